@@ -1,0 +1,50 @@
+Partial Class FrmAusUms
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents SqlDataAdapter1 As System.Data.SqlClient.SqlDataAdapter
+    Friend WithEvents SqlSelectCommand1 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlInsertCommand1 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlUpdateCommand1 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlDeleteCommand1 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlConnection1 As System.Data.SqlClient.SqlConnection
+    Friend WithEvents DsVonProjekt1 As branevo.SIEMI2023.Auswertungen.dsVonProjekt
+    Friend WithEvents SqlDataAdapter2 As System.Data.SqlClient.SqlDataAdapter
+    Friend WithEvents SqlSelectCommand2 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlInsertCommand2 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlUpdateCommand2 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlDeleteCommand2 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents DsBisProjekt1 As branevo.SIEMI2023.Auswertungen.dsBisProjekt
+    Friend WithEvents RbSortHon As System.Windows.Forms.RadioButton
+    Friend WithEvents RbSortPro As System.Windows.Forms.RadioButton
+    Friend WithEvents CbAllePro As System.Windows.Forms.CheckBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents CbAkonto As System.Windows.Forms.CheckBox
+    Friend WithEvents LblProGru As System.Windows.Forms.Label
+    Friend WithEvents LblBisProNr As System.Windows.Forms.Label
+    Friend WithEvents LblVonProNr As System.Windows.Forms.Label
+    Friend WithEvents LblbPro As System.Windows.Forms.Label
+    Friend WithEvents LblVonPro As System.Windows.Forms.Label
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents CbDirekt As System.Windows.Forms.CheckBox
+    Friend WithEvents Cbnverr As System.Windows.Forms.CheckBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents RbAuf As System.Windows.Forms.RadioButton
+    Friend WithEvents RbAb As System.Windows.Forms.RadioButton
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents BtnQuit As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnOK As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents CmbBisProNr As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbVonProNr As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbBisPro As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbVonPro As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents DtpBisDat As Infragistics.Win.UltraWinEditors.UltraDateTimeEditor
+    Friend WithEvents DtpVonDat As Infragistics.Win.UltraWinEditors.UltraDateTimeEditor
+    Friend WithEvents CmbAbteilung As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbVonMit As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbBisMit As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbZust As Infragistics.Win.UltraWinEditors.UltraComboEditor
+End Class

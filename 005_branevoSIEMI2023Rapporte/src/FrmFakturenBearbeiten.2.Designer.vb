@@ -1,0 +1,4 @@
+Partial Class FrmFakturenBearbeiten
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class FrmFakturenFakturieren
+    Inherits System.Windows.Forms.Form
+
+End Class

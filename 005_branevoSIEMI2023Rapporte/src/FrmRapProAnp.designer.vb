@@ -1,0 +1,602 @@
+Partial Class FrmRapProAnp
+    Inherits System.Windows.Forms.Form
+
+    'Form überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Wird vom Windows Form-Designer benötigt.
+    Private components As System.ComponentModel.IContainer
+
+    'Hinweis: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
+    'Das Bearbeiten ist mit dem Windows Form-Designer möglich.
+    'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmRapProAnp))
+        Dim Appearance1 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance
+        Dim Appearance2 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance
+        Dim Appearance3 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance
+        Dim Appearance4 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance
+        Dim Appearance5 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance
+        Dim Appearance6 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance
+        Dim Appearance7 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance
+        Dim Appearance8 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance
+        Dim Appearance9 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance
+        Dim Appearance10 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance
+        Dim Appearance11 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance
+        Me.Label8 = New System.Windows.Forms.Label
+        Me.Label9 = New System.Windows.Forms.Label
+        Me.Label11 = New System.Windows.Forms.Label
+        Me.Label10 = New System.Windows.Forms.Label
+        Me.LblBisProNr = New System.Windows.Forms.Label
+        Me.LblVonProNr = New System.Windows.Forms.Label
+        Me.DsBisProjekt1 = New branevo.SIEMI2023.Rapporte.dsBisProjekt
+        Me.DsVonProjekt1 = New branevo.SIEMI2023.Rapporte.DsVonProjekt
+        Me.LblBisPro = New System.Windows.Forms.Label
+        Me.LblVonPro = New System.Windows.Forms.Label
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.LblKurzz = New System.Windows.Forms.Label
+        Me.LbRapJahr = New System.Windows.Forms.Label
+        Me.SqlDataAdapter1 = New System.Data.SqlClient.SqlDataAdapter
+        Me.SqlDeleteCommand1 = New System.Data.SqlClient.SqlCommand
+        Me.SqlConnection1 = New System.Data.SqlClient.SqlConnection
+        Me.SqlSelectCommand1 = New System.Data.SqlClient.SqlCommand
+        Me.SqlUpdateCommand1 = New System.Data.SqlClient.SqlCommand
+        Me.SqlDataAdapter2 = New System.Data.SqlClient.SqlDataAdapter
+        Me.SqlDeleteCommand2 = New System.Data.SqlClient.SqlCommand
+        Me.SqlInsertCommand2 = New System.Data.SqlClient.SqlCommand
+        Me.SqlSelectCommand2 = New System.Data.SqlClient.SqlCommand
+        Me.SqlUpdateCommand2 = New System.Data.SqlClient.SqlCommand
+        Me.BtnQuit = New Infragistics.Win.Misc.UltraButton
+        Me.BtnOK = New Infragistics.Win.Misc.UltraButton
+        Me.CmbNachProNr = New Infragistics.Win.UltraWinEditors.UltraComboEditor
+        Me.CmbVonProNr = New Infragistics.Win.UltraWinEditors.UltraComboEditor
+        Me.CmbNachPro = New Infragistics.Win.UltraWinEditors.UltraComboEditor
+        Me.CmbVonPro = New Infragistics.Win.UltraWinEditors.UltraComboEditor
+        Me.TxtJahr = New Infragistics.Win.UltraWinEditors.UltraTextEditor
+        Me.CmbVonMit = New Infragistics.Win.UltraWinEditors.UltraComboEditor
+        Me.CmbBisMit = New Infragistics.Win.UltraWinEditors.UltraComboEditor
+        Me.DtpBisDat = New Infragistics.Win.UltraWinEditors.UltraDateTimeEditor
+        Me.DtpVonDat = New Infragistics.Win.UltraWinEditors.UltraDateTimeEditor
+        Me.CmbBisLst = New Infragistics.Win.UltraWinEditors.UltraComboEditor
+        Me.CmbVonLst = New Infragistics.Win.UltraWinEditors.UltraComboEditor
+        Me.GroupBox2 = New System.Windows.Forms.GroupBox
+        Me.RbBudget = New System.Windows.Forms.RadioButton
+        Me.RbAufgaben = New System.Windows.Forms.RadioButton
+        Me.RbOffene = New System.Windows.Forms.RadioButton
+        CType(Me.DsBisProjekt1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.DsVonProjekt1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.CmbNachProNr, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.CmbVonProNr, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.CmbNachPro, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.CmbVonPro, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.TxtJahr, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.CmbVonMit, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.CmbBisMit, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.DtpBisDat, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.DtpVonDat, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.CmbBisLst, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.CmbVonLst, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.GroupBox2.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Label8
+        '
+        Me.Label8.Location = New System.Drawing.Point(8, 116)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(104, 20)
+        Me.Label8.TabIndex = 225
+        Me.Label8.Text = "bis Leistungscode"
+        Me.Label8.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'Label9
+        '
+        Me.Label9.Location = New System.Drawing.Point(8, 91)
+        Me.Label9.Name = "Label9"
+        Me.Label9.Size = New System.Drawing.Size(104, 20)
+        Me.Label9.TabIndex = 224
+        Me.Label9.Text = "von Leistungscode"
+        Me.Label9.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'Label11
+        '
+        Me.Label11.Location = New System.Drawing.Point(242, 166)
+        Me.Label11.Name = "Label11"
+        Me.Label11.Size = New System.Drawing.Size(24, 20)
+        Me.Label11.TabIndex = 220
+        Me.Label11.Text = "bis"
+        Me.Label11.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'Label10
+        '
+        Me.Label10.Location = New System.Drawing.Point(8, 166)
+        Me.Label10.Name = "Label10"
+        Me.Label10.Size = New System.Drawing.Size(104, 20)
+        Me.Label10.TabIndex = 219
+        Me.Label10.Text = "Zeitbereich"
+        Me.Label10.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'LblBisProNr
+        '
+        Me.LblBisProNr.Location = New System.Drawing.Point(516, 238)
+        Me.LblBisProNr.Name = "LblBisProNr"
+        Me.LblBisProNr.Size = New System.Drawing.Size(96, 20)
+        Me.LblBisProNr.TabIndex = 218
+        Me.LblBisProNr.Text = "bis Projekt Nr."
+        Me.LblBisProNr.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'LblVonProNr
+        '
+        Me.LblVonProNr.Location = New System.Drawing.Point(516, 214)
+        Me.LblVonProNr.Name = "LblVonProNr"
+        Me.LblVonProNr.Size = New System.Drawing.Size(96, 20)
+        Me.LblVonProNr.TabIndex = 217
+        Me.LblVonProNr.Text = "von Projekt Nr."
+        Me.LblVonProNr.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'DsBisProjekt1
+        '
+        Me.DsBisProjekt1.DataSetName = "dsBisProjekt"
+        Me.DsBisProjekt1.Locale = New System.Globalization.CultureInfo("de-CH")
+        Me.DsBisProjekt1.SchemaSerializationMode = System.Data.SchemaSerializationMode.IncludeSchema
+        '
+        'DsVonProjekt1
+        '
+        Me.DsVonProjekt1.DataSetName = "dsVonProjekt"
+        Me.DsVonProjekt1.Locale = New System.Globalization.CultureInfo("de-CH")
+        Me.DsVonProjekt1.SchemaSerializationMode = System.Data.SchemaSerializationMode.IncludeSchema
+        '
+        'LblBisPro
+        '
+        Me.LblBisPro.Location = New System.Drawing.Point(8, 239)
+        Me.LblBisPro.Name = "LblBisPro"
+        Me.LblBisPro.Size = New System.Drawing.Size(96, 20)
+        Me.LblBisPro.TabIndex = 216
+        Me.LblBisPro.Text = "nach Projekt"
+        Me.LblBisPro.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'LblVonPro
+        '
+        Me.LblVonPro.Location = New System.Drawing.Point(8, 215)
+        Me.LblVonPro.Name = "LblVonPro"
+        Me.LblVonPro.Size = New System.Drawing.Size(96, 20)
+        Me.LblVonPro.TabIndex = 215
+        Me.LblVonPro.Text = "von Projekt"
+        Me.LblVonPro.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'Label1
+        '
+        Me.Label1.Location = New System.Drawing.Point(8, 63)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(96, 20)
+        Me.Label1.TabIndex = 214
+        Me.Label1.Text = "bis Mitarbeiter"
+        Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'LblKurzz
+        '
+        Me.LblKurzz.Location = New System.Drawing.Point(8, 41)
+        Me.LblKurzz.Name = "LblKurzz"
+        Me.LblKurzz.Size = New System.Drawing.Size(96, 20)
+        Me.LblKurzz.TabIndex = 213
+        Me.LblKurzz.Text = "von Mitarbeiter"
+        Me.LblKurzz.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'LbRapJahr
+        '
+        Me.LbRapJahr.Location = New System.Drawing.Point(8, 141)
+        Me.LbRapJahr.Name = "LbRapJahr"
+        Me.LbRapJahr.Size = New System.Drawing.Size(104, 20)
+        Me.LbRapJahr.TabIndex = 221
+        Me.LbRapJahr.Text = "Rapport Jahr"
+        Me.LbRapJahr.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'SqlDataAdapter1
+        '
+        Me.SqlDataAdapter1.DeleteCommand = Me.SqlDeleteCommand1
+        Me.SqlDataAdapter1.SelectCommand = Me.SqlSelectCommand1
+        Me.SqlDataAdapter1.TableMappings.AddRange(New System.Data.Common.DataTableMapping() {New System.Data.Common.DataTableMapping("Table", "mProjekte", New System.Data.Common.DataColumnMapping() {New System.Data.Common.DataColumnMapping("ProjekteId", "ProjekteId"), New System.Data.Common.DataColumnMapping("FirmaId", "FirmaId"), New System.Data.Common.DataColumnMapping("ProjekteCode", "ProjekteCode"), New System.Data.Common.DataColumnMapping("ProjekteNummer", "ProjekteNummer")})})
+        Me.SqlDataAdapter1.UpdateCommand = Me.SqlUpdateCommand1
+        '
+        'SqlDeleteCommand1
+        '
+        Me.SqlDeleteCommand1.CommandText = resources.GetString("SqlDeleteCommand1.CommandText")
+        Me.SqlDeleteCommand1.Connection = Me.SqlConnection1
+        Me.SqlDeleteCommand1.Parameters.AddRange(New System.Data.SqlClient.SqlParameter() {New System.Data.SqlClient.SqlParameter("@Original_ProjekteId", System.Data.SqlDbType.Int, 4, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "ProjekteId", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@Original_FirmaId", System.Data.SqlDbType.Int, 4, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "FirmaId", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@Original_ProjekteCode", System.Data.SqlDbType.VarChar, 0, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "ProjekteCode", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@IsNull_ProjekteNummer", System.Data.SqlDbType.Int, 4, System.Data.ParameterDirection.Input, CType(0, Byte), CType(0, Byte), "ProjekteNummer", System.Data.DataRowVersion.Original, True, Nothing, "", "", ""), New System.Data.SqlClient.SqlParameter("@Original_ProjekteNummer", System.Data.SqlDbType.VarChar, 0, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "ProjekteNummer", System.Data.DataRowVersion.Original, Nothing)})
+        '
+        'SqlConnection1
+        '
+        Me.SqlConnection1.ConnectionString = "Data Source=dbserver.example;Initial Catalog=SIEMI_Muster80;Integrated Security=True"
+        Me.SqlConnection1.FireInfoMessageEventOnUserErrors = False
+        '
+        'SqlSelectCommand1
+        '
+        Me.SqlSelectCommand1.CommandText = "SELECT        ProjekteId, FirmaId, ProjekteCode, ProjekteNummer" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "FROM            mProjekte"
+        Me.SqlSelectCommand1.Connection = Me.SqlConnection1
+        '
+        'SqlUpdateCommand1
+        '
+        Me.SqlUpdateCommand1.CommandText = resources.GetString("SqlUpdateCommand1.CommandText")
+        Me.SqlUpdateCommand1.Connection = Me.SqlConnection1
+        Me.SqlUpdateCommand1.Parameters.AddRange(New System.Data.SqlClient.SqlParameter() {New System.Data.SqlClient.SqlParameter("@FirmaId", System.Data.SqlDbType.Int, 4, "FirmaId"), New System.Data.SqlClient.SqlParameter("@ProjekteCode", System.Data.SqlDbType.VarChar, 0, "ProjekteCode"), New System.Data.SqlClient.SqlParameter("@ProjekteNummer", System.Data.SqlDbType.VarChar, 0, "ProjekteNummer"), New System.Data.SqlClient.SqlParameter("@Original_ProjekteId", System.Data.SqlDbType.Int, 4, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "ProjekteId", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@Original_FirmaId", System.Data.SqlDbType.Int, 4, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "FirmaId", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@Original_ProjekteCode", System.Data.SqlDbType.VarChar, 0, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "ProjekteCode", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@IsNull_ProjekteNummer", System.Data.SqlDbType.Int, 4, System.Data.ParameterDirection.Input, CType(0, Byte), CType(0, Byte), "ProjekteNummer", System.Data.DataRowVersion.Original, True, Nothing, "", "", ""), New System.Data.SqlClient.SqlParameter("@Original_ProjekteNummer", System.Data.SqlDbType.VarChar, 0, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "ProjekteNummer", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@ProjekteId", System.Data.SqlDbType.Int, 4, "ProjekteId")})
+        '
+        'SqlDataAdapter2
+        '
+        Me.SqlDataAdapter2.DeleteCommand = Me.SqlDeleteCommand2
+        Me.SqlDataAdapter2.InsertCommand = Me.SqlInsertCommand2
+        Me.SqlDataAdapter2.SelectCommand = Me.SqlSelectCommand2
+        Me.SqlDataAdapter2.TableMappings.AddRange(New System.Data.Common.DataTableMapping() {New System.Data.Common.DataTableMapping("Table", "mProjekte", New System.Data.Common.DataColumnMapping() {New System.Data.Common.DataColumnMapping("ProjekteId", "ProjekteId"), New System.Data.Common.DataColumnMapping("FirmaId", "FirmaId"), New System.Data.Common.DataColumnMapping("ProjekteCode", "ProjekteCode"), New System.Data.Common.DataColumnMapping("ProjekteNummer", "ProjekteNummer")})})
+        Me.SqlDataAdapter2.UpdateCommand = Me.SqlUpdateCommand2
+        '
+        'SqlDeleteCommand2
+        '
+        Me.SqlDeleteCommand2.CommandText = resources.GetString("SqlDeleteCommand2.CommandText")
+        Me.SqlDeleteCommand2.Connection = Me.SqlConnection1
+        Me.SqlDeleteCommand2.Parameters.AddRange(New System.Data.SqlClient.SqlParameter() {New System.Data.SqlClient.SqlParameter("@Original_ProjekteId", System.Data.SqlDbType.Int, 4, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "ProjekteId", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@Original_FirmaId", System.Data.SqlDbType.Int, 4, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "FirmaId", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@Original_ProjekteCode", System.Data.SqlDbType.VarChar, 50, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "ProjekteCode", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@Original_ProjekteNummer", System.Data.SqlDbType.VarChar, 10, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "ProjekteNummer", System.Data.DataRowVersion.Original, Nothing)})
+        '
+        'SqlInsertCommand2
+        '
+        Me.SqlInsertCommand2.CommandText = resources.GetString("SqlInsertCommand2.CommandText")
+        Me.SqlInsertCommand2.Connection = Me.SqlConnection1
+        Me.SqlInsertCommand2.Parameters.AddRange(New System.Data.SqlClient.SqlParameter() {New System.Data.SqlClient.SqlParameter("@FirmaId", System.Data.SqlDbType.Int, 4, "FirmaId"), New System.Data.SqlClient.SqlParameter("@ProjekteCode", System.Data.SqlDbType.VarChar, 50, "ProjekteCode"), New System.Data.SqlClient.SqlParameter("@ProjekteNummer", System.Data.SqlDbType.VarChar, 10, "ProjekteNummer")})
+        '
+        'SqlSelectCommand2
+        '
+        Me.SqlSelectCommand2.CommandText = "SELECT ProjekteId, FirmaId, ProjekteCode, ProjekteNummer FROM mProjekte"
+        Me.SqlSelectCommand2.Connection = Me.SqlConnection1
+        '
+        'SqlUpdateCommand2
+        '
+        Me.SqlUpdateCommand2.CommandText = resources.GetString("SqlUpdateCommand2.CommandText")
+        Me.SqlUpdateCommand2.Connection = Me.SqlConnection1
+        Me.SqlUpdateCommand2.Parameters.AddRange(New System.Data.SqlClient.SqlParameter() {New System.Data.SqlClient.SqlParameter("@FirmaId", System.Data.SqlDbType.Int, 4, "FirmaId"), New System.Data.SqlClient.SqlParameter("@ProjekteCode", System.Data.SqlDbType.VarChar, 50, "ProjekteCode"), New System.Data.SqlClient.SqlParameter("@ProjekteNummer", System.Data.SqlDbType.VarChar, 10, "ProjekteNummer"), New System.Data.SqlClient.SqlParameter("@Original_ProjekteId", System.Data.SqlDbType.Int, 4, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "ProjekteId", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@Original_FirmaId", System.Data.SqlDbType.Int, 4, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "FirmaId", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@Original_ProjekteCode", System.Data.SqlDbType.VarChar, 50, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "ProjekteCode", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@Original_ProjekteNummer", System.Data.SqlDbType.VarChar, 10, System.Data.ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "ProjekteNummer", System.Data.DataRowVersion.Original, Nothing), New System.Data.SqlClient.SqlParameter("@ProjekteId", System.Data.SqlDbType.Int, 4, "ProjekteId")})
+        '
+        'BtnQuit
+        '
+        Me.BtnQuit.ButtonStyle = Infragistics.Win.UIElementButtonStyle.VisualStudio2005Button
+        Me.BtnQuit.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.BtnQuit.Location = New System.Drawing.Point(209, 10)
+        Me.BtnQuit.Name = "BtnQuit"
+        Me.BtnQuit.Size = New System.Drawing.Size(75, 23)
+        Me.BtnQuit.TabIndex = 21
+        Me.BtnQuit.Text = "&Schliessen"
+        Me.BtnQuit.UseAppStyling = False
+        Me.BtnQuit.UseOsThemes = Infragistics.Win.DefaultableBoolean.[False]
+        '
+        'BtnOK
+        '
+        Me.BtnOK.ButtonStyle = Infragistics.Win.UIElementButtonStyle.VisualStudio2005Button
+        Me.BtnOK.Location = New System.Drawing.Point(128, 10)
+        Me.BtnOK.Name = "BtnOK"
+        Me.BtnOK.Size = New System.Drawing.Size(75, 23)
+        Me.BtnOK.TabIndex = 20
+        Me.BtnOK.Text = "&OK"
+        Me.BtnOK.UseAppStyling = False
+        Me.BtnOK.UseOsThemes = Infragistics.Win.DefaultableBoolean.[False]
+        '
+        'CmbNachProNr
+        '
+        Appearance1.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbNachProNr.Appearance = Appearance1
+        Me.CmbNachProNr.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend
+        Me.CmbNachProNr.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbNachProNr.DataMember = "mProjekte"
+        Me.CmbNachProNr.DataSource = Me.DsBisProjekt1
+        Me.CmbNachProNr.DisplayMember = "ProjekteNummer"
+        Me.CmbNachProNr.HasMRUList = True
+        Me.CmbNachProNr.LimitToList = True
+        Me.CmbNachProNr.Location = New System.Drawing.Point(620, 240)
+        Me.CmbNachProNr.MaxLength = 50
+        Me.CmbNachProNr.Name = "CmbNachProNr"
+        Me.CmbNachProNr.Size = New System.Drawing.Size(120, 19)
+        Me.CmbNachProNr.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending
+        Me.CmbNachProNr.TabIndex = 10
+        Me.CmbNachProNr.UseFlatMode = Infragistics.Win.DefaultableBoolean.[True]
+        Me.CmbNachProNr.ValueMember = "ProjekteId"
+        '
+        'CmbVonProNr
+        '
+        Appearance2.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbVonProNr.Appearance = Appearance2
+        Me.CmbVonProNr.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend
+        Me.CmbVonProNr.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbVonProNr.DataMember = "mProjekte"
+        Me.CmbVonProNr.DataSource = Me.DsVonProjekt1
+        Me.CmbVonProNr.DisplayMember = "ProjekteNummer"
+        Me.CmbVonProNr.HasMRUList = True
+        Me.CmbVonProNr.LimitToList = True
+        Me.CmbVonProNr.Location = New System.Drawing.Point(620, 215)
+        Me.CmbVonProNr.MaxLength = 50
+        Me.CmbVonProNr.Name = "CmbVonProNr"
+        Me.CmbVonProNr.Size = New System.Drawing.Size(120, 19)
+        Me.CmbVonProNr.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending
+        Me.CmbVonProNr.TabIndex = 8
+        Me.CmbVonProNr.UseFlatMode = Infragistics.Win.DefaultableBoolean.[True]
+        Me.CmbVonProNr.ValueMember = "ProjekteId"
+        '
+        'CmbNachPro
+        '
+        Appearance3.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbNachPro.Appearance = Appearance3
+        Me.CmbNachPro.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend
+        Me.CmbNachPro.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbNachPro.DataMember = "mProjekte"
+        Me.CmbNachPro.DataSource = Me.DsBisProjekt1
+        Me.CmbNachPro.DisplayMember = "ProjekteCode"
+        Me.CmbNachPro.HasMRUList = True
+        Me.CmbNachPro.LimitToList = True
+        Me.CmbNachPro.Location = New System.Drawing.Point(128, 240)
+        Me.CmbNachPro.MaxLength = 50
+        Me.CmbNachPro.Name = "CmbNachPro"
+        Me.CmbNachPro.Nullable = False
+        Me.CmbNachPro.Size = New System.Drawing.Size(370, 19)
+        Me.CmbNachPro.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending
+        Me.CmbNachPro.TabIndex = 9
+        Me.CmbNachPro.UseFlatMode = Infragistics.Win.DefaultableBoolean.[True]
+        Me.CmbNachPro.ValueMember = "ProjekteId"
+        '
+        'CmbVonPro
+        '
+        Appearance4.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbVonPro.Appearance = Appearance4
+        Me.CmbVonPro.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend
+        Me.CmbVonPro.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbVonPro.DataMember = "mProjekte"
+        Me.CmbVonPro.DataSource = Me.DsVonProjekt1
+        Me.CmbVonPro.DisplayMember = "ProjekteCode"
+        Me.CmbVonPro.HasMRUList = True
+        Me.CmbVonPro.LimitToList = True
+        Me.CmbVonPro.Location = New System.Drawing.Point(128, 216)
+        Me.CmbVonPro.MaxLength = 50
+        Me.CmbVonPro.Name = "CmbVonPro"
+        Me.CmbVonPro.Nullable = False
+        Me.CmbVonPro.Size = New System.Drawing.Size(370, 19)
+        Me.CmbVonPro.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending
+        Me.CmbVonPro.TabIndex = 7
+        Me.CmbVonPro.UseFlatMode = Infragistics.Win.DefaultableBoolean.[True]
+        Me.CmbVonPro.ValueMember = "ProjekteId"
+        '
+        'TxtJahr
+        '
+        Appearance5.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.TxtJahr.Appearance = Appearance5
+        Me.TxtJahr.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.TxtJahr.BorderStyle = Infragistics.Win.UIElementBorderStyle.Solid
+        Me.TxtJahr.Location = New System.Drawing.Point(128, 142)
+        Me.TxtJahr.MaxLength = 2
+        Me.TxtJahr.Name = "TxtJahr"
+        Me.TxtJahr.Size = New System.Drawing.Size(36, 19)
+        Me.TxtJahr.TabIndex = 4
+        '
+        'CmbVonMit
+        '
+        Appearance6.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbVonMit.Appearance = Appearance6
+        Me.CmbVonMit.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend
+        Me.CmbVonMit.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbVonMit.HasMRUList = True
+        Me.CmbVonMit.LimitToList = True
+        Me.CmbVonMit.Location = New System.Drawing.Point(128, 42)
+        Me.CmbVonMit.MaxLength = 6
+        Me.CmbVonMit.Name = "CmbVonMit"
+        Me.CmbVonMit.Nullable = False
+        Me.CmbVonMit.Size = New System.Drawing.Size(96, 19)
+        Me.CmbVonMit.TabIndex = 0
+        Me.CmbVonMit.UseFlatMode = Infragistics.Win.DefaultableBoolean.[True]
+        '
+        'CmbBisMit
+        '
+        Appearance7.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbBisMit.Appearance = Appearance7
+        Me.CmbBisMit.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend
+        Me.CmbBisMit.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbBisMit.HasMRUList = True
+        Me.CmbBisMit.LimitToList = True
+        Me.CmbBisMit.Location = New System.Drawing.Point(128, 67)
+        Me.CmbBisMit.MaxLength = 6
+        Me.CmbBisMit.Name = "CmbBisMit"
+        Me.CmbBisMit.Nullable = False
+        Me.CmbBisMit.Size = New System.Drawing.Size(96, 19)
+        Me.CmbBisMit.TabIndex = 1
+        Me.CmbBisMit.UseFlatMode = Infragistics.Win.DefaultableBoolean.[True]
+        '
+        'DtpBisDat
+        '
+        Me.DtpBisDat.AlphaBlendMode = Infragistics.Win.AlphaBlendMode.Disabled
+        Appearance8.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.DtpBisDat.Appearance = Appearance8
+        Me.DtpBisDat.Location = New System.Drawing.Point(292, 167)
+        Me.DtpBisDat.Name = "DtpBisDat"
+        Me.DtpBisDat.PromptChar = Global.Microsoft.VisualBasic.ChrW(32)
+        Me.DtpBisDat.Size = New System.Drawing.Size(92, 19)
+        Me.DtpBisDat.TabIndex = 6
+        Me.DtpBisDat.UseFlatMode = Infragistics.Win.DefaultableBoolean.[True]
+        '
+        'DtpVonDat
+        '
+        Me.DtpVonDat.AlphaBlendMode = Infragistics.Win.AlphaBlendMode.Disabled
+        Appearance9.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.DtpVonDat.Appearance = Appearance9
+        Me.DtpVonDat.Location = New System.Drawing.Point(128, 167)
+        Me.DtpVonDat.Name = "DtpVonDat"
+        Me.DtpVonDat.PromptChar = Global.Microsoft.VisualBasic.ChrW(32)
+        Me.DtpVonDat.Size = New System.Drawing.Size(92, 19)
+        Me.DtpVonDat.TabIndex = 5
+        Me.DtpVonDat.UseFlatMode = Infragistics.Win.DefaultableBoolean.[True]
+        '
+        'CmbBisLst
+        '
+        Appearance10.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbBisLst.Appearance = Appearance10
+        Me.CmbBisLst.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend
+        Me.CmbBisLst.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbBisLst.HasMRUList = True
+        Me.CmbBisLst.LimitToList = True
+        Me.CmbBisLst.Location = New System.Drawing.Point(128, 117)
+        Me.CmbBisLst.MaxLength = 50
+        Me.CmbBisLst.Name = "CmbBisLst"
+        Me.CmbBisLst.Nullable = False
+        Me.CmbBisLst.Size = New System.Drawing.Size(370, 19)
+        Me.CmbBisLst.TabIndex = 3
+        Me.CmbBisLst.UseFlatMode = Infragistics.Win.DefaultableBoolean.[True]
+        '
+        'CmbVonLst
+        '
+        Appearance11.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbVonLst.Appearance = Appearance11
+        Me.CmbVonLst.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend
+        Me.CmbVonLst.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
+        Me.CmbVonLst.HasMRUList = True
+        Me.CmbVonLst.LimitToList = True
+        Me.CmbVonLst.Location = New System.Drawing.Point(128, 92)
+        Me.CmbVonLst.MaxLength = 50
+        Me.CmbVonLst.Name = "CmbVonLst"
+        Me.CmbVonLst.Nullable = False
+        Me.CmbVonLst.Size = New System.Drawing.Size(370, 19)
+        Me.CmbVonLst.TabIndex = 2
+        Me.CmbVonLst.UseFlatMode = Infragistics.Win.DefaultableBoolean.[True]
+        '
+        'GroupBox2
+        '
+        Me.GroupBox2.Controls.Add(Me.RbBudget)
+        Me.GroupBox2.Controls.Add(Me.RbAufgaben)
+        Me.GroupBox2.Controls.Add(Me.RbOffene)
+        Me.GroupBox2.Location = New System.Drawing.Point(519, 42)
+        Me.GroupBox2.Name = "GroupBox2"
+        Me.GroupBox2.Size = New System.Drawing.Size(221, 96)
+        Me.GroupBox2.TabIndex = 11
+        Me.GroupBox2.TabStop = False
+        Me.GroupBox2.Text = "Leistungen"
+        '
+        'RbBudget
+        '
+        Me.RbBudget.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.RbBudget.Location = New System.Drawing.Point(16, 63)
+        Me.RbBudget.Name = "RbBudget"
+        Me.RbBudget.Size = New System.Drawing.Size(154, 24)
+        Me.RbBudget.TabIndex = 14
+        Me.RbBudget.Text = "Budget"
+        '
+        'RbAufgaben
+        '
+        Me.RbAufgaben.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.RbAufgaben.Location = New System.Drawing.Point(16, 41)
+        Me.RbAufgaben.Name = "RbAufgaben"
+        Me.RbAufgaben.Size = New System.Drawing.Size(154, 24)
+        Me.RbAufgaben.TabIndex = 13
+        Me.RbAufgaben.Text = "Aufgaben"
+        '
+        'RbOffene
+        '
+        Me.RbOffene.Checked = True
+        Me.RbOffene.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.RbOffene.Location = New System.Drawing.Point(16, 19)
+        Me.RbOffene.Name = "RbOffene"
+        Me.RbOffene.Size = New System.Drawing.Size(154, 24)
+        Me.RbOffene.TabIndex = 12
+        Me.RbOffene.TabStop = True
+        Me.RbOffene.Text = "offene Leistungen"
+        '
+        'FrmRapProAnp
+        '
+        Me.AcceptButton = Me.BtnOK
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.CancelButton = Me.BtnQuit
+        Me.ClientSize = New System.Drawing.Size(778, 279)
+        Me.Controls.Add(Me.GroupBox2)
+        Me.Controls.Add(Me.DtpBisDat)
+        Me.Controls.Add(Me.DtpVonDat)
+        Me.Controls.Add(Me.CmbBisLst)
+        Me.Controls.Add(Me.CmbVonLst)
+        Me.Controls.Add(Me.TxtJahr)
+        Me.Controls.Add(Me.CmbVonMit)
+        Me.Controls.Add(Me.CmbBisMit)
+        Me.Controls.Add(Me.CmbNachProNr)
+        Me.Controls.Add(Me.CmbVonProNr)
+        Me.Controls.Add(Me.CmbNachPro)
+        Me.Controls.Add(Me.CmbVonPro)
+        Me.Controls.Add(Me.BtnQuit)
+        Me.Controls.Add(Me.BtnOK)
+        Me.Controls.Add(Me.Label8)
+        Me.Controls.Add(Me.Label9)
+        Me.Controls.Add(Me.Label11)
+        Me.Controls.Add(Me.Label10)
+        Me.Controls.Add(Me.LblBisProNr)
+        Me.Controls.Add(Me.LblVonProNr)
+        Me.Controls.Add(Me.LblBisPro)
+        Me.Controls.Add(Me.LblVonPro)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.LblKurzz)
+        Me.Controls.Add(Me.LbRapJahr)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "FrmRapProAnp"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Rapporte - Projektdaten verschieben"
+        CType(Me.DsBisProjekt1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.DsVonProjekt1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.CmbNachProNr, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.CmbVonProNr, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.CmbNachPro, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.CmbVonPro, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.TxtJahr, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.CmbVonMit, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.CmbBisMit, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.DtpBisDat, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.DtpVonDat, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.CmbBisLst, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.CmbVonLst, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.GroupBox2.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents LblBisProNr As System.Windows.Forms.Label
+    Friend WithEvents LblVonProNr As System.Windows.Forms.Label
+    Friend WithEvents LblBisPro As System.Windows.Forms.Label
+    Friend WithEvents LblVonPro As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents LblKurzz As System.Windows.Forms.Label
+    Friend WithEvents LbRapJahr As System.Windows.Forms.Label
+    Friend WithEvents SqlDataAdapter1 As System.Data.SqlClient.SqlDataAdapter
+    Friend WithEvents SqlSelectCommand1 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlUpdateCommand1 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlDeleteCommand1 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlConnection1 As System.Data.SqlClient.SqlConnection
+    Friend WithEvents SqlDataAdapter2 As System.Data.SqlClient.SqlDataAdapter
+    Friend WithEvents SqlSelectCommand2 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlInsertCommand2 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlUpdateCommand2 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlDeleteCommand2 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents DsVonProjekt1 As branevo.SIEMI2023.Rapporte.DsVonProjekt
+    Friend WithEvents DsBisProjekt1 As branevo.SIEMI2023.Rapporte.dsBisProjekt
+    Friend WithEvents BtnQuit As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnOK As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents CmbNachProNr As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbVonProNr As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbNachPro As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbVonPro As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents TxtJahr As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents CmbVonMit As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents DtpBisDat As Infragistics.Win.UltraWinEditors.UltraDateTimeEditor
+    Friend WithEvents DtpVonDat As Infragistics.Win.UltraWinEditors.UltraDateTimeEditor
+    Friend WithEvents CmbBisLst As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbVonLst As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents RbBudget As System.Windows.Forms.RadioButton
+    Friend WithEvents RbAufgaben As System.Windows.Forms.RadioButton
+    Friend WithEvents RbOffene As System.Windows.Forms.RadioButton
+    Friend WithEvents CmbBisMit As Infragistics.Win.UltraWinEditors.UltraComboEditor
+
+End Class

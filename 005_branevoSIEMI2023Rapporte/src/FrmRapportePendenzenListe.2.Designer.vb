@@ -1,0 +1,51 @@
+Partial Public Class FrmRapportePendenzenListe
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CmbSachbearbeiter As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents TxtUpdatedBy As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents CmTop As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CmDatumEingang As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CmWiederholungAnzMte As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CmDatumErfasst As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CmMonat1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CmMonat2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CmFallNr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CmJahr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CmUpdatedDate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CmDatumNeu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CbFensterPendenzenAus As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents BtnQuit2 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnCopy2 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnDelete2 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnPrint2 As System.Windows.Forms.Button
+    Friend WithEvents CmbProjektNummerSuche As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbProjektCodeSuche As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents LbProNrSuche As System.Windows.Forms.Label
+    Friend WithEvents LbProSuche As System.Windows.Forms.Label
+    Friend WithEvents BtnErledigt As System.Windows.Forms.Button
+    Friend WithEvents BtnEingang As System.Windows.Forms.Button
+    Friend WithEvents LbPrioritaet As System.Windows.Forms.Label
+    Friend WithEvents CmbPrioritaet As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents UneAusbAnzTage As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents LbAusbAnzTage As System.Windows.Forms.Label
+    Friend WithEvents CmAusblendenNachTage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PanelInfo As System.Windows.Forms.Panel
+    Friend WithEvents LblProInfo As System.Windows.Forms.ListBox
+    Friend WithEvents BtnErfassung As System.Windows.Forms.Button
+    Friend WithEvents TxtNeu As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents CmbAbteilung As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents CmbVerantwortlicher As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents BtnErledigtNein As System.Windows.Forms.Button
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents CmbAbteilung3 As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents LbAbtSuche As System.Windows.Forms.Label
+    Friend WithEvents BtnQuit3 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnCopy3 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnDelete3 As Infragistics.Win.Misc.UltraButton
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class FrmAdmin
+    Inherits System.Windows.Forms.Form
+
+End Class

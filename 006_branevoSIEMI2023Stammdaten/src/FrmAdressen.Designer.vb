@@ -1,0 +1,51 @@
+Partial Class FrmAdressen
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BtnNext3 As System.Windows.Forms.Button
+    Friend WithEvents LblCode3 As System.Windows.Forms.Label
+    Friend WithEvents TabPage7 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage6 As System.Windows.Forms.TabPage
+    Friend WithEvents BtnAlle6 As System.Windows.Forms.Button
+    Friend WithEvents LblCode6 As System.Windows.Forms.Label
+    Friend WithEvents BtnFirst5 As System.Windows.Forms.Button
+    Friend WithEvents BtnPrev5 As System.Windows.Forms.Button
+    Friend WithEvents BtnNext5 As System.Windows.Forms.Button
+    Friend WithEvents LblSuchschluessel5 As System.Windows.Forms.Label
+    Friend WithEvents LblSuch5 As System.Windows.Forms.Label
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents LblCode5 As System.Windows.Forms.Label
+    Friend WithEvents BtnAdresse5 As System.Windows.Forms.Button
+    Friend WithEvents BtnLast5 As System.Windows.Forms.Button
+    Friend WithEvents BtnWord As System.Windows.Forms.Button
+    Friend WithEvents BtnExcel As System.Windows.Forms.Button
+    Friend WithEvents BtnText As System.Windows.Forms.Button
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents BtnDelSucheBem As System.Windows.Forms.Button
+    Friend WithEvents Panel3UAdr As System.Windows.Forms.Panel
+    Friend WithEvents LbAdresse As System.Windows.Forms.Label
+    Friend WithEvents LblSuchschluesselSuche As System.Windows.Forms.Label
+    Friend WithEvents LblSuchBem As System.Windows.Forms.Label
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents ToolTip2 As System.Windows.Forms.ToolTip
+    Friend WithEvents BtnProjekte As System.Windows.Forms.Button
+    Friend WithEvents BtnClose As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnDel As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnNeu As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnOK As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents TxtSucheOrt As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents TxtSuchePLZ As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents TxtSucheSuchschluessel As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents CboUAdressen As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel2 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel3 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents BtnClose2 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnDelete2 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnSpeichern2 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents TxtZusN11 As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents TxtZus11 As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents TxtZusN10 As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents TxtZus10 As Infragistics.Win.UltraWinEditors.UltraTextEditor
+End Class

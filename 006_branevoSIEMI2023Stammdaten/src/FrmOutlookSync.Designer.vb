@@ -1,0 +1,50 @@
+Partial Class FrmOutlookSync
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BtnProGru As System.Windows.Forms.Button
+    Friend WithEvents RbAufgaben As System.Windows.Forms.RadioButton
+    Friend WithEvents LblVonProjekt As System.Windows.Forms.Label
+    Friend WithEvents LblKurzz As System.Windows.Forms.Label
+    Friend WithEvents LblBispronr As System.Windows.Forms.Label
+    Friend WithEvents LblVonProNr As System.Windows.Forms.Label
+    Friend WithEvents LblBisProjekt As System.Windows.Forms.Label
+    Friend WithEvents LblBis As System.Windows.Forms.Label
+    Friend WithEvents Lblzeit As System.Windows.Forms.Label
+    Friend WithEvents Lblabt As System.Windows.Forms.Label
+    Friend WithEvents Lblrappjahr As System.Windows.Forms.Label
+    Friend WithEvents LblAdrGru As System.Windows.Forms.Label
+    Friend WithEvents LblKurzz2 As System.Windows.Forms.Label
+    Friend WithEvents LblProGru As System.Windows.Forms.Label
+    Friend WithEvents DsBisProjekt1 As branevo.SIEMI2023.Stammdaten.dsBisProjekt
+    Friend WithEvents DsVonProjekt1 As branevo.SIEMI2023.Stammdaten.dsVonProjekt
+    Friend WithEvents CbErinnerung As System.Windows.Forms.CheckBox
+    Friend WithEvents SqlDataAdapter3 As System.Data.SqlClient.SqlDataAdapter
+    Friend WithEvents SqlCommand1 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlCommand2 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlCommand3 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlCommand4 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlDataAdapter4 As System.Data.SqlClient.SqlDataAdapter
+    Friend WithEvents SqlCommand5 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlCommand6 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlCommand7 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents SqlCommand8 As System.Data.SqlClient.SqlCommand
+    Friend WithEvents RbTermine As System.Windows.Forms.RadioButton
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents LblErrMinuten As System.Windows.Forms.Label
+    Friend WithEvents LblOrdner As System.Windows.Forms.Label
+    Friend WithEvents CbmitGeburi As System.Windows.Forms.CheckBox
+    Friend WithEvents CbmitFax As System.Windows.Forms.CheckBox
+    Friend WithEvents TxtOrdner As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents CmbSubfolder As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents BtnNeu As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnQuit As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnOK As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents CmbBisProNr As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbVonProNr As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbBisPro As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbVonPro As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents DtpBisDat As Infragistics.Win.UltraWinEditors.UltraDateTimeEditor
+    Friend WithEvents DtpVonDat As Infragistics.Win.UltraWinEditors.UltraDateTimeEditor
+    Friend WithEvents CmbAbteilung As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents CmbVonMit As Infragistics.Win.UltraWinEditors.UltraComboEditor
+End Class

@@ -1,0 +1,54 @@
+Partial Class FrmFirmaBearbeiten
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents BtnQuit2 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnSpeichern2 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents rbDebiOderFibu As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents txtMandantBuchhaltung As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents btnMandBuha As System.Windows.Forms.Button
+    Friend WithEvents cbProjektNrAktiv As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents cbBudgetProjektdauer As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents cbVisum2 As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents cbVisum1 As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents cbProjekteSperren As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents uosLinie As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents txtLetzteAbrechnung As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents uneLohnarten_m As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents uneLohnarten_h As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents PanelTAXSOFT As System.Windows.Forms.Panel
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents cbVST As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents cbTaxware As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents cbSpez As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents cbFristen As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents unePlaetzeJU As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents unePlaetzeNA As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents uneGRJU As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents uneGRNA As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents PanelLohn As System.Windows.Forms.Panel
+    Friend WithEvents LbUID As System.Windows.Forms.Label
+    Friend WithEvents TxtUID As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents CmbTSchnittstelle As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents TxtSchnittstelle As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents CbFileStream As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents CbTeams As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents CBfreieRgNr As System.Windows.Forms.CheckBox
+    Friend WithEvents TxtHausnummer As Infragistics.Win.UltraWinEditors.UltraTextEditor
+End Class

@@ -1,0 +1,51 @@
+Partial Public Class MdiSIEMI
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MnuAusStaAdr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuFakExpFibu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuFakExpDebi As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuFakExpLinie As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuFakExpFibuZah As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuHilfeStarten As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuExtAdrExp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuExtAdrImp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuExtOutSync As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuLinieE1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuExtAdmin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusDat As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusSta As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusRap As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusFak As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuAusArb As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusSollIst As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MMnuAusStuMit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStuPro As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusUms As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuAusLogin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusArbMit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusArbPro As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusArbGesamt As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusFakUeO As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusFakDetO As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusFakUeF As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusFakDetF As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusFakMahn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusDatFirma As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaAdressen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaMitarbeiter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaProjekte As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaLeistungen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaBenutzer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaBen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaZugriff As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaAdrGru As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaDok As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaMit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaSoll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaPro As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaProGru As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAusStaLei As System.Windows.Forms.ToolStripMenuItem
+End Class
