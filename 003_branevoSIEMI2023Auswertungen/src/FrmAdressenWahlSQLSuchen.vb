@@ -75,6 +75,7 @@ L1:
         ToolStripStatusLabel1.Width = CInt(Math.Round(Me.Width / 3) - 10)
         ToolStripStatusLabel2.Width = CInt(Math.Round(Me.Width / 3) - 10)
         ToolStripStatusLabel3.Width = CInt(Math.Round(Me.Width / 3) - 10)
+        Me.BackColor = Color.FromArgb(myArrColorBackColor(0), myArrColorBackColor(1), myArrColorBackColor(2), myArrColorBackColor(3))
 
         bolChange = False
         ' The flag must be False so the first PopulateSQLSuchenGrid call adds and wires the grid.

@@ -253,7 +253,7 @@ Partial Public Class FrmAusFakUe
         Dim strSQLAdrNrTmp() As String
 
         Cursor.Current = Cursors.AppStarting
-        Dim goon As New branevo.SIEMI2023.Common.FrmAdressenWahlSQLSuchen
+        Dim goon As New FrmAdressenWahlSQLSuchen
         goon.Text = "Nummernkreise"
 
         goon.strFenster = Me.Name

@@ -363,10 +363,10 @@ Partial Public Class FrmAusStaPro
                     Else
                         strDatumStr = strDatumStr & CInt(Month(CDate(strRapport)))
                     End If
-                    If Day(CDate(strRapport)) < 10 Then
-                        strDatumStr = strDatumStr & "0" & CInt(Day(CDate(strRapport)))
+                    If Microsoft.VisualBasic.Day(CDate(strRapport)) < 10 Then
+                        strDatumStr = strDatumStr & "0" & CInt(Microsoft.VisualBasic.Day(CDate(strRapport)))
                     Else
-                        strDatumStr = strDatumStr & CInt(Day(CDate(strRapport)))
+                        strDatumStr = strDatumStr & CInt(Microsoft.VisualBasic.Day(CDate(strRapport)))
                     End If
                     drAus.Item("DatumRapportLetzterStr") = strDatumStr
                 Else

@@ -423,6 +423,12 @@ HoleVoreinstellung:
     ''' FakturenArt, project groups, address groups. It then reads the reports for that list and
     ''' opens, prints or exports the layout.
     ''' </summary>
+    ''' <summary>
+    ''' The employee check (FrmAusStuMit) sorts by employee first and prints its own list.
+    ''' </summary>
+    Protected strStuSortierung As String = ""
+    Protected strStuListe As String = "StundenkontrollePro.lst"
+
     Private Sub BtnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
             Handles BtnOK.Click
         Dim sqlString As String
@@ -766,9 +772,9 @@ HoleVoreinstellung:
       ' highlighted and both numbers are filled, otherwise by code.
       If LblVonProNr.ForeColor = Color.FromArgb(myArrColorMarkierung3(0), myArrColorMarkierung3(1), myArrColorMarkierung3(2), _
             myArrColorMarkierung3(3)) And CmbVonProNr.Text.Trim.Length > 0 And CmbBisProNr.Text.Trim.Length > 0 Then
-         sqlString = sqlString & " Order By mProjekte.ProjekteNummer"
+         sqlString = sqlString & " Order By " & strStuSortierung & "mProjekte.ProjekteNummer"
       Else
-         sqlString = sqlString & " Order By mProjekte.ProjekteCode"
+         sqlString = sqlString & " Order By " & strStuSortierung & "mProjekte.ProjekteCode"
       End If
 
       objCommand2 = New SqlClient.SqlCommand
@@ -817,7 +823,7 @@ HoleVoreinstellung:
 
       ' From here on, sqlString holds the GetAuswertung result for "StundenkontrollePro.lst", not
       ' SQL. It is passed to the viewer and to MdiFensterDarstellen.
-      sqlString = GetAuswertung("StundenkontrollePro.lst", False)
+      sqlString = GetAuswertung(strStuListe, False)
 
       ' strList and strInhalt are parallel: strList(i) names a layout variable and strInhalt(i)
       ' holds its value. ReDim (8) gives slots 0 to 8.
@@ -827,7 +833,7 @@ HoleVoreinstellung:
       strList(0) = "strZeile1"
       strInhalt(0) = gFirmaName & strStundenArt
       strList(1) = "strZeile2"
-      strInhalt(1) = "Stundenkontrolle - " & gProjektBezeichnungMZ
+      strInhalt(1) = "Stundenkontrolle - " & If(strStuSortierung = "", gProjektBezeichnungMZ, "Mitarbeiter")
 
       If RbAlle.Checked Then
          strStundenArt = " (Rapporte)"

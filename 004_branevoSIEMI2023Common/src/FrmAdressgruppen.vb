@@ -13,6 +13,8 @@ Public Class FrmAdressgruppen
         Dim Height As Integer
         Dim WindowState As Integer
         Dim strSoftware As String
+        Dim RegistryName As String
+        Dim rkey As RegistryKey
 
         strSoftware = gSoftware
         RegistryName = gPfadReg

@@ -140,10 +140,10 @@ Partial Public Module ModuleTools
                 Else
                     strRapNr = strRapNr & Month(Date.Today)
                 End If
-                If Day(Date.Today) < 10 Then
-                    strRapNr = strRapNr & "0" & Day(Date.Today)
+                If DateAndTime.Day(Date.Today) < 10 Then
+                    strRapNr = strRapNr & "0" & DateAndTime.Day(Date.Today)
                 Else
-                    strRapNr = strRapNr & Day(Date.Today)
+                    strRapNr = strRapNr & DateAndTime.Day(Date.Today)
                 End If
             ElseIf gRapNrVorschlag = 2 Then
                 If gKW < 10 Then

@@ -756,7 +756,7 @@ Partial Public Module ModuleTools
         If IsDate(dteDatum) Then
             intJahr = Year(dteDatum)
             intMonat = Month(dteDatum)
-            intTag = Day(dteDatum)
+            intTag = DateAndTime.Day(dteDatum)
 
             strDatum = CStr(intJahr) & "-"
 

@@ -223,7 +223,7 @@ Partial Public Module ModuleTools
 
             intJahr = Year(dteDatum)
             intMonat = Month(dteDatum)
-            intTag = Day(dteDatum)
+            intTag = DateAndTime.Day(dteDatum)
 
             strReturn = intJahr
 

@@ -25,7 +25,7 @@ Partial Public Module ModuleTools
         If IsDate(dteDatum) Then
             iJahr = Year(dteDatum)
             iMonat = Month(dteDatum)
-            iTag = Day(dteDatum)
+            iTag = DateAndTime.Day(dteDatum)
             If iTag < 10 Then
                 sDatum = "0" & CStr(iTag)
             Else

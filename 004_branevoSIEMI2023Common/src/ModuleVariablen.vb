@@ -55,6 +55,20 @@ Public Module ModuleVariablen
     Public gSIEMIStation As Boolean
     Public gZoomAuswertungen As Short = 100
     Public gWindowsStateParent As Short = 2
+    ''' <summary>
+    ''' Size of the primary screen. Forms reset a stored window position that lies beyond twice
+    ''' this size.
+    ''' </summary>
+    Public ReadOnly Property gScreen_Width As Integer
+        Get
+            Return Screen.PrimaryScreen.Bounds.Width
+        End Get
+    End Property
+    Public ReadOnly Property gScreen_Height As Integer
+        Get
+            Return Screen.PrimaryScreen.Bounds.Height
+        End Get
+    End Property
     Public gIntRow As Integer = 0
     ''' <summary>
     ''' This is never assigned here, so it holds the Date default until set.

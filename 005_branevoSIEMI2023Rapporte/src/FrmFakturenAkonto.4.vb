@@ -169,7 +169,7 @@ Partial Public Class FrmFakturenAkonto
     ''' </summary>
     Private Sub BtnWahl_Click(sender As Object, e As System.EventArgs) Handles BtnWahl.Click
         Cursor.Current = Cursors.AppStarting
-        Dim frmWahl As New Stammdaten.FrmAdressenWahlSQLSuchen
+        Dim frmWahl As New Auswertungen.FrmAdressenWahlSQLSuchen
         frmWahl.Text = "Nummernkreise"
         frmWahl.strFenster = "FrmFakturenFakturieren"
         Dim arrBereich() As String

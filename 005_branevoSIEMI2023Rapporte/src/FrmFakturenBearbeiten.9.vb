@@ -71,7 +71,7 @@ Partial Public Class FrmFakturenBearbeiten
         sender.SelectAll()
     End Sub
 
-    Private Sub BtnEmail_Click(sender As Object, e As EventArgs) Handles BtnEmail.Click
+    Private Sub BtnEmail_Click(sender As Object, e As EventArgs) Handles BtnEmail.Click, BtnEinPDF.Click
 
         Cursor.Current = Cursors.AppStarting
         Dim strVon As String

@@ -259,7 +259,7 @@ Public Class FrmRapporteAuswahlKopieren
                     If Math.Abs(UneJahr.Value) > 0 Then
                         ' jahr anpassen
                         Dim strField As String
-                        strField = CStr(Day(dtmRapporteDatum)) & "." & CStr(Month(dtmRapporteDatum)) & "." & CStr(Year(dtmRapporteDatum) + UneJahr.Value)
+                        strField = CStr(DateAndTime.Day(dtmRapporteDatum)) & "." & CStr(Month(dtmRapporteDatum)) & "." & CStr(Year(dtmRapporteDatum) + UneJahr.Value)
                         Try
                             dtmRapporteDatum = CDate(strField)
                         Catch Exc As FormatException

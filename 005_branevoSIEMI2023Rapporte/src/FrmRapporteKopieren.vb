@@ -378,7 +378,7 @@ Public Class FrmRapporteKopieren
           ' The new date keeps the source's day and month, takes the year from UneJahr, and is
           ' then shifted by UneTage (-999 to 999 by mask). For example, 15.3 with year 2025 and 10
           ' days gives 25.3.2025. The string is converted with the current culture's date format.
-          strRapDate = Day(datRapDatum) & "." & Month(datRapDatum) & "." & UneJahr.Value()
+          strRapDate = DateAndTime.Day(datRapDatum) & "." & Month(datRapDatum) & "." & UneJahr.Value()
           Try
             datNeuesDatum = CType(strRapDate, Date)
             intProzent = UneTage.Value()

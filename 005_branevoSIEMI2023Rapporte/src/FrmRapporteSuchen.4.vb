@@ -8,7 +8,7 @@ Imports branevo.SIEMI2023.Common.ModuleTools
 Partial Public Class FrmRapporteSuchen
     Inherits System.Windows.Forms.Form
 
-    Private Sub DataGridRapport_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGridRapport_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnChange.Click
 
         Cursor.Current = Cursors.AppStarting
         Dim intIndex As Integer = -1

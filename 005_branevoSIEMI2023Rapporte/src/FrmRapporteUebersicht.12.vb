@@ -21,10 +21,10 @@ Partial Public Class FrmRapporteUebersicht
                 'Bezeichnung aus Code lesen
                 CmbLeistungsbezeichnung.Text = Mid(CmbLeistungsCode.Text, 10, Len(CmbLeistungsCode.Text) - 9)
                 'Leistungsansatz lesen
-                LeistungenAnsaetzeLesen(Left(CmbLeistungsCode.Text, 6))
+                LeistungenAnsaetzeLesen(Strings.Left(CmbLeistungsCode.Text, 6))
                 If CmbLeistungsCode.Text.Trim.Length > 6 Then
                     'Einheit
-                    LblEinheit.Text = LeistungenEinheitLesen(CInt(Left(CmbLeistungsCode.Text, 6)))
+                    LblEinheit.Text = LeistungenEinheitLesen(CInt(Strings.Left(CmbLeistungsCode.Text, 6)))
                 End If
                 ' Six or more characters keep the first six as the current code; shorter entries
                 ' store "0".
@@ -62,7 +62,7 @@ Partial Public Class FrmRapporteUebersicht
                     ' Text of six characters or less gives 0 here, which switches foreign currency
                     ' off.
                     If CmbLeistungsCode.Text.Trim.Length > 6 Then
-                        strLstCode = CInt(Left(CmbLeistungsCode.Text, 6))
+                        strLstCode = CInt(Strings.Left(CmbLeistungsCode.Text, 6))
                     Else
                         strLstCode = 0
                     End If
@@ -111,9 +111,9 @@ Partial Public Class FrmRapporteUebersicht
             'Bezeichnung aus Code lesen
             CmbLeistungsbezeichnung.Text = Mid(CmbLeistungsCode.Text, 10, Len(CmbLeistungsCode.Text) - 9)
             'Leistungsansatz lesen
-            LeistungenAnsaetzeLesen(Left(CmbLeistungsCode.Text, 6))
+            LeistungenAnsaetzeLesen(Strings.Left(CmbLeistungsCode.Text, 6))
             'Einheit
-            LblEinheit.Text = LeistungenEinheitLesen(CInt(Left(CmbLeistungsCode.Text, 6)))
+            LblEinheit.Text = LeistungenEinheitLesen(CInt(Strings.Left(CmbLeistungsCode.Text, 6)))
             'Berechnung Leistung (ohne ProAnzahl)
             BerechnenL()
             ' Stunden und Ansatz ein- oder ausblenden
@@ -141,7 +141,7 @@ Partial Public Class FrmRapporteUebersicht
     ''' </summary>
     Private Sub AnzeigeWennStdEinAus()
 
-        Dim sngCode As Integer = CInt(Left(CmbLeistungsCode.Text, 6))
+        Dim sngCode As Integer = CInt(Strings.Left(CmbLeistungsCode.Text, 6))
 
         If UneAnzahlFW.Visible Then
             'Fremdwährung
@@ -402,8 +402,8 @@ Partial Public Class FrmRapporteUebersicht
 
         CmbLeistungsbezeichnung.TabIndex = 7
         If CmbLeistungsCode.Text.Trim.Length > 0 Then
-            If IsNumeric(Left(CmbLeistungsCode.Text, 6)) Then
-                sngCode = CInt(Left(CmbLeistungsCode.Text, 6))
+            If IsNumeric(Strings.Left(CmbLeistungsCode.Text, 6)) Then
+                sngCode = CInt(Strings.Left(CmbLeistungsCode.Text, 6))
             Else
                 sngCode = 0
             End If

@@ -8,19 +8,9 @@ Partial Public Class FrmRapporteUebersicht
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Eight employee rates and eight service rates. Index 0 holds StundenAnsatz1, so rate number n
-    ''' is read at index n - 1.
+    ''' intStdAnsLstNr is the service's default rate number (0 = none).
     ''' </summary>
-    Private ReadOnly dblstdAnsMit() As Double,
-                    dblstdAnsLst() As Double
-    ''' <summary>
-    ''' intStdAnsLstNr is the service's default rate number (0 = none). dblstdAnsPro is the
-    ''' project's own amount used for rate 9. intStdAnsProNr is the project's rate number (1 when
-    ''' none is found).
-    ''' </summary>
-    Private intStdAnsLstNr As Integer,
-            dblstdAnsPro As Double,
-            intStdAnsProNr As Short
+    Private intStdAnsLstNr As Integer
 
 #Region "Leistungen"
 

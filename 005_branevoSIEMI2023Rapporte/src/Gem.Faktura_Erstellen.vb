@@ -489,7 +489,7 @@ Partial Public Class FrmFakturenBearbeiten
 
                 ' A non-zero foreign-currency amount is the base for the payment-slip split;
                 ' otherwise the base-currency amount is used.
-                If Math.Abs(dblBetragDBFW) > 0 Then
+                If System.Math.Abs(dblBetragDBFW) > 0 Then
                     Call BerechnenAufteilungEZ(dblBetragDBFW)
                 Else
                     Call BerechnenAufteilungEZ(dblBetragDB)
@@ -2334,7 +2334,7 @@ Partial Public Class FrmFakturenBearbeiten
                                             ' printed; the combined total further down takes its
                                             ' place.
                                             If CbHonorarSpesen.Checked <> True _
-                                                AndAlso Math.Abs(tverrL0) > 0.0001 _
+                                                AndAlso System.Math.Abs(tverrL0) > 0.0001 _
                                                 AndAlso Not bolOhneNurEinZwischentotal Then
 
                                                 ZeileSchreibenXMLleer(AnzZvGT)
@@ -2434,7 +2434,7 @@ Partial Public Class FrmFakturenBearbeiten
                                     If Not tverrL1 = Nothing Then
                                         If Not tverrL1 = 0 Then
                                             If CbHonorarSpesen.Checked <> True _
-                                                AndAlso Math.Abs(tverrL1) > 0.0001 _
+                                                AndAlso System.Math.Abs(tverrL1) > 0.0001 _
                                                 AndAlso Not bolOhneNurEinZwischentotal Then
 
                                                 InsertTotal(tverrL1, TtverrL1, Merker, False, "")
@@ -2531,7 +2531,7 @@ Partial Public Class FrmFakturenBearbeiten
                                     If Not tverrL2 = Nothing Then
                                         If Not tverrL2 = 0 Then
                                             If CbHonorarSpesen.Checked <> True _
-                                                AndAlso Math.Abs(tverrL2) > 0.0001 _
+                                                AndAlso System.Math.Abs(tverrL2) > 0.0001 _
                                                 AndAlso Not bolOhneNurEinZwischentotal Then
 
                                                 ZeileSchreibenXMLleer(AnzZvGT)
@@ -3031,7 +3031,7 @@ Partial Public Class FrmFakturenBearbeiten
                                 ' The VAT correction runs only when prepayments are not moved to
                                 ' the end, or when there are none. With prepayments at the end the
                                 ' gross total is not the amount the stored figure refers to.
-                                If bolAkontoSchluss = False Or Math.Abs(takonto0 + takonto1 + takonto2 + takonto3) = 0 Then
+                                If bolAkontoSchluss = False Or System.Math.Abs(takonto0 + takonto1 + takonto2 + takonto3) = 0 Then
 
                                     totbetrag = 0
 
@@ -3043,7 +3043,7 @@ Partial Public Class FrmFakturenBearbeiten
                                     totbetrag = FncConvertToDec05(tzTotal3 + FncConvertToDec05(tMWST1) + FncConvertToDec05(tMWST2) + FncConvertToDec05(tMWST1X) + FncConvertToDec05(tMWST2X)) - dblBetragDB
 
                                     'Rundungsdifferenz:
-                                    If Math.Abs(totbetrag) > 0 And Math.Abs(totbetrag) < 0.06 Then
+                                    If System.Math.Abs(totbetrag) > 0 And System.Math.Abs(totbetrag) < 0.06 Then
 
                                         ' Only a difference strictly between 0 and 0.06 counts as
                                         ' rounding. It is absorbed into the larger of the two
@@ -3053,9 +3053,9 @@ Partial Public Class FrmFakturenBearbeiten
                                         ' Larger differences are left to the "Rundungsdifferenz"
                                         ' line further down.
                                         If tMWST2 > tMWST2X Then
-                                            tMWST2 = Math.Round(FncConvertToDec05(tMWST2), 2) - totbetrag
+                                            tMWST2 = System.Math.Round(FncConvertToDec05(tMWST2), 2) - totbetrag
                                         Else
-                                            tMWST2X = Math.Round(FncConvertToDec05(tMWST2X), 2) - totbetrag
+                                            tMWST2X = System.Math.Round(FncConvertToDec05(tMWST2X), 2) - totbetrag
                                         End If
                                     End If
                                 End If
@@ -3152,7 +3152,7 @@ Partial Public Class FrmFakturenBearbeiten
 
                                 ' The second-rate lines are printed only above 0.0001, while the
                                 ' first rate prints for any non-zero amount.
-                                If Not tMWST2 = Nothing AndAlso Math.Abs(tMWST2) > 0.0001 Then
+                                If Not tMWST2 = Nothing AndAlso System.Math.Abs(tMWST2) > 0.0001 Then
 
                                     If TaxPer3_5 <> Nothing AndAlso TaxPer3_5 <> Nothing Then
 
@@ -3187,7 +3187,7 @@ Partial Public Class FrmFakturenBearbeiten
                                     InsertUnterstreichen(TtMwst1, 2)
                                 End If
 
-                                If Not tMWST2X = Nothing AndAlso Math.Abs(tMWST2X) > 0.0001 Then
+                                If Not tMWST2X = Nothing AndAlso System.Math.Abs(tMWST2X) > 0.0001 Then
 
                                     If TaxPer3_5X <> Nothing AndAlso TaxPer3_5X <> Nothing Then
 
@@ -3240,7 +3240,7 @@ Partial Public Class FrmFakturenBearbeiten
                                         ' replacement use that amount instead of dblBetragDB.
                                         If dblBetragDBFW = 0 Then
 
-                                            If Math.Round(tTotalinkl, 2) <> Math.Round(dblBetragDB, 2) Then
+                                            If System.Math.Round(tTotalinkl, 2) <> System.Math.Round(dblBetragDB, 2) Then
                                                 ZeileSchreibenXMLleer(AnzZvEBetr)
 
                                                 InsertTotal(tTotalinkl - dblBetragDB, "Rundungsdifferenz", Merker, False, "")
@@ -3250,7 +3250,7 @@ Partial Public Class FrmFakturenBearbeiten
 
                                         Else
 
-                                            If Math.Round(tTotalinkl, 2) <> FncConvertToDec05(dblBetragDBFW) Then
+                                            If System.Math.Round(tTotalinkl, 2) <> FncConvertToDec05(dblBetragDBFW) Then
                                                 ZeileSchreibenXMLleer(AnzZvEBetr)
 
                                                 InsertTotal(tTotalinkl - dblBetragDBFW, "Rundungsdifferenz", Merker, False, "")
@@ -3356,7 +3356,7 @@ Partial Public Class FrmFakturenBearbeiten
                                     ' printed here, and only when bolAkontoNurTotal is set and the
                                     ' amount is non-zero. The other three only enter the sum
                                     ' below.
-                                    If bolAkontoNurTotal = True And Math.Abs(takonto3) > 0 Then
+                                    If bolAkontoNurTotal = True And System.Math.Abs(takonto3) > 0 Then
 
                                         InsertTotal(takonto3, Ttakonto3, Merker, False, "")
 
@@ -3366,7 +3366,7 @@ Partial Public Class FrmFakturenBearbeiten
                                     ' 123.47 * 20 = 2469.4, rounded to 2469, divided by 20 gives
                                     ' 123.45. Math.Round without a mode sends an exact half to the
                                     ' even neighbour.
-                                    tzTotal2 = Math.Round((tTotalinkl + FncConvertToDec05(takonto0 + takonto1 + takonto2 + takonto3)) * 20) / 20
+                                    tzTotal2 = System.Math.Round((tTotalinkl + FncConvertToDec05(takonto0 + takonto1 + takonto2 + takonto3)) * 20) / 20
 
                                     ' Same rule as for the normal total: a mismatch with the
                                     ' stored amount is printed as "Rundungsdifferenz" before the
@@ -3563,7 +3563,7 @@ Partial Public Class FrmFakturenBearbeiten
                                 ' A fixed amount from UneBetrag99 replaces the open balance only
                                 ' when CbFix is checked and the amount is non-zero. This last
                                 ' column is written even when earlier columns were skipped.
-                                If CbFix.Checked And Math.Abs(UneBetrag99.Value) > 0 Then
+                                If CbFix.Checked And System.Math.Abs(UneBetrag99.Value) > 0 Then
                                     dblMahnbetrag = CDbl(UneBetrag99.Value)
 
                                     arrString(iAnzTab) = dView.Item(0).Item("Code") & "   " & dblMahnbetrag.ToString("n")

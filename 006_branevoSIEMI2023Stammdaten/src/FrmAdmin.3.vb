@@ -332,7 +332,7 @@ l2:
 
         ' The correction is added to the computed week. For example, week 10 with gKWKorr = -1
         ' gives gKW = 9.
-        gKW = DateToWeek(DateSerial(Year(Today), Month(Today), Day(Today)))
+        gKW = DateToWeek(DateSerial(Year(Today), Month(Today), DateAndTime.Day(Today)))
         gKW = gKW + gKWKorr
 
 

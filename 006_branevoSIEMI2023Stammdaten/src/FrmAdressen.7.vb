@@ -265,7 +265,7 @@ Partial Public Class FrmAdressen
             End If
         Loop
         If gstrProjekteId.Trim.Length > 0 Then
-            gstrProjekteId = Left(gstrProjekteId, gstrProjekteId.Length - 1)
+            gstrProjekteId = Strings.Left(gstrProjekteId, gstrProjekteId.Length - 1)
         End If
         myReader2.Close()
         myConnection3.Close()

@@ -539,7 +539,7 @@ Readini:
                 .DisplayLayout.Bands(0).Columns(4).Header.Appearance.TextHAlign = HAlign.Right
 
                 ' The rate is shown as a right-aligned number and cannot be edited in the grid.
-                .DisplayLayout.Bands(0).Columns(4).Style = ColumnStyle.Double
+                .DisplayLayout.Bands(0).Columns(4).Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Double
                 .DisplayLayout.Bands(0).Columns(4).CellActivation = Activation.NoEdit
                 .DisplayLayout.Bands(0).Columns(4).Width = 100
 

@@ -583,7 +583,7 @@ Partial Public Class FrmProjekte
             intSortExpression2 = hti.ColumnIndex
             If DataGridProjektGruppen.SortOrder = 0 Then
                 strSortDirection2 = "ASC"
-            ElseIf DataGridProjektGruppen.SortOrder = SortOrder.Ascending Then
+            ElseIf DataGridProjektGruppen.SortOrder = System.Windows.Forms.SortOrder.Ascending Then
                 strSortDirection2 = "DESC"
             Else
                 strSortDirection2 = "ASC"

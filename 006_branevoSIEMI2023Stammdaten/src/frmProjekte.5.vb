@@ -256,7 +256,7 @@ Partial Public Class FrmProjekte
                     myCommand.ExecuteNonQuery()
 
                 Catch ex As SqlException
-                    MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OK, "SIEMI")
+                    MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI")
                     DatenOk = False
                 End Try
 
@@ -296,7 +296,7 @@ Partial Public Class FrmProjekte
                                 myCommand.ExecuteNonQuery()
 
                             Catch ex As SqlException
-                                MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OK, "SIEMI")
+                                MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI")
                                 DatenOk = False
                             End Try
                         End If
@@ -332,7 +332,7 @@ Partial Public Class FrmProjekte
                                 myCommand.ExecuteNonQuery()
 
                             Catch ex As SqlException
-                                MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OK, "SIEMI")
+                                MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI")
                                 DatenOk = False
                             End Try
 
@@ -536,7 +536,7 @@ Partial Public Class FrmProjekte
                     Me.DialogResult = DialogResult.OK
 
                 Catch ex As SqlException
-                    MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OK, "SIEMI")
+                    MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI")
                     DatenOk = False
                 End Try
 

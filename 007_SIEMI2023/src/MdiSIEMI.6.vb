@@ -278,7 +278,7 @@ Partial Public Class MdiSIEMI
             ' child window shows the report and the frame is given the report path.
             If bolDesign Then
                 'Report direkt starten im Designer
-                intReturnValue = AuswertungLLGo(strPath, dsList, strField, strValue, bolDesign, False, "List", Nothing, "", "")
+                AuswertungLLGo(strPath, dsList, strField, strValue, bolDesign, False, "List", Nothing, "", "")
             Else
                 'Report mit DialogBox bevor gestartet wird
                 gWindowsStateParent = Me.WindowState
@@ -360,7 +360,7 @@ Partial Public Class MdiSIEMI
 
         If bolDesign Then
             'Report direkt starten im Designer
-            intReturnValue = AuswertungLLGo(strPath, dsAuswertung, strField, strValue, bolDesign, False, "List", Nothing, "", "")
+            AuswertungLLGo(strPath, dsAuswertung, strField, strValue, bolDesign, False, "List", Nothing, "", "")
         Else
             'Report mit DialogBox bevor gestartet wird
             gWindowsStateParent = Me.WindowState
@@ -517,7 +517,7 @@ Partial Public Class MdiSIEMI
             'Report Direkt starten Modus
             If bolDesign Then
                 'Report direkt starten im Designer
-                intReturnValue = AuswertungLLGo(strPath, dsList, strField, strValue, bolDesign, False, "List", Nothing, "", "")
+                AuswertungLLGo(strPath, dsList, strField, strValue, bolDesign, False, "List", Nothing, "", "")
             Else
                 'Report mit DialogBox bevor gestartet wird
                 gWindowsStateParent = Me.WindowState
@@ -658,7 +658,7 @@ Partial Public Class MdiSIEMI
 
         If bolDesign Then
             'Report direkt starten im Designer
-            intReturnValue = AuswertungLLGo(strPath, dsAuswertung, strField, strValue, bolDesign, False, "List", Nothing, "", "")
+            AuswertungLLGo(strPath, dsAuswertung, strField, strValue, bolDesign, False, "List", Nothing, "", "")
         Else
             'Report mit DialogBox bevor gestartet wird
             gWindowsStateParent = Me.WindowState
@@ -784,7 +784,7 @@ Partial Public Class MdiSIEMI
 
             If bolDesign Then
                 'Report direkt starten im Designer
-                intReturnValue = AuswertungLLGo(strPath, dsList, strField, strValue, bolDesign, False, "List", Nothing, "", "")
+                AuswertungLLGo(strPath, dsList, strField, strValue, bolDesign, False, "List", Nothing, "", "")
             Else
                 'Report mit DialogBox bevor gestartet wird
                 gWindowsStateParent = Me.WindowState

@@ -1,0 +1,144 @@
+// Stand-in for the misc controls and components of the grid and editor control library
+// (Infragistics.Win.Misc: button, panel, label; Infragistics.Win.UltraWinSpellChecker: a spell
+// checker that finds nothing; Infragistics.Win.AppStyling.Runtime: the style runtime, which does
+// nothing; Infragistics.Shared: the resource customizer). Written from the callers.
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Windows.Forms;
+
+namespace Infragistics.Win.Misc
+{
+    /// <summary>Button on a Button.</summary>
+    public class UltraButton : Button, ISupportInitialize
+    {
+        private Appearance appearance;
+        public Appearance Appearance
+        {
+            get { return appearance ?? (appearance = AppearanceBinder.Bind(this, null, new Appearance())); }
+            set { appearance = AppearanceBinder.Bind(this, appearance, value); }
+        }
+        public Appearance HotTrackAppearance { get; set; }
+        public Appearance PressedAppearance { get; set; }
+        public UIElementButtonStyle ButtonStyle { get; set; }
+        public DefaultableBoolean UseOsThemes { get; set; }
+        public bool UseAppStyling { get; set; }
+        public bool UseFlatMode { get; set; }
+        public bool ShowFocusRect { get; set; }
+        public bool ShowOutline { get; set; }
+        public TextRenderingMode TextRenderingMode { get; set; }
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+
+    /// <summary>Panel on a Panel; its ClientArea is the panel itself.</summary>
+    public class UltraPanel : Panel, ISupportInitialize
+    {
+        private Appearance appearance;
+        public Panel ClientArea { get { return this; } }
+        public Appearance Appearance
+        {
+            get { return appearance ?? (appearance = AppearanceBinder.Bind(this, null, new Appearance())); }
+            set { appearance = AppearanceBinder.Bind(this, appearance, value); }
+        }
+        public new UIElementBorderStyle BorderStyle
+        {
+            get { return borderStyle; }
+            set { borderStyle = value; base.BorderStyle = value == UIElementBorderStyle.None || value == UIElementBorderStyle.Default ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle; }
+        }
+        private UIElementBorderStyle borderStyle;
+        public DefaultableBoolean UseFlatMode { get; set; }
+        public bool UseAppStyling { get; set; }
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+
+    /// <summary>Label on a Label.</summary>
+    public class UltraLabel : Label, ISupportInitialize
+    {
+        private Appearance appearance;
+        public Appearance Appearance
+        {
+            get { return appearance ?? (appearance = AppearanceBinder.Bind(this, null, new Appearance())); }
+            set { appearance = AppearanceBinder.Bind(this, appearance, value); }
+        }
+        public UIElementBorderStyle BorderStyleOuter { get; set; }
+        public bool UseAppStyling { get; set; }
+        public bool WrapText { get; set; }
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+}
+
+namespace Infragistics.Win.UltraWinSpellChecker
+{
+    public enum SpellCheckingMode { AsYouType = 0, OnDemand, AllAtOnce, WholeDocument }
+    public enum LanguageType { Unknown = 0, English, German, GermanExtendedPostReform, French, Italian, Spanish }
+
+    public class SpellOptions
+    {
+        public LanguageType LanguageParser { get; set; }
+    }
+
+    public class SpellCheckerSettings
+    {
+        public SpellCheckerSettings() { }
+        public SpellCheckerSettings(bool spellCheck) { SpellCheck = spellCheck; }
+        public bool SpellCheck { get; set; }
+    }
+
+    /// <summary>Plain stand-in for the spell checker: it keeps its settings and finds no errors.</summary>
+    public class UltraSpellChecker : Component, ISupportInitialize
+    {
+        private readonly Dictionary<Control, SpellCheckerSettings> settings = new Dictionary<Control, SpellCheckerSettings>();
+        public UltraSpellChecker() { SpellOptions = new SpellOptions(); }
+        public UltraSpellChecker(IContainer container) : this() { if (container != null) container.Add(this); }
+        public Control ContainingControl { get; set; }
+        public string Dictionary { get; set; }
+        public string UserDictionary { get; set; }
+        public SpellCheckingMode Mode { get; set; }
+        public SpellOptions SpellOptions { get; private set; }
+        public void SetSpellCheckerSettings(Control control, SpellCheckerSettings value) { if (control != null) settings[control] = value; }
+        public SpellCheckerSettings GetSpellCheckerSettings(Control control) { SpellCheckerSettings s; return control != null && settings.TryGetValue(control, out s) ? s : null; }
+        /// <summary>Checks the control's text; the stand-in has no dictionary, so nothing is found and nothing is shown.</summary>
+        public void ShowSpellCheckDialog(Control control) { }
+        public void ShowSpellCheckDialog() { }
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+
+    /// <summary>The spell checker's texts that a program may replace.</summary>
+    public static class Resources
+    {
+        private static readonly Infragistics.Shared.ResourceCustomizer customizer = new Infragistics.Shared.ResourceCustomizer();
+        public static Infragistics.Shared.ResourceCustomizer Customizer { get { return customizer; } }
+    }
+}
+
+namespace Infragistics.Shared
+{
+    /// <summary>Holds texts that replace the library's own texts, by resource name.</summary>
+    public class ResourceCustomizer
+    {
+        private readonly Dictionary<string, string> strings = new Dictionary<string, string>(StringComparer.Ordinal);
+        public ResourceCustomizer() { }
+        public void SetCustomizedString(string name, string value) { strings[name] = value; }
+        public string GetCustomizedString(string name) { string s; return strings.TryGetValue(name, out s) ? s : null; }
+        public void ResetCustomizedString(string name) { strings.Remove(name); }
+        public void ResetAllCustomizedStrings() { strings.Clear(); }
+    }
+}
+
+namespace Infragistics.Win.AppStyling.Runtime
+{
+    /// <summary>Plain stand-in for the application style runtime: it loads no style.</summary>
+    public class AppStylistRuntime : Component, ISupportInitialize
+    {
+        public AppStylistRuntime() { }
+        public AppStylistRuntime(IContainer container) { if (container != null) container.Add(this); }
+        public string StyleLibraryName { get; set; }
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+}

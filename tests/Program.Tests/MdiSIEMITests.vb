@@ -1,0 +1,91 @@
+Imports Xunit
+Imports branevo.SIEMI2023.Common
+Imports SIEMI2023
+
+''' <summary>
+''' The main window after the login, and the access rights it gives (Zugriffsrechte, MenuSperren,
+''' MenuFreigeben): the user's status rows in mStatusFunktion2 and the product line SIEMI_Linie.
+''' </summary>
+Public Class MdiSIEMITests
+
+    <Fact>
+    Public Sub HauptfensterOeffnetNachDemLogin()
+        Anmelden()
+        gSIEMI_Linie = 0
+        Using frm As New MdiSIEMI
+            frm.Show()
+            Application.DoEvents()
+            ' Shown reads the company (product line 0 of the seed) and the user's rights.
+            Assert.Equal("SIEMI 2023 - " & gFirmaName, frm.Text)
+            Assert.Equal("Admin", Feld(Of StatusStrip)(frm, "StatusStrip1").Items("ToolStripStatusLabel2").Text)
+            Assert.True(Menu(frm, "MnuAdressen").Enabled)
+            Assert.True(Menu(frm, "TblAdressen").Enabled)
+            Assert.True(Menu(frm, "MnuExtAdmin").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProduktlinieGibtFakturenUndPendenzenFrei()
+        Anmelden()
+
+        gSIEMI_Linie = 0
+        Using frm As New MdiSIEMI
+            Assert.False(Menu(frm, "MnuFakturen").Enabled)
+            Assert.False(Menu(frm, "MnuFakturen").Available)
+            Assert.False(Menu(frm, "MnuRapportePendenzenliste").Available)
+            Assert.False(Menu(frm, "MnuRapporteExportLohn").Available)
+            Assert.True(Menu(frm, "MnuAdressen").Enabled)
+        End Using
+
+        gSIEMI_Linie = 3
+        Using frm As New MdiSIEMI
+            Assert.True(Menu(frm, "MnuFakturen").Enabled)
+            Assert.True(Menu(frm, "MnuFakturen").Available)
+            Assert.True(Menu(frm, "MnuRapportePendenzenliste").Enabled)
+            Assert.True(Menu(frm, "TblPendenzen").Enabled)
+            Assert.True(Menu(frm, "MnuRapporteExportLohn").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StatusGibtNurFreigegebeneMenusFrei()
+        Anmelden()
+        gSIEMI_Linie = 3
+        Sql("DELETE FROM mStatusFunktion2 WHERE StatusId = 2")
+        For Each strMenu In {"MnuDatei", "MnuStammdaten", "MnuAdressen", "MnuBenutzer"}
+            Sql("INSERT INTO mStatusFunktion2 (StatusId, FirmaId, MenuId, StatusFlag) SELECT 2, 1, MenuId, @p1 FROM mMenu2 WHERE MenuName = @p0",
+                strMenu, If(strMenu = "MnuBenutzer", "0", "1"))
+        Next
+        gStatus = 2
+        gStatusName = "Benutzer"
+
+        Using frm As New MdiSIEMI
+            Assert.True(Menu(frm, "MnuAdressen").Enabled)
+            Assert.False(Menu(frm, "MnuBenutzer").Enabled)
+            Assert.False(Menu(frm, "MnuProjekte").Enabled)
+            Assert.False(Menu(frm, "MnuFakturen").Enabled)
+            Assert.False(gEigeneDaten)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ErfassungsstationUndAlteVersionSperren()
+        Anmelden()
+        gSIEMI_Linie = 3
+        gSIEMIStation = True
+        Using frm As New MdiSIEMI
+            Assert.False(Menu(frm, "MnuMitarbeiter").Enabled)
+            Assert.False(Menu(frm, "MnuFakturen").Enabled)
+            Assert.True(Menu(frm, "MnuProjekte").Enabled)
+        End Using
+
+        gSIEMIStation = False
+        gVersionDB = "2020"
+        Using frm As New MdiSIEMI
+            Assert.False(Menu(frm, "MnuStammdaten").Enabled)
+            Assert.False(Menu(frm, "MnuRapporteBearbeiten").Enabled)
+            Assert.True(Menu(frm, "MnuDatei").Enabled)
+        End Using
+    End Sub
+
+End Class
