@@ -178,6 +178,6 @@ Partial Class FrmAdressenWahlSQLSuchen
     Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStripStatusLabel2 As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStripStatusLabel3 As System.Windows.Forms.ToolStripStatusLabel
-    Friend WithEvents TxtBezeichnung As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Public WithEvents TxtBezeichnung As Infragistics.Win.UltraWinEditors.UltraTextEditor
 
 End Class

@@ -1,0 +1,55 @@
+Imports System.Data.SqlClient
+Imports System.Windows.Forms
+
+''' <summary>
+''' Opens the company database as the program does (myServer, myDB, StartDBSQL) on the SQL Server
+''' stand-in of this machine; SIEMI_SQLSERVER names it when it does not listen on 127.0.0.1:1433.
+''' </summary>
+Friend Module TestDatenbank
+
+    Friend Const TestFirma As Integer = 9001
+
+    Friend Sub Verbinden()
+        myServer = If(Environment.GetEnvironmentVariable("SIEMI_SQLSERVER"), "127.0.0.1")
+        myDB = "SIEMI_COMMON_TESTS"
+        gFirma = TestFirma
+        Assert.True(ModuleTools.StartDBSQL())
+    End Sub
+
+    ''' <summary>Runs one statement with its values as parameters.</summary>
+    Friend Sub Ausfuehren(strSql As String, ParamArray werte() As Object)
+        Using cnn As New SqlConnection(myConnectionString)
+            cnn.Open()
+            Using cmd As New SqlCommand(strSql, cnn)
+                For i As Integer = 0 To werte.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, werte(i))
+                Next
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Calls aufruf and closes the message box it shows (the code's own MsgBox), so a refusal
+    ''' can be checked; the box's text is handed back.
+    ''' </summary>
+    Friend Function MitMeldung(Of T)(aufruf As Func(Of T), ByRef meldung As String) As T
+        Dim text As String = Nothing
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       text = String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text))
+                                       f.Close()
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            Return aufruf()
+        Finally
+            timer.Stop()
+            timer.Dispose()
+            meldung = text
+        End Try
+    End Function
+
+End Module
