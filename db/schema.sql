@@ -55,10 +55,10 @@ CREATE TABLE [dMWST] (
 GO
 
 CREATE TABLE [dPost] (
+    [Id] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [PLZ] varchar(10) NULL,
     [Ort] varchar(40) NULL,
-    [Kanton] varchar(2) NULL,
-    [Id] int IDENTITY(1,1) NOT NULL PRIMARY KEY
+    [Kanton] varchar(2) NULL
 )
 GO
 
@@ -117,12 +117,10 @@ CREATE TABLE [mAdressen] (
     [Adressengruppen] varchar(60) NULL,
     [Status] varchar(1) NULL,
     [Geburtstag] datetime NULL,
-    [UnterAdressenId] int NULL,
     [kurzadresse] varchar(30) NULL,
     [FrauGeburtstag] smalldatetime NULL,
     [AHVF] varchar(14) NULL,
     [AHVFN] varchar(17) NULL,
-    [Code] varchar(50) NULL,
     [HauptID] int NULL,
     [UnterID] int NULL,
     [UnterAdressenCode] varchar(40) NULL,
@@ -199,9 +197,6 @@ CREATE TABLE [mAnhang] (
     [AnhangDatenId] int NULL,
     [RapporteId] int NULL,
     [FakturenNummer] int NULL,
-    [BelegeId] int NULL,
-    [R] varchar(50) NULL,
-    [Le] varchar(50) NULL,
     [AnhangId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [DateiName] varchar(200) NULL,
     [PendenzenListeId] int NULL,
@@ -215,7 +210,7 @@ GO
 
 CREATE TABLE [mAnhangDaten] (
     [Art] varchar(30) NULL,
-    [Datei] varchar(50) NULL,
+    [Datei] varbinary(max) NULL,
     [DateiName] varchar(200) NULL,
     [RapporteId] int NULL,
     [Fakturennummer] int NULL,
@@ -262,7 +257,6 @@ CREATE TABLE [mBenutzer] (
     [FirmaId] int NULL,
     [MitarbeiterId] int NULL,
     [StatusId] int NULL,
-    [Zustaendig] int NULL,
     [Passwort] varchar(100) NULL,
     [StatusFlag] int NULL,
     [StatusIdTaxJ] int NULL
@@ -351,8 +345,7 @@ CREATE TABLE [mFunktionen] (
     [Fenster] varchar(50) NULL,
     [UpdatedBy] int NULL,
     [UpdatedDate] datetime NULL,
-    [FunktionenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-    [ProjekteId] int NULL
+    [FunktionenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY
 )
 GO
 
@@ -383,13 +376,12 @@ CREATE TABLE [mLeistungen] (
     [Italienisch] varchar(50) NULL,
     [Englisch] varchar(50) NULL,
     [Gruppe] varchar(1) NULL,
-    [mLe] varchar(50) NULL,
-    [mProjekteLe] varchar(50) NULL,
-    [Le] varchar(50) NULL,
     [Intern] float NULL,
     [UpdatedBy] int NULL,
     [UpdatedDate] datetime NULL,
-    [Status] varchar(1) NULL
+    [Status] varchar(1) NULL,
+    [Lohnartenschluessel] int NULL,
+    [LohnAnsatz] bit NULL
 )
 GO
 
@@ -461,7 +453,6 @@ GO
 CREATE TABLE [mMitarbeiterAnsaetze] (
     [AnsatzNr] int NULL,
     [MitarbeiterId] int NULL,
-    [wird] varchar(50) NULL,
     [Beschreibung] varchar(200) NULL,
     [Ansatz] float NULL,
     [UpdatedBy] int NULL,
@@ -501,7 +492,6 @@ CREATE TABLE [mPendenzArten] (
     [Art] varchar(30) NULL,
     [Status] varchar(1) NULL,
     [WiederholungAddJahre] int NULL,
-    [PendenzenListeId] int NULL,
     [DatumEingang] bit NULL,
     [DatumErfassung] bit NULL,
     [DatumErledigt] bit NULL,
@@ -522,8 +512,7 @@ CREATE TABLE [mPendenzArten] (
     [Dauer] bit NULL,
     [PendenzArtenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [UpdatedBy] int NULL,
-    [UpdatedDate] datetime NULL,
-    [ID] int NULL
+    [UpdatedDate] datetime NULL
 )
 GO
 
@@ -532,7 +521,6 @@ CREATE TABLE [mPendenzenListe] (
     [Status] varchar(1) NULL,
     [PendenzenListeId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [PendenzArtenId] int NULL,
-    [ID] int NULL,
     [MitarbeiterId] int NULL,
     [ProjekteId] int NULL,
     [Prioritaet] varchar(3) NULL,
@@ -557,9 +545,7 @@ CREATE TABLE [mPendenzenListe] (
     [Neu] varchar(1) NULL,
     [Dauer] float NULL,
     [UpdatedBy] int NULL,
-    [UpdatedDate] datetime NULL,
-    [Art] varchar(30) NULL,
-    [FibuKonto] int NULL
+    [UpdatedDate] datetime NULL
 )
 GO
 
@@ -601,10 +587,7 @@ CREATE TABLE [mProjekte] (
     [LeistungenGruppenId] int NULL,
     [Auftragseingang] datetime NULL,
     [Auftragsende] datetime NULL,
-    [Status] varchar(1) NULL,
-    [ProjekteGruppenId] int NULL,
-    [Code] varchar(50) NULL,
-    [SubStr] varchar(50) NULL
+    [Status] varchar(1) NULL
 )
 GO
 
@@ -614,8 +597,7 @@ CREATE TABLE [mProjekteGruppen] (
     [Beschreibung] varchar(200) NULL,
     [FirmaID] int NULL,
     [UpdatedBy] int NULL,
-    [UpdatedDate] datetime NULL,
-    [ProjekteId] int NULL
+    [UpdatedDate] datetime NULL
 )
 GO
 
@@ -675,12 +657,7 @@ CREATE TABLE [mRapporte] (
     [UpdatedDate] datetime NULL,
     [FakturenDatum] datetime NULL,
     [WaehrungFaktor] float NULL,
-    [Le] varchar(50) NULL,
-    [mLe] varchar(50) NULL,
-    [LohnFlag] bit NULL,
-    [Kostenverteilung] varchar(50) NULL,
-    [für] varchar(50) NULL,
-    [BenutzerName] varchar(50) NULL
+    [LohnFlag] bit NULL
 )
 GO
 
@@ -697,8 +674,7 @@ CREATE TABLE [mRapporteZeit] (
     [bis4] varchar(8) NULL,
     [UpdatedBy] int NULL,
     [UpdatedDate] datetime NULL,
-    [RapporteZeitId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-    [FirmaId] int NULL
+    [RapporteZeitId] int IDENTITY(1,1) NOT NULL PRIMARY KEY
 )
 GO
 
@@ -728,10 +704,7 @@ CREATE TABLE [mRechnung] (
     [MWSTB4] float NULL,
     [Transfer] varchar(50) NULL,
     [FakturenId] int NULL,
-    [ID] int NULL,
-    [AdressenId] int NULL,
-    [BankCode] int NULL,
-    [FirmaId] int NULL
+    [AdressenId] int NULL
 )
 GO
 
@@ -826,7 +799,24 @@ CREATE TABLE [m_SteuerDaten] (
     [SteuernId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [AdressenId] int NULL,
     [GemeindenId] int NULL,
-    [Art] varchar(10) NULL
+    [Art] varchar(10) NULL,
+    [VertreterId] int NULL,
+    [Passwort] varchar(100) NULL
+)
+GO
+
+CREATE TABLE [m_SteuerFristen] (
+    [FristenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [GemeindenId] int NULL
+)
+GO
+
+CREATE TABLE [m_SteuerDauer] (
+    [AdressenId] int NULL,
+    [Dauer1_von] datetime NULL,
+    [Dauer1_bis] datetime NULL,
+    [Dauer2_von] datetime NULL,
+    [Dauer2_bis] datetime NULL
 )
 GO
 
@@ -834,7 +824,14 @@ CREATE TABLE [m_SteuerGemeinden] (
     [GemeindenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [Suchschluessel] varchar(50) NULL,
     [GemeindeNummer] varchar(10) NULL,
-    [Kanton] varchar(2) NULL
+    [Kanton] varchar(2) NULL,
+    [Adresse1] varchar(50) NULL,
+    [Adresse2] varchar(50) NULL,
+    [Adresse3] varchar(50) NULL,
+    [Adresse4] varchar(50) NULL,
+    [Strasse] varchar(50) NULL,
+    [PLZ] varchar(10) NULL,
+    [Ort] varchar(40) NULL
 )
 GO
 

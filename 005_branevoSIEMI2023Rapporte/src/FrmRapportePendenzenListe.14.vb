@@ -22,7 +22,8 @@ Partial Public Class FrmRapportePendenzenListe
         ToolTip1 = New ToolTip(components)
         UltraSpellChecker = New Infragistics.Win.UltraWinSpellChecker.UltraSpellChecker(components)
         CmTop = New ContextMenuStrip(components)
-        TabControl1 = New TabControl()
+        ' TabControl1 is assigned last: its Resize handler (GitterFormatieren) needs all controls.
+        Dim tabRegister As New TabControl()
         TabPage1 = New TabPage()
         TabPage2 = New TabPage()
         TabPage3 = New TabPage()
@@ -101,11 +102,11 @@ Partial Public Class FrmRapportePendenzenListe
             cmb.DropDownStyle = Infragistics.Win.DropDownStyle.DropDownList
         Next
 
-        TabControl1.TabPages.AddRange(New TabPage() {TabPage1, TabPage2, TabPage3})
-        TabControl1.Location = New Point(0, 0)
-        TabControl1.Size = New Size(1000, 330)
-        TabControl1.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
-        TabControl1.ContextMenuStrip = CmTop
+        tabRegister.TabPages.AddRange(New TabPage() {TabPage1, TabPage2, TabPage3})
+        tabRegister.Location = New Point(0, 0)
+        tabRegister.Size = New Size(1000, 330)
+        tabRegister.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
+        tabRegister.ContextMenuStrip = CmTop
 
         ' The fields of one task.
         PanelBearbeiten.Location = New Point(0, 332)
@@ -194,11 +195,12 @@ Partial Public Class FrmRapportePendenzenListe
         StatusStrip1.Items.AddRange(New ToolStripItem() {ToolStripStatusLabel1, ToolStripStatusLabel2, ToolStripStatusLabel3})
         ToolStripStatusLabel2.Spring = True
 
-        Controls.AddRange(New Control() {TabControl1, PanelBearbeiten, PanelInfo, StatusStrip1})
+        Controls.AddRange(New Control() {tabRegister, PanelBearbeiten, PanelInfo, StatusStrip1})
         ClientSize = New Size(1234, 690)
         Name = "FrmRapportePendenzenListe"
         Text = "Pendenzenliste bearbeiten"
         StartPosition = FormStartPosition.Manual
+        TabControl1 = tabRegister
         ResumeLayout(False)
         PerformLayout()
     End Sub

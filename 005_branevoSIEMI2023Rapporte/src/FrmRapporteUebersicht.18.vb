@@ -221,9 +221,12 @@ Partial Public Class FrmRapporteUebersicht
         myCommand.Parameters.Add("@MitarbeiterId", SqlDbType.Int, 4, "MitarbeiterId").Value = intMitId
         myCommand.Parameters.Add("@CodeVon", SqlDbType.Int, 4, "LeistungenCode").Value = intCodeVon
         myCommand.Parameters.Add("@CodeBis", SqlDbType.Int, 4, "LeistungenCode").Value = intCodeBis
-        myCommand.Parameters.Add("@RapporteNummer", SqlDbType.VarChar, 20, "RapporteNummer").Value = strRapNr
-        myCommand.Parameters.Add("@VonDat", SqlDbType.DateTime, 8, "RapporteDatum").Value = datVon
-        myCommand.Parameters.Add("@BisDat", SqlDbType.DateTime, 8, "RapporteDatum").Value = datBis
+        If strRapNr.Length > 0 Then
+            myCommand.Parameters.Add("@RapporteNummer", SqlDbType.VarChar, 20, "RapporteNummer").Value = strRapNr
+        Else
+            myCommand.Parameters.Add("@VonDat", SqlDbType.DateTime, 8, "RapporteDatum").Value = datVon
+            myCommand.Parameters.Add("@BisDat", SqlDbType.DateTime, 8, "RapporteDatum").Value = datBis
+        End If
         Try
             myConnection.Open()
             Dim objSumme As Object = myCommand.ExecuteScalar()

@@ -111,8 +111,8 @@ Public Class FrmLeistungen
                         CmbMWST.Text = If(rdr.IsDBNull(4), "", CStr(rdr.GetValue(4)))
                         TxtFibuKonto.Text = If(rdr.IsDBNull(5), "", CStr(rdr.GetValue(5)))
                         UneFaktor.Value = If(rdr.IsDBNull(6), 1, CDbl(rdr.GetValue(6)))
-                        CbIntern.Checked = Not rdr.IsDBNull(7) AndAlso CBool(rdr.GetValue(7))
-                        CbGesperrt.Checked = Not rdr.IsDBNull(8) AndAlso CBool(rdr.GetValue(8))
+                        CbIntern.Checked = Not rdr.IsDBNull(7) AndAlso Val(CStr(rdr.GetValue(7))) <> 0
+                        CbGesperrt.Checked = Not rdr.IsDBNull(8) AndAlso CStr(rdr.GetValue(8)) = "1"
                     End If
                 End Using
             End Using
@@ -163,10 +163,10 @@ Public Class FrmLeistungen
                     .Add("@Bezeichnung", SqlDbType.VarChar, 50, "Bezeichnung").Value = FncText(TxtBezeichnung.Text.Trim)
                     .Add("@Gruppe", SqlDbType.VarChar, 1, "Gruppe").Value = FncText(TxtGruppe.Text.Trim)
                     .Add("@Einheit", SqlDbType.VarChar, 10, "Einheit").Value = FncText(TxtEinheit.Text.Trim)
-                    .Add("@FibuKonto", SqlDbType.VarChar, 20, "FibuKonto").Value = FncText(TxtFibuKonto.Text.Trim)
+                    .Add("@FibuKonto", SqlDbType.Int, 4, "FibuKonto").Value = CInt(Val(TxtFibuKonto.Text.Trim))
                     .Add("@Faktor", SqlDbType.Float, 8, "Faktor").Value = CDbl(UneFaktor.Value)
-                    .Add("@Intern", SqlDbType.Bit, 1, "Intern").Value = CbIntern.Checked
-                    .Add("@Gesperrt", SqlDbType.Bit, 1, "Gesperrt").Value = CbGesperrt.Checked
+                    .Add("@Intern", SqlDbType.Float, 8, "Intern").Value = If(CbIntern.Checked, 1, 0)
+                    .Add("@Gesperrt", SqlDbType.VarChar, 1, "Gesperrt").Value = If(CbGesperrt.Checked, "1", "0")
                     .Add("@UpdatedBy", SqlDbType.Int, 4, "UpdatedBy").Value = gUserId
                     .Add("@UpdatedDate", SqlDbType.DateTime, 8, "UpdatedDate").Value = Now
                     .Add("@LeistungenId", SqlDbType.Int, 4, "LeistungenId").Value = intLeistungenId

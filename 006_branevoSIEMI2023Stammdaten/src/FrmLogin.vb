@@ -60,10 +60,10 @@ Public Class FrmLogin
     End Function
 
     ''' <summary>
-    ''' Opens the chosen company and checks user and password. True when the login is valid; the
-    ''' globals are set only then.
+    ''' Opens the chosen company and checks user and password. Returns "" when the login is valid
+    ''' (the globals are set only then), else the message that BtnOK shows.
     ''' </summary>
-    Public Function Anmelden() As Boolean
+    Public Function Anmelden() As String
         Dim strBenutzer As String = TxtBenutzer.Text.Trim
         Dim strDB As String = ""
         Dim strServer As String = ""
@@ -71,12 +71,10 @@ Public Class FrmLogin
         Dim strFirmaName As String = ""
 
         If CmbFirma.Text.Trim.Length = 0 Then
-            MsgBox("Bitte eine Firma wählen!", MsgBoxStyle.Exclamation, "SIEMI")
-            Return False
+            Return "Bitte eine Firma wählen!"
         End If
         If strBenutzer.Length = 0 Then
-            MsgBox("Bitte Benutzer eingeben!", MsgBoxStyle.Exclamation, "SIEMI")
-            Return False
+            Return "Bitte Benutzer eingeben!"
         End If
 
         For Each strZeile As String In IO.File.ReadAllLines(gFirmenTxt)
@@ -87,14 +85,13 @@ Public Class FrmLogin
             End If
         Next
         If strDB.Length = 0 Then
-            MsgBox("Firma " & CmbFirma.Text & " nicht in der Firmenliste!", MsgBoxStyle.Exclamation, "SIEMI")
-            Return False
+            Return "Firma " & CmbFirma.Text & " nicht in der Firmenliste!"
         End If
 
         myDB = strDB
         myServer = strServer
         If Not StartDBSQL() Then
-            Return False
+            Return "Datenbank " & strDB & " konnte nicht geöffnet werden!"
         End If
 
         Using cnn As New SqlConnection(myConnectionString)
@@ -109,8 +106,7 @@ Public Class FrmLogin
                 End Using
             End Using
             If intFirmaId = 0 Then
-                MsgBox("Keine Firmendaten in " & strDB & " gefunden!", MsgBoxStyle.Critical, "SIEMI")
-                Return False
+                Return "Keine Firmendaten in " & strDB & " gefunden!"
             End If
 
             Dim strSql As String = "SELECT mBenutzer.MitarbeiterId, mBenutzer.StatusId, mBenutzer.Passwort, mMitarbeiter.Kurzzeichen, mStatus.StatusName " &
@@ -123,8 +119,7 @@ Public Class FrmLogin
                 Using rdr As SqlDataReader = cmd.ExecuteReader
                     Dim Password As String = BitConverter.ToString(New HashEncryption().Convert2ByteArray(TxtPasswort.Text.Trim))
                     If Not rdr.Read OrElse rdr.IsDBNull(2) OrElse rdr.GetString(2) <> Password Then
-                        MsgBox("Benutzer oder Passwort falsch!", MsgBoxStyle.Exclamation, "SIEMI")
-                        Return False
+                        Return "Benutzer oder Passwort falsch!"
                     End If
                     gUserId = If(rdr.IsDBNull(0), 0, rdr.GetInt32(0))
                     gStatus = If(rdr.IsDBNull(1), 0, rdr.GetInt32(1))
@@ -142,15 +137,17 @@ Public Class FrmLogin
         rk.SetValue("user", strBenutzer)
         rk.SetValue("Name", strDB)
         rk.Close()
-        Return True
+        Return ""
     End Function
 
     Private Sub BtnOK_Click(sender As Object, e As EventArgs) Handles BtnOK.Click
         Cursor.Current = Cursors.WaitCursor
-        If Anmelden() Then
+        Dim strFehler As String = Anmelden()
+        If strFehler.Length = 0 Then
             DialogResult = DialogResult.OK
         Else
             DialogResult = DialogResult.None
+            MsgBox(strFehler, MsgBoxStyle.Exclamation, "SIEMI")
         End If
         Cursor.Current = Cursors.Default
     End Sub

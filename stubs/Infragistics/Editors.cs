@@ -52,7 +52,6 @@ namespace Infragistics.Win.UltraWinEditors
         }
         public event EventHandler ValueChanged;
         public event EventHandler AfterEnterEditMode;
-        public event EventHandler AfterExitEditMode;
         public EditorWithText Editor { get; private set; }
         public AppearancesCollection Appearances { get; private set; }
         public Appearance Appearance
@@ -72,13 +71,11 @@ namespace Infragistics.Win.UltraWinEditors
         public bool AlwaysInEditMode { get; set; }
         public bool Nullable { get; set; }
         public string NullText { get; set; }
-        public EmbeddableElementDisplayStyle DisplayStyle { get; set; }
         public virtual object Value
         {
             get { return Text; }
             set { Text = value == null || value is DBNull ? "" : Convert.ToString(value); }
         }
-        public bool IsInEditMode { get { return Focused; } }
         protected override void OnTextChanged(EventArgs e)
         {
             base.OnTextChanged(e);
@@ -86,12 +83,10 @@ namespace Infragistics.Win.UltraWinEditors
             if (!Equals(v, lastValue)) { lastValue = v; ValueChanged?.Invoke(this, EventArgs.Empty); }
         }
         protected override void OnEnter(EventArgs e) { base.OnEnter(e); AfterEnterEditMode?.Invoke(this, EventArgs.Empty); }
-        protected override void OnLeave(EventArgs e) { base.OnLeave(e); AfterExitEditMode?.Invoke(this, EventArgs.Empty); }
         public void BeginInit() { }
         public void EndInit() { }
     }
 
-    public enum EmbeddableElementDisplayStyle { Default = 0, Standard, Office2000, OfficeXP, Office2003, VisualStudio2005, Office2007, WindowsVista }
 
     public class UltraTextEditor : TextEditorBase { }
 
@@ -120,9 +115,6 @@ namespace Infragistics.Win.UltraWinEditors
         public char PromptChar { get; set; }
         public string MaskInput { get; set; }
         public string FormatString { get; set; }
-        public DateTime MinDate { get; set; } = new DateTime(1753, 1, 1);
-        public DateTime MaxDate { get; set; } = new DateTime(9998, 12, 31);
-        public DropDownButtonDisplayStyle DropDownButtonDisplayStyle { get; set; }
         /// <summary>The typed date, or Nothing while the text is empty or no date.</summary>
         public override object Value
         {
@@ -151,7 +143,6 @@ namespace Infragistics.Win.UltraWinEditors
         }
     }
 
-    public enum DropDownButtonDisplayStyle { Default = 0, Always, Never, OnMouseEnter, OnFocus }
 
     /// <summary>Numeric editor on a NumericUpDown; Value is an Integer, Double or Decimal after NumericType.</summary>
     public class UltraNumericEditor : NumericUpDown, TextEditorControlBase
@@ -170,7 +161,6 @@ namespace Infragistics.Win.UltraWinEditors
         }
         public new event EventHandler ValueChanged;
         public event EventHandler AfterEnterEditMode;
-        public event EventHandler AfterExitEditMode;
         public EditorWithText Editor { get; private set; }
         internal TextBoxBase InnerTextBox { get { foreach (Control c in Controls) if (c is TextBoxBase) return (TextBoxBase)c; return null; } }
         public Appearance Appearance
@@ -245,7 +235,10 @@ namespace Infragistics.Win.UltraWinEditors
             set { base.Text = value; decimal d; if (TryParse(value, out d)) { if (d < Minimum) d = Minimum; if (d > Maximum) d = Maximum; base.Value = d; } }
         }
         public void SelectAll() { var b = InnerTextBox; if (b != null) b.SelectAll(); else Select(0, Text.Length); }
-        public bool IsInEditMode { get { return ContainsFocus; } }
+        public int SelectionStart { get { return Editor.SelectionStart; } set { Editor.SelectionStart = value; } }
+        public int SelectionLength { get { return Editor.SelectionLength; } set { Editor.SelectionLength = value; } }
+        public string SelectedText { get { return Editor.SelectedText; } set { Editor.SelectedText = value; } }
+        public int TextLength { get { return Editor.TextLength; } }
         private decimal Current()
         {
             decimal d;
@@ -275,7 +268,6 @@ namespace Infragistics.Win.UltraWinEditors
         protected override void OnValueChanged(EventArgs e) { base.OnValueChanged(e); RaiseValueChanged(); }
         protected override void OnTextBoxTextChanged(object source, EventArgs e) { base.OnTextBoxTextChanged(source, e); RaiseValueChanged(); }
         protected override void OnEnter(EventArgs e) { base.OnEnter(e); AfterEnterEditMode?.Invoke(this, EventArgs.Empty); }
-        protected override void OnLeave(EventArgs e) { base.OnLeave(e); AfterExitEditMode?.Invoke(this, EventArgs.Empty); }
     }
 
     /// <summary>Drop-down editor on a ComboBox holding ValueListItems (DataValue, DisplayText), or bound to a DataSource.</summary>
@@ -306,10 +298,6 @@ namespace Infragistics.Win.UltraWinEditors
         public event EventHandler SelectionChanged;
         public event EventHandler ValueChanged;
         public event EventHandler AfterEnterEditMode;
-        public event EventHandler AfterExitEditMode;
-        public event CancelEventHandler BeforeDropDown;
-        public event EventHandler AfterDropDown;
-        public event EventHandler AfterCloseUp;
 
         public new ValueListItemsCollection Items { get { return valueList.ValueListItems; } }
         public ValueList ValueList { get { return valueList; } }
@@ -438,8 +426,6 @@ namespace Infragistics.Win.UltraWinEditors
         public bool LimitToList { get; set; }
         public bool Nullable { get; set; }
         public string NullText { get; set; }
-        public EmbeddableElementDisplayStyle DisplayStyle { get; set; }
-        public ButtonDisplayStyle DropDownButtonDisplayStyle { get; set; }
 
         private void Sync()
         {
@@ -456,39 +442,48 @@ namespace Infragistics.Win.UltraWinEditors
         }
         protected override void OnSelectedIndexChanged(EventArgs e) { base.OnSelectedIndexChanged(e); Sync(); }
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); Sync(); }
-        protected override void OnKeyPress(KeyPressEventArgs e)
+        private string lastTyped = "";
+        private bool completing;
+        /// <summary>
+        /// After the user typed: applies CharacterCasing, and completes the typed start with the
+        /// first item that begins with it (AutoCompleteMode Append/SuggestAppend).
+        /// </summary>
+        protected override void OnTextUpdate(EventArgs e)
         {
-            if (characterCasing == CharacterCasing.Upper) e.KeyChar = char.ToUpper(e.KeyChar);
-            else if (characterCasing == CharacterCasing.Lower) e.KeyChar = char.ToLower(e.KeyChar);
-            base.OnKeyPress(e);
-            if (e.Handled || char.IsControl(e.KeyChar) || autoCompleteMode == Win.AutoCompleteMode.None || autoCompleteMode == Win.AutoCompleteMode.Default
-                || base.DropDownStyle == ComboBoxStyle.DropDownList) return;
-            // Append: complete the typed start with the first item that begins with it.
-            string typed = Text.Substring(0, Math.Min(SelectionStart, Text.Length)) + e.KeyChar;
-            for (int k = 0; k < Items.Count; k++)
+            base.OnTextUpdate(e);
+            if (completing) return;
+            completing = true;
+            try
             {
-                string t = Items[k].DisplayText;
-                if (t.StartsWith(typed, StringComparison.CurrentCultureIgnoreCase))
+                string text = Text;
+                int caret = SelectionStart;
+                if (characterCasing != CharacterCasing.Normal)
                 {
-                    e.Handled = true;
-                    base.SelectedIndex = k;
-                    Select(typed.Length, t.Length - typed.Length);
-                    Sync();
-                    return;
+                    string cased = characterCasing == CharacterCasing.Upper ? text.ToUpper() : text.ToLower();
+                    if (cased != text) { base.Text = cased; text = cased; Select(caret, 0); }
+                }
+                bool grew = text.Length > lastTyped.Length && caret == text.Length;
+                lastTyped = text;
+                if (grew && text.Length > 0 && autoCompleteMode != Win.AutoCompleteMode.None && autoCompleteMode != Win.AutoCompleteMode.Default
+                    && autoCompleteMode != Win.AutoCompleteMode.Suggest && base.DropDownStyle != ComboBoxStyle.DropDownList)
+                {
+                    for (int k = 0; k < Items.Count; k++)
+                    {
+                        string t = Items[k].DisplayText;
+                        if (t.Length > text.Length && t.StartsWith(text, StringComparison.CurrentCultureIgnoreCase))
+                        {
+                            base.SelectedIndex = k;
+                            if (Text != t) base.Text = t;
+                            Select(text.Length, t.Length - text.Length);
+                            break;
+                        }
+                    }
                 }
             }
+            finally { completing = false; }
+            Sync();
         }
-        protected override void OnDropDown(EventArgs e)
-        {
-            var c = new CancelEventArgs();
-            BeforeDropDown?.Invoke(this, c);
-            base.OnDropDown(e);
-            AfterDropDown?.Invoke(this, EventArgs.Empty);
-        }
-        protected override void OnDropDownClosed(EventArgs e) { base.OnDropDownClosed(e); AfterCloseUp?.Invoke(this, EventArgs.Empty); }
         protected override void OnEnter(EventArgs e) { base.OnEnter(e); AfterEnterEditMode?.Invoke(this, EventArgs.Empty); }
-        protected override void OnLeave(EventArgs e) { base.OnLeave(e); AfterExitEditMode?.Invoke(this, EventArgs.Empty); }
-        public bool IsInEditMode { get { return Focused; } }
         public void BeginInit() { initializing = true; }
         public void EndInit() { initializing = false; Rebind(); }
     }
@@ -547,8 +542,6 @@ namespace Infragistics.Win.UltraWinEditors
         public event EventHandler ValueChanged;
         public ValueListItemsCollection Items { get { return valueList.ValueListItems; } }
         public ValueList ValueList { get { return valueList; } }
-        public int CheckedIndex { get { return valueList.SelectedIndex; } set { valueList.SelectedIndex = value; } }
-        public ValueListItem CheckedItem { get { return valueList.SelectedItem; } set { valueList.SelectedItem = value; } }
         public object Value
         {
             get { var i = valueList.SelectedItem; return i == null ? null : i.DataValue; }
@@ -559,16 +552,11 @@ namespace Infragistics.Win.UltraWinEditors
             get { return appearance ?? (appearance = AppearanceBinder.Bind(this, null, new Appearance())); }
             set { appearance = AppearanceBinder.Bind(this, appearance, value); }
         }
-        public Appearance ItemAppearance { get; set; }
         public new UIElementBorderStyle BorderStyle { get; set; }
         public UIElementButtonStyle ButtonStyle { get; set; }
         public DefaultableBoolean UseFlatMode { get; set; }
         public DefaultableBoolean UseOsThemes { get; set; }
         public bool UseAppStyling { get; set; }
-        public int ItemSpacingVertical { get; set; }
-        public int ItemSpacingHorizontal { get; set; }
-        public int ItemOrigin { get; set; }
-        public bool GlyphInfo { get; set; }
         private void Build()
         {
             building = true;
@@ -583,7 +571,7 @@ namespace Infragistics.Win.UltraWinEditors
                     rb.CheckedChanged += Radio_CheckedChanged;
                     rb.Click += (s, e) => OnClick(e);
                     Controls.Add(rb);
-                    y += Math.Max(rb.PreferredSize.Height, 17) + ItemSpacingVertical;
+                    y += Math.Max(rb.PreferredSize.Height, 17);
                 }
             }
             finally { ResumeLayout(); building = false; }
@@ -650,9 +638,6 @@ namespace Infragistics.Win.UltraWinMaskedEdit
         public EditAsType EditAs { get; set; }
         public char PromptChar { get; set; }
         public MaskedEditTabNavigation TabNavigation { get; set; }
-        public MaskMode ClipMode { get; set; }
-        public MaskMode DisplayMode { get; set; }
-        public MaskMode DataMode { get; set; }
         public int NonAutoSizeHeight { get; set; }
         private bool IsTime { get { var m = inputMask.ToLowerInvariant(); return m.Contains("hh") && m.Contains("mm") || EditAs == EditAsType.TimeSpan || EditAs == EditAsType.Time || EditAs == EditAsType.Time_24HourFormat; } }
         /// <summary>The mask's literal characters, which stay in the text when nothing is typed.</summary>

@@ -23,15 +23,11 @@ namespace Infragistics.Win.UltraWinGrid
     public enum CellClickAction { Default = 0, Edit, RowSelect, CellSelect, EditAndSelectText, ActivateOnly }
     public enum AllowAddNew { Default = 0, No, Yes, TemplateOnTop, TemplateOnBottom, FixedAddRowOnTop, FixedAddRowOnBottom, TemplateOnTopWithTabRepeat }
     public enum AllowColSwapping { Default = 0, NotAllowed, WithinBand, WithinGroup }
-    public enum AllowColMoving { Default = 0, NotAllowed, WithinBand, WithinGroup }
-    public enum AutoFitStyle { None = 0, ResizeAllColumns, ExtendLastColumn }
 
     public delegate void ClickCellEventHandler(object sender, ClickCellEventArgs e);
     public delegate void AfterColPosChangedEventHandler(object sender, AfterColPosChangedEventArgs e);
     public delegate void AfterSelectChangeEventHandler(object sender, AfterSelectChangeEventArgs e);
-    public delegate void InitializeLayoutEventHandler(object sender, InitializeLayoutEventArgs e);
     public delegate void BandEventHandler(object sender, BandEventArgs e);
-    public delegate void DoubleClickRowEventHandler(object sender, DoubleClickRowEventArgs e);
 
     public class ClickCellEventArgs : EventArgs
     {
@@ -44,20 +40,10 @@ namespace Infragistics.Win.UltraWinGrid
         public UltraGridColumn Column { get; private set; }
     }
     public class AfterSelectChangeEventArgs : EventArgs { }
-    public class InitializeLayoutEventArgs : EventArgs
-    {
-        public InitializeLayoutEventArgs(UltraGridLayout layout) { Layout = layout; }
-        public UltraGridLayout Layout { get; private set; }
-    }
     public class BandEventArgs : EventArgs
     {
         public BandEventArgs(UltraGridBand band) { Band = band; }
         public UltraGridBand Band { get; private set; }
-    }
-    public class DoubleClickRowEventArgs : EventArgs
-    {
-        public DoubleClickRowEventArgs(UltraGridRow row) { Row = row; }
-        public UltraGridRow Row { get; private set; }
     }
 
     /// <summary>The grid: a DataGridView filling this control.</summary>
@@ -69,7 +55,6 @@ namespace Infragistics.Win.UltraWinGrid
         private object dataSource;
         private string dataMember = "";
         internal bool SortingByCode;
-        private int lastActiveRow = -1;
 
         public UltraGrid()
         {
@@ -94,7 +79,6 @@ namespace Infragistics.Win.UltraWinGrid
             {
                 if (e.RowIndex >= 0 && e.ColumnIndex >= 0) ClickCell?.Invoke(this, new ClickCellEventArgs(GetRow(View.Rows[e.RowIndex]).Cells[e.ColumnIndex]));
             };
-            View.CellDoubleClick += (s, e) => { if (e.RowIndex >= 0) DoubleClickRow?.Invoke(this, new DoubleClickRowEventArgs(GetRow(View.Rows[e.RowIndex]))); };
             View.Click += (s, e) => OnClick(e);
             View.DoubleClick += (s, e) => OnDoubleClick(e);
             View.MouseDown += (s, e) => OnMouseDown(e);
@@ -104,11 +88,6 @@ namespace Infragistics.Win.UltraWinGrid
             View.KeyUp += (s, e) => OnKeyUp(e);
             View.KeyPress += (s, e) => OnKeyPress(e);
             View.SelectionChanged += (s, e) => AfterSelectChange?.Invoke(this, new AfterSelectChangeEventArgs());
-            View.CurrentCellChanged += (s, e) =>
-            {
-                int r = View.CurrentCell == null ? -1 : View.CurrentCell.RowIndex;
-                if (r != lastActiveRow) { lastActiveRow = r; AfterRowActivate?.Invoke(this, EventArgs.Empty); }
-            };
             View.Sorted += (s, e) => { if (!SortingByCode) AfterSortChange?.Invoke(this, new BandEventArgs(DisplayLayout.Bands[0])); };
             View.ColumnWidthChanged += (s, e) => AfterColPosChanged?.Invoke(this, new AfterColPosChangedEventArgs(GetColumn(e.Column)));
             View.ColumnDisplayIndexChanged += (s, e) => AfterColPosChanged?.Invoke(this, new AfterColPosChangedEventArgs(GetColumn(e.Column)));
@@ -118,12 +97,9 @@ namespace Infragistics.Win.UltraWinGrid
         }
 
         public event ClickCellEventHandler ClickCell;
-        public event DoubleClickRowEventHandler DoubleClickRow;
         public event AfterSelectChangeEventHandler AfterSelectChange;
         public event BandEventHandler AfterSortChange;
         public event AfterColPosChangedEventHandler AfterColPosChanged;
-        public event InitializeLayoutEventHandler InitializeLayout;
-        public event EventHandler AfterRowActivate;
 
         public UltraGridLayout DisplayLayout { get; private set; }
         public Selected Selected { get; private set; }
@@ -152,14 +128,12 @@ namespace Infragistics.Win.UltraWinGrid
         private void Bind()
         {
             if (BindingContext == null) BindingContext = new BindingContext();
-            lastActiveRow = -1;
             DisplayLayout.Bands[0].SortedColumns.Reset();
             View.DataSource = null;
             View.DataSource = dataSource;
             if (View.DataMember != DataMember) View.DataMember = DataMember;
             WatchList();
             DisplayLayout.ApplyToColumns();
-            InitializeLayout?.Invoke(this, new InitializeLayoutEventArgs(DisplayLayout));
         }
 
         // A table bound while still empty gets its columns later (DataAdapter.Fill after binding):
@@ -202,10 +176,8 @@ namespace Infragistics.Win.UltraWinGrid
         protected override void OnEnabledChanged(EventArgs e) { base.OnEnabledChanged(e); View.Enabled = Enabled; }
         public void BeginInit() { }
         public void EndInit() { }
-        public void PerformAction(UltraGridAction action) { }
     }
 
-    public enum UltraGridAction { FirstRowInGrid = 0, LastRowInGrid, NextRow, PrevRow }
 
     /// <summary>Layout of the grid: its bands, rows and default settings.</summary>
     public class UltraGridLayout
@@ -224,13 +196,6 @@ namespace Infragistics.Win.UltraWinGrid
         public RowsCollection Rows { get; private set; }
         public UltraGridOverride Override { get; private set; }
         public Appearance Appearance { get; set; }
-        public AutoFitStyle AutoFitStyle
-        {
-            get { return grid.View.AutoSizeColumnsMode == DataGridViewAutoSizeColumnsMode.Fill ? AutoFitStyle.ResizeAllColumns : AutoFitStyle.None; }
-            set { grid.View.AutoSizeColumnsMode = value == AutoFitStyle.ResizeAllColumns ? DataGridViewAutoSizeColumnsMode.Fill : DataGridViewAutoSizeColumnsMode.None; }
-        }
-        public int MaxColScrollRegions { get; set; }
-        public int MaxRowScrollRegions { get; set; }
         public UIElementBorderStyle BorderStyle { get; set; }
         /// <summary>Applies the settings that depend on the columns once the data is bound.</summary>
         internal void ApplyToColumns()
@@ -253,7 +218,6 @@ namespace Infragistics.Win.UltraWinGrid
             RowAlternateAppearance = Watch(a => { if (a.BackColor != Color.Empty) v.AlternatingRowsDefaultCellStyle.BackColor = a.BackColor; });
             HeaderAppearance = Watch(a => { if (a.BackColor != Color.Empty) v.ColumnHeadersDefaultCellStyle.BackColor = a.BackColor; if (a.ForeColor != Color.Empty) v.ColumnHeadersDefaultCellStyle.ForeColor = a.ForeColor; });
             SelectedRowAppearance = Watch(a => { if (a.BackColor != Color.Empty) v.DefaultCellStyle.SelectionBackColor = a.BackColor; if (a.ForeColor != Color.Empty) v.DefaultCellStyle.SelectionForeColor = a.ForeColor; });
-            ActiveRowAppearance = new Appearance();
             CellAppearance = Watch(a => { if (a.BackColor != Color.Empty) v.DefaultCellStyle.BackColor = a.BackColor; if (a.ForeColor != Color.Empty) v.DefaultCellStyle.ForeColor = a.ForeColor; });
         }
         private static Appearance Watch(Action<Appearance> apply) { var a = new Appearance(); a.Changed += (s, e) => apply(a); return a; }
@@ -261,14 +225,11 @@ namespace Infragistics.Win.UltraWinGrid
         public Appearance RowAlternateAppearance { get; private set; }
         public Appearance HeaderAppearance { get; private set; }
         public Appearance SelectedRowAppearance { get; private set; }
-        public Appearance ActiveRowAppearance { get; private set; }
         public Appearance CellAppearance { get; private set; }
         public RowSizing RowSizing { get; set; }
         public int RowSizingAutoMaxLines { get; set; }
         public DefaultableBoolean RowSelectors { get { return rowSelectors; } set { rowSelectors = value; grid.View.RowHeadersVisible = value == DefaultableBoolean.True; } }
         public SelectType SelectTypeRow { get { return selectTypeRow; } set { selectTypeRow = value; grid.View.MultiSelect = value != SelectType.Single && value != SelectType.SingleAutoDrag && value != SelectType.None; } }
-        public SelectType SelectTypeCell { get; set; }
-        public SelectType SelectTypeCol { get; set; }
         public SelectType SelectTypeGroupByRow { get; set; }
         public int MaxSelectedRows { get; set; }
         public CellClickAction CellClickAction { get; set; }
@@ -278,8 +239,6 @@ namespace Infragistics.Win.UltraWinGrid
         public DefaultableBoolean AllowDelete { get; set; }
         public HeaderClickAction HeaderClickAction { get; set; }
         public AllowColSwapping AllowColSwapping { get; set; }
-        public AllowColMoving AllowColMoving { get; set; }
-        public DefaultableBoolean AllowColSizing { get; set; }
         public DefaultableBoolean CellMultiLine { get; set; }
         internal bool Updatable { get { return allowUpdate != DefaultableBoolean.False; } }
     }
@@ -437,8 +396,6 @@ namespace Infragistics.Win.UltraWinGrid
             set { multiLine = value; Column.DefaultCellStyle.WrapMode = value == DefaultableBoolean.True ? DataGridViewTriState.True : DataGridViewTriState.NotSet; }
         }
         public int MaxLength { get; set; }
-        public int MinWidth { get { return Column.MinimumWidth; } set { if (value > 0) Column.MinimumWidth = value; } }
-        public Type DataType { get { return Column.ValueType; } }
         /// <summary>Sort direction of this column; setting Ascending or Descending sorts the grid by it.</summary>
         public SortIndicator SortIndicator
         {
@@ -481,7 +438,6 @@ namespace Infragistics.Win.UltraWinGrid
             Appearance.Changed += (s, e) => Apply();
         }
         public string Caption { get { return column.HeaderText; } set { column.HeaderText = value; } }
-        public int VisiblePosition { get { return column.DisplayIndex; } set { try { column.DisplayIndex = value; } catch (ArgumentOutOfRangeException) { } } }
         public Appearance Appearance { get; private set; }
         internal void Apply() { column.HeaderCell.Style.Alignment = Align(Appearance.TextHAlign, Appearance.TextVAlign); }
         internal static DataGridViewContentAlignment Align(HAlign h, VAlign v)
@@ -529,15 +485,12 @@ namespace Infragistics.Win.UltraWinGrid
         }
         internal UltraGrid Grid { get { return grid; } }
         public int Index { get { return Row.Index; } }
-        public int VisibleIndex { get { return Row.Index; } }
         public CellsCollection Cells { get; private set; }
         public Appearance Appearance { get; private set; }
         public Appearance CellAppearance { get; private set; }
         public bool Hidden { get { return !Row.Visible; } set { Row.Visible = !value; } }
         public UltraGridBand Band { get { return grid.DisplayLayout.Bands[0]; } }
-        public object ListObject { get { return Row.DataBoundItem; } }
         public bool Selected { get { return Row.Selected; } set { Row.Selected = value; } }
-        public bool IsActiveRow { get { return grid.View.CurrentRow == Row; } }
         /// <summary>Makes this the active row (the DataGridView's current row).</summary>
         public bool Activate()
         {

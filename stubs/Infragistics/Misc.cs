@@ -19,14 +19,10 @@ namespace Infragistics.Win.Misc
             get { return appearance ?? (appearance = AppearanceBinder.Bind(this, null, new Appearance())); }
             set { appearance = AppearanceBinder.Bind(this, appearance, value); }
         }
-        public Appearance HotTrackAppearance { get; set; }
-        public Appearance PressedAppearance { get; set; }
         public UIElementButtonStyle ButtonStyle { get; set; }
         public DefaultableBoolean UseOsThemes { get; set; }
         public bool UseAppStyling { get; set; }
         public bool UseFlatMode { get; set; }
-        public bool ShowFocusRect { get; set; }
-        public bool ShowOutline { get; set; }
         public TextRenderingMode TextRenderingMode { get; set; }
         public void BeginInit() { }
         public void EndInit() { }
@@ -63,9 +59,7 @@ namespace Infragistics.Win.Misc
             get { return appearance ?? (appearance = AppearanceBinder.Bind(this, null, new Appearance())); }
             set { appearance = AppearanceBinder.Bind(this, appearance, value); }
         }
-        public UIElementBorderStyle BorderStyleOuter { get; set; }
         public bool UseAppStyling { get; set; }
-        public bool WrapText { get; set; }
         public void BeginInit() { }
         public void EndInit() { }
     }
@@ -84,8 +78,8 @@ namespace Infragistics.Win.UltraWinSpellChecker
     public class SpellCheckerSettings
     {
         public SpellCheckerSettings() { }
-        public SpellCheckerSettings(bool spellCheck) { SpellCheck = spellCheck; }
-        public bool SpellCheck { get; set; }
+        public SpellCheckerSettings(bool spellCheck) { this.spellCheck = spellCheck; }
+        internal readonly bool spellCheck;
     }
 
     /// <summary>Plain stand-in for the spell checker: it keeps its settings and finds no errors.</summary>
@@ -100,7 +94,6 @@ namespace Infragistics.Win.UltraWinSpellChecker
         public SpellCheckingMode Mode { get; set; }
         public SpellOptions SpellOptions { get; private set; }
         public void SetSpellCheckerSettings(Control control, SpellCheckerSettings value) { if (control != null) settings[control] = value; }
-        public SpellCheckerSettings GetSpellCheckerSettings(Control control) { SpellCheckerSettings s; return control != null && settings.TryGetValue(control, out s) ? s : null; }
         /// <summary>Checks the control's text; the stand-in has no dictionary, so nothing is found and nothing is shown.</summary>
         public void ShowSpellCheckDialog(Control control) { }
         public void ShowSpellCheckDialog() { }
@@ -124,9 +117,6 @@ namespace Infragistics.Shared
         private readonly Dictionary<string, string> strings = new Dictionary<string, string>(StringComparer.Ordinal);
         public ResourceCustomizer() { }
         public void SetCustomizedString(string name, string value) { strings[name] = value; }
-        public string GetCustomizedString(string name) { string s; return strings.TryGetValue(name, out s) ? s : null; }
-        public void ResetCustomizedString(string name) { strings.Remove(name); }
-        public void ResetAllCustomizedStrings() { strings.Clear(); }
     }
 }
 
@@ -137,7 +127,6 @@ namespace Infragistics.Win.AppStyling.Runtime
     {
         public AppStylistRuntime() { }
         public AppStylistRuntime(IContainer container) { if (container != null) container.Add(this); }
-        public string StyleLibraryName { get; set; }
         public void BeginInit() { }
         public void EndInit() { }
     }

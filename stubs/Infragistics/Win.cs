@@ -33,7 +33,6 @@ namespace Infragistics.Win
     public enum TextRenderingMode { Default = 0, GDI, GDIPlus }
     public enum Alpha { Default = 0, UseAlphaLevel, Opaque, Transparent }
     public enum ScaleImage { Never = 0, Always, OnlyWhenNeeded }
-    public enum GradientStyle { Default = 0, None, Vertical, Horizontal, BackwardDiagonal, ForwardDiagonal, Elliptical, Rectangular, Circular, GlassTop37, GlassTop50 }
 
     /// <summary>Font settings of an appearance.</summary>
     public class FontData
@@ -43,7 +42,6 @@ namespace Infragistics.Win
         public DefaultableBoolean Bold { get; set; }
         public DefaultableBoolean Italic { get; set; }
         public DefaultableBoolean Underline { get; set; }
-        public DefaultableBoolean Strikeout { get; set; }
     }
 
     /// <summary>Colours and alignment of an element; the control that shows it applies the colours.</summary>
@@ -58,23 +56,15 @@ namespace Infragistics.Win
         public string Key { get; set; }
         public Color BackColor { get { return backColor; } set { backColor = value; Changed?.Invoke(this, EventArgs.Empty); } }
         public Color ForeColor { get { return foreColor; } set { foreColor = value; Changed?.Invoke(this, EventArgs.Empty); } }
-        public Color BackColor2 { get; set; }
         public Color BackColorDisabled { get; set; }
-        public Color BackColorDisabled2 { get; set; }
         public Color ForeColorDisabled { get; set; }
-        public Color BorderColor { get; set; }
-        public GradientStyle BackGradientStyle { get; set; }
         private HAlign textHAlign;
         private VAlign textVAlign;
         public HAlign TextHAlign { get { return textHAlign; } set { textHAlign = value; Changed?.Invoke(this, EventArgs.Empty); } }
         public VAlign TextVAlign { get { return textVAlign; } set { textVAlign = value; Changed?.Invoke(this, EventArgs.Empty); } }
-        public HAlign ImageHAlign { get; set; }
-        public VAlign ImageVAlign { get; set; }
         public FontData FontData { get; private set; }
         public object Image { get; set; }
         public Alpha ThemedElementAlpha { get; set; }
-        public Alpha ImageBackgroundAlpha { get; set; }
-        public Alpha BackColorAlpha { get; set; }
     }
 
     public class AppearancesCollection : CollectionBase
@@ -90,10 +80,21 @@ namespace Infragistics.Win
         internal static Appearance Bind(System.Windows.Forms.Control control, Appearance old, Appearance value)
         {
             if (value == null) return null;
+            Color appliedBack = Color.Empty, appliedFore = Color.Empty;
             EventHandler apply = (s, e) =>
             {
-                if (value.BackColor != Color.Empty) try { control.BackColor = value.BackColor; } catch (ArgumentException) { }
-                if (value.ForeColor != Color.Empty) control.ForeColor = value.ForeColor;
+                // A colour set back to Empty gives the control its own colour again.
+                if (value.BackColor != appliedBack)
+                {
+                    if (value.BackColor != Color.Empty) try { control.BackColor = value.BackColor; } catch (ArgumentException) { }
+                    else control.ResetBackColor();
+                    appliedBack = value.BackColor;
+                }
+                if (value.ForeColor != appliedFore)
+                {
+                    if (value.ForeColor != Color.Empty) control.ForeColor = value.ForeColor; else control.ResetForeColor();
+                    appliedFore = value.ForeColor;
+                }
             };
             value.Changed += apply;
             apply(value, EventArgs.Empty);
@@ -126,8 +127,10 @@ namespace Infragistics.Win
     {
         private int selectedIndex = -1;
         public ValueList() { ValueListItems = new ValueListItemsCollection(this); }
-        public ValueListItemsCollection ValueListItems { get; private set; }
-        public ValueListSortStyle SortStyle { get; set; }
+        internal ValueListItemsCollection ValueListItems { get; private set; }
+        private ValueListSortStyle sortStyle;
+        /// <summary>Order of the items; setting it sorts the items already there.</summary>
+        public ValueListSortStyle SortStyle { get { return sortStyle; } set { sortStyle = value; if (value != ValueListSortStyle.None) ValueListItems.Sort(value); } }
         public string Key { get; set; }
         /// <summary>Raised when SelectedIndex changes (the owning control shows the selection).</summary>
         internal event EventHandler SelectedIndexChanged;
@@ -149,7 +152,7 @@ namespace Infragistics.Win
         }
         internal void SetSelectedIndexSilently(int index) { selectedIndex = index; }
         /// <summary>Index of the first item whose DataValue equals the value (loosely, as text), or -1.</summary>
-        public int FindByDataValue(object value)
+        internal int FindByDataValue(object value)
         {
             for (int i = 0; i < ValueListItems.Count; i++)
                 if (ValueListItemsCollection.SameValue(ValueListItems[i].DataValue, value)) return i;
@@ -217,6 +220,22 @@ namespace Infragistics.Win
             OnChanged();
         }
         public int IndexOf(ValueListItem item) { return items.IndexOf(item); }
+        internal void Sort(ValueListSortStyle style)
+        {
+            var selected = ValueList == null ? null : ValueList.SelectedItem;
+            var sorted = new List<ValueListItem>(items);
+            // stable: equal items keep their order
+            var order = new Dictionary<ValueListItem, int>();
+            for (int i = 0; i < sorted.Count; i++) order[sorted[i]] = i;
+            sorted.Sort((a, b) => { int c = Compare(a, b, style); return c != 0 ? c : order[a].CompareTo(order[b]); });
+            bool same = true;
+            for (int i = 0; i < sorted.Count && same; i++) same = ReferenceEquals(sorted[i], items[i]);
+            if (same) return;
+            items.Clear(); items.AddRange(sorted);
+            if (Mirror != null) { Mirror.Clear(); foreach (var i in sorted) Mirror.Add(i); }
+            if (ValueList != null) ValueList.SetSelectedIndexSilently(selected == null ? -1 : items.IndexOf(selected));
+            OnChanged();
+        }
         public bool Contains(ValueListItem item) { return items.Contains(item); }
         public ValueListItem[] All { get { return items.ToArray(); } }
         private void OnChanged() { Changed?.Invoke(this, EventArgs.Empty); }

@@ -67,7 +67,7 @@ public static class Catalogs
                 string path = Path.Combine(Program.DbDir, part);
                 if (!File.Exists(path)) continue;
                 var text = File.ReadAllText(path);
-                foreach (var st in Translator.Translate(text, new HashSet<string>(), _ => false))
+                foreach (var st in Translator.Translate(text, new HashSet<string>(), new HashSet<string>(), _ => false))
                 {
                     if (st.Kind is StatementKind.Ignore or StatementKind.Begin or StatementKind.Commit or StatementKind.Use) continue;
                     if (raw.sqlite3_exec(c.Handle, st.Sql) != 0)
@@ -89,6 +89,7 @@ public static class Catalogs
         {
             var set = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
             var nonText = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            var numeric = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
             using var c = Connect(FileOf(n), n);
             using var cmd = c.CreateCommand();
             cmd.CommandText = "SELECT p.name, p.type FROM sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type = 'table'";
@@ -97,10 +98,22 @@ public static class Catalogs
             {
                 var t = ColType.FromDecl(r.IsDBNull(1) ? null : r.GetString(1));
                 if (t != null && t.Name == "nvarchar") set.Add(r.GetString(0)); else nonText.Add(r.GetString(0));
+                if (t != null && t.Name is "int" or "smallint" or "tinyint" or "bigint" or "float" or "real" or "money" or "decimal" or "bit") numeric.Add(r.GetString(0));
             }
+            numeric.ExceptWith(set);
             set.ExceptWith(nonText);
+            numericColumns[n] = numeric;
             return set;
         });
+    }
+
+    static readonly ConcurrentDictionary<string, HashSet<string>> numericColumns = new(StringComparer.OrdinalIgnoreCase);
+
+    /// <summary>Names of the columns that hold numbers in every table that has them.</summary>
+    public static HashSet<string> NumericColumns(string name)
+    {
+        TextColumns(name);
+        return numericColumns.TryGetValue(name ?? "", out var set) ? set : new HashSet<string>();
     }
 
     static readonly ConcurrentDictionary<string, (HashSet<string> keys, string identity)> keyColumns = new(StringComparer.OrdinalIgnoreCase);
@@ -132,6 +145,7 @@ public static class Catalogs
     public static void SchemaChanged(string name)
     {
         textColumns.TryRemove(name ?? "", out _);
+        numericColumns.TryRemove(name ?? "", out _);
         foreach (var k in keyColumns.Keys) if (k.StartsWith((name ?? "") + "\u0001", StringComparison.OrdinalIgnoreCase)) keyColumns.TryRemove(k, out _);
     }
 }

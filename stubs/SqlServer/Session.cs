@@ -405,7 +405,7 @@ public sealed class Session
     {
         browse = sql.Contains("NO_BROWSETABLE ON", StringComparison.OrdinalIgnoreCase);
         List<Statement> statements;
-        try { statements = Translator.Translate(sql, Catalogs.TextColumns(db), n => pars.TryGetValue(n, out var v) && v is string); }
+        try { statements = Translator.Translate(sql, Catalogs.TextColumns(db), Catalogs.NumericColumns(db), n => pars.TryGetValue(n, out var v) && v is string); }
         catch (SqlError) { throw; }
         catch (Exception e) { throw new SqlError("Falsche Syntax: " + e.Message, 102); }
         if (Environment.GetEnvironmentVariable("SQLSTANDIN_TRACE") == "1")
@@ -520,6 +520,7 @@ public sealed class Session
                 var (keys, identity) = Catalogs.Keys(db, h, table);
                 types[i].BaseColumn = origin;
                 types[i].Key = keys.Contains(origin);
+                if (types[i].Key && rows.All(r => r[i] != null)) types[i].Nullable = false;
                 types[i].Identity = identity != null && identity.Equals(origin, StringComparison.OrdinalIgnoreCase);
                 int ti = tables.FindIndex(x => x.Equals(table, StringComparison.OrdinalIgnoreCase));
                 if (ti < 0) { tables.Add(table); ti = tables.Count - 1; }

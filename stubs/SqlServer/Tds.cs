@@ -9,6 +9,7 @@ public sealed class ColType
     public string Name = "nvarchar";   // int, smallint, tinyint, bigint, bit, float, real, money, decimal, datetime, nvarchar, varbinary
     public int Length = 4000;           // characters for nvarchar (-1 = max)
     public bool Identity, Key;
+    public bool Nullable = true;        // false: key column without NULLs, sent as a fixed-length type as SQL Server does
     public int TableNum;                // 1-based index into the result's base tables (0 = expression)
     public string BaseColumn;
     public byte Precision = 18, Scale = 0;
@@ -140,7 +141,9 @@ public sealed class TokenWriter
         {
             var t = types[i];
             U32(0);           // user type
-            U16(t.Identity ? 0x0010 : 0x0009);      // identity, or nullable and updatable
+            U16((t.Nullable ? 0x0001 : 0) | (t.Identity ? 0x0010 : 0x0008));   // nullable, identity or updatable
+            byte fixedType = Fixed(t);
+            if (fixedType != 0) { Byte(fixedType); BVarChar(names[i]); continue; }
             switch (t.Name)
             {
                 case "int": Byte(0x26); Byte(4); break;
@@ -179,6 +182,12 @@ public sealed class TokenWriter
         Byte(0xA5); U16((int)body.Ms.Length); Bytes(body.Ms.ToArray());
     }
 
+    static byte Fixed(ColType t) => t.Nullable ? (byte)0 : t.Name switch
+    {
+        "int" => (byte)0x38, "smallint" => (byte)0x34, "tinyint" => (byte)0x30, "bigint" => (byte)0x7F, "bit" => (byte)0x32,
+        "float" => (byte)0x3E, "money" => (byte)0x3C, "datetime" => (byte)0x3D, _ => (byte)0,
+    };
+
     static byte DecLen(byte prec) => prec <= 9 ? (byte)5 : prec <= 19 ? (byte)9 : prec <= 28 ? (byte)13 : (byte)17;
 
     public void Row(object[] values, ColType[] types)
@@ -188,6 +197,19 @@ public sealed class TokenWriter
     }
 
     void Value(object v, ColType t)
+    {
+        if (Fixed(t) != 0 && v != null)
+        {
+            var tmp = new TokenWriter();
+            tmp.NullableValue(v, t);
+            var b = tmp.Ms.ToArray();
+            Ms.Write(b, 1, b.Length - 1);   // without the length byte
+            return;
+        }
+        NullableValue(v, t);
+    }
+
+    void NullableValue(object v, ColType t)
     {
         bool isNull = v == null || v is DBNull;
         switch (t.Name)

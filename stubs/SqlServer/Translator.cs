@@ -44,14 +44,14 @@ public static class Translator
     static readonly HashSet<string> StringFunctions = new(StringComparer.OrdinalIgnoreCase)
     { "LEFT", "RIGHT", "SUBSTRING", "SUBSTR", "LTRIM", "RTRIM", "TRIM", "UPPER", "LOWER", "REPLACE", "STR", "FORMAT", "CONCAT", "SPACE", "REPLICATE", "CHAR", "NCHAR" };
 
-    public static List<Statement> Translate(string sql, HashSet<string> textColumns, Func<string, bool> paramIsString)
+    public static List<Statement> Translate(string sql, HashSet<string> textColumns, HashSet<string> numericColumns, Func<string, bool> paramIsString)
     {
         var result = new List<Statement>();
         foreach (var toks in Split(Tokenize(sql)))
         {
             if (toks.Count == 0) continue;
             var tree = Tree(toks, 0, out _);
-            var ctx = new Ctx { TextColumns = textColumns, ParamIsString = paramIsString };
+            var ctx = new Ctx { TextColumns = textColumns, NumericColumns = numericColumns, ParamIsString = paramIsString };
             Statement(tree, ctx, result);
         }
         return result;
@@ -59,7 +59,7 @@ public static class Translator
 
     sealed class Ctx
     {
-        public HashSet<string> TextColumns;
+        public HashSet<string> TextColumns, NumericColumns;
         public Func<string, bool> ParamIsString;
     }
 
@@ -273,6 +273,7 @@ public static class Translator
                 break;
         }
         if (first == "DELETE" && st.Count > 1 && !st[1].Is("FROM")) st.Insert(1, W("FROM"));
+        if (first == "UPDATE") st = UpdateFrom(st);
         if (first == "UPDATE")
         {
             // SET t.col = ... -> SET col = ...
@@ -301,6 +302,48 @@ public static class Translator
         };
         int curCmd = first switch { "SELECT" => 0xC1, "INSERT" => 0xC3, "DELETE" => 0xC4, "UPDATE" => 0xC5, _ => 0 };
         result.Add(new Statement { Kind = kind, Sql = Emit(st), CurCmd = curCmd });
+    }
+
+    static readonly HashSet<string> JoinWords = new(StringComparer.OrdinalIgnoreCase) { "INNER", "LEFT", "RIGHT", "FULL", "CROSS", "JOIN", "OUTER", "WHERE", "ON" };
+
+    /// <summary>
+    /// UPDATE a SET ... FROM t AS a JOIN u ON c ... WHERE w  ->  UPDATE t AS a SET ... FROM u ... WHERE (c) AND (w):
+    /// SQLite's UPDATE ... FROM names the target table only after UPDATE.
+    /// </summary>
+    static List<Node> UpdateFrom(List<Node> st)
+    {
+        int set = st.FindIndex(n => n.Is("SET"));
+        int from = set < 0 ? -1 : st.FindIndex(set, n => n.Is("FROM"));
+        if (from < 0 || from + 1 >= st.Count || !st[1].IsName) return st;
+        int where = st.FindIndex(from, n => n.Is("WHERE"));
+        if (where < 0) where = st.Count;
+        string target = st[1].Tok.Text;
+        int k = from + 1;
+        if (!st[k].IsName) return st;
+        var table = st[k];
+        k++;
+        if (k < where && st[k].Is("AS")) k++;
+        Node alias = null;
+        if (k < where && st[k].IsName && !JoinWords.Contains(st[k].Tok.Text)) alias = st[k++];
+        string refName = alias?.Tok.Text ?? table.Tok.Text;
+        if (!refName.Equals(target, StringComparison.OrdinalIgnoreCase)) return st;
+        // first join: [INNER] JOIN u [AS x] ON cond
+        while (k < where && (st[k].Is("INNER") || st[k].Is("LEFT") || st[k].Is("OUTER"))) k++;
+        if (k >= where || !st[k].Is("JOIN")) return st;
+        k++;
+        int on = st.FindIndex(k, n => n.Is("ON"));
+        if (on < 0 || on > where) return st;
+        int condEnd = on + 1;
+        while (condEnd < where && !(st[condEnd].Is("INNER") || st[condEnd].Is("LEFT") || st[condEnd].Is("JOIN") || st[condEnd].Is("RIGHT") || st[condEnd].Is("CROSS"))) condEnd++;
+        var result = new List<Node> { st[0], table };
+        if (alias != null) { result.Add(W("AS")); result.Add(alias); }
+        result.AddRange(st.GetRange(set, from - set + 1));           // SET ... FROM
+        result.AddRange(st.GetRange(k, on - k));                     // u [AS x]
+        result.AddRange(st.GetRange(condEnd, where - condEnd));      // further joins
+        result.Add(W("WHERE"));
+        result.Add(new Node(st.GetRange(on + 1, condEnd - on - 1)));
+        if (where < st.Count) { result.Add(W("AND")); result.Add(new Node(st.GetRange(where + 1, st.Count - where - 1))); }
+        return result;
     }
 
     static Node W(string w) => new(new Tok(T.Word, w));
@@ -408,6 +451,8 @@ public static class Translator
             if (n.IsGroup) Expr(n.Kids, ctx);
         }
 
+        CaseTypes(list, ctx);
+
         for (int i = 0; i < list.Count; i++)
         {
             var n = list[i];
@@ -419,6 +464,7 @@ public static class Translator
                     {
                         string d = Values.DateLiteral(t.Text);
                         if (d != null) n.Tok = new Tok(T.Str, d);
+                        else if (t.Text == "True" || t.Text == "False") n.Tok = new Tok(T.Num, t.Text == "True" ? "1" : "0");   // bit as SQL Server converts it
                         break;
                     }
                 case T.Var:
@@ -462,6 +508,59 @@ public static class Translator
                     if (end < 0) end = list.Count;
                     list.InsertRange(end, new[] { W("LIMIT"), count });
                 }
+            }
+        }
+    }
+
+    /// <summary>
+    /// A CASE has the type of its highest-precedence branch in SQL Server: with a numeric column
+    /// among the branches, text literals in the others are converted to numbers (' ' -> 0).
+    /// </summary>
+    static void CaseTypes(List<Node> list, Ctx ctx)
+    {
+        for (int i = 0; i < list.Count; i++)
+        {
+            if (!list[i].Is("CASE")) continue;
+            int depth = 0, end = -1;
+            for (int k = i; k < list.Count; k++)
+            {
+                if (list[k].Is("CASE")) depth++;
+                else if (list[k].Is("END") && --depth == 0) { end = k; break; }
+            }
+            if (end < 0) return;
+            var branches = new List<(int start, int stop)>();
+            depth = 0;
+            for (int k = i + 1; k < end; k++)
+            {
+                if (list[k].Is("CASE")) depth++;
+                if (list[k].Is("END")) depth--;
+                if (depth == 0 && (list[k].Is("THEN") || list[k].Is("ELSE")))
+                {
+                    int stop = k + 1;
+                    int d2 = 0;
+                    while (stop < end && !(d2 == 0 && (list[stop].Is("WHEN") || list[stop].Is("ELSE"))))
+                    {
+                        if (list[stop].Is("CASE")) d2++;
+                        if (list[stop].Is("END")) d2--;
+                        stop++;
+                    }
+                    branches.Add((k + 1, stop));
+                }
+            }
+            bool numeric = branches.Any(b =>
+            {
+                var last = list[b.stop - 1];
+                bool simple = b.stop - b.start == 1 || (b.stop - b.start == 3 && list[b.start + 1].Tok?.Type == T.Dot);
+                return simple && last.IsName && ctx.NumericColumns.Contains(last.Tok.Text);
+            });
+            if (!numeric) continue;
+            foreach (var b in branches)
+            {
+                if (b.stop - b.start != 1 || list[b.start].Tok?.Type != T.Str) continue;
+                string text = list[b.start].Tok.Text.Trim();
+                if (text.Length == 0) list[b.start] = new Node(new Tok(T.Num, "0"));
+                else if (double.TryParse(text, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out _))
+                    list[b.start] = new Node(new Tok(T.Num, text));
             }
         }
     }
@@ -561,7 +660,12 @@ public static class Translator
         int i = 1;
         string type = d.Count > 1 && d[1].Tok != null ? d[1].Tok.Text.ToLowerInvariant() : "nvarchar";
         i = 2;
-        if (d.Count > 2 && d[2].IsGroup) { type += "(" + Raw(d[2].Kids).Replace(" ", "") + ")"; i = 3; }
+        if (d.Count > 2 && d[2].IsGroup)
+        {
+            string args = Raw(d[2].Kids).Replace(" ", "");
+            type += "(" + (args.Equals("max", StringComparison.OrdinalIgnoreCase) ? "-1" : args) + ")";   // (max): SQLite takes numbers only
+            i = 3;
+        }
         bool identity = false, notNull = false, pk = false, unique = false;
         string dflt = null;
         for (; i < d.Count; i++)

@@ -28,7 +28,7 @@ Public Module Anmeldung
             Feld(Of ComboBox)(frm, "CmbFirma").Text = Katalog
             Feld(Of TextBox)(frm, "TxtBenutzer").Text = "Admin"
             Feld(Of TextBox)(frm, "TxtPasswort").Text = "admin"
-            Xunit.Assert.True(frm.Anmelden())
+            Xunit.Assert.Equal("", frm.Anmelden())
         End Using
     End Sub
 
@@ -44,17 +44,22 @@ Public Module Anmeldung
         Throw New ArgumentException(strName)
     End Function
 
-    ''' <summary>Runs one statement with parameters on the test catalog.</summary>
+    ''' <summary>Runs one statement with parameters (@p0, @p1, ...) on the test catalog.</summary>
     Public Sub Sql(strSql As String, ParamArray werte() As Object)
+        Wert(strSql, werte)
+    End Sub
+
+    ''' <summary>Runs one statement and returns the first value it reads, if any.</summary>
+    Public Function Wert(strSql As String, ParamArray werte() As Object) As Object
         Using cnn As New SqlConnection(myConnectionString)
             cnn.Open()
             Using cmd As New SqlCommand(strSql, cnn)
                 For i = 0 To werte.Length - 1
                     cmd.Parameters.AddWithValue("@p" & i, werte(i))
                 Next
-                cmd.ExecuteNonQuery()
+                Return cmd.ExecuteScalar()
             End Using
         End Using
-    End Sub
+    End Function
 
 End Module

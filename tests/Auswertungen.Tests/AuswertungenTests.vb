@@ -1,0 +1,108 @@
+Imports System.Data.SqlClient
+Imports branevo.SIEMI2023.Auswertungen
+Imports branevo.SIEMI2023.Common.ModuleVariablen
+
+''' <summary>
+''' The evaluations against the SQL Server stand-in (127.0.0.1, port SQLSTANDIN_PORT or 1433). Each
+''' test writes the rows it reads, in its own id range, after removing what an earlier run left.
+''' </summary>
+<Collection("db")>
+Public Class AuswertungenTests
+
+    Shared Sub New()
+        Dim strPort As String = Environment.GetEnvironmentVariable("SQLSTANDIN_PORT")
+        myConnectionString = "data source=127.0.0.1" & If(String.IsNullOrEmpty(strPort), "", "," & strPort) &
+                             ";initial catalog=AUSWERTUNGENTEST;User ID=branevoSIEMI;Password=test"
+        gFirma = 1
+    End Sub
+
+    Private Shared Sub Sql(ParamArray astrSql() As String)
+        Using cn As New SqlConnection(myConnectionString)
+            cn.Open()
+            For Each strSql As String In astrSql
+                Using cmd As New SqlCommand(strSql, cn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Project pro (id intPro), services with ids = codes given, and the reports
+    ''' "LeistungsCode;Anzahl;Ansatz;Rabatt;FakNr;Datum;MitarbeiterId" of that project.
+    ''' </summary>
+    Private Shared Sub Daten(intPro As Integer, strPro As String, aintCodes() As Integer, astrRapporte() As String)
+        Sql("DELETE FROM mRapporte WHERE ProjekteId = " & intPro, "DELETE FROM mRechnung WHERE ProjekteId = " & intPro,
+            "DELETE FROM mProjekte WHERE ProjekteId = " & intPro,
+            "INSERT INTO mProjekte (ProjekteId, FirmaId, ProjekteCode, ProjekteNummer, AdressenId, ProjekteGruppen) VALUES (" & intPro & ", 1, '" & strPro & "', '" & intPro & "', 1, '')")
+        For Each intCode As Integer In aintCodes
+            Sql("DELETE FROM mLeistungen WHERE LeistungenId = " & intCode,
+                "INSERT INTO mLeistungen (LeistungenId, FirmaId, LeistungenCode, Bezeichnung, Einheit, Gruppe) VALUES (" & intCode & ", 1, " & intCode & ", 'L" & intCode & "', 'Std', 'A')")
+        Next
+        For Each strRap As String In astrRapporte
+            Dim a() As String = strRap.Split(";"c)
+            Sql("INSERT INTO mRapporte (ProjekteId, LeistungenId, Anzahl, AnsatzBetrag, LeistungenFaktor, ProAnzahl, Rabatt, FakturenNummer, FakturenArt, RapporteDatum, MitarbeiterId) " &
+                "VALUES (" & intPro & ", " & a(0) & ", " & a(1) & ", " & a(2) & ", 1, 1, " & a(3) & ", " & a(4) & ", '" & If(a(4) = "0", "0", "1") & "', '" & a(5) & "', " & a(6) & ")")
+            If a(4) <> "0" Then
+                Sql("DELETE FROM mRechnung WHERE FakturenNummer = " & a(4),
+                    "INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, FirmaId) VALUES (" & a(4) & ", " & intPro & ", '1', '" & a(5) & "', 100, 1)")
+            End If
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DetailZuFakturen_ZeigtDieRapporteDerFakturenImBereich()
+        Daten(9101, "DZF", {101}, {"101;1;100;0;9101;2023-03-01;1", "101;2;100;0;9102;2023-03-02;1", "101;3;100;0;9103;2023-03-03;1"})
+        Dim strKrit As String = ""
+        Dim ds As DataSet = FrmAusFakDetZuFak.DetailLesen(9101, 9102, 1, False, False, False, False, strKrit)
+        Dim aintFak = ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CInt(r("FAK_NR"))).ToArray()
+        Assert.Equal({9101, 9102}, aintFak)
+        ' A reversed range finds nothing.
+        Assert.Equal(0, FrmAusFakDetZuFak.DetailLesen(9102, 9101, 1, False, False, False, False, strKrit).Tables(0).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Arbeitsstatistik_BetragNachLeistungsbereichUndTotale()
+        Daten(9201, "AST", {100, 400001, 700100, 700300, 800001, 900001},
+              {"100;2;150;10;9201;2023-04-01;1", "400001;50;0;0;9201;2023-04-01;1", "700100;10;0;0;9201;2023-04-01;1",
+               "700300;20;0;0;9201;2023-04-01;1", "800001;100;0;0;9201;2023-04-01;1", "900001;3;100;0;9201;2023-04-01;1"})
+        Dim strKrit As String = ""
+        Dim dt As DataTable = FrmAusFakDetZuFak.DetailLesen(9201, 9201, 5, False, False, False, False, strKrit).Tables(0)
+        Dim betrag = dt.Rows.Cast(Of DataRow).ToDictionary(Function(r) CInt(r("LeistungenCode")), Function(r) Math.Round(CDbl(r("Betrag")), 2))
+        Assert.Equal(270, betrag(100))       ' quantity x rate x factor x (100 - discount) / 100
+        Assert.Equal(50, betrag(400001))     ' no rate
+        Assert.Equal(10, betrag(700100))     ' the quantity itself
+        Assert.Equal(-20, betrag(700300))    ' the quantity, deducted
+        Assert.Equal(-100, betrag(800001))   ' advance, deducted
+        Assert.Equal(300, betrag(900001))
+        Dim dblAnzahl, dblBetrag As Double
+        FrmAusFakDetZuFak.ArbeitsstatistikTotale(dt, dblAnzahl, dblBetrag)
+        Assert.Equal(5, dblAnzahl)            ' only services below 400000 and from 900000
+        Assert.Equal(610, Math.Round(dblBetrag, 2)) ' advances left out
+        ' "nur verrechenbare Leistungen" drops the services from 900000 up.
+        Dim dtOhne As DataTable = FrmAusFakDetZuFak.DetailLesen(9201, 9201, 5, True, False, False, False, strKrit).Tables(0)
+        Assert.DoesNotContain(dtOhne.Rows.Cast(Of DataRow), Function(r) CInt(r("LeistungenCode")) >= 900000)
+        Assert.Equal("Auswahl: Nur verr. Leistungen", strKrit)
+    End Sub
+
+    <Fact>
+    Public Sub Fakturasaldo_WieDieMahnliste()
+        Dim dt As New DataTable
+        For Each strSpalte As String In {"Bill", "neg3", "pos3", "pay4", "pay5", "pay6"}
+            dt.Columns.Add(strSpalte, GetType(Double))
+        Next
+        ' Payments (negative type 3) reduce, positive type 3 postings are subtracted too, 4 to 6 add.
+        Assert.Equal(450, FrmAusFakUe.FakturaSaldo(dt.Rows.Add(1000, -200, 50, -300, DBNull.Value, DBNull.Value)))
+        Assert.Equal(0, FrmAusFakUe.FakturaSaldo(dt.Rows.Add(100.004, -100, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value)))
+    End Sub
+
+    <Fact>
+    Public Sub Projektauswahl_BereichInklusiveUndUmgekehrtLeer()
+        Daten(9301, "PA1", {}, {})
+        Daten(9302, "PA2", {}, {})
+        Daten(9303, "PA3", {}, {})
+        Assert.Equal({"9301", "9302"}, ModuleAuswahl.ProjekteAuswahl(False, "PA1", "PA2", 0, "", "").Split(","c).OrderBy(Function(s) s).ToArray())
+        Assert.Equal("", ModuleAuswahl.ProjekteAuswahl(False, "PA3", "PA1", 0, "", ""))
+    End Sub
+
+End Class

@@ -1,0 +1,103 @@
+''' <summary>
+''' The login and the master-data jobs through the forms' own save and read code, then the rules
+''' they rest on (required fields, duplicates, the licence key).
+''' </summary>
+Public Class StammdatenTests
+
+    <Fact>
+    Public Sub Login_AcceptsTheSeedUserAndRefusesAWrongPassword()
+        Assert.Equal("Benutzer oder Passwort falsch!", Login("Admin", "falsch"))
+        Assert.Equal("Firma XY nicht in der Firmenliste!", Login("Admin", "admin", "XY"))
+        Assert.Equal("", Login("Admin", "admin"))
+        Assert.Equal("Admin", gBenutzerName)
+        Assert.True(gFirma > 0)
+        Assert.Equal(Katalog, myDB)
+        Assert.Equal("Admin", gStatusName)
+    End Sub
+
+    <Fact>
+    Public Sub Abteilungen_ListsAddsChangesAndDeletesARow()
+        Anmelden()
+        Dim strName As String = "Abt " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Using frm As New FrmAbteilungen
+            Feld(Of TextBox)(frm, "TxtAbteilung").Text = strName
+            Assert.True(frm.DatenSpeichern())
+            frm.PopulateDataGrid()
+            Dim dt = CType(Feld(Of DataGridView)(frm, "DataGridAbteilungen").DataSource, DataTable)
+            Dim row = dt.Select("AbteilungName = '" & strName & "'").Single()
+
+            frm.intAbteilungId = CInt(row("AbteilungId"))
+            Feld(Of TextBox)(frm, "TxtAbteilung").Text = strName & " neu"
+            Assert.True(frm.DatenSpeichern())
+            Assert.Equal(strName & " neu", Wert("SELECT AbteilungName FROM mAbteilung WHERE AbteilungId = @p0", frm.intAbteilungId))
+
+            frm.DatenLoeschen()
+            Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mAbteilung WHERE AbteilungName = @p0", strName & " neu")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Abteilungen_RefusesAnEmptyNameAndADuplicate()
+        Anmelden()
+        Dim strName As String = "Dup " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim meldung As String = ""
+        Using frm As New FrmAbteilungen
+            Feld(Of TextBox)(frm, "TxtAbteilung").Text = "  "
+            Assert.False(MitMeldung(Function() frm.DatenSpeichern(), meldung))
+            Assert.Contains("Bitte Abteilung eingeben!", meldung)
+
+            Feld(Of TextBox)(frm, "TxtAbteilung").Text = strName
+            Assert.True(frm.DatenSpeichern())
+            Assert.False(MitMeldung(Function() frm.DatenSpeichern(), meldung))
+            Assert.Contains("bereits vorhanden", meldung)
+            Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mAbteilung WHERE AbteilungName = @p0", strName)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Leistungen_SavesReadsAndRefusesADuplicateCode()
+        Anmelden()
+        Dim intCode As Integer = New Random().Next(100000, 999999)
+        Dim meldung As String = ""
+        Using frm As New FrmLeistungen
+            frm.FelderNeu()
+            Feld(Of Infragistics.Win.UltraWinEditors.UltraNumericEditor)(frm, "UneCode").Value = intCode
+            Feld(Of TextBox)(frm, "TxtBezeichnung").Text = "Beratung"
+            Feld(Of TextBox)(frm, "TxtEinheit").Text = "h"
+            Feld(Of CheckBox)(frm, "CbGesperrt").Checked = True
+            Assert.True(frm.DatenSpeichern())
+            Dim intId As Integer = frm.intLeistungenId
+
+            frm.DatenLesen(intId)
+            Assert.Equal(intCode, CInt(Feld(Of Infragistics.Win.UltraWinEditors.UltraNumericEditor)(frm, "UneCode").Value))
+            Assert.Equal("Beratung", Feld(Of TextBox)(frm, "TxtBezeichnung").Text)
+            Assert.True(Feld(Of CheckBox)(frm, "CbGesperrt").Checked)
+
+            frm.FelderNeu()
+            Feld(Of Infragistics.Win.UltraWinEditors.UltraNumericEditor)(frm, "UneCode").Value = intCode
+            Feld(Of TextBox)(frm, "TxtBezeichnung").Text = "Zweite"
+            Assert.False(MitMeldung(Function() frm.DatenSpeichern(), meldung))
+            Assert.Contains("Leistungscode bereits vorhanden!", meldung)
+
+            frm.intLeistungenId = intId
+            Assert.True(frm.DatenLoeschen())
+            Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mLeistungen WHERE LeistungenId = @p0", intId)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Lizenz_AWrongKeySavesNothing()
+        Anmelden()
+        Dim strVorher As Object = Wert("SELECT FirmaName FROM mFirma2012 WHERE FirmaId = @p0", gFirma)
+        Dim meldung As String = ""
+        Using frm As New FrmFirmaBearbeitenName
+            Feld(Of TextBox)(frm, "TxtFirma").Text = "Meine Firma AG"
+            Feld(Of Infragistics.Win.UltraWinEditors.UltraNumericEditor)(frm, "UneAnzahl").Value = 5
+            Feld(Of TextBox)(frm, "TxtSchluessel").Text = "00-11-22"
+            Assert.False(MitMeldung(Function() frm.LizenzSpeichern(), meldung))
+            Assert.Contains("Lizenzschlüssel", meldung)
+        End Using
+        Assert.Equal(strVorher, Wert("SELECT FirmaName FROM mFirma2012 WHERE FirmaId = @p0", gFirma))
+    End Sub
+
+End Class
