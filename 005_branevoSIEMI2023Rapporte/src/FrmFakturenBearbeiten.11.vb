@@ -73,46 +73,6 @@ Partial Public Class FrmFakturenBearbeiten
         Return System.Text.Encoding.GetEncoding(28591).GetString(System.Text.Encoding.UTF8.GetBytes(strText))
     End Function
 
-    ''' <summary>
-    ''' The VAT details of the QR bill (tag /32/): the rate alone when the whole invoice
-    ''' (dblBetrag) bears one rate, else "rate:amount" per VAT code and rate period, joined by ";".
-    ''' The amounts are those of MWST_Saetze_BetragLesen.
-    ''' </summary>
-    Private Function MWST_Saetze_Lesen(ByVal strFakNr As String, ByVal dblBetrag As Double) As String
-        Dim lstSaetze As New List(Of String)
-        Dim objPunkt As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
-        Dim myConnection As New SqlConnection(myConnectionString)
-        Dim myCommand As New SqlCommand("SELECT DISTINCT dMWST.MWSTCode, dMWST.Satz, dMWST.Satz2, dMWST.VonDatumSatz2, dMWST.BisDatumSatz2, " _
-            & "CASE WHEN mRapporte.RapporteDatum >= dMWST.VonDatumSatz2 AND mRapporte.RapporteDatum <= dMWST.BisDatumSatz2 THEN 2 ELSE 1 END " _
-            & "FROM mRapporte INNER JOIN mLeistungen ON mRapporte.LeistungenId = mLeistungen.LeistungenId INNER JOIN dMWST ON mLeistungen.MWSTId = dMWST.MWSTID " _
-            & "WHERE mRapporte.FakturenNummer = @FakturenNummer", myConnection)
-        myCommand.Parameters.Add("@FakturenNummer", SqlDbType.Int, 4, "FakturenNummer").Value = CInt(Val(strFakNr))
-        Dim lstZeilen As New List(Of Object())
-        Try
-            myConnection.Open()
-            Dim rdr As SqlDataReader = myCommand.ExecuteReader()
-            While rdr.Read()
-                Dim arrZeile(5) As Object
-                rdr.GetValues(arrZeile)
-                lstZeilen.Add(arrZeile)
-            End While
-            rdr.Close()
-        Catch ex As SqlException
-            MsgBox("Fehler beim Lesen der MWST-Sätze: " & ex.Message, MsgBoxStyle.Critical, gSoftwareText)
-        End Try
-        myConnection.Dispose()
-        For Each arrZeile As Object() In lstZeilen
-            Dim bolSatz2 As Boolean = CInt(arrZeile(5)) = 2
-            Dim dblSatz As Double = If(IsDBNull(arrZeile(If(bolSatz2, 2, 1))), 0, CDbl(arrZeile(If(bolSatz2, 2, 1))))
-            Dim datVon As Date = If(bolSatz2, CDate(arrZeile(3)), #1/1/1900#)
-            Dim datBis As Date = If(bolSatz2, CDate(arrZeile(4)), If(IsDBNull(arrZeile(3)), #12/31/2999#, CDate(arrZeile(3)).AddDays(-1)))
-            Dim dblSatzBetrag As Double = Val(MWST_Saetze_BetragLesen(strFakNr, CShort(arrZeile(0)), datVon, datBis).Replace(",", "."))
-            lstSaetze.Add(dblSatz.ToString("0.##", objPunkt) & ":" & dblSatzBetrag.ToString("0.00", objPunkt))
-        Next
-        If lstSaetze.Count = 1 Then Return lstSaetze(0).Split(":"c)(0)
-        Return String.Join(";", lstSaetze)
-    End Function
-
 #End Region
 
 #Region " Anzeige "

@@ -538,8 +538,9 @@ namespace Infragistics.Win.UltraWinGrid
     /// <summary>What is selected in the grid.</summary>
     public class Selected
     {
-        internal Selected(UltraGrid grid) { Rows = new SelectedRowsCollection(grid); }
+        internal Selected(UltraGrid grid) { Rows = new SelectedRowsCollection(grid); Cells = new SelectedCellsCollection(grid); }
         public SelectedRowsCollection Rows { get; private set; }
+        public SelectedCellsCollection Cells { get; private set; }
     }
 
     public class SelectedRowsCollection : IEnumerable
@@ -559,6 +560,23 @@ namespace Infragistics.Win.UltraWinGrid
             }
         }
         public void Clear() { grid.View.ClearSelection(); }
+        public IEnumerator GetEnumerator() { for (int i = 0; i < Count; i++) yield return this[i]; }
+    }
+
+    /// <summary>Cells selected one by one (the cells of a selected row count as the row).</summary>
+    public class SelectedCellsCollection : IEnumerable
+    {
+        private readonly UltraGrid grid;
+        internal SelectedCellsCollection(UltraGrid grid) { this.grid = grid; }
+        private List<DataGridViewCell> List()
+        {
+            var l = new List<DataGridViewCell>();
+            foreach (DataGridViewCell c in grid.View.SelectedCells)
+                if (c.RowIndex >= 0 && !grid.View.Rows[c.RowIndex].Selected) l.Add(c);
+            return l;
+        }
+        public int Count { get { return List().Count; } }
+        public UltraGridCell this[int index] { get { var c = List()[index]; return grid.GetRow(grid.View.Rows[c.RowIndex]).Cells[c.ColumnIndex]; } }
         public IEnumerator GetEnumerator() { for (int i = 0; i < Count; i++) yield return this[i]; }
     }
 

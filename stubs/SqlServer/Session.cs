@@ -234,7 +234,7 @@ public sealed class Session
             }
             string sql;
             var pars = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
-            if (proc.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase) || proc.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase))
+            if (proc.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase))
             {
                 sql = positional.Count > 0 ? positional[0] as string : "";
                 // parameters after @stmt and @params are named
@@ -244,10 +244,9 @@ public sealed class Session
             }
             else
             {
-                // a plain stored procedure call: EXEC name @p = @p, ...
-                var sb = new StringBuilder("EXEC " + proc);
-                foreach (var kv in named) { pars[kv.Key] = kv.Value; }
-                sql = sb.ToString();
+                // a plain stored procedure call: the catalogs hold no procedures
+                foreach (var kv in named) pars[kv.Key] = kv.Value;
+                sql = "EXEC " + proc;
             }
             Execute(sql, pars, w);
         }

@@ -70,7 +70,12 @@ public sealed class TokenWriter
     public void I32(int v) => U32((uint)v);
     public void U64(ulong v) { U32((uint)v); U32((uint)(v >> 32)); }
     public void Bytes(byte[] b) => Ms.Write(b, 0, b.Length);
-    public void BVarChar(string s) { s ??= ""; Byte((byte)s.Length); Bytes(Encoding.Unicode.GetBytes(s)); }
+    public void BVarChar(string s)
+    {
+        s ??= "";
+        if (s.Length > 128) s = s.Substring(0, 128);   // a name is at most 128 characters (an unnamed expression column is named by its text)
+        Byte((byte)s.Length); Bytes(Encoding.Unicode.GetBytes(s));
+    }
     public void UsVarChar(string s) { s ??= ""; U16(s.Length); Bytes(Encoding.Unicode.GetBytes(s)); }
 
     public static readonly byte[] Collation = { 0x09, 0x04, 0xD0, 0x00, 0x34 }; // Latin1_General_CI_AS, code page 1252

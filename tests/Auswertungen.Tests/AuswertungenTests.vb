@@ -14,6 +14,9 @@ Public Class AuswertungenTests
         myConnectionString = "data source=127.0.0.1" & If(String.IsNullOrEmpty(strPort), "", "," & strPort) &
                              ";initial catalog=AUSWERTUNGENTEST;User ID=branevoSIEMI;Password=test"
         gFirma = 1
+        ' The start reads the window colours from the registry; opaque ones, as forms need them.
+        myArrColorBackColor = {255, 240, 240, 240, 0}
+        myArrColorMarkierung3 = {255, 0, 0, 200, 0}
     End Sub
 
     Private Shared Sub Sql(ParamArray astrSql() As String)
@@ -45,7 +48,7 @@ Public Class AuswertungenTests
                 "VALUES (" & intPro & ", " & a(0) & ", " & a(1) & ", " & a(2) & ", 1, 1, " & a(3) & ", " & a(4) & ", '" & If(a(4) = "0", "0", "1") & "', '" & a(5) & "', " & a(6) & ")")
             If a(4) <> "0" Then
                 Sql("DELETE FROM mRechnung WHERE FakturenNummer = " & a(4),
-                    "INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, FirmaId) VALUES (" & a(4) & ", " & intPro & ", '1', '" & a(5) & "', 100, 1)")
+                    "INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag) VALUES (" & a(4) & ", " & intPro & ", '1', '" & a(5) & "', 100)")
             End If
         Next
     End Sub
@@ -103,6 +106,31 @@ Public Class AuswertungenTests
         Daten(9303, "PA3", {}, {})
         Assert.Equal({"9301", "9302"}, ModuleAuswahl.ProjekteAuswahl(False, "PA1", "PA2", 0, "", "").Split(","c).OrderBy(Function(s) s).ToArray())
         Assert.Equal("", ModuleAuswahl.ProjekteAuswahl(False, "PA3", "PA1", 0, "", ""))
+    End Sub
+
+    <Fact>
+    Public Sub ArbeitsstatistikMitarbeiter_ZeitbereichInklusiveUndProMitarbeiterSummiert()
+        Sql("DELETE FROM mMitarbeiter WHERE MitarbeiterId = 9401",
+            "INSERT INTO mMitarbeiter (MitarbeiterId, FirmaId, AdressenId, Kurzzeichen) VALUES (9401, 1, 1, 'ZZZ')")
+        Daten(9401, "ARB", {9401}, {"9401;1;100;0;0;2023-05-01;1", "9401;2;100;0;0;2023-05-31;1", "9401;4;100;0;0;2023-05-31;9401",
+                                    "9401;8;100;0;0;2023-04-30;1", "9401;16;100;0;0;2023-06-01;9401"})
+        Using mdi As New Form With {.IsMdiContainer = True}
+            mdi.Show()
+            Dim frm As New FrmAusArbMit With {.MdiParent = mdi}
+            frm.Show()
+            frm.CmbVonPro.Text = "ARB"
+            frm.CmbBisPro.Text = "ARB"
+            frm.DtpVonDat.Value = #5/1/2023#
+            frm.DtpBisDat.Value = #5/31/2023#
+            frm.RbAlle.Checked = True
+            Dim dt As DataTable = frm.ArbeitsstatistikLesen("").Tables(0)
+            Dim anzahl = dt.Rows.Cast(Of DataRow).ToDictionary(Function(r) CStr(r("Kurzzeichen")), Function(r) CDbl(r("Anzahl")))
+            ' Both ends of the period count, the days before and after do not.
+            Assert.Equal(3, anzahl("ADM"))
+            Assert.Equal(4, anzahl("ZZZ"))
+            Assert.Equal(300, CDbl(dt.Select("Kurzzeichen = 'ADM'")(0)("Betrag")))
+            frm.Close()
+        End Using
     End Sub
 
 End Class

@@ -1,0 +1,91 @@
+Imports branevo.SIEMI2023.Rapporte
+Imports branevo.SIEMI2023.Common.ModuleVariablen
+
+''' <summary>
+''' One test a job of part 005: reports of work, tasks, invoices.
+''' </summary>
+<Collection("rapporte")>
+Public Class JobsTests
+
+    <Fact>
+    Public Sub Rapport_wird_erfasst_gefunden_und_geaendert()
+        Dim objFirma As New Firma()
+        Dim frm As FrmRapporteUebersicht = Firma.Zeigen(New FrmRapporteUebersicht())
+        ' A new report: project, service, 2.5 hours, a comment; saved as the button does.
+        Firma.Feld(frm, "CmbProjekteCode").Text = "P1"
+        Firma.Aufruf(frm, "SetProjekteNummerItem")
+        Firma.Aufruf(frm, "PopulateLeistungen")
+        Firma.Feld(frm, "CmbLeistungsCode").SelectedIndex = 0
+        Firma.Feld(frm, "UneAnzahl").Value = 2.5
+        Firma.Feld(frm, "UneAnsatzBetrag").Value = 150
+        Firma.Feld(frm, "TxtKommentar").Text = "Erster Rapport"
+        Firma.Setzen(frm, "strMode", "Neu")
+        Firma.Feld(frm, "BtnNeuSave").Text = "&Speichern"
+        Firma.Aufruf(frm, "BtnNeuSave_Click", frm, EventArgs.Empty)
+        Assert.Equal(2.5, CDbl(Firma.Wert("SELECT Anzahl FROM mRapporte WHERE Kommentar = 'Erster Rapport'")))
+        Dim intId As Integer = CInt(Firma.Wert("SELECT RapporteId FROM mRapporte"))
+
+        ' The search finds it.
+        Dim frmSuchen As FrmRapporteSuchen = Firma.Zeigen(New FrmRapporteSuchen())
+        Firma.Aufruf(frmSuchen, "BtnSuchen_Click", frmSuchen, EventArgs.Empty)
+        Assert.Equal(intId, CInt(Firma.Feld(frmSuchen, "DataGridRapport").Rows(0).Cells(0).Value))
+        frmSuchen.Dispose()
+
+        ' Read back into the entry fields, changed and saved.
+        gRapporteId = intId
+        Firma.Aufruf(frm, "DatenLesen")
+        Assert.Equal("Erster Rapport", Firma.Feld(frm, "TxtKommentar").Text)
+        Firma.Feld(frm, "UneAnzahl").Value = 4
+        Firma.Setzen(frm, "strMode", "Edit")
+        Firma.Feld(frm, "BtnNeuSave").Text = "&Speichern"
+        Firma.Aufruf(frm, "BtnNeuSave_Click", frm, EventArgs.Empty)
+        Assert.Equal(4.0, CDbl(Firma.Wert("SELECT Anzahl FROM mRapporte WHERE RapporteId = " & intId)))
+        Assert.Equal(1, CInt(Firma.Wert("SELECT COUNT(*) FROM mRapporte")))
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Pendenz_wird_erfasst_und_erledigt()
+        Dim objFirma As New Firma()
+        Firma.Sql("INSERT INTO mPendenzArten (PendenzArtenId, Art, Status, WiederholungAddJahre, DatumEingang, DatumErfassung, DatumErledigt, Prioritaet, Wiederholung, WiederholungDef, Monat1, Monat2, FallNr, Jahr, AusblendenNachTage, TageAusblenden, ProzentErledigt, TageVorherAnzeigen, AnzeigeTageVorher, FristIntern, Dauer) VALUES (1, 'Abklaerung', '0', 0, 1, 1, 1, 1, 1, 0, 0, 0, 0, 0, 1, 10, 1, 1, 5, 0, 0)")
+        Dim frm As FrmRapportePendenzenListe = Firma.Zeigen(New FrmRapportePendenzenListe())
+        Firma.Aufruf(frm, "BtnNeuSave_Click", frm, EventArgs.Empty)
+        Firma.Feld(frm, "CmbSachbearbeiter").Text = "ADM"
+        Firma.Feld(frm, "CmbArt").Text = "Abklaerung"
+        Firma.Feld(frm, "CmbProjekteCode").Text = "P1"
+        Firma.Feld(frm, "DtpDatFrist").Value = Date.Today.AddDays(7)
+        Firma.Feld(frm, "UneJahr").Value = Date.Today.Year
+        Firma.Feld(frm, "TxtKommentar").Text = "Offerte nachfassen"
+        Firma.Setzen(frm, "strMode", "Neu")
+        Firma.Feld(frm, "BtnNeuSave").Text = "&Speichern"
+        Firma.Aufruf(frm, "BtnNeuSave_Click", frm, EventArgs.Empty)
+        Dim intId As Integer = CInt(Firma.Wert("SELECT PendenzenListeId FROM mPendenzenListe WHERE Kommentar = 'Offerte nachfassen'"))
+        Assert.Equal(1, frm.DataGridPendenzenMit.Rows.Count)
+
+        ' Closing the task shown: done today, 100 %.
+        Firma.Setzen(frm, "intPendenzenListeId", intId)
+        Firma.Aufruf(frm, "DatenAnzeigen", intId)
+        Firma.Aufruf(frm, "BtnErledigt_Click", frm, EventArgs.Empty)
+        Assert.Equal(Date.Today, CDate(Firma.Wert("SELECT DatumErledigt FROM mPendenzenListe WHERE PendenzenListeId = " & intId)).Date)
+        Assert.Equal(100, CInt(Firma.Wert("SELECT ProzentErledigt FROM mPendenzenListe WHERE PendenzenListeId = " & intId)))
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Offene_Leistungen_werden_fakturiert()
+        Dim objFirma As New Firma()
+        ' Invoices sit behind the product line of the licence.
+        gSIEMI_Linie = 1
+        Firma.Rapport(1, 1, 1, 2, 150, 0)
+        ' One project chosen in FrmFakturenFakturieren: its invoicing dialog writes the invoice.
+        Dim frm As New FrmFakturenFakturierenUeLst With {.strRapporteId = "1", .intProjekteId = 1, .strMitarbeiter = "1", .strLeistungen = "1,2,3,4,5,6", .intFakNr = 1, .strRapJahr = "", .strKommentar = "",
+            .dteVonDatum = Date.Today.AddDays(-30), .dteBisDatum = Date.Today, .dteFakDatum = Date.Today}
+        Firma.Zeigen(frm)
+        Assert.True(CBool(Firma.Aufruf(frm, "FncFakturaErstellen", "1", "1", "1,2,3,4,5,6", "1", 1, 1)))
+        Assert.Equal("1", CStr(Firma.Wert("SELECT FakturenArt FROM mRapporte WHERE RapporteId = 1")))
+        Assert.Equal(1, CInt(Firma.Wert("SELECT FakturenNummer FROM mRapporte WHERE RapporteId = 1")))
+        Assert.Equal(1, CInt(Firma.Wert("SELECT COUNT(*) FROM mRechnung WHERE FakturenNummer = 1 AND FakturenArt = '1'")))
+        frm.Dispose()
+    End Sub
+
+End Class
