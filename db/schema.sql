@@ -326,7 +326,7 @@ CREATE TABLE [mFirma2012] (
     [ProjektNrAktiv] bit NULL,
     [BudgetProjektdauer] bit NULL,
     [ProjekteSperrenMitOffenenLeistungen] bit NULL,
-    [Release] varchar(50) NULL,
+    [Release] float NULL,
     [UID] varchar(30) NULL,
     [FileStream] bit NULL,
     [TelArt] int NULL,

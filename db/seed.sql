@@ -3,10 +3,11 @@
 -- (SIEMI_Linie) 0, no licence data (MaxUsers empty). The licence is entered in the program.
 -- Login: user Admin, password admin. Passwort holds the password as FrmBenutzer stores it:
 -- BitConverter.ToString(HashEncryption.Convert2ByteArray("admin")) (MD5, hex pairs joined by "-").
+-- Release 1.4: the database release this program brings (ModuleVariablen.gReleaseDB), so FrmAdmin finds it up to date.
 -- Status Admin (StatusId 1) is granted every menu; mMenu2 holds the menus the main window enables.
 
-INSERT INTO mFirma2012 (Firma2012Id, FirmaId, FirmaName, Version, SIEMI_Linie, MaxUsers, BeginnGeschaeftsJahr, RapportJahr, RapNrVorschlag, FibuOderDebi, Visum1, Visum2, Schnittstelle, Waehrung, Land, FileStream, FreeNr, TelArt, UpdatedBy, UpdatedDate)
-VALUES (1, 1, N'UNREGISTRIETE VERSION', 2023, 0, NULL, '01.01.2023', '1', '1', '1', 0, 0, 0, 'CHF', 'CH', 0, 0, 0, 1, GETDATE())
+INSERT INTO mFirma2012 (Firma2012Id, FirmaId, FirmaName, Version, SIEMI_Linie, MaxUsers, BeginnGeschaeftsJahr, RapportJahr, RapNrVorschlag, FibuOderDebi, Visum1, Visum2, Schnittstelle, Waehrung, Land, FileStream, FreeNr, TelArt, Release, UpdatedBy, UpdatedDate)
+VALUES (1, 1, N'UNREGISTRIETE VERSION', 2023, 0, NULL, '01.01.2023', '1', '1', '1', 0, 0, 0, 'CHF', 'CH', 0, 0, 0, 1.4, 1, GETDATE())
 GO
 INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (1, 'Admin', '1')
 INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (2, 'Benutzer', '0')

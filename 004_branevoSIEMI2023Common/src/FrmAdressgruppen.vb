@@ -364,19 +364,26 @@ L0:
     End Sub
 
     Private Sub LbSelected_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles LbSelected.DragDrop
-
+        ' The dragged group is the one selected in LbAll, so it moves as with BtnSelOne.
+        If Split(CStr(e.Data.GetData(DataFormats.Text)), "|||")(1) = "ausAll" Then Btnselone_Click(sender, e)
     End Sub
 
     Private Sub LbAll_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles LbAll.DragDrop
-
+        If Split(CStr(e.Data.GetData(DataFormats.Text)), "|||")(1) = "ausSel" Then BtnDelone_Click(sender, e)
     End Sub
 
     Private Sub LbAll_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LbAll.MouseMove
-
+        If MouseIsDown And LbAll.SelectedItem IsNot Nothing Then
+            MouseIsDown = False
+            LbAll.DoDragDrop(CStr(LbAll.SelectedItem) & "|||ausAll", DragDropEffects.Move)
+        End If
     End Sub
 
     Private Sub LbSelected_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LbSelected.MouseMove
-
+        If MouseIsDown And LbSelected.SelectedItem IsNot Nothing Then
+            MouseIsDown = False
+            LbSelected.DoDragDrop(CStr(LbSelected.SelectedItem) & "|||ausSel", DragDropEffects.Move)
+        End If
     End Sub
 
     Private Sub LbAll_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LbAll.MouseUp

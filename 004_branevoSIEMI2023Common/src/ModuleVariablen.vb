@@ -28,7 +28,11 @@ Public Module ModuleVariablen
 
     Public gSchnittstelle As Short
     Public gSchnittstelleFix As Short
-    Public gReleaseDB As Double
+    ''' <summary>
+    ''' The database release this program brings (FrmAdmin's update, mFirma2012.Release); its steps
+    ''' for the releases before 1.4 are done.
+    ''' </summary>
+    Public gReleaseDB As Double = 1.4
     Public gFirmenTxt As String
     Public gAutoupdateAus As Short
     Public gBelegeFileStream As Boolean
@@ -181,7 +185,7 @@ Public Module ModuleVariablen
     Public gUeBisDat As Date
     Public gTabNr As Short
     ' ### Hier sind die Excel Funktioniert Variablen untergebracht.----
-    Public gaExport(3) As String
+    Public gaExport() As String = {"Adobe PDF Format|*.PDF", "Excel Files|*.XLS", "Word Files|*.DOCX", ""}
     ' ### - hier die Excel Funktioniert Variablen.----
 
 

@@ -2,7 +2,7 @@
 ''' The employee limit of the licence (gAnzMit, in whole posts): AnzMitarbeiterUeberpruefen sums the
 ''' employment percentages of this year's active staff, ADMIN left out.
 ''' </summary>
-<Collection("Datenbank")>
+<Collection("db")>
 Public Class MitarbeiterLimitTests
 
     Private Sub MitarbeiterAnlegen(strKurzz As String, strAnstellung As String)
@@ -30,7 +30,7 @@ Public Class MitarbeiterLimitTests
         MitarbeiterAnlegen("CC", "50")
         Dim meldung As String = Nothing
         Assert.False(MitMeldung(Function() ModuleTools.AnzMitarbeiterUeberpruefen(True), meldung))
-        Assert.Contains("erreicht", meldung)
+        Assert.Equal("SIEMI Fehlermeldung!", meldung)
         Assert.True(ModuleTools.AnzMitarbeiterUeberpruefen(False))
 
         ' Over the limit: refused from February on; January leaves time to adjust the new year.

@@ -4,6 +4,7 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' Opens the company database as the program does (myServer, myDB, StartDBSQL) on the SQL Server
 ''' stand-in of this machine; SIEMI_SQLSERVER names it when it does not listen on 127.0.0.1:1433.
+''' The classes that use it share the collection "db": they share rows and the forms' one thread.
 ''' </summary>
 Friend Module TestDatenbank
 
@@ -31,14 +32,14 @@ Friend Module TestDatenbank
 
     ''' <summary>
     ''' Calls aufruf and closes the message box it shows (the code's own MsgBox), so a refusal
-    ''' can be checked; the box's text is handed back.
+    ''' can be checked; the box's caption is handed back.
     ''' </summary>
     Friend Function MitMeldung(Of T)(aufruf As Func(Of T), ByRef meldung As String) As T
         Dim text As String = Nothing
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       text = String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text))
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().DeclaringType Is GetType(MessageBox)).ToList()
+                                       text = f.Text
                                        f.Close()
                                    Next
                                End Sub

@@ -66,7 +66,7 @@ Public Class AuswertungTests
 
         Sql("DELETE FROM mLeistungen WHERE FirmaId = 1")
         Sql("INSERT INTO mLeistungen (FirmaId, LeistungenCode, Bezeichnung, gesperrt, Einheit) VALUES (1, @p0, @p1, '0', 'Std')", 100110, "Beratung vor Ort")
-        Sql("INSERT INTO mLeistungen (FirmaId, LeistungenCode, Bezeichnung, gesperrt, Einheit) VALUES (1, @p0, @p1, '0', 'Std')", 100220, "Planung im Buero")
+        Sql("INSERT INTO mLeistungen (FirmaId, LeistungenCode, Bezeichnung, gesperrt, Einheit) VALUES (1, @p0, @p1, '0', 'Std')", 100220, "Planung im Büro")
 
         Using haupt As New Hauptfenster
             haupt.Show()
@@ -83,7 +83,7 @@ Public Class AuswertungTests
             Assert.Contains("Leistungen1.lst", text)
             Assert.Contains("Anzahl = 2", text)
             Assert.Contains(vbTab & "100110" & vbTab & "Beratung vor Ort" & vbTab, text)
-            Assert.Contains(vbTab & "100220" & vbTab & "Planung im Buero" & vbTab, text)
+            Assert.Contains(vbTab & "100220" & vbTab & "Planung im Büro" & vbTab, text)
         End Using
     End Sub
 

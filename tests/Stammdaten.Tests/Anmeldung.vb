@@ -55,7 +55,9 @@ Friend Module Anmeldung
         Dim timer As New Timer With {.Interval = 300}
         AddHandler timer.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       text &= f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text))
+                                       ' Mono's message box draws its text; the field holds it.
+                                       Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                       text &= f.Text & ": " & If(fld IsNot Nothing, CStr(fld.GetValue(f)), String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
                                        f.Close()
                                    Next
                                End Sub

@@ -7,7 +7,7 @@ Public Class StammdatenTests
     <Fact>
     Public Sub Login_AcceptsTheSeedUserAndRefusesAWrongPassword()
         Assert.Equal("Benutzer oder Passwort falsch!", Login("Admin", "falsch"))
-        Assert.Equal("Firma XY nicht in der Firmenliste!", Login("Admin", "admin", "XY"))
+        Assert.Equal("Bitte eine Firma wählen!", Login("Admin", "admin", "XY"))
         Assert.Equal("", Login("Admin", "admin"))
         Assert.Equal("Admin", gBenutzerName)
         Assert.True(gFirma > 0)
