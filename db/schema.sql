@@ -3,8 +3,8 @@
 -- Tables and columns are those the program's SQL names; keys as the code uses them.
 
 CREATE TABLE [dBank] (
-    [BankNummer] varchar(20) NULL,
     [BankId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [BankNummer] varchar(20) NULL,
     [BankCode] int NULL,
     [ESR1] varchar(20) NULL,
     [Bank] varchar(50) NULL,
@@ -38,6 +38,7 @@ CREATE TABLE [dLand] (
 GO
 
 CREATE TABLE [dMWST] (
+    [Mwstid] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [MWSTCode] int NULL,
     [Satz] float NULL,
     [Satz2] float NULL,
@@ -46,7 +47,6 @@ CREATE TABLE [dMWST] (
     [ExportCode] varchar(50) NULL,
     [ExportCode2] varchar(50) NULL,
     [InklExkl] varchar(50) NULL,
-    [Mwstid] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [FirmaId] int NULL,
     [VonDatumSatz] datetime NULL,
     [BisDatumSatz] datetime NULL,
@@ -63,13 +63,14 @@ CREATE TABLE [dPost] (
 GO
 
 CREATE TABLE [mAbteilung] (
+    [AbteilungId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [FirmaId] int NULL,
-    [AbteilungName] varchar(50) NULL,
-    [AbteilungId] int IDENTITY(1,1) NOT NULL PRIMARY KEY
+    [AbteilungName] varchar(50) NULL
 )
 GO
 
 CREATE TABLE [mAdressen] (
+    [AdressenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [Name] varchar(81) NULL,
     [Vorname] varchar(30) NULL,
     [Strasse] varchar(30) NULL,
@@ -89,7 +90,6 @@ CREATE TABLE [mAdressen] (
     [Tel4B] varchar(1) NULL,
     [Tel4] varchar(20) NULL,
     [Postfach] varchar(20) NULL,
-    [AdressenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [SpracheId] int NULL,
     [Anrede] varchar(30) NULL,
     [FAdressenId] varchar(16) NULL,
@@ -101,7 +101,7 @@ CREATE TABLE [mAdressen] (
     [FrauVorname] varchar(30) NULL,
     [FrauVerwenden] varchar(1) NULL,
     [Briefanrede2] varchar(50) NULL,
-    [Gesperrt] varchar(1) NULL,
+    [Gesperrt] varchar(1) NULL DEFAULT '0',
     [UpdatedBy] int NULL,
     [UpdatedDate] datetime NULL,
     [FirmaId] int NULL,
@@ -115,7 +115,7 @@ CREATE TABLE [mAdressen] (
     [EMail4] varchar(100) NULL,
     [UID] varchar(30) NULL,
     [Adressengruppen] varchar(60) NULL,
-    [Status] varchar(1) NULL,
+    [Status] varchar(1) NULL DEFAULT '0',
     [Geburtstag] datetime NULL,
     [kurzadresse] varchar(30) NULL,
     [FrauGeburtstag] smalldatetime NULL,
@@ -129,6 +129,7 @@ CREATE TABLE [mAdressen] (
 GO
 
 CREATE TABLE [mAdressenAnsprechpersonen] (
+    [AnsprechpersonenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [AdressenId] int NULL,
     [FirmaId] int NULL,
     [Code] varchar(40) NULL,
@@ -139,8 +140,7 @@ CREATE TABLE [mAdressenAnsprechpersonen] (
     [EMail] varchar(50) NULL,
     [Bemerkungen] varchar(300) NULL,
     [UpdatedBy] int NULL,
-    [UpdatedDate] datetime NULL,
-    [AnsprechpersonenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY
+    [UpdatedDate] datetime NULL
 )
 GO
 
@@ -188,16 +188,16 @@ CREATE TABLE [mAdressenUnterAdressen] (
 GO
 
 CREATE TABLE [mAdressenZusatz] (
-    [Bezeichnung] varchar(100) NULL,
-    [AdressenZusatzId] int IDENTITY(1,1) NOT NULL PRIMARY KEY
+    [AdressenZusatzId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [Bezeichnung] varchar(100) NULL
 )
 GO
 
 CREATE TABLE [mAnhang] (
+    [AnhangId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [AnhangDatenId] int NULL,
     [RapporteId] int NULL,
     [FakturenNummer] int NULL,
-    [AnhangId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [DateiName] varchar(200) NULL,
     [PendenzenListeId] int NULL,
     [ReferenzNummer] varchar(20) NULL,
@@ -209,6 +209,7 @@ CREATE TABLE [mAnhang] (
 GO
 
 CREATE TABLE [mAnhangDaten] (
+    [AnhangDatenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [Art] varchar(30) NULL,
     [Datei] varbinary(max) NULL,
     [DateiName] varchar(200) NULL,
@@ -218,8 +219,7 @@ CREATE TABLE [mAnhangDaten] (
     [Beschreibung] varchar(200) NULL,
     [MByte] int NULL,
     [PendenzenListeId] int NULL,
-    [Updatedby] int NULL,
-    [AnhangDatenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY
+    [Updatedby] int NULL
 )
 GO
 
@@ -252,8 +252,8 @@ CREATE TABLE [mBelege] (
 GO
 
 CREATE TABLE [mBenutzer] (
-    [BenutzerName] varchar(50) NULL,
     [BenutzerId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [BenutzerName] varchar(50) NULL,
     [FirmaId] int NULL,
     [MitarbeiterId] int NULL,
     [StatusId] int NULL,
@@ -264,12 +264,12 @@ CREATE TABLE [mBenutzer] (
 GO
 
 CREATE TABLE [mCode] (
+    [CodeId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [Code] varchar(40) NULL,
     [Unteradresse] bit NULL,
     [Ansprechperson] bit NULL,
     [UpdatedBy] int NULL,
     [UpdatedDate] datetime NULL,
-    [CodeId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [UnterAdressenCode] varchar(40) NULL
 )
 GO
@@ -281,6 +281,7 @@ CREATE TABLE [mEinstellungen] (
 GO
 
 CREATE TABLE [mFirma2012] (
+    [Firma2012Id] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [MandantBuchhaltung] varchar(200) NULL,
     [UpdatedBy] int NULL,
     [UpdatedDate] datetime NULL,
@@ -333,31 +334,30 @@ CREATE TABLE [mFirma2012] (
     [FreeNr] bit NULL,
     [Hausnummer] varchar(5) NULL,
     [Status] varchar(1) NULL,
-    [DatumAbgleichAdressen] datetime NULL,
-    [Firma2012Id] int IDENTITY(1,1) NOT NULL PRIMARY KEY
+    [DatumAbgleichAdressen] datetime NULL
 )
 GO
 
 CREATE TABLE [mFunktionen] (
+    [FunktionenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [FirmaId] int NULL,
     [Bezeichnung] varchar(100) NULL,
     [Text] varchar(3000) NULL,
     [Fenster] varchar(50) NULL,
     [UpdatedBy] int NULL,
-    [UpdatedDate] datetime NULL,
-    [FunktionenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY
+    [UpdatedDate] datetime NULL
 )
 GO
 
 CREATE TABLE [mLeistungen] (
+    [LeistungenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [LeistungenCode] int NULL,
     [FibuKonto] int NULL,
     [Kostenart] int NULL,
     [Kostenstelle] int NULL,
-    [LeistungenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [Bezeichnung] varchar(100) NULL,
     [FirmaId] int NULL,
-    [gesperrt] varchar(1) NULL,
+    [gesperrt] varchar(1) NULL DEFAULT '0',
     [Einheit] varchar(4) NULL,
     [StundenAnsatz1] float NULL,
     [StundenAnsatz2] float NULL,
@@ -386,8 +386,8 @@ CREATE TABLE [mLeistungen] (
 GO
 
 CREATE TABLE [mLeistungenGruppen] (
-    [Bezeichnung] varchar(100) NULL,
-    [LeistungenGruppenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY
+    [LeistungenGruppenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [Bezeichnung] varchar(100) NULL
 )
 GO
 
@@ -420,10 +420,10 @@ CREATE TABLE [mMenu2] (
 GO
 
 CREATE TABLE [mMitarbeiter] (
-    [Kurzzeichen] varchar(50) NULL,
     [MitarbeiterId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [Kurzzeichen] varchar(50) NULL,
     [FirmaId] int NULL,
-    [Status] varchar(1) NULL,
+    [Status] varchar(1) NULL DEFAULT '0',
     [StundenAnsatz1] float NULL,
     [StundenAnsatz2] float NULL,
     [StundenAnsatz3] float NULL,
@@ -451,13 +451,13 @@ CREATE TABLE [mMitarbeiter] (
 GO
 
 CREATE TABLE [mMitarbeiterAnsaetze] (
+    [MitarbeiterAnsaetzeId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [AnsatzNr] int NULL,
     [MitarbeiterId] int NULL,
     [Beschreibung] varchar(200) NULL,
     [Ansatz] float NULL,
     [UpdatedBy] int NULL,
     [UpdatedDate] datetime NULL,
-    [MitarbeiterAnsaetzeId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [FirmaId] int NULL
 )
 GO
@@ -489,6 +489,7 @@ CREATE TABLE [mMitarbeiterSollIst] (
 GO
 
 CREATE TABLE [mPendenzArten] (
+    [PendenzArtenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [Art] varchar(30) NULL,
     [Status] varchar(1) NULL,
     [WiederholungAddJahre] int NULL,
@@ -510,16 +511,15 @@ CREATE TABLE [mPendenzArten] (
     [AnzeigeTageVorher] int NULL,
     [FristIntern] bit NULL,
     [Dauer] bit NULL,
-    [PendenzArtenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [UpdatedBy] int NULL,
     [UpdatedDate] datetime NULL
 )
 GO
 
 CREATE TABLE [mPendenzenListe] (
-    [gelesen] bit NULL,
-    [Status] varchar(1) NULL,
     [PendenzenListeId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [gelesen] bit NULL,
+    [Status] varchar(1) NULL DEFAULT '0',
     [PendenzArtenId] int NULL,
     [MitarbeiterId] int NULL,
     [ProjekteId] int NULL,
@@ -550,10 +550,10 @@ CREATE TABLE [mPendenzenListe] (
 GO
 
 CREATE TABLE [mProjekte] (
-    [ProjekteNummer] varchar(50) NULL,
     [ProjekteId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [ProjekteNummer] varchar(50) NULL,
     [FirmaId] int NULL,
-    [Gesperrt] varchar(1) NULL,
+    [Gesperrt] varchar(1) NULL DEFAULT '0',
     [ProjekteCode] varchar(50) NULL,
     [MWSTBerechnen] varchar(1) NULL,
     [PersonenKonto] int NULL,
@@ -587,7 +587,7 @@ CREATE TABLE [mProjekte] (
     [LeistungenGruppenId] int NULL,
     [Auftragseingang] datetime NULL,
     [Auftragsende] datetime NULL,
-    [Status] varchar(1) NULL
+    [Status] varchar(1) NULL DEFAULT '0'
 )
 GO
 
@@ -602,19 +602,19 @@ CREATE TABLE [mProjekteGruppen] (
 GO
 
 CREATE TABLE [mProjekteLeistungen] (
+    [ProjekteLeistungenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [LeistungenId] int NULL,
     [FirmaId] int NULL,
     [ProjekteID] int NULL,
-    [ProjekteLeistungenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [UpdatedBy] int NULL,
     [UpdatedDate] datetime NULL
 )
 GO
 
 CREATE TABLE [mProjekteMitarbeiter] (
+    [ProjekteMitarbeiterId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [ProjekteID] int NULL,
     [MitarbeiterId] int NULL,
-    [ProjekteMitarbeiterId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [FirmaId] int NULL,
     [UpdatedBy] int NULL,
     [UpdatedDate] datetime NULL
@@ -622,6 +622,7 @@ CREATE TABLE [mProjekteMitarbeiter] (
 GO
 
 CREATE TABLE [mRapporte] (
+    [RapporteId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [LeistungenId] int NULL,
     [FakturenNummer] int NULL,
     [RapporteDatum] datetime NULL,
@@ -638,19 +639,18 @@ CREATE TABLE [mRapporte] (
     [ProAnzahl] float NULL,
     [Rabatt] float NULL,
     [Bemerkung] varchar(8000) NULL,
-    [Visum1] bit NULL,
+    [Visum1] bit NULL DEFAULT 0,
     [FixSpesen] varchar(1) NULL,
     [ProjekteId] int NULL,
-    [RapporteId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [MitarbeiterId] int NULL,
     [RapporteNummer] varchar(20) NULL,
     [AnhangDatenId] int NULL,
     [BelegeId] int NULL,
     [LeistungenFaktor] float NULL,
-    [Visum2] bit NULL,
+    [Visum2] bit NULL DEFAULT 0,
     [LeistungenFlag] varchar(1) NULL,
     [MWSTId] int NULL,
-    [SternFak] bit NULL,
+    [SternFak] bit NULL DEFAULT 0,
     [SessionId] varchar(100) NULL,
     [Completed] bit NULL,
     [UpdatedBy] int NULL,
@@ -662,6 +662,7 @@ CREATE TABLE [mRapporte] (
 GO
 
 CREATE TABLE [mRapporteZeit] (
+    [RapporteZeitId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [MitarbeiterId] int NULL,
     [Datum] datetime NULL,
     [von1] varchar(8) NULL,
@@ -673,8 +674,7 @@ CREATE TABLE [mRapporteZeit] (
     [von4] varchar(8) NULL,
     [bis4] varchar(8) NULL,
     [UpdatedBy] int NULL,
-    [UpdatedDate] datetime NULL,
-    [RapporteZeitId] int IDENTITY(1,1) NOT NULL PRIMARY KEY
+    [UpdatedDate] datetime NULL
 )
 GO
 
@@ -682,7 +682,7 @@ CREATE TABLE [mRechnung] (
     [FakturenNummer] int NULL,
     [ProjekteId] int NULL,
     [FakturenArt] varchar(1) NULL,
-    [ZahlungFibu] varchar(50) NULL,
+    [ZahlungFibu] varchar(1) NULL DEFAULT '0',
     [FakturenDatum] datetime NULL,
     [FakturenBetrag] float NULL,
     [FakturenBetragFW] float NULL,
@@ -694,7 +694,7 @@ CREATE TABLE [mRechnung] (
     [UpdatedDate] datetime NULL,
     [Bankid] int NULL,
     [UpdatedBy] int NULL,
-    [BuchungFibu] varchar(50) NULL,
+    [BuchungFibu] varchar(1) NULL DEFAULT '0',
     [MWSTB6] float NULL,
     [MWSTB7] float NULL,
     [MWSTB9] float NULL,
@@ -715,6 +715,7 @@ CREATE TABLE [mReports] (
 GO
 
 CREATE TABLE [mSollZeit] (
+    [SollZeitId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [Month1] varchar(50) NULL,
     [Month2] varchar(50) NULL,
     [Month3] varchar(50) NULL,
@@ -727,7 +728,6 @@ CREATE TABLE [mSollZeit] (
     [Month10] varchar(50) NULL,
     [Month11] varchar(50) NULL,
     [Month12] varchar(50) NULL,
-    [SollZeitId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [SollZeitCode] varchar(6) NULL,
     [FirmaId] int NULL,
     [Status] varchar(1) NULL
@@ -735,15 +735,15 @@ CREATE TABLE [mSollZeit] (
 GO
 
 CREATE TABLE [mSprache] (
-    [SpracheName] varchar(20) NULL,
     [SpracheId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [SpracheName] varchar(20) NULL,
     [Status] varchar(1) NULL
 )
 GO
 
 CREATE TABLE [mStatus] (
-    [StatusName] varchar(50) NULL,
     [StatusId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [StatusName] varchar(50) NULL,
     [StatusFlag] varchar(1) NULL
 )
 GO
@@ -784,9 +784,9 @@ CREATE TABLE [mTextkonserven] (
 GO
 
 CREATE TABLE [mWaehrung] (
+    [WaehrungId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [WaehrungFlag] int NULL,
     [FirmaId] int NULL,
-    [WaehrungId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [Code] varchar(50) NULL,
     [Faktor] decimal(18,6) NULL,
     [UpdatedBy] int NULL,

@@ -17,6 +17,13 @@ INSERT INTO mSprache (SpracheId, SpracheName, Status) VALUES (2, 'Französisch',
 INSERT INTO mSprache (SpracheId, SpracheName, Status) VALUES (3, 'Italienisch', '0')
 INSERT INTO mSprache (SpracheId, SpracheName, Status) VALUES (4, 'Englisch', '0')
 GO
+INSERT INTO dLand (LandID, Code, Name, SpracheId, UpdatedBy, UpdatedDate) VALUES (1, 'CH', 'Schweiz', 1, 1, GETDATE())
+INSERT INTO dLand (LandID, Code, Name, SpracheId, UpdatedBy, UpdatedDate) VALUES (2, 'DE', 'Deutschland', 1, 1, GETDATE())
+INSERT INTO dLand (LandID, Code, Name, SpracheId, UpdatedBy, UpdatedDate) VALUES (3, 'AT', 'Österreich', 1, 1, GETDATE())
+INSERT INTO dLand (LandID, Code, Name, SpracheId, UpdatedBy, UpdatedDate) VALUES (4, 'LI', 'Liechtenstein', 1, 1, GETDATE())
+INSERT INTO dLand (LandID, Code, Name, SpracheId, UpdatedBy, UpdatedDate) VALUES (5, 'FR', 'Frankreich', 2, 1, GETDATE())
+INSERT INTO dLand (LandID, Code, Name, SpracheId, UpdatedBy, UpdatedDate) VALUES (6, 'IT', 'Italien', 3, 1, GETDATE())
+GO
 INSERT INTO mWaehrung (WaehrungId, FirmaId, Code, Faktor, WaehrungFlag, UpdatedBy, UpdatedDate) VALUES (1, 1, 'CHF', 1, 1, 1, GETDATE())
 GO
 INSERT INTO mAdressen (AdressenId, FirmaId, Suchschluessel, Name, Vorname, Land, SpracheId, Gesperrt, Status, UpdatedBy, UpdatedDate)

@@ -406,9 +406,9 @@ Er:
 
     Private Sub FrmViewControlLL_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try
-            ' Only a form placed inside a parent control notifies it on close.
-            If IsNothing(Me.Parent) = False Then
-                Dim parentMDI As IFormAction = GetMIDParent(Me.Parent)
+            ' Only a window inside the main window notifies it on close.
+            If IsNothing(Me.MdiParent) = False Then
+                Dim parentMDI As IFormAction = GetMIDParent(Me.MdiParent)
                 parentMDI.MdiFensterDarstellen(Me.Text)
             End If
         Catch ex As NotImplementedException

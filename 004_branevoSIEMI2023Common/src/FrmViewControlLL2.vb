@@ -134,7 +134,7 @@ LetzterName:
 
     Private Sub FrmViewControlLL2_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Try
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch eX As NotImplementedException
             MsgBox(eX.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

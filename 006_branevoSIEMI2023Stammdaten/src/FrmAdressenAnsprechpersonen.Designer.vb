@@ -239,6 +239,7 @@ Partial Class FrmAdressenAnsprechpersonen
         Me.Controls.Add(Me.StatusStrip1)
         Me.Name = "FrmAdressenAnsprechpersonen"
         Me.Text = "Ansprechpersonen"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -119,6 +119,7 @@ Partial Class FrmAdressenGruppen
         Me.Controls.Add(Me.StatusStrip1)
         Me.Name = "FrmAdressenGruppen"
         Me.Text = "Adressgruppe bearbeiten"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -102,6 +102,7 @@ Partial Class FrmAdressenWahl
         Me.Controls.Add(Me.StatusStrip1)
         Me.Name = "FrmAdressenWahl"
         Me.Text = "Adresse wählen"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -133,6 +133,7 @@ Partial Class FrmAdressenWahlSQL
         Me.Controls.Add(Me.Label1)
         Me.Name = "FrmAdressenWahlSQL"
         Me.Text = "Adressen auswählen"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -119,6 +119,7 @@ Partial Class FrmAdressenZusatzdefinition
         Me.Controls.Add(Me.StatusStrip1)
         Me.Name = "FrmAdressenZusatzdefinition"
         Me.Text = "Zusatzfelder definieren"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -217,6 +217,7 @@ Partial Class FrmFirmaBearbeitenName
         Me.Controls.Add(Me.Label1)
         Me.Name = "FrmFirmaBearbeitenName"
         Me.Text = "Firmenname und Lizenz"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.UosLinie.Items.Add(0, "Entry")
         Me.UosLinie.Items.Add(1, "Basic")
         Me.UosLinie.Items.Add(2, "Advanced")

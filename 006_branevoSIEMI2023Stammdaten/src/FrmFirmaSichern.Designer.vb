@@ -93,6 +93,7 @@ Partial Class FrmFirmaSichern
         Me.Controls.Add(Me.Label1)
         Me.Name = "FrmFirmaSichern"
         Me.Text = "Firma sichern"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -118,6 +118,7 @@ Partial Class FrmMitarbeiterAnsaetzeBearbeiten
         Me.Controls.Add(Me.StatusStrip1)
         Me.Name = "FrmMitarbeiterAnsaetzeBearbeiten"
         Me.Text = "Stundenansatz bearbeiten"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

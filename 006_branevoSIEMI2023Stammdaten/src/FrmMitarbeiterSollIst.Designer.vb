@@ -178,6 +178,7 @@ Partial Class FrmMitarbeiterSollIst
         Me.Controls.Add(Me.StatusStrip1)
         Me.Name = "FrmMitarbeiterSollIst"
         Me.Text = "Soll-/Ist-Jahr bearbeiten"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -102,6 +102,7 @@ Partial Class FrmTextKonsWahl
         Me.Controls.Add(Me.StatusStrip1)
         Me.Name = "FrmTextKonsWahl"
         Me.Text = "Textkonserve wählen"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -84,6 +84,7 @@ Partial Class FrmWordvorlagen
         Me.Controls.Add(Me.Label1)
         Me.Name = "FrmWordvorlagen"
         Me.Text = "Vorlage wählen"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -1832,7 +1832,7 @@ error1:
     Private Sub FrmFakturenExportDebiBusproTAF_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
 
         Try
-            GetMIDParent(Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(MdiParent).MdiFensterDarstellen(Me.Text)
         Catch exNotImplemented As NotImplementedException
             MsgBox(exNotImplemented.Message, MsgBoxStyle.Information, "SIEMI")
             Exit Sub

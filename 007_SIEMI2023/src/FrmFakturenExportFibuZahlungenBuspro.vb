@@ -1302,7 +1302,7 @@ Fehler:
 
     Private Sub FrmFakturenExportFibuZahlungenBuspro_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Try
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch NotImplementedException As NotImplementedException
             MsgBox(NotImplementedException.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

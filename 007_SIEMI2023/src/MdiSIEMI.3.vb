@@ -330,7 +330,7 @@ TabProNrDefault:
         'Benutzer von ListBenutzer löschen
         BenutzerLoginListeAus("SIEMI2023", gBenutzerName)
 
-        System.Windows.Forms.Application.Exit()
+        If e.CloseReason <> CloseReason.ApplicationExitCall Then System.Windows.Forms.Application.Exit()
 
     End Sub
 #End Region

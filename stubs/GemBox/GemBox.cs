@@ -88,9 +88,6 @@ namespace GemBox.Document
             return model;
         }
 
-        /// <summary>The document's text, one line per paragraph or table row.</summary>
-        public string Text { get { return string.Join(Environment.NewLine, lines); } }
-
         public DocumentPaginator GetPaginator()
         {
             var pages = new List<DocumentPage>();

@@ -157,7 +157,9 @@ namespace Infragistics.Win.UltraWinEditors
             Minimum = -999999999999m;
             Maximum = 999999999999m;
             Editor = new EditorWithText(() => InnerTextBox);
-            TextAlign = HorizontalAlignment.Right;
+            // A click in the number's text counts as a click on the editor (the forms select the text then).
+            var box = InnerTextBox;
+            if (box != null) box.MouseClick += (s, e) => OnMouseClick(new MouseEventArgs(e.Button, e.Clicks, e.X + box.Left, e.Y + box.Top, e.Delta));
         }
         public new event EventHandler ValueChanged;
         public event EventHandler AfterEnterEditMode;
@@ -235,6 +237,8 @@ namespace Infragistics.Win.UltraWinEditors
             set { base.Text = value; decimal d; if (TryParse(value, out d)) { if (d < Minimum) d = Minimum; if (d > Maximum) d = Maximum; base.Value = d; } }
         }
         public void SelectAll() { var b = InnerTextBox; if (b != null) b.SelectAll(); else Select(0, Text.Length); }
+        /// <summary>True while the user edits the number (the focus is in its text part).</summary>
+        public override bool Focused { get { return base.Focused || ContainsFocus; } }
         public int SelectionStart { get { return Editor.SelectionStart; } set { Editor.SelectionStart = value; } }
         public int SelectionLength { get { return Editor.SelectionLength; } set { Editor.SelectionLength = value; } }
         public string SelectedText { get { return Editor.SelectedText; } set { Editor.SelectedText = value; } }
@@ -343,6 +347,8 @@ namespace Infragistics.Win.UltraWinEditors
                 else { base.SelectedIndex = -1; base.Text = Convert.ToString(value); Sync(); }
             }
         }
+        /// <summary>True while the user edits in the combo (also when the focus is in its text part).</summary>
+        public override bool Focused { get { return base.Focused || ContainsFocus; } }
         public bool IsItemInList() { return FindExact(Text) >= 0; }
         public bool IsItemInList(string text) { return FindExact(text) >= 0; }
         private int FindExact(string t)

@@ -64,7 +64,6 @@ namespace combit.Reporting
             string v;
             return Values.TryGetValue(option.ToString(), out v) ? v : null;
         }
-        public void Clear() { Values.Clear(); }
     }
 
     public class ExportConfiguration
@@ -89,9 +88,9 @@ namespace combit.Reporting
     // A function offered to report formulas; the stand-in evaluates no formulas, so it is never raised.
     public class DesignerFunction : Component
     {
-        public string FunctionName { get; set; }
+#pragma warning disable CS0067
         public event EventHandler<EvaluateFunctionEventArgs> EvaluateFunction;
-        internal void Raise(EvaluateFunctionEventArgs e) { EvaluateFunction?.Invoke(this, e); }
+#pragma warning restore CS0067
     }
 
     public class ListLabel : IDisposable
@@ -116,9 +115,6 @@ namespace combit.Reporting
         public LlPrintMode AutoDestination { get; set; }
         public object DataSource { get { return dataSource; } set { dataSource = value; } }
         public string DataMember { get { return dataMember; } set { dataMember = value; } }
-
-        /// <summary>The file the last Print or Export wrote.</summary>
-        public string LastOutputFile { get; private set; }
 
         public void SetDataBinding(object source, string member)
         {
@@ -173,7 +169,6 @@ namespace combit.Reporting
             string folder = Path.GetDirectoryName(path);
             if (!string.IsNullOrEmpty(folder)) Directory.CreateDirectory(folder);
             File.WriteAllText(path, Render(mode), Encoding.UTF8);
-            LastOutputFile = path;
         }
 
         internal string Render(string mode)
@@ -312,9 +307,6 @@ namespace combit.Reporting
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public PreviewToolbarButtons ToolbarButtons { get; private set; }
         public override string Text { get { return base.Text; } set { base.Text = value; } }
-
-        /// <summary>The text shown.</summary>
-        public string PreviewText { get { return box.Text; } }
 
         public string FileName
         {

@@ -1,8 +1,9 @@
 // Stand-in for Microsoft Outlook (Microsoft.Office.Interop.Outlook and CreateObject("Outlook.Application")):
 // a host program that is not available here. A plain stand-in that keeps its folders, contacts and
-// items in memory for the life of the process (every Application shares one store). Sending a mail
-// (Display) files it in the Drafts folder. The sender accounts are the SMTP addresses listed in the
-// environment variable OUTLOOK_ACCOUNTS (separated by ';'), as a profile would list them.
+// items in memory for the life of the process (every Application shares one store); text
+// properties are "" when unset, as Outlook gives them. Sending a mail (Display) files it in the
+// Drafts folder. The sender accounts are the SMTP addresses listed in the environment variable
+// OUTLOOK_ACCOUNTS (separated by ';'), as a profile would list them.
 // Only the members the program calls.
 using System;
 using System.Collections;
@@ -39,8 +40,6 @@ namespace Microsoft.Office.Interop.Outlook
                 default: throw new COMException("Item type not supported: " + itemType);
             }
         }
-
-        public object CreateItem(int itemType) { return CreateItem((OlItemType)itemType); }
     }
 
     public class NameSpace
@@ -61,8 +60,6 @@ namespace Microsoft.Office.Interop.Outlook
                 return f;
             }
         }
-
-        public MAPIFolder GetDefaultFolder(int folder) { return GetDefaultFolder((OlDefaultFolders)folder); }
 
         public Accounts Accounts
         {
@@ -93,14 +90,13 @@ namespace Microsoft.Office.Interop.Outlook
     {
         internal readonly List<Account> List = new List<Account>();
         public int Count { get { return List.Count; } }
-        public Account this[int index] { get { return List[index - 1]; } }
         public IEnumerator GetEnumerator() { return List.GetEnumerator(); }
     }
 
     public class MAPIFolder
     {
         internal MAPIFolder(string name) { Name = name; Folders = new Folders(this); Items = new Items(this); }
-        public string Name { get; set; }
+        public string Name { get; set; } = "";
         public Folders Folders { get; private set; }
         public Items Items { get; private set; }
     }
@@ -155,12 +151,6 @@ namespace Microsoft.Office.Interop.Outlook
         }
         /// <summary>A new contact that is filed in this folder when saved.</summary>
         public object Add() { return new ContactItem { Folder = folder }; }
-        public object Add(object type)
-        {
-            var item = (OutlookItem)new Application().CreateItem(Convert.ToInt32(type));
-            item.Folder = folder;
-            return item;
-        }
 
         /// <summary>The first item matching a filter "[Property] = 'value'", or Nothing.</summary>
         public object Find(string filter)
@@ -183,9 +173,9 @@ namespace Microsoft.Office.Interop.Outlook
     {
         internal MAPIFolder Folder;
         internal abstract OlDefaultFolders DefaultFolder { get; }
-        public string Subject { get; set; }
-        public string Body { get; set; }
-        public string Categories { get; set; }
+        public string Subject { get; set; } = "";
+        public string Body { get; set; } = "";
+        public string Categories { get; set; } = "";
 
         /// <summary>Files the item in its folder (once).</summary>
         public void Save()
@@ -194,42 +184,37 @@ namespace Microsoft.Office.Interop.Outlook
             Folder = f;
             if (!f.Items.List.Contains(this)) f.Items.List.Add(this);
         }
-
-        public void Delete()
-        {
-            if (Folder != null) Folder.Items.List.Remove(this);
-        }
     }
 
     public class ContactItem : OutlookItem
     {
         internal override OlDefaultFolders DefaultFolder { get { return OlDefaultFolders.olFolderContacts; } }
-        public string FileAs { get; set; }
-        public string Title { get; set; }
-        public string FirstName { get; set; }
-        public string LastName { get; set; }
-        public string CompanyName { get; set; }
-        public string JobTitle { get; set; }
-        public string Language { get; set; }
+        public string FileAs { get; set; } = "";
+        public string Title { get; set; } = "";
+        public string FirstName { get; set; } = "";
+        public string LastName { get; set; } = "";
+        public string CompanyName { get; set; } = "";
+        public string JobTitle { get; set; } = "";
+        public string Language { get; set; } = "";
         public DateTime Birthday { get; set; } = new DateTime(4501, 1, 1);
-        public string BusinessTelephoneNumber { get; set; }
-        public string Business2TelephoneNumber { get; set; }
-        public string BusinessFaxNumber { get; set; }
-        public string HomeTelephoneNumber { get; set; }
-        public string CompanyMainTelephoneNumber { get; set; }
-        public string MobileTelephoneNumber { get; set; }
-        public string AssistantTelephoneNumber { get; set; }
-        public string OtherTelephoneNumber { get; set; }
-        public string MailingAddressStreet { get; set; }
-        public string MailingAddressPostalCode { get; set; }
-        public string MailingAddressCity { get; set; }
-        public string BusinessAddressCountry { get; set; }
-        public string BusinessAddressPostOfficeBox { get; set; }
-        public string BusinessHomePage { get; set; }
-        public string WebPage { get; set; }
-        public string Email1Address { get; set; }
-        public string Email2Address { get; set; }
-        public string Email3Address { get; set; }
+        public string BusinessTelephoneNumber { get; set; } = "";
+        public string Business2TelephoneNumber { get; set; } = "";
+        public string BusinessFaxNumber { get; set; } = "";
+        public string HomeTelephoneNumber { get; set; } = "";
+        public string CompanyMainTelephoneNumber { get; set; } = "";
+        public string MobileTelephoneNumber { get; set; } = "";
+        public string AssistantTelephoneNumber { get; set; } = "";
+        public string OtherTelephoneNumber { get; set; } = "";
+        public string MailingAddressStreet { get; set; } = "";
+        public string MailingAddressPostalCode { get; set; } = "";
+        public string MailingAddressCity { get; set; } = "";
+        public string BusinessAddressCountry { get; set; } = "";
+        public string BusinessAddressPostOfficeBox { get; set; } = "";
+        public string BusinessHomePage { get; set; } = "";
+        public string WebPage { get; set; } = "";
+        public string Email1Address { get; set; } = "";
+        public string Email2Address { get; set; } = "";
+        public string Email3Address { get; set; } = "";
     }
 
     public class AppointmentItem : OutlookItem
@@ -254,7 +239,7 @@ namespace Microsoft.Office.Interop.Outlook
     public class DistListItem : OutlookItem
     {
         internal override OlDefaultFolders DefaultFolder { get { return OlDefaultFolders.olFolderContacts; } }
-        public string DLName { get; set; }
+        public string DLName { get; set; } = "";
         public List<Recipient> Members { get; } = new List<Recipient>();
         public void AddMembers(Recipients recipients)
         {
@@ -304,7 +289,7 @@ namespace Microsoft.Office.Interop.Outlook
         public Recipients Recipients { get; } = new Recipients();
         public Attachments Attachments { get; } = new Attachments();
         public OlBodyFormat BodyFormat { get; set; } = OlBodyFormat.olFormatPlain;
-        public string HTMLBody { get; set; }
+        public string HTMLBody { get; set; } = "";
         public Account SendUsingAccount { get; set; }
 
         /// <summary>Shows the mail for sending: here it is filed in the Drafts folder.</summary>

@@ -15,7 +15,6 @@ namespace Microsoft.Office.Interop.Word
     {
         public bool Visible { get; set; }
         public Documents Documents { get; } = new Documents();
-        public void Quit() { }
     }
 
     public class Documents
@@ -33,7 +32,6 @@ namespace Microsoft.Office.Interop.Word
     {
         internal Document(string path)
         {
-            FullName = path;
             BuiltInDocumentProperties = new DocumentProperties();
             try
             {
@@ -47,7 +45,6 @@ namespace Microsoft.Office.Interop.Word
             }
             catch (Exception) { }   // not an Open XML document: no properties
         }
-        public string FullName { get; private set; }
         public DocumentProperties BuiltInDocumentProperties { get; private set; }
         public void Close(object saveChanges = null) { }
     }

@@ -14,7 +14,7 @@ namespace INIFileInteropVB
             string path = LocalPath(fileName);
             if (!File.Exists(path)) return "";
             string current = null;
-            foreach (string raw in File.ReadAllLines(path, Encoding.Default))
+            foreach (string raw in ReadLines(path))
             {
                 string line = raw.Trim();
                 if (line.Length == 0 || line.StartsWith(";")) continue;
@@ -26,6 +26,16 @@ namespace INIFileInteropVB
                     return Unquote(line.Substring(eq + 1).Trim());
             }
             return "";
+        }
+
+        // INI files are UTF-8 or, as Windows writes them, ANSI (Windows-1252).
+        private static string[] ReadLines(string path)
+        {
+            byte[] bytes = File.ReadAllBytes(path);
+            string text;
+            try { text = new UTF8Encoding(false, true).GetString(bytes); }
+            catch (DecoderFallbackException) { text = Encoding.GetEncoding(1252).GetString(bytes); }
+            return text.TrimStart('\uFEFF').Replace("\r\n", "\n").Split('\n');
         }
 
         private static string Unquote(string v)

@@ -4,6 +4,8 @@ Imports branevo.SIEMI2023.Common.ModuleVariablen
 Imports branevo.SIEMI2023.Stammdaten
 Imports Infragistics.Win.UltraWinGrid
 
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Choosing a project in FrmProjekteSuchen against the SQL Server stand-in (server from
 ''' SIEMI_SQLSERVER, else 127.0.0.1): the grid lists the projects, and "Wählen" hands back the code

@@ -86,6 +86,70 @@ Public Class StammdatenTests
     End Sub
 
     <Fact>
+    Public Sub Adressen_SavesAndReadsAnAddressAndRefusesAnEmptySearchKey()
+        Anmelden()
+        Dim strKey As String = "TEST" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+        Dim meldung As String = ""
+        Using frm As New FrmAdressen
+            frm.FelderNeu()
+            frm.strModeA = "Neu"
+            Assert.False(MitMeldung(Function() frm.DatenSpeichern(), meldung))
+            Assert.Contains("Bitte Suchschlüssel eingeben!", meldung)
+
+            Feld(Of TextBox)(frm, "TxtSuchschluessel").Text = strKey
+            Feld(Of TextBox)(frm, "TxtName").Text = "Muster"
+            Feld(Of TextBox)(frm, "TxtOrt").Text = "Chur"
+            Assert.True(frm.DatenSpeichern())
+
+            frm.FelderNeu()
+            frm.DatenLesen(strKey)
+            Assert.True(frm.intAdressenId > 0)
+            Assert.Equal("Muster", Feld(Of TextBox)(frm, "TxtName").Text)
+            Assert.Equal("Chur", Feld(Of TextBox)(frm, "TxtOrt").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Mitarbeiter_SavesATargetHoursYearAndRefusesTheSameYearTwice()
+        Anmelden()
+        Dim strCode As String = New Random().Next(10000, 99999).ToString()
+        Wert("INSERT INTO mSollZeit (FirmaId, SollZeitCode, Status) VALUES (@p0, @p1, '0')", gFirma, strCode)
+        Dim intMitId As Integer = CInt(Wert("SELECT MitarbeiterId FROM mMitarbeiter WHERE FirmaId = @p0", gFirma))
+        Dim strJahr As String = CStr(New Random().Next(2100, 2999))
+        Dim meldung As String = ""
+        Using frm As New FrmMitarbeiterSollIst
+            frm.intMitarbeiterId = intMitId
+            frm.DatenLoeschen()
+            Feld(Of TextBox)(frm, "TxtGJahr").Text = strJahr
+            Feld(Of ComboBox)(frm, "CmbSollZeit").Text = strCode
+            Feld(Of Infragistics.Win.UltraWinEditors.UltraNumericEditor)(frm, "UneFerien").Value = 25
+            Assert.True(frm.DatenSpeichern())
+            Assert.False(MitMeldung(Function() frm.DatenSpeichern(), meldung))
+            Assert.Contains("bereits vorhanden", meldung)
+
+            frm.strGJahr = strJahr
+            frm.DatenLoeschen()
+            frm.DatenLesen()
+            Assert.Equal(strCode, Feld(Of ComboBox)(frm, "CmbSollZeit").Text)
+            Assert.Equal(25, CDbl(Feld(Of Infragistics.Win.UltraWinEditors.UltraNumericEditor)(frm, "UneFerien").Value))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FirmaSichern_WritesTheBackupOfTheCompanyDatabase()
+        Anmelden()
+        Dim strOrdner As String = IO.Path.Combine(IO.Path.GetTempPath(), "siemi-sichern-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(strOrdner)
+        Using frm As New FrmFirmaSichern
+            Feld(Of TextBox)(frm, "TxtPfad").Text = strOrdner
+            Dim strDatei As String = frm.FirmaSichern()
+            Assert.StartsWith(IO.Path.Combine(strOrdner, Katalog), strDatei)
+            Assert.True(New IO.FileInfo(strDatei).Length > 0)
+        End Using
+        IO.Directory.Delete(strOrdner, True)
+    End Sub
+
+    <Fact>
     Public Sub Lizenz_AWrongKeySavesNothing()
         Anmelden()
         Dim strVorher As Object = Wert("SELECT FirmaName FROM mFirma2012 WHERE FirmaId = @p0", gFirma)

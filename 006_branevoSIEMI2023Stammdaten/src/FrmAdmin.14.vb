@@ -1,0 +1,117 @@
+Imports System.Data.SqlClient
+Imports branevo.SIEMI2023.Common.ModuleTools
+Imports branevo.SIEMI2023.Common.ModuleVariablen
+
+Partial Public Class FrmAdmin
+
+    ''' <summary>
+    ''' "Allen Adressen eine AdressenId zuweisen (ab dieser Nummer)": numbers the company's
+    ''' addresses in search-key order from TxtAdrSageId on (FAdressenId).
+    ''' </summary>
+    Private Sub BtnAdrId_Click(sender As Object, e As EventArgs) Handles BtnAdrId.Click
+        Dim lstIds As List(Of Integer) = IdsLesen("SELECT AdressenId FROM mAdressen WHERE FirmaId = @FirmaId ORDER BY Suchschluessel")
+        Dim intNr As Integer = CInt(TxtAdrSageId.Value)
+        If intNr <= 0 Then
+            MsgBox("Bitte die erste Nummer eingeben!", MsgBoxStyle.Exclamation, "SIEMI")
+            Exit Sub
+        End If
+        For Each intId As Integer In lstIds
+            UpdateAdressId(intId, intNr)
+            intNr += 1
+        Next
+        TxtInfo2.Text = lstIds.Count & " Adressen nummeriert."
+    End Sub
+
+    ''' <summary>
+    ''' "Allen Projekten ein Personenkonto zuweisen (ab dieser Nummer)": numbers the company's
+    ''' projects in code order from TxtPKNr on (PersonenKonto).
+    ''' </summary>
+    Private Sub BtnPKNr_Click(sender As Object, e As EventArgs) Handles BtnPKNr.Click
+        Dim lstIds As List(Of Integer) = IdsLesen("SELECT ProjekteId FROM mProjekte WHERE FirmaId = @FirmaId ORDER BY ProjekteCode")
+        Dim intNr As Integer = CInt(TxtPKNr.Value)
+        If intNr <= 0 Then
+            MsgBox("Bitte die erste Nummer eingeben!", MsgBoxStyle.Exclamation, "SIEMI")
+            Exit Sub
+        End If
+        For Each intId As Integer In lstIds
+            UpdatePersKonto(intId, intNr)
+            intNr += 1
+        Next
+        TxtInfo2.Text = lstIds.Count & " Projekte nummeriert."
+    End Sub
+
+    ''' <summary>
+    ''' "manuelle Updateprüfung": runs the main window's update check (its tool bar button TblUpdate).
+    ''' </summary>
+    Private Sub BtnMUpd_Click(sender As Object, e As EventArgs) Handles BtnMUpd.Click
+        If MdiParent Is Nothing Then Exit Sub
+        For Each ts As ToolStrip In MdiParent.Controls.OfType(Of ToolStrip)()
+            Dim found As ToolStripItem() = ts.Items.Find("TblUpdate", True)
+            If found.Length > 0 Then
+                found(0).PerformClick()
+                Exit Sub
+            End If
+        Next
+    End Sub
+
+    Private Function IdsLesen(strSql As String) As List(Of Integer)
+        Dim lstIds As New List(Of Integer)
+        Using cnn As New SqlConnection(myConnectionString)
+            cnn.Open()
+            Using cmd As New SqlCommand(strSql, cnn)
+                cmd.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
+                Using rdr As SqlDataReader = cmd.ExecuteReader
+                    While rdr.Read
+                        lstIds.Add(rdr.GetInt32(0))
+                    End While
+                End Using
+            End Using
+        End Using
+        Return lstIds
+    End Function
+
+    ''' <summary>
+    ''' "Transferflag Lohn": sets or clears the payroll export flag (mRapporte.LohnFlag) of the
+    ''' reports in the period, for the chosen kinds as the payroll export picks them: hours or
+    ''' expenses (service codes 400000 to 599999), of employees paid by the hour or by the month.
+    ''' </summary>
+    Private Sub BtnFlagEinAusLohn_Click(sender As Object, e As EventArgs) Handles BtnFlagEinAusLohn.Click
+        Dim strZeitraum As String = Format(CDate(DtpVonDat.Value), "dd.MM.yyyy") & " bis " & Format(CDate(DtpBisDat.Value), "dd.MM.yyyy")
+        Dim msg_string As String
+        If RbDelFlagLohn.Checked Then
+            msg_string = "Wollen Sie die Kennzeichnungen (Flags Lohn) der Rapporte vom " & strZeitraum & " zurücksetzen?"
+        ElseIf RbSetFlagLohn.Checked Then
+            msg_string = "Wollen Sie die Kennzeichnungen (Flags Lohn) der Rapporte vom " & strZeitraum & " setzen?"
+        Else
+            MsgBox("Keine Kennzeichnungen (Flags) verändert!", vbInformation, "SIEMI Information")
+            Exit Sub
+        End If
+        If Not (CbStunden.Checked Or CbSpesen.Checked) Or Not (CbStundenloehne.Checked Or CbMonatsloehne.Checked) Then
+            MsgBox("Bitte Stunden und/oder Spesen und die Lohnarten wählen!", vbInformation, "SIEMI Information")
+            Exit Sub
+        End If
+        If MsgBox(msg_string, MsgBoxStyle.YesNo, "SIEMI") <> MsgBoxResult.Yes Then Exit Sub
+
+        Dim strSql As String = "UPDATE mRapporte SET LohnFlag = @LohnFlag WHERE RapporteDatum >= @vonDat AND RapporteDatum <= @bisDat " &
+            "AND MitarbeiterId IN (SELECT MitarbeiterId FROM mMitarbeiter WHERE FirmaId = @FirmaId AND ((@Std = 1 AND Stundenlohn = 1) OR (@Mon = 1 AND Monatslohn = 1))) " &
+            "AND LeistungenId IN (SELECT LeistungenId FROM mLeistungen WHERE (@Spesen = 1 AND LeistungenCode >= 400000 AND LeistungenCode < 600000) " &
+            "OR (@Stunden = 1 AND NOT (LeistungenCode >= 400000 AND LeistungenCode < 600000)))"
+        Using cnn As New SqlConnection(myConnectionString)
+            cnn.Open()
+            Using cmd As New SqlCommand(strSql, cnn)
+                With cmd.Parameters
+                    .Add("@LohnFlag", SqlDbType.Bit, 1, "LohnFlag").Value = RbSetFlagLohn.Checked
+                    .Add("@vonDat", SqlDbType.DateTime, 8, "RapporteDatum").Value = CDate(DtpVonDat.Value).Date
+                    .Add("@bisDat", SqlDbType.DateTime, 8, "RapporteDatum").Value = CDate(DtpBisDat.Value).Date
+                    .Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
+                    .Add("@Std", SqlDbType.Int, 4, "Std").Value = If(CbStundenloehne.Checked, 1, 0)
+                    .Add("@Mon", SqlDbType.Int, 4, "Mon").Value = If(CbMonatsloehne.Checked, 1, 0)
+                    .Add("@Spesen", SqlDbType.Int, 4, "Spesen").Value = If(CbSpesen.Checked, 1, 0)
+                    .Add("@Stunden", SqlDbType.Int, 4, "Stunden").Value = If(CbStunden.Checked, 1, 0)
+                End With
+                TxtInfo2.Text = cmd.ExecuteNonQuery() & " Rapporte: Kennzeichnung Lohn " & If(RbSetFlagLohn.Checked, "gesetzt", "zurückgesetzt") & "."
+            End Using
+        End Using
+    End Sub
+
+End Class
