@@ -330,7 +330,7 @@ Partial Public Class FrmFakturenAkonto
     ''' </summary>
     Private Sub FrmFakturenAkonto_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -533,7 +533,7 @@ Partial Public Class FrmFakturenBearbeiten
         Try
             ' Only NotImplementedException from MdiFensterDarstellen is turned into a message;
             ' other exceptions propagate.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -2394,7 +2394,7 @@ FehlerRollback:
     Private Sub FrmFakturenExportDebi_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         Try
-            Dim mdiParent As IFormAction = GetMIDParent(Me.Parent)
+            Dim mdiParent As IFormAction = GetMIDParent(Me.MdiParent)
             mdiParent.MdiFensterDarstellen(Me.Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message(), MsgBoxStyle.Information, "SIEMI")

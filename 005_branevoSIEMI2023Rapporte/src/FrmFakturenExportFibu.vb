@@ -894,7 +894,7 @@ Tschau:
 
         Try
             ' Notifies the IFormAction host with this form's title once the form has closed.
-            Me.GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            Me.GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch myException As NotImplementedException
             MsgBox(myException.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

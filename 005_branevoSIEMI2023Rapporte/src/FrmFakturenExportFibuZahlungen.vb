@@ -1353,7 +1353,7 @@ lblNext:
 
     Private Sub FrmFakturenExportFibuZahlungen_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
         Try
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

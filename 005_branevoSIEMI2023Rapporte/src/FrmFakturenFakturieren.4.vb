@@ -582,7 +582,7 @@ Partial Public Class FrmFakturenFakturieren
             ' Parent must not be Nothing, and the root of its chain must implement IFormAction.
             ' Otherwise the call fails with an exception the Catch below does not handle, because
             ' it only catches NotImplementedException.
-            GetMIDParent(Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, vbInformation, "SIEMI")
         End Try

@@ -826,7 +826,7 @@ Public Class FrmFakturenLoeschen
     ''' </summary>
     Private Sub FrmFakturenLoeschen_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

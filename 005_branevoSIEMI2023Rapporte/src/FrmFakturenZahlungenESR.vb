@@ -1332,7 +1332,7 @@ L0:
         Try
             ' Passes this form's caption to the outermost IFormAction. Only
             ' NotImplementedException is caught here.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch excpt As NotImplementedException
             MsgBox(excpt.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

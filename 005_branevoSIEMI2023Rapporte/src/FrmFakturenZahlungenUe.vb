@@ -1148,7 +1148,7 @@ L0:
 	''' </summary>
 	Private Sub FrmFakturenZahlungenUe_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch ex As System.NotImplementedException
             MsgBox(ex.Message, vbInformation, "SIEMI")
         End Try

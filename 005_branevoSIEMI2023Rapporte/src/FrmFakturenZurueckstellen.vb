@@ -742,7 +742,7 @@ Public Class FrmFakturenZurueckstellen
     Private Sub FrmFakturenZurueckstellen_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Try
             ' Only NotImplementedException is caught here.
-            Dim [iF] As branevo.SIEMI2023.Common.IFormAction = Me.GetMIDParent(Me.Parent)
+            Dim [iF] As branevo.SIEMI2023.Common.IFormAction = Me.GetMIDParent(Me.MdiParent)
 
             [iF].MdiFensterDarstellen(Me.Text)
         Catch ex As System.NotImplementedException

@@ -1067,7 +1067,7 @@ Public Class FrmRapLstAnp
     ''' </summary>
     Private Sub FrmRapLstAnp_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try
-            GetMIDParent(Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch myexception As NotImplementedException
             MsgBox(myexception.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -898,7 +898,7 @@ Public Class FrmRapLstCodeAnp
         Try
             ' The form title is passed to the IFormAction ancestor. Only NotImplementedException
             ' is caught, and it is shown as information.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch notimplementedex As NotImplementedException
             MsgBox(notimplementedex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

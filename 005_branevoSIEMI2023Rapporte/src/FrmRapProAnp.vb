@@ -869,7 +869,7 @@ Public Class FrmRapProAnp
         Try
             ' Tells the container that this window, identified by its title, has closed. Only
             ' NotImplementedException is caught here.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch nEx As NotImplementedException
             MsgBox(nEx.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -898,7 +898,7 @@ Public Class FrmRapStdAnp
     Private Sub FrmRapStdAnp_FormClosed(ByVal sender As Object, _
        ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Try
-            GetMIDParent(Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch err As NotImplementedException
             MsgBox(err.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

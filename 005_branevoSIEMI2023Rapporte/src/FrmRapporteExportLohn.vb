@@ -708,7 +708,7 @@ Fortsetzen:
     Private Sub FrmRapporteExportLohn_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' Only NotImplementedException is handled here.
         Try
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch ex As System.NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -616,7 +616,7 @@ Public Class FrmRapporteKopieren
   Private Sub FrmRapporteKopieren_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
     Try
       ' This tells the MDI parent that the window with this title has closed.
-      GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+      GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
     Catch enotImplemnted As NotImplementedException
       MsgBox(enotImplemnted.Message, MsgBoxStyle.Information, "SIEMI")
     End Try

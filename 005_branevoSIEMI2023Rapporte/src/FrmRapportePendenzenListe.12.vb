@@ -386,7 +386,7 @@ Partial Public Class FrmRapportePendenzenListe
             'Der zugehörende TOOLBAR wieder sichtbar machen
             'Gab einen Absturz, wenn der TabPage 1 aktiv war (OWN), Toolbar2 eingeblendet war.
             'also nicht gefunden wurde und somit das Objekt NOTHING war.
-            Me.GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            Me.GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

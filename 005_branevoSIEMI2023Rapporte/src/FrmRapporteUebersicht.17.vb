@@ -376,7 +376,7 @@ Partial Public Class FrmRapporteUebersicht
     Private Sub FrmRapporteUebersicht_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try
             ' The window title is passed to the IFormAction found above this form's parent.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

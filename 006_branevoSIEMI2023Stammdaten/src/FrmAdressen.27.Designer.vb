@@ -935,7 +935,7 @@ Partial Class FrmAdressen
         Me.TabPage2.Controls.Add(Me.LbAdressgruppen)
         Me.BtnAdresse.Text = "Adressgruppen wählen"
         Me.BtnAdresse.Location = New System.Drawing.Point(860, 296)
-        Me.BtnAdresse.Size = New System.Drawing.Size(120, 23)
+        Me.BtnAdresse.Size = New System.Drawing.Size(160, 23)
         Me.TabPage2.Controls.Add(Me.BtnAdresse)
         Dim lblCap49 As New System.Windows.Forms.Label() With {.Text = "Weitere Infos", .Location = New System.Drawing.Point(0, 2), .Size = New System.Drawing.Size(125, 18)}
         Me.PanelWeitereInfos.Controls.Add(lblCap49)

@@ -293,7 +293,7 @@ Partial Class FrmFirmaBearbeiten
         Me.tpLizenz.Controls.Add(Me.cbTaxware)
         Me.btnFirmaAendern.Text = "Firmenname / Lizenz ändern"
         Me.btnFirmaAendern.Location = New System.Drawing.Point(500, 222)
-        Me.btnFirmaAendern.Size = New System.Drawing.Size(120, 23)
+        Me.btnFirmaAendern.Size = New System.Drawing.Size(208, 23)
         Me.tpLizenz.Controls.Add(Me.btnFirmaAendern)
         Me.BtnSpeichern.Text = "&Speichern"
         Me.BtnSpeichern.Location = New System.Drawing.Point(370, 248)

@@ -161,40 +161,40 @@ Partial Class FrmFirmaBearbeitenName
         '
         Me.UosLinie.Name = "UosLinie"
         Me.UosLinie.Location = New System.Drawing.Point(135, 170)
-        Me.UosLinie.Size = New System.Drawing.Size(260, 22)
+        Me.UosLinie.Size = New System.Drawing.Size(260, 80)
         '
         'Label6
         '
         Me.Label6.Name = "Label6"
-        Me.Label6.Location = New System.Drawing.Point(10, 204)
+        Me.Label6.Location = New System.Drawing.Point(10, 258)
         Me.Label6.Size = New System.Drawing.Size(120, 20)
         Me.Label6.Text = "Lizenzschlüssel"
         '
         'TxtSchluessel
         '
         Me.TxtSchluessel.Name = "TxtSchluessel"
-        Me.TxtSchluessel.Location = New System.Drawing.Point(135, 202)
+        Me.TxtSchluessel.Location = New System.Drawing.Point(135, 256)
         Me.TxtSchluessel.Size = New System.Drawing.Size(260, 20)
         Me.TxtSchluessel.MaxLength = 200
         '
         'BtnOK
         '
         Me.BtnOK.Name = "BtnOK"
-        Me.BtnOK.Location = New System.Drawing.Point(235, 235)
+        Me.BtnOK.Location = New System.Drawing.Point(235, 289)
         Me.BtnOK.Size = New System.Drawing.Size(75, 23)
         Me.BtnOK.Text = "&OK"
         '
         'BtnQuit
         '
         Me.BtnQuit.Name = "BtnQuit"
-        Me.BtnQuit.Location = New System.Drawing.Point(320, 235)
+        Me.BtnQuit.Location = New System.Drawing.Point(320, 289)
         Me.BtnQuit.Size = New System.Drawing.Size(75, 23)
         Me.BtnQuit.Text = "&Abbrechen"
         '
         'FrmFirmaBearbeitenName
         '
         Me.CancelButton = Me.BtnQuit
-        Me.ClientSize = New System.Drawing.Size(410, 270)
+        Me.ClientSize = New System.Drawing.Size(410, 325)
         Me.Controls.Add(Me.BtnQuit)
         Me.Controls.Add(Me.BtnOK)
         Me.Controls.Add(Me.TxtSchluessel)

@@ -278,7 +278,7 @@ Partial Class FrmProjekte
         Me.TabPage2.Controls.Add(Me.TxtProNr)
         Me.BtnProNr.Text = "Nummer vorschlagen"
         Me.BtnProNr.Location = New System.Drawing.Point(140, 62)
-        Me.BtnProNr.Size = New System.Drawing.Size(120, 23)
+        Me.BtnProNr.Size = New System.Drawing.Size(144, 23)
         Me.TabPage2.Controls.Add(Me.BtnProNr)
         Dim lblCap1 As New System.Windows.Forms.Label() With {.Text = "Fibu-Konto", .Location = New System.Drawing.Point(10, 90), .Size = New System.Drawing.Size(125, 18)}
         Me.TabPage2.Controls.Add(lblCap1)

@@ -1,6 +1,7 @@
 Imports System.Data.SqlClient
 Imports branevo.SIEMI2023.Auswertungen
 Imports branevo.SIEMI2023.Common.ModuleVariablen
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' The evaluations against the SQL Server stand-in (127.0.0.1, port SQLSTANDIN_PORT or 1433). Each

@@ -4,7 +4,6 @@ Imports System.Windows.Forms
 ''' The address group chooser (FrmAdressgruppen, opened by the address and evaluation forms): it
 ''' shows the chosen groups of a position string and hands back the new string on OK.
 ''' </summary>
-<Collection("db")>
 Public Class GruppenWahlTests
 
     Private Shared Function Knopf(frm As Form, strName As String) As Button

@@ -2,7 +2,6 @@
 ''' The employee limit of the licence (gAnzMit, in whole posts): AnzMitarbeiterUeberpruefen sums the
 ''' employment percentages of this year's active staff, ADMIN left out.
 ''' </summary>
-<Collection("db")>
 Public Class MitarbeiterLimitTests
 
     Private Sub MitarbeiterAnlegen(strKurzz As String, strAnstellung As String)

@@ -1,10 +1,12 @@
 Imports System.Data.SqlClient
 Imports System.Windows.Forms
 
+' Windows Forms under Mono is not thread-safe: the test classes run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Opens the company database as the program does (myServer, myDB, StartDBSQL) on the SQL Server
 ''' stand-in of this machine; SIEMI_SQLSERVER names it when it does not listen on 127.0.0.1:1433.
-''' The classes that use it share the collection "db": they share rows and the forms' one thread.
 ''' </summary>
 Friend Module TestDatenbank
 
@@ -14,7 +16,9 @@ Friend Module TestDatenbank
         myServer = If(Environment.GetEnvironmentVariable("SIEMI_SQLSERVER"), "127.0.0.1")
         myDB = "SIEMI_COMMON_TESTS"
         gFirma = TestFirma
-        Assert.True(ModuleTools.StartDBSQL())
+        ' A server that does not answer shows the code's MsgBox; it is closed, and the test fails.
+        Dim meldung As String = Nothing
+        Assert.True(MitMeldung(Function() ModuleTools.StartDBSQL(), meldung))
     End Sub
 
     ''' <summary>Runs one statement with its values as parameters.</summary>

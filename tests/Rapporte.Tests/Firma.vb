@@ -3,6 +3,9 @@ Imports System.Reflection
 Imports branevo.SIEMI2023.Common.ModuleVariablen
 Imports branevo.SIEMI2023.Common.ModuleTools
 
+' Windows Forms under Mono is not thread-safe: the tests run one after another.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' A fresh company catalog on the SQL Server stand-in (SIEMI_SQLSERVER, default 127.0.0.1),
 ''' logged in as the program's login leaves it, with one project, the services invoicing needs

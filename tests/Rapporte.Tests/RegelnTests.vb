@@ -28,6 +28,30 @@ Public Class RegelnTests
     End Sub
 
     ''' <summary>
+    ''' The amount of a report line follows its service code: hours at their rate less discount,
+    ''' a reduction (700200-700499) as minus the quantity, an advance (800000-899999) negative
+    ''' without a rate.
+    ''' </summary>
+    <Fact>
+    Public Sub Betrag_einer_Leistung_folgt_dem_Leistungscode()
+        Dim objFirma As New Firma()
+        Firma.Sql("INSERT INTO mLeistungen (LeistungenId, LeistungenCode, Bezeichnung, FirmaId, gesperrt, Einheit, Faktor, MWSTId, Status) VALUES (20, 800100, 'Akonto', 1, '0', 'Fr.', 1, 1, '0')")
+        Firma.Rapport(1, 1, 1, 2, 150, 10)
+        Firma.Rapport(2, 1, 4, 50, 0, 0)
+        Firma.Rapport(3, 1, 20, 500, 0, 0)
+        Dim frm As FrmRapporteSuchen = Firma.Zeigen(New FrmRapporteSuchen())
+        Firma.Aufruf(frm, "BtnSuchen_Click", frm, EventArgs.Empty)
+        Dim dicBetrag As New Dictionary(Of Integer, Double)
+        For Each objRow In Firma.Feld(frm, "DataGridRapport").Rows
+            dicBetrag(CInt(objRow.Cells(0).Value)) = CDbl(objRow.Cells(10).Value)
+        Next
+        Assert.Equal(270.0, dicBetrag(1), 2)
+        Assert.Equal(-50.0, dicBetrag(2), 2)
+        Assert.Equal(-500.0, dicBetrag(3), 2)
+        frm.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' A payment booked on an invoice of 324.30 leaves the rest open; the second one settles it.
     ''' </summary>
     <Fact>
