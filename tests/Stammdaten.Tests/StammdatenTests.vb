@@ -16,6 +16,30 @@ Public Class StammdatenTests
     End Sub
 
     <Fact>
+    Public Sub Login_AcceptsAUserAsFrmBenutzerSavesIt()
+        Anmelden()
+        Dim strKurzz As String = "T" & New Random().Next(10000, 99999).ToString()
+        Wert("INSERT INTO mMitarbeiter (FirmaId, Kurzzeichen, Status, AdressenId) VALUES (@p0, @p1, '0', 1)", gFirma, strKurzz)
+        Using frm As New FrmBenutzer
+            frm.Show()
+            Feld(Of TabControl)(frm, "TabControl1").SelectedIndex = 1
+            Feld(Of Button)(frm, "BtnNeu1").PerformClick()
+            Feld(Of TextBox)(frm, "TxtBenutzer").Text = "U" & strKurzz
+            Feld(Of TextBox)(frm, "TxtPasswort").Text = "geheim"
+            Feld(Of TextBox)(frm, "TxtPasswortW").Text = "geheim"
+            Feld(Of ComboBox)(frm, "CmbKurzz").Text = strKurzz
+            Feld(Of ComboBox)(frm, "CmbStatus").Text = "Admin"
+            Dim meldung As String = ""
+            Dim ok As Boolean = MitMeldung(Function() frm.DatenSpeichern(), meldung)
+            Assert.Equal("", meldung)
+            Assert.True(ok)
+        End Using
+        Assert.Equal("Benutzer oder Passwort falsch!", Login("U" & strKurzz, "Geheim"))
+        Assert.Equal("", Login("U" & strKurzz, "geheim"))
+        Assert.Equal(strKurzz, gKurzz)
+    End Sub
+
+    <Fact>
     Public Sub Abteilungen_ListsAddsChangesAndDeletesARow()
         Anmelden()
         Dim strName As String = "Abt " & Guid.NewGuid.ToString("N").Substring(0, 8)
