@@ -87,12 +87,21 @@ namespace SesamFibuSDK
             return 0;
         }
 
-        public int Schreiben()
+        /// <summary>Stores a new address; 1 when its ID is taken.</summary>
+        public int Einfügen()
+        {
+            if (OMandant.Addresses.ContainsKey(ID ?? "")) return 1;
+            return Store("NewAddress");
+        }
+
+        public int Schreiben() { return Store("Address"); }
+
+        private int Store(string record)
         {
             var copy = new OAdres();
             foreach (var p in typeof(OAdres).GetProperties()) p.SetValue(copy, p.GetValue(this, null), null);
             OMandant.Addresses[ID ?? ""] = copy;
-            Journal.Write("Sesam", "Address", ID, SortID, Anrede, Firma, Strasse, PLZ, Ort, Land, EMail, Telefon1);
+            Journal.Write("Sesam", record, ID, SortID, Anrede, Firma, Strasse, PLZ, Ort, Land, EMail, Telefon1);
             return 0;
         }
     }
@@ -138,11 +147,20 @@ namespace SesamFibuSDK
         public int SetAdressID(string id) { AdressID = id; return 0; }
         public int SetKontoNr(string kontoNr) { KontoNr = kontoNr; return 0; }
 
-        public int Schreiben()
+        /// <summary>Stores a new personal account; 1 when its number is taken.</summary>
+        public int Einfügen()
+        {
+            if (OMandant.Accounts.ContainsKey(Convert.ToString(PkNr, CultureInfo.InvariantCulture))) return 1;
+            return Store("NewPersonalAccount");
+        }
+
+        public int Schreiben() { return Store("PersonalAccount"); }
+
+        private int Store(string record)
         {
             var copy = (OPkSet)MemberwiseClone();
             OMandant.Accounts[Convert.ToString(PkNr, CultureInfo.InvariantCulture)] = copy;
-            Journal.Write("Sesam", "PersonalAccount", PkNr, Bezeichnung, Code, AdressID, KontoNr);
+            Journal.Write("Sesam", record, PkNr, Bezeichnung, Code, AdressID, KontoNr);
             return 0;
         }
     }

@@ -94,7 +94,8 @@ namespace Infragistics.Win.UltraWinEditors
     public class UltraDateTimeEditor : TextEditorBase
     {
         private const string DateFormat = "dd.MM.yyyy";
-        public UltraDateTimeEditor() { MaxLength = 10; }
+        /// <summary>A new editor holds today's date; forms that want it empty set Value = Nothing.</summary>
+        public UltraDateTimeEditor() { MaxLength = 10; Text = DateTime.Today.ToString(DateFormat, CultureInfo.InvariantCulture); }
         /// <summary>F4 or Alt+Down opens a calendar to pick the date from.</summary>
         protected override void OnKeyDown(KeyEventArgs e)
         {

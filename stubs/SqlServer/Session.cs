@@ -64,6 +64,14 @@ public sealed class Session
                     w.Message(true, e.Number, 16, e.Message);
                     w.Done(TokenWriter.DoneError, 0, 0);
                 }
+                catch (Exception e) when (e is not IOException && e is not SocketException)
+                {
+                    // a fault of the stand-in itself: report it as a server error, keep the connection
+                    Console.Error.WriteLine("session " + spid + ": " + e);
+                    w = new TokenWriter();
+                    w.Message(true, 50000, 16, "SQL Server stand-in: " + e.Message);
+                    w.Done(TokenWriter.DoneError, 0, 0);
+                }
                 w.Finish();
                 Send(0x04, w.Ms.ToArray());
             }

@@ -38,10 +38,22 @@ Public Module Anmeldung
 
     Public Function Menu(frm As Form, strName As String) As ToolStripItem
         For Each strip As ToolStrip In {frm.MainMenuStrip, Feld(Of ToolStrip)(frm, "ToolStrip1")}
-            Dim found = strip.Items.Find(strName, True)
-            If found.Length > 0 Then Return found(0)
+            Dim found = Suchen(strip.Items, strName)
+            If found IsNot Nothing Then Return found
         Next
         Throw New ArgumentException(strName)
+    End Function
+
+    Private Function Suchen(items As ToolStripItemCollection, strName As String) As ToolStripItem
+        For Each item As ToolStripItem In items
+            If item.Name = strName Then Return item
+            Dim menuItem = TryCast(item, ToolStripMenuItem)
+            If menuItem IsNot Nothing Then
+                Dim found = Suchen(menuItem.DropDownItems, strName)
+                If found IsNot Nothing Then Return found
+            End If
+        Next
+        Return Nothing
     End Function
 
     ''' <summary>Runs one statement with parameters (@p0, @p1, ...) on the test catalog.</summary>
