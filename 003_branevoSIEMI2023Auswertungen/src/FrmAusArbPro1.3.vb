@@ -287,7 +287,7 @@ Partial Public Class FrmAusArbPro1
         Try
             ' Only NotImplementedException is caught and shown as information; any other exception
             ' propagates.
-            GetMIDParent(Parent).MdiFensterDarstellen(Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Text)
         Catch ex As System.NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -22,6 +22,8 @@ Partial Public Class FrmAusArbPro1
         If blnDesign Then MsgBox("Design Modus wird gestartet!", MsgBoxStyle.Information, "SIEMI")
         Cursor.Current = Cursors.AppStarting
 
+        ' An empty end date counts as today, as leaving the field sets it.
+        If Not IsDate(DtpBisDat.Value) Then DtpBisDat.Value = Today
         Dim strAnzeige As String = ""
         Dim dtsArbeit As DataSet = ArbeitsstatistikLesen(strAnzeige)
         If dtsArbeit Is Nothing Then Exit Sub

@@ -201,7 +201,7 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
         ' Only NotImplementedException is caught and shown; any other exception from the parent
         ' lookup or the call propagates.
         Try
-            Dim ctrlParent As IFormAction = GetMIDParent(Parent)
+            Dim ctrlParent As IFormAction = GetMIDParent(Me.MdiParent)
             ctrlParent.MdiFensterDarstellen(Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")

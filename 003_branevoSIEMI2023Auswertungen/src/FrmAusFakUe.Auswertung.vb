@@ -97,7 +97,7 @@ Partial Public Class FrmAusFakUe
         Dim strZahlDatum As String = If(CbohneSpZa.Checked, " AND FakturenDatum <= @ZahlungenBis", "")
         If CbohneSpZa.Checked Then strKriterien = FakKriterium(strKriterien, "ohne spätere Zahlungen")
 
-        Dim strSql As String = "SELECT A.FakturenNummer, A.FakturenArt, A.FakturenDatum, A.FakturenBetrag, A.FakturenText, A.BankCode, " _
+        Dim strSql As String = "SELECT A.FakturenNummer, A.FakturenArt, A.FakturenDatum, A.FakturenBetrag, A.FakturenText, A.Bankid, " _
             & "mProjekte.ProjekteCode, mProjekte.ProjekteNummer, mAdressen.Suchschluessel, mAdressen.Name, mAdressen.Vorname "
         If Not RbZahlungen.Checked Then
             strSql &= ", (SELECT SUM(FakturenBetrag) FROM mRechnung WHERE FakturenNummer = A.FakturenNummer AND FakturenArt IN ('1','2')) AS Bill, " _
@@ -123,7 +123,7 @@ Partial Public Class FrmAusFakUe
             strKriterien = FakKriterium(strKriterien, "Zuständig = " & CmbZust.Text.Trim)
         End If
         If CmbBanken.Visible And CmbBanken.Text.Trim.Length > 0 Then
-            strSql &= "AND A.BankCode = @BankCode "
+            strSql &= "AND A.Bankid = @Bankid "
             strKriterien = FakKriterium(strKriterien, "Bank = " & CmbBanken.Text.Trim)
         End If
         If CbNurProNr.Checked Then strSql &= "AND mProjekte.ProjekteNummer <> '' "
@@ -141,7 +141,7 @@ Partial Public Class FrmAusFakUe
                 cmd.Parameters.Add("@vonBetrag", SqlDbType.Float).Value = Val(UneVonBetrag.Value)
                 cmd.Parameters.Add("@bisBetrag", SqlDbType.Float).Value = Val(UneBisBetrag.Value)
                 If CmbZust.Text.Trim.Length > 0 Then cmd.Parameters.Add("@Zustaendig", SqlDbType.Int).Value = MitarbeiterIdLesen(CmbZust.Text.Trim)
-                If CmbBanken.Visible And CmbBanken.Text.Trim.Length > 0 Then cmd.Parameters.Add("@BankCode", SqlDbType.Int).Value = CInt(Val(CmbBanken.Text))
+                If CmbBanken.Visible And CmbBanken.Text.Trim.Length > 0 Then cmd.Parameters.Add("@Bankid", SqlDbType.Int).Value = BankIdLesen(CInt(Val(CmbBanken.Text)))
                 Dim da As New SqlDataAdapter(cmd)
                 da.Fill(ds, "Auswertung")
             End Using

@@ -122,7 +122,7 @@ Partial Public Class FrmAusFakUeOffeneLeistungen
         Try
             ' Tells the main window to update its window list, using this form's caption. Only
             ' NotImplementedException is caught and shown; any other exception propagates.
-            Call GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            Call GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch exi As NotImplementedException
             MsgBox(exi.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -138,7 +138,7 @@ Partial Public Class FrmAusPendListe
     Private Sub FrmAusPendListe_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
             Dim VMDIParent As Common.IFormAction
-            VMDIParent = GetMIDParent(Me.Parent)
+            VMDIParent = GetMIDParent(Me.MdiParent)
             VMDIParent.MdiFensterDarstellen(Me.Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")

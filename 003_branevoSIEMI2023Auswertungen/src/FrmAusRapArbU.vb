@@ -843,7 +843,7 @@ L1:
     Private Sub FrmAusRapArbU_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
         Try
             ' Tells the MDI parent this window closed, identified by its title text.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Text)
         Catch nex As NotImplementedException
             MsgBox(nex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

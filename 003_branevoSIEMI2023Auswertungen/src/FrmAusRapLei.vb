@@ -1470,7 +1470,7 @@ L1:
 
     Private Sub FrmAusRapLei_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -379,7 +379,7 @@ Partial Public Class FrmAusRapMit1
 		Try
 			' Me.Parent of an MDI child is the MDI client area, and the search climbs from there
 			' to the main window.
-			GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+			GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
 		Catch ex As AccessViolationException
 			MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
 		End Try

@@ -347,7 +347,7 @@ Partial Public Class FrmAusRapPro1
         Try
             ' The main window redraws its window list using this form's caption. A
             ' NotImplementedException from it is only reported.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -844,7 +844,7 @@ L1:
     ''' </summary>
     Private Sub FrmAusRapSpesen_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Try
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch oFehler As System.NotImplementedException
             MsgBox(oFehler.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

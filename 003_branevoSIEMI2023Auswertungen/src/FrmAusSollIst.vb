@@ -1161,7 +1161,7 @@ constructor_error2:
   Private Sub FrmAusSollIst_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
 
     Try
-      GetMIDParent(Parent).MdiFensterDarstellen(Text)
+      GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Text)
     Catch ex As NotImplementedException
       MsgBox(ex.Message(), MsgBoxStyle.Information, "SIEMI")
     End Try

@@ -1238,7 +1238,7 @@ L0:
     Private Sub FrmAusStaAdr_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
             ' Tells the MDI parent to update its window display for this form's title.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch ax As NotImplementedException
             MsgBox(ax.Message, MsgBoxStyle.Information, gSoftwareText)
         End Try

@@ -237,7 +237,7 @@ Public Class FrmAusStaLeistungsGruppen
     ''' </summary>
     Private Sub FrmAusStaLeistungsGruppen_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch nie As NotImplementedException
             MsgBox(nie.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -779,7 +779,7 @@ L0:
     Private Sub FrmAusStaMit_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
             ' On close, the form's Text is passed to the root control found by GetMIDParent.
-            Me.GetMIDParent(Parent).MdiFensterDarstellen(Text)
+            Me.GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "SIEMI")
         End Try

@@ -54,7 +54,7 @@ Partial Public Class FrmAusStaPro
     End Function
 
     Private Sub FrmAusStaPro_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
-        Dim mdi As IFormAction = GetMIDParent(Me)
+        Dim mdi As IFormAction = GetMIDParent(Me.MdiParent)
         If mdi IsNot Nothing Then mdi.MdiFensterDarstellen(Text)
     End Sub
 

@@ -1704,7 +1704,7 @@ HoleVoreinstellung:
    ''' </summary>
    Private Sub FrmAusStuPro_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
       Try
-         Me.GetMIDParent(Me.Parent).MdiFensterDarstellen(Text)
+         Me.GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Text)
       Catch ex As NotImplementedException
          MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
       End Try

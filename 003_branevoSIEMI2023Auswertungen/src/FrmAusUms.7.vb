@@ -225,7 +225,7 @@ Partial Public Class FrmAusUms
             ' As an MDI child, the form's Parent is the MDI client area, so the owning window is
             ' found by walking up the chain. Only NotImplementedException is caught, and it is
             ' shown as an information message.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch enie As NotImplementedException
             MsgBox(enie.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -638,7 +638,7 @@ L0:
     Private Sub FrmAusFakMahn_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
             ' Passes this form's title to the MDI parent when the form closes.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch eX As NotImplementedException
             MsgBox(eX.Message, MsgBoxStyle.Information, "SIEMI")
             Exit Sub

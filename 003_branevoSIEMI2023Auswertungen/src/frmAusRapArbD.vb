@@ -1579,7 +1579,7 @@ Registryende:
     Private Sub FrmAusRapArbD_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
             ' Tells the parent window, by title, that this dialog has closed.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
 
         Catch ex As NotImplementedException
             MsgBox(ex.Message, vbInformation, "SIEMI")

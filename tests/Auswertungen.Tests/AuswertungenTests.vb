@@ -66,6 +66,24 @@ Public Class AuswertungenTests
     End Sub
 
     <Fact>
+    Public Sub Dokumente_DateienDerAdressenImBereich()
+        Dim strWurzel As String = IO.Path.Combine(IO.Path.GetTempPath(), "AusDok" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(strWurzel, "Dokumente", "ADMIN", "Briefe"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(strWurzel, "Dokumente", "DOKZZ"))
+        IO.File.WriteAllText(IO.Path.Combine(strWurzel, "Dokumente", "ADMIN", "Briefe", "brief.txt"), "x")
+        IO.File.WriteAllText(IO.Path.Combine(strWurzel, "Dokumente", "DOKZZ", "andere.txt"), "x")
+        Sql("DELETE FROM mAdressen WHERE AdressenId = 9501",
+            "INSERT INTO mAdressen (AdressenId, FirmaId, Suchschluessel, Name, Vorname) VALUES (9501, 1, 'DOKZZ', 'Zett', '')",
+            "UPDATE mFirma2012 SET PfadDokumente = '" & IO.Path.Combine(strWurzel, "Dokumente").Replace("/", "\") & "\'")
+        Dim dt As DataTable = FrmAusStaDok.DokumenteLesen("ADMIN", "ADMIN").Tables(0)
+        Assert.Equal(1, dt.Rows.Count)
+        Assert.Equal("Briefe", CStr(dt.Rows(0)("Ordner")))
+        Assert.Equal("brief.txt", CStr(dt.Rows(0)("Datei")))
+        Assert.Equal(0, FrmAusStaDok.DokumenteLesen("DOKZZ", "ADMIN").Tables(0).Rows.Count)
+        IO.Directory.Delete(strWurzel, True)
+    End Sub
+
+    <Fact>
     Public Sub Arbeitsstatistik_BetragNachLeistungsbereichUndTotale()
         Daten(9201, "AST", {100, 400001, 700100, 700300, 800001, 900001},
               {"100;2;150;10;9201;2023-04-01;1", "400001;50;0;0;9201;2023-04-01;1", "700100;10;0;0;9201;2023-04-01;1",

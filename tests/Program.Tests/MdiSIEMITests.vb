@@ -12,6 +12,7 @@ Public Class MdiSIEMITests
     Public Sub HauptfensterOeffnetNachDemLogin()
         Anmelden()
         gSIEMI_Linie = 0
+        Sql("DELETE FROM mLogin")
         Using frm As New MdiSIEMI
             frm.Show()
             Application.DoEvents()
@@ -21,6 +22,7 @@ Public Class MdiSIEMITests
             Assert.True(Menu(frm, "MnuAdressen").Enabled)
             Assert.True(Menu(frm, "TblAdressen").Enabled)
             Assert.True(Menu(frm, "MnuExtAdmin").Enabled)
+            Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mLogin WHERE BenutzerName = 'Admin'")))
         End Using
     End Sub
 

@@ -48,6 +48,9 @@ Namespace My
                 MsgBox("Bitte nach dem Einstieg Datenbank updaten und/oder neue Lizenz erfassen!", vbInformation, "SIEMI")
                 gVersionDB = Strings.Right(gSoftwareVV, 4)
             End If
+
+            'Dokumentverzeichnis der Installation (<Installation>\Dokumente\)
+            IO.Directory.CreateDirectory(LesenPfadDokumente())
         End Sub
 
         Private Shared Sub FarbeLesen(rk As RegistryKey, strName As String, arrFarbe() As Integer, ParamArray arrDefault() As Integer)
