@@ -4,6 +4,7 @@
 -- Login: user Admin, password admin. Passwort holds the password as FrmBenutzer stores it:
 -- BitConverter.ToString(HashEncryption.Convert2ByteArray("admin")) (MD5, hex pairs joined by "-").
 -- Release 1.4: the database release this program brings (ModuleVariablen.gReleaseDB), so FrmAdmin finds it up to date.
+-- Staff ADMIN: the administrator, whom the program's staff count (ModuleTools.AnzMitarbeiterLesen) leaves out.
 -- Status Admin (StatusId 1) is granted every menu; mMenu2 holds the menus the main window enables.
 
 INSERT INTO mFirma2012 (Firma2012Id, FirmaId, FirmaName, Version, SIEMI_Linie, MaxUsers, BeginnGeschaeftsJahr, RapportJahr, RapNrVorschlag, FibuOderDebi, Visum1, Visum2, Schnittstelle, Waehrung, Land, FileStream, FreeNr, TelArt, Release, UpdatedBy, UpdatedDate)
@@ -30,7 +31,7 @@ INSERT INTO mAdressen (AdressenId, FirmaId, Suchschluessel, Name, Vorname, Land,
 VALUES (1, 1, 'ADMIN', 'Administrator', '', 'CH', 1, '0', '0', 1, GETDATE())
 GO
 INSERT INTO mMitarbeiter (MitarbeiterId, FirmaId, AdressenId, Kurzzeichen, Status, Stundenlohn, Monatslohn, UpdatedBy, UpdatedDate)
-VALUES (1, 1, 1, 'ADM', '0', 0, 1, 1, GETDATE())
+VALUES (1, 1, 1, 'ADMIN', '0', 0, 1, 1, GETDATE())
 GO
 INSERT INTO mBenutzer (BenutzerId, FirmaId, BenutzerName, Passwort, MitarbeiterId, StatusId, StatusFlag)
 VALUES (1, 1, 'Admin', '21-23-2F-29-7A-57-A5-A7-43-89-4A-0E-4A-80-1F-C3', 1, 1, 0)

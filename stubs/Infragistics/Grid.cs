@@ -382,7 +382,7 @@ namespace Infragistics.Win.UltraWinGrid
         }
         public string Key { get { return string.IsNullOrEmpty(Column.DataPropertyName) ? Column.Name : Column.DataPropertyName; } }
         public int Index { get { return Column.Index; } }
-        public int Width { get { return Column.Width; } set { if (value > 0) Column.Width = value; } }
+        public int Width { get { return Column.Width; } set { if (value > 0) Column.Width = Math.Max(value, Column.MinimumWidth); } }
         public bool Hidden { get { return !Column.Visible; } set { Column.Visible = !value; } }
         public GridColumnHeader Header { get; private set; }
         public Appearance CellAppearance { get; private set; }

@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports Microsoft.Win32
 Imports Microsoft.VisualBasic.ApplicationServices
 Imports branevo.SIEMI2023.Common
@@ -48,6 +49,16 @@ Namespace My
                 MsgBox("Bitte nach dem Einstieg Datenbank updaten und/oder neue Lizenz erfassen!", vbInformation, "SIEMI")
                 gVersionDB = Strings.Right(gSoftwareVV, 4)
             End If
+
+            'Produktlinie der Firma, bevor das Hauptfenster beim Aufbau seine Menüs freigibt
+            '(seine Firmadaten liest es danach mit LesenFirmadatenStart)
+            Using cnn As New SqlConnection(myConnectionString), cmd As New SqlCommand("SELECT SIEMI_Linie FROM mFirma2012 WHERE FirmaId = @FirmaId AND Version = @Version", cnn)
+                cmd.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
+                cmd.Parameters.Add("@Version", SqlDbType.Int, 4, "Version").Value = CInt(gVersionDB)
+                cnn.Open()
+                Dim linie As Object = cmd.ExecuteScalar()
+                If linie IsNot Nothing AndAlso Not IsDBNull(linie) Then gSIEMI_Linie = CShort(linie)
+            End Using
 
             'Dokumentverzeichnis der Installation (<Installation>\Dokumente\)
             IO.Directory.CreateDirectory(LesenPfadDokumente())
