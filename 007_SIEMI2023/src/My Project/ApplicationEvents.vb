@@ -50,14 +50,18 @@ Namespace My
                 gVersionDB = Strings.Right(gSoftwareVV, 4)
             End If
 
-            'Produktlinie der Firma, bevor das Hauptfenster beim Aufbau seine Menüs freigibt
-            '(seine Firmadaten liest es danach mit LesenFirmadatenStart)
-            Using cnn As New SqlConnection(myConnectionString), cmd As New SqlCommand("SELECT SIEMI_Linie FROM mFirma2012 WHERE FirmaId = @FirmaId AND Version = @Version", cnn)
+            'Produktlinie und Leitwährung der Firma, bevor das Hauptfenster beim Aufbau seine Menüs
+            'freigibt (seine übrigen Firmadaten liest es danach mit LesenFirmadatenStart)
+            Using cnn As New SqlConnection(myConnectionString), cmd As New SqlCommand("SELECT SIEMI_Linie, Waehrung FROM mFirma2012 WHERE FirmaId = @FirmaId AND Version = @Version", cnn)
                 cmd.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                 cmd.Parameters.Add("@Version", SqlDbType.Int, 4, "Version").Value = CInt(gVersionDB)
                 cnn.Open()
-                Dim linie As Object = cmd.ExecuteScalar()
-                If linie IsNot Nothing AndAlso Not IsDBNull(linie) Then gSIEMI_Linie = CShort(linie)
+                Using rdr As SqlDataReader = cmd.ExecuteReader()
+                    If rdr.Read() Then
+                        If Not rdr.IsDBNull(0) Then gSIEMI_Linie = CShort(rdr.GetValue(0))
+                        If Not rdr.IsDBNull(1) Then gLeitWaehrung = rdr.GetString(1)
+                    End If
+                End Using
             End Using
 
             'Dokumentverzeichnis der Installation (<Installation>\Dokumente\)
