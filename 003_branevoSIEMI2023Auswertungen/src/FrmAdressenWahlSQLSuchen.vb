@@ -257,7 +257,7 @@ L1:
             If DataGridSQLSuchen.ColumnCount > 0 Then
                 .Columns(0).HeaderText = "FunktionenId"
                 ' Column 0 holds FunktionenId and stays hidden.
-                .Columns(0).Width = 0
+                .Columns(0).Width = .Columns(0).MinimumWidth
                 .Columns(0).Visible = False
                 .Columns(1).HeaderText = "Bezeichnung"
                 .Columns(1).Width = intSpalten(1)

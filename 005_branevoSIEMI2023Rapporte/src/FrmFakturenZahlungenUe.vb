@@ -771,7 +771,7 @@ L0:
 		With DataGridZa
 			If DataGridZa.ColumnCount > 0 Then
 				.Columns(0).HeaderText = "Fakturen-ID"
-				.Columns(0).Width = 0
+				.Columns(0).Width = .Columns(0).MinimumWidth
 				.Columns(0).Visible = False
 				.Columns(1).HeaderText = "Datum"
 				.Columns(1).Width = intSpalten(1)

@@ -372,7 +372,7 @@ Partial Public Class FrmAdmin
         Try
             ' On close, the parent window is told this form's caption. A NotImplementedException
             ' from that call is shown as information rather than stopping the close.
-            Me.GetMIDParent(Parent).MdiFensterDarstellen(Me.Text)
+            Me.GetMIDParent(MdiParent).MdiFensterDarstellen(Me.Text)
         Catch exc As NotImplementedException
             MsgBox(exc.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -339,7 +339,7 @@ l2:
         Try
             ' Only NotImplementedException is caught. Any other exception from the refresh leaves
             ' the Closing handler.
-            GetMIDParent(Me.Parent).AnzeigeAktuallisieren()
+            GetMIDParent(Me.MdiParent).AnzeigeAktuallisieren()
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -356,7 +356,7 @@ L1:
 
         Try
             Dim midGUI As IFormAction
-            midGUI = GetMIDParent(Me.Parent)
+            midGUI = GetMIDParent(Me.MdiParent)
             midGUI.MdiFensterDarstellen(Me.Text)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, gSoftwareText)

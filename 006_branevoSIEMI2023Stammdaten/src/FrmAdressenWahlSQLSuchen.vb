@@ -310,7 +310,7 @@ LabError:
         If DataGridSQLSuchen.ColumnCount > 0 Then
             'Suchspalte formatieren
             dgs.Columns(0).HeaderText = "FunktionenId"
-            dgs.Columns(0).Width = 0
+            dgs.Columns(0).Width = dgs.Columns(0).MinimumWidth
             dgs.Columns(0).Visible = False
             dgs.Columns(1).HeaderText = "Bezeichnung"
             dgs.Columns(1).Width = intSpalten(1)

@@ -190,13 +190,13 @@ keineRechte:
 
         'Fill a data table.
         Dim dt As New DataTable With {.Locale = Globalization.CultureInfo.InvariantCulture}
-        DataGridBanken.DataSource = dt
         Try
             intRecordsAffected = da.Fill(dt)
         Catch ex As SqlClient.SqlException
             MsgBox(ex.Message, MsgBoxStyle.Critical, "SIEMI")
         Finally
             cn.Close()
+            DataGridBanken.DataSource = dt
             bolChangeSave = bolChange
             FormatDataGridBanken()
             bolChange = bolChangeSave

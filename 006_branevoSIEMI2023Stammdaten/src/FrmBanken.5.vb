@@ -368,7 +368,7 @@ Partial Public Class FrmBanken
         Try
             ' This hands the current caption to the main window when the form closes. Only
             ' NotImplementedException is caught here.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, vbInformation, "SIEMI")
 

@@ -327,9 +327,9 @@ Fehler:
 
         dtTable = New DataTable
         dtTable.Locale = CultureInfo.InvariantCulture
-        DataGridBenutzer.DataSource = dtTable
         ' Fill opens the closed connection itself and closes it again.
         iCount = mySqlDataAdapter.Fill(dtTable)
+        DataGridBenutzer.DataSource = dtTable
 
         If iCount = 0 Then
             ToolStripStatusLabel2.Text = "Keine Einträge gefunden"

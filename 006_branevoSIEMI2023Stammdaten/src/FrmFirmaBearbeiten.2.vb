@@ -163,7 +163,7 @@ Partial Class FrmFirmaBearbeiten
         Try
             ' The parent is refreshed after every global is written, so it displays the new
             ' settings.
-            With GetMIDParent(Me.Parent)
+            With GetMIDParent(Me.MdiParent)
                 .AnzeigeSchnittstelle()
                 .AnzeigeAktuallisieren()
             End With

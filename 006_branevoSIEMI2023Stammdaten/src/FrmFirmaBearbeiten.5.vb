@@ -441,7 +441,7 @@ Partial Public Class FrmFirmaBearbeiten
         Dim f As IFormAction
 
         Try
-            f = GetMIDParent(Parent)
+            f = GetMIDParent(MdiParent)
             f.MdiFensterDarstellen(Text)
 
         Catch exMode As NotImplementedException

@@ -53,7 +53,7 @@ Public Class FrmInfo
 
     Private Sub FrmInfo_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, vbInformation, "SIEMI")
         End Try

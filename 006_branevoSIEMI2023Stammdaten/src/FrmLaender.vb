@@ -1172,7 +1172,7 @@ Fortfahren:
         Try
             ' The IFormAction ancestor receives the window title. Only NotImplementedException is
             ' caught here.
-            GetMIDParent(Me.Parent).MdiFensterDarstellen(Me.Text)
+            GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Me.Text)
         Catch ex As System.NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -402,7 +402,7 @@ Partial Public Class FrmMitarbeiter
     Private Sub FrmMitarbeiter_FormClosed(sender As Object, _
                                           e As FormClosedEventArgs) Handles Me.FormClosed
         Try
-            GetMIDParent(Parent).MdiFensterDarstellen(Text)
+            GetMIDParent(MdiParent).MdiFensterDarstellen(Text)
         Catch excep As NotImplementedException
             MsgBox(excep.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

@@ -203,7 +203,7 @@ Partial Public Class FrmOutlookSync
         ' Any exception here, including one from a missing parent, is shown as a message and not
         ' rethrown, so closing always completes.
         Try
-            Call GetMIDParent(Me.Parent).MdiFensterDarstellen(Text)
+            Call GetMIDParent(Me.MdiParent).MdiFensterDarstellen(Text)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")
         End Try

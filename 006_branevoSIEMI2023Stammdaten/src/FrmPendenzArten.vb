@@ -2100,7 +2100,7 @@ ErrLblDef:
     Private Sub FrmPendenzArten_FormClosed(ByVal sender As System.Object, ByVal e As FormClosedEventArgs) _
     Handles MyBase.FormClosed
         Try
-            Dim myParent As IFormAction = GetMIDParent(Me.Parent)
+            Dim myParent As IFormAction = GetMIDParent(Me.MdiParent)
             myParent.MdiFensterDarstellen(Me.Text)
         Catch Ex As Exception
             MsgBox(Ex.Message, vbInformation, "SIEMI")

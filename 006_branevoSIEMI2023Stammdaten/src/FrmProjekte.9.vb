@@ -215,7 +215,7 @@ Partial Public Class FrmProjekte
         ' The search starts at the form's Parent, not at the form.
         Try
             '-------------- Edit-Button im Menü wieder sperren (Klapptext bleibt!)
-            objTmp = GetMIDParent(Parent)
+            objTmp = GetMIDParent(MdiParent)
             objTmp.MdiFensterDarstellen(Me.Text)
         Catch ex As NotImplementedException
             MsgBox(ex.Message, MsgBoxStyle.Information, "SIEMI")

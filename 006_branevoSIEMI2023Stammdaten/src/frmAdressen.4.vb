@@ -20,7 +20,7 @@ Partial Public Class FrmAdressen
         Dim strForm As String = Text
         If gWoher <> "Mitarbeiter" And gWoher <> "Projekte" And gWoher <> "AdressenWahl" Then
             Try
-                GetMIDParent(Me.Parent)?.MdiFensterDarstellen(strForm)
+                GetMIDParent(Me.MdiParent)?.MdiFensterDarstellen(strForm)
             Catch ex As NotImplementedException
                 MsgBox(ex.Message, vbInformation, gSoftwareText)
             End Try
@@ -260,7 +260,7 @@ Partial Public Class FrmAdressen
                 .Columns(1).Width = 100
 
                 .Columns(2).HeaderText = "UnterAdressenId"
-                .Columns(2).Width = 0
+                .Columns(2).Width = .Columns(2).MinimumWidth
                 .Columns(2).Visible = False
             End If
         End With
@@ -271,7 +271,7 @@ Partial Public Class FrmAdressen
         With DataGridAdressenGruppen
             ' This expects at least three columns once any exist. Column 0 is the hidden id.
             If DataGridAdressenGruppen.ColumnCount > 0 Then
-                .Columns(0).Width = 0
+                .Columns(0).Width = .Columns(0).MinimumWidth
                 .Columns(0).Visible = False 'AdressenGruppenId
 
                 .Columns(1).HeaderText = "Code"

@@ -331,14 +331,14 @@ namespace Infragistics.Win.UltraWinEditors
             get { int i = SelectedIndex; return i >= 0 ? Items[i] : null; }
             set { SelectedIndex = value == null ? -1 : Items.IndexOf(value); }
         }
-        /// <summary>DataValue of the item shown; the typed text if it names no item; Nothing when empty.</summary>
+        /// <summary>DataValue of the item shown; else the typed text ("" when empty), or Nothing for a DropDownList.</summary>
         public object Value
         {
             get
             {
                 var item = SelectedItem;
                 if (item != null) return item.DataValue;
-                return Text.Length == 0 ? null : Text;
+                return base.DropDownStyle == ComboBoxStyle.DropDownList ? null : Text;
             }
             set
             {
@@ -443,7 +443,7 @@ namespace Infragistics.Win.UltraWinEditors
                 int i = SelectedIndex;
                 if (i != lastIndex) { lastIndex = i; SelectionChanged?.Invoke(this, EventArgs.Empty); }
                 var v = Value;
-                if (!ValueListItemsCollection.SameValue(v, lastValue)) { lastValue = v; ValueChanged?.Invoke(this, EventArgs.Empty); }
+                if (!ValueListItemsCollection.SameValue(v ?? "", lastValue ?? "")) { lastValue = v; ValueChanged?.Invoke(this, EventArgs.Empty); }
             }
             finally { syncing = false; }
         }

@@ -145,9 +145,9 @@ Public Class AuswertungenTests
             Dim dt As DataTable = frm.ArbeitsstatistikLesen("").Tables(0)
             Dim anzahl = dt.Rows.Cast(Of DataRow).ToDictionary(Function(r) CStr(r("Kurzzeichen")), Function(r) CDbl(r("Anzahl")))
             ' Both ends of the period count, the days before and after do not.
-            Assert.Equal(3, anzahl("ADM"))
+            Assert.Equal(3, anzahl("ADMIN"))
             Assert.Equal(4, anzahl("ZZZ"))
-            Assert.Equal(300, CDbl(dt.Select("Kurzzeichen = 'ADM'")(0)("Betrag")))
+            Assert.Equal(300, CDbl(dt.Select("Kurzzeichen = 'ADMIN'")(0)("Betrag")))
             frm.Close()
         End Using
     End Sub

@@ -18,7 +18,7 @@ Public Class Firma
         myServer = If(Environment.GetEnvironmentVariable("SIEMI_SQLSERVER"), "127.0.0.1")
         myDB = "RAPTEST_" & Guid.NewGuid().ToString("N").Substring(0, 8)
         StartDBSQL()
-        gFirma = 1 : gKurzz = "ADM" : gStatus = 1 : gStatusName = "Admin" : gUserId = 1
+        gFirma = 1 : gKurzz = "ADMIN" : gStatus = 1 : gStatusName = "Admin" : gUserId = 1
         gProjektBezeichnungEZ = "Projekt" : gProjektBezeichnungEW = "Projekt" : gProjektBezeichnungMZ = "Projekte"
         gBeginnGeschaeftsJahr = New Date(Date.Today.Year, 1, 1)
         gLeitWaehrung = "CHF" : gWoerterbuchAus = 1
@@ -55,7 +55,7 @@ Public Class Firma
         End Using
     End Function
 
-    ''' <summary>An open report of employee 1 (ADM) on project intProjekt, service intLeistung.</summary>
+    ''' <summary>An open report of employee 1 (ADMIN) on project intProjekt, service intLeistung.</summary>
     Public Shared Sub Rapport(ByVal intId As Integer, ByVal intProjekt As Integer, ByVal intLeistung As Integer, ByVal dblAnzahl As Double, ByVal dblAnsatz As Double, ByVal dblRabatt As Double, Optional ByVal intMwst As Integer = 1)
         Sql("INSERT INTO mRapporte (RapporteId, LeistungenId, RapporteDatum, AnsatzNummer, Anzahl, FakturenArt, Kommentar, AnsatzBetrag, WaehrungId, ProAnzahl, Rabatt, ProjekteId, MitarbeiterId, RapporteNummer, LeistungenFaktor, MWSTId, WaehrungFaktor, AnzahlFW, Jahr) VALUES (" _
             & intId & ", " & intLeistung & ", '" & Date.Today.ToString("yyyy-MM-dd") & "', 1, " & Str(dblAnzahl) & ", '0', 'Arbeit', " & Str(dblAnsatz) & ", 1, 1, " & Str(dblRabatt) & ", " & intProjekt & ", 1, '1', 1, " & intMwst & ", 1, 0, '')")

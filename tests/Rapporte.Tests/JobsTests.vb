@@ -50,7 +50,7 @@ Public Class JobsTests
         Firma.Sql("INSERT INTO mPendenzArten (PendenzArtenId, Art, Status, WiederholungAddJahre, DatumEingang, DatumErfassung, DatumErledigt, Prioritaet, Wiederholung, WiederholungDef, Monat1, Monat2, FallNr, Jahr, AusblendenNachTage, TageAusblenden, ProzentErledigt, TageVorherAnzeigen, AnzeigeTageVorher, FristIntern, Dauer) VALUES (1, 'Abklaerung', '0', 0, 1, 1, 1, 1, 1, 0, 0, 0, 0, 0, 1, 10, 1, 1, 5, 0, 0)")
         Dim frm As FrmRapportePendenzenListe = Firma.Zeigen(New FrmRapportePendenzenListe())
         Firma.Aufruf(frm, "BtnNeuSave_Click", frm, EventArgs.Empty)
-        Firma.Feld(frm, "CmbSachbearbeiter").Text = "ADM"
+        Firma.Feld(frm, "CmbSachbearbeiter").Text = "ADMIN"
         Firma.Feld(frm, "CmbArt").Text = "Abklaerung"
         Firma.Feld(frm, "CmbProjekteCode").Text = "P1"
         Firma.Feld(frm, "DtpDatFrist").Value = Date.Today.AddDays(7)
