@@ -48,9 +48,11 @@ Public Class JobsTests
     Public Sub Pendenz_wird_erfasst_und_erledigt()
         Dim objFirma As New Firma()
         Firma.Sql("INSERT INTO mPendenzArten (PendenzArtenId, Art, Status, WiederholungAddJahre, DatumEingang, DatumErfassung, DatumErledigt, Prioritaet, Wiederholung, WiederholungDef, Monat1, Monat2, FallNr, Jahr, AusblendenNachTage, TageAusblenden, ProzentErledigt, TageVorherAnzeigen, AnzeigeTageVorher, FristIntern, Dauer) VALUES (1, 'Abklaerung', '0', 0, 1, 1, 1, 1, 1, 0, 0, 0, 0, 0, 1, 10, 1, 1, 5, 0, 0)")
+        ' The task lists leave the administrator (ADMIN) out: the task goes to a staff member of the company.
+        Firma.Sql("INSERT INTO mMitarbeiter (MitarbeiterId, FirmaId, AdressenId, Kurzzeichen, Status, Stundenlohn, Monatslohn, UpdatedBy, UpdatedDate) VALUES (2, 1, 1, 'PM', '0', 0, 1, 1, GETDATE())")
         Dim frm As FrmRapportePendenzenListe = Firma.Zeigen(New FrmRapportePendenzenListe())
         Firma.Aufruf(frm, "BtnNeuSave_Click", frm, EventArgs.Empty)
-        Firma.Feld(frm, "CmbSachbearbeiter").Text = "ADMIN"
+        Firma.Feld(frm, "CmbSachbearbeiter").Text = "PM"
         Firma.Feld(frm, "CmbArt").Text = "Abklaerung"
         Firma.Feld(frm, "CmbProjekteCode").Text = "P1"
         Firma.Feld(frm, "DtpDatFrist").Value = Date.Today.AddDays(7)
