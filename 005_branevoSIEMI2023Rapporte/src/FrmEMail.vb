@@ -3,8 +3,8 @@ Imports branevo.SIEMI2023.Common.ModuleTools
 
 ''' <summary>
 ''' E-mail of an invoice (FrmFakturenBearbeiten, BtnEmail): recipient, subject and text are
-''' proposed from the invoice address, the attachments are the invoice documents, and Senden hands
-''' the mail to Outlook (SendEmailViaOutlook).
+''' proposed from the invoice address, the attachments are the invoice documents, the sender is one
+''' of the Outlook accounts, and Senden hands the mail to Outlook (SendEmailViaOutlook).
 ''' </summary>
 Public Class FrmEMail
     Inherits System.Windows.Forms.Form
@@ -19,6 +19,7 @@ Public Class FrmEMail
     Public strSignatur As String = ""
     Public strFont As String = ""
 
+    Private ReadOnly CmbVon As New ComboBox() With {.DropDownStyle = ComboBoxStyle.DropDownList}
     Private ReadOnly TxtAn As New TextBox()
     Private ReadOnly TxtCc As New TextBox()
     Private ReadOnly TxtBetreff As New TextBox()
@@ -31,16 +32,16 @@ Public Class FrmEMail
         Text = "E-Mail Rechnung"
         ClientSize = New Size(600, 460)
         StartPosition = FormStartPosition.CenterParent
-        Dim arrLabel() As String = {"An", "Cc", "Betreff"}
-        Dim arrFeld() As Control = {TxtAn, TxtCc, TxtBetreff}
-        For i As Integer = 0 To 2
+        Dim arrLabel() As String = {"Von", "An", "Cc", "Betreff"}
+        Dim arrFeld() As Control = {CmbVon, TxtAn, TxtCc, TxtBetreff}
+        For i As Integer = 0 To 3
             Controls.Add(New Label() With {.Text = arrLabel(i), .Location = New Point(8, 12 + i * 28), .Size = New Size(70, 20)})
             arrFeld(i).Location = New Point(80, 10 + i * 28)
             arrFeld(i).Size = New Size(510, 21)
             Controls.Add(arrFeld(i))
         Next
-        TxtText.Location = New Point(8, 96)
-        TxtText.Size = New Size(582, 230)
+        TxtText.Location = New Point(8, 124)
+        TxtText.Size = New Size(582, 202)
         LbAnhaenge.Location = New Point(8, 332)
         LbAnhaenge.Size = New Size(582, 80)
         BtnSenden.Location = New Point(400, 422)
@@ -54,6 +55,11 @@ Public Class FrmEMail
 
     Private Sub FrmEMail_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         BackColor = Color.FromArgb(myArrColorBackColor(0), myArrColorBackColor(1), myArrColorBackColor(2), myArrColorBackColor(3))
+        ' Outlook sends only from one of its accounts (SendEmailViaOutlook matches the sender to them).
+        For Each objKonto As Microsoft.Office.Interop.Outlook.Account In New Microsoft.Office.Interop.Outlook.Application().Session.Accounts
+            CmbVon.Items.Add(objKonto.SmtpAddress)
+        Next
+        If CmbVon.Items.Count > 0 Then CmbVon.SelectedIndex = 0
         Dim intAdressenId As Integer = LesenFakturenAdressenIdDB(intFakturaNr)
         TxtAn.Text = AdressenEMailLesen(intAdressenId, "R")
         TxtBetreff.Text = "Rechnung" & If(bolBetreffMitRe, " Nr. " & intFakturaNr, "")
@@ -75,7 +81,7 @@ Public Class FrmEMail
         For Each strAnhang As String In LbAnhaenge.Items
             lstAnhaenge.Add(strAnhang)
         Next
-        SendEmailViaOutlook("", TxtAn.Text, TxtCc.Text, "", TxtBetreff.Text, TxtText.Text, lstAnhaenge, strSignatur, strFont)
+        SendEmailViaOutlook(CmbVon.Text, TxtAn.Text, TxtCc.Text, "", TxtBetreff.Text, TxtText.Text, lstAnhaenge, strSignatur, strFont)
         DialogResult = DialogResult.OK
     End Sub
 

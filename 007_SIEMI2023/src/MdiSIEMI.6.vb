@@ -443,10 +443,13 @@ Partial Public Class MdiSIEMI
             ' Expects one row for gFirma and gVersionDB; if none matches, Read returns False and
             ' Item(0) throws, and further rows are ignored.
             drList.Read()
-            strMaxUser = drList.Item(0)
-            ' MaxUsers is stored encrypted; the decrypted result is assigned to an Integer, so it
-            ' must convert to a whole number or this line throws.
-            intMaxUser = secure.DecryptData("SIEMI", strMaxUser)
+            ' A NULL MaxUsers (unregistered company) leaves intMaxUser at 0.
+            If Not drList.IsDBNull(0) Then
+                strMaxUser = drList.Item(0)
+                ' MaxUsers is stored encrypted; the decrypted result is assigned to an Integer, so it
+                ' must convert to a whole number or this line throws.
+                intMaxUser = secure.DecryptData("SIEMI", strMaxUser)
+            End If
             'den drList schliessen
             drList.Close()
 

@@ -129,6 +129,9 @@ public static class Translator
             {
                 list.Add(new Tok(T.Op, two == "!<" ? ">=" : two == "!>" ? "<=" : two)); i += 2; continue;
             }
+            // T-SQL also takes a comparison written with a space inside it, e.g. "> =".
+            if (c == '=' && list.Count > 0 && list[^1].Type == T.Op && list[^1].Text is "<" or ">" or "!")
+            { list[^1] = new Tok(T.Op, list[^1].Text + "="); i++; continue; }
             list.Add(new Tok(T.Op, c.ToString()));
             i++;
         }

@@ -90,4 +90,58 @@ Public Class JobsTests
         frm.Dispose()
     End Sub
 
+    <Fact>
+    Public Sub Rechnung_wird_per_EMail_an_Outlook_uebergeben()
+        Dim objFirma As New Firma()
+        Environment.SetEnvironmentVariable("OUTLOOK_ACCOUNTS", "buero@firma.example")
+        ' A message box on a broken path is closed, so the test fails instead of waiting.
+        Dim tmr As New Timer With {.Interval = 500}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms
+                                     If f.GetType().Name.Contains("MessageBox") Then f.Close() : Exit For
+                                 Next
+                             End Sub
+        tmr.Start()
+        Dim frm As New FrmEMail With {.intFakturaNr = 1, .bolBetreffMitRe = True}
+        frm.Show()
+        Application.DoEvents()
+        Firma.Feld(frm, "TxtAn").Text = "kunde@example.com"
+        Firma.Feld(frm, "BtnSenden").PerformClick()
+        tmr.Stop()
+        Dim objOutlook As Object = Activator.CreateInstance(Type.GetType("Microsoft.Office.Interop.Outlook.Application, Office"))
+        Dim objEntwuerfe As Object = objOutlook.GetNamespace("MAPI").GetDefaultFolder(16).Items
+        Assert.Equal(1, CInt(objEntwuerfe.Count))
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Stundenansatz_wird_angepasst()
+        Dim objFirma As New Firma()
+        Firma.Rapport(501, 1, 1, 2, 150, 0)
+        Dim frm As FrmRapStdAnp = Firma.Zeigen(New FrmRapStdAnp())
+        For Each strName As String In {"CmbVonPro", "CmbVonMit", "CmbVonLst"}
+            Firma.Feld(frm, strName).SelectedIndex = 0
+        Next
+        For Each strName As String In {"CmbBisPro", "CmbBisMit", "CmbBisLst"}
+            Firma.Feld(frm, strName).SelectedIndex = Firma.Feld(frm, strName).Items.Count - 1
+        Next
+        Firma.Feld(frm, "TxtAnsatzAlt").Value = 150
+        Firma.Feld(frm, "TxtAnsatzNeu").Value = 180
+        ' The confirmation is answered with Yes, any other message box is closed.
+        Dim tmr As New Timer With {.Interval = 300}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms
+                                     If f.GetType().Name.Contains("MessageBox") Then
+                                         f.DialogResult = If(f.Text = "SIEMI Sicherheitsabfrage", DialogResult.Yes, DialogResult.OK)
+                                         Exit For
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+        Firma.Feld(frm, "BtnOK").PerformClick()
+        tmr.Stop()
+        Assert.Equal(180.0, CDbl(Firma.Wert("SELECT AnsatzBetrag FROM mRapporte WHERE RapporteId = 501")))
+        frm.Dispose()
+    End Sub
+
 End Class
