@@ -114,4 +114,18 @@ Partial Public Class FrmAdmin
         End Using
     End Sub
 
+    ''' <summary>
+    ''' "Gelöschte Daten entfernen": removes for good the tasks that the task list only marks as
+    ''' deleted (mPendenzenListe.Status '1', "nur gelöschte Pendenzen" in the task list evaluation);
+    ''' attachments left without their task are then found by "Datenintegrität prüfen".
+    ''' </summary>
+    Private Sub BtnDelDef_Click(sender As Object, e As EventArgs) Handles BtnDelDef.Click
+        If MsgBox("Sollen die gelöschten Pendenzen endgültig entfernt werden? Dieser Vorgang kann nicht mehr rückgängig gemacht werden!", MsgBoxStyle.YesNo, "SIEMI") <> MsgBoxResult.Yes Then Exit Sub
+        Using cnn As New SqlConnection(myConnectionString), cmd As New SqlCommand("DELETE FROM mPendenzenListe WHERE Status = @Status", cnn)
+            cmd.Parameters.Add("@Status", SqlDbType.VarChar, 1, "Status").Value = "1"
+            cnn.Open()
+            TxtInfo.Text = cmd.ExecuteNonQuery() & " gelöschte Pendenzen entfernt." & vbCrLf
+        End Using
+    End Sub
+
 End Class

@@ -144,6 +144,12 @@ Public Class FrmLogin
         Cursor.Current = Cursors.WaitCursor
         Dim strFehler As String = Anmelden()
         If strFehler.Length = 0 Then
+            'Falls Benutzer bereits angemeldet: Freigabe aus der Loginliste anbieten
+            If BenutzerEingeloggt() Then
+                Using frmFreigabe As New FrmBenutzerfreigabe
+                    frmFreigabe.ShowDialog(Me)
+                End Using
+            End If
             DialogResult = DialogResult.OK
         Else
             DialogResult = DialogResult.None
@@ -151,6 +157,20 @@ Public Class FrmLogin
         End If
         Cursor.Current = Cursors.Default
     End Sub
+
+    ''' <summary>
+    ''' True when the login list (mLogin) still holds the user for this product, as FrmBenutzerfreigabe
+    ''' looks for it: a session that was not closed, or the user working at another place.
+    ''' </summary>
+    Public Function BenutzerEingeloggt() As Boolean
+        Using cnn As New SqlConnection(myConnectionString),
+              cmd As New SqlCommand("SELECT COUNT(*) FROM mLogin WHERE BenutzerName = @BenutzerName AND Produkt = @Produkt", cnn)
+            cmd.Parameters.Add("@BenutzerName", SqlDbType.VarChar, 50, "BenutzerName").Value = gBenutzerName
+            cmd.Parameters.Add("@Produkt", SqlDbType.VarChar, 10, "Produkt").Value = gSoftware
+            cnn.Open()
+            Return CInt(cmd.ExecuteScalar()) > 0
+        End Using
+    End Function
 
     Private Sub BtnQuit_Click(sender As Object, e As EventArgs) Handles BtnQuit.Click
         DialogResult = DialogResult.Cancel

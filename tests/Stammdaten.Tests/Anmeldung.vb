@@ -48,9 +48,10 @@ Friend Module Anmeldung
 
     ''' <summary>
     ''' Calls aufruf and closes the message box it shows (the code's own MsgBox), so a refusal can
-    ''' be checked; the box's text is handed back ("" when none was shown).
+    ''' be checked; the box's text is handed back ("" when none was shown). With antwort the box
+    ''' is answered with that button instead.
     ''' </summary>
-    Friend Function MitMeldung(Of T)(aufruf As Func(Of T), ByRef meldung As String) As T
+    Friend Function MitMeldung(Of T)(aufruf As Func(Of T), ByRef meldung As String, Optional antwort As DialogResult = DialogResult.None) As T
         Dim text As String = ""
         Dim timer As New Timer With {.Interval = 300}
         AddHandler timer.Tick, Sub()
@@ -58,7 +59,7 @@ Friend Module Anmeldung
                                        ' Mono's message box draws its text; the field holds it.
                                        Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                        text &= f.Text & ": " & If(fld IsNot Nothing, CStr(fld.GetValue(f)), String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
-                                       f.Close()
+                                       If antwort = DialogResult.None Then f.Close() Else f.DialogResult = antwort
                                    Next
                                End Sub
         timer.Start()

@@ -188,4 +188,64 @@ Public Class StammdatenTests
         Assert.Equal(strVorher, Wert("SELECT FirmaName FROM mFirma2012 WHERE FirmaId = @p0", gFirma))
     End Sub
 
+    <Fact>
+    Public Sub Login_OffersTheReleaseOfAUserLeftInTheLoginList()
+        Anmelden()
+        ' A session that was not closed leaves its row in the login list.
+        Wert("DELETE FROM mLogin WHERE BenutzerName = @p0", "Admin")
+        Wert("INSERT INTO mLogin (FirmaId, BenutzerName, StartZeit, Produkt) VALUES (@p0, @p1, @p2, @p3)", gFirma, "Admin", Now, gSoftware)
+        Dim strCode As String = CStr((Year(Today) + Month(Today) + DateAndTime.Day(Today)) * (Year(Today) + Month(Today)) * 3)
+        Dim meldungen As New List(Of String)
+        Dim bolFreigabe As Boolean = False
+        Dim timer As New Timer With {.Interval = 300}
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If TypeOf f Is FrmBenutzerfreigabe Then
+                                           If Not bolFreigabe Then
+                                               bolFreigabe = True
+                                               Feld(Of TextBox)(f, "txtPW").Text = strCode
+                                               f.BeginInvoke(Sub() Feld(Of Button)(f, "btnOK").PerformClick())
+                                           End If
+                                       ElseIf Not TypeOf f Is FrmLogin Then
+                                           ' The release's questions and messages, answered with OK.
+                                           meldungen.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+                                           f.DialogResult = DialogResult.OK
+                                       End If
+                                   Next
+                               End Sub
+        Using frm As New FrmLogin
+            frm.Show()
+            frm.FirmenLesen()
+            Feld(Of ComboBox)(frm, "CmbFirma").Text = Katalog
+            Feld(Of TextBox)(frm, "TxtBenutzer").Text = "Admin"
+            Feld(Of TextBox)(frm, "TxtPasswort").Text = "admin"
+            timer.Start()
+            Feld(Of Button)(frm, "BtnOK").PerformClick()
+            timer.Stop()
+            Assert.Equal(DialogResult.OK, frm.DialogResult)
+        End Using
+        Assert.True(bolFreigabe)
+        Assert.Contains(meldungen, Function(m) m.StartsWith("Soll der Benutzer Admin"))
+        Assert.Contains("Benutzer gelöscht!", meldungen)
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mLogin WHERE BenutzerName = @p0", "Admin")))
+    End Sub
+
+    <Fact>
+    Public Sub Admin_RemovesOnlyTheTasksMarkedDeleted()
+        Anmelden()
+        Dim intGeloescht As Integer = CInt(Wert("INSERT INTO mPendenzenListe (Status, Bemerkung) VALUES ('1', 'weg'); SELECT SCOPE_IDENTITY()"))
+        Dim intOffen As Integer = CInt(Wert("INSERT INTO mPendenzenListe (Status, Bemerkung) VALUES ('0', 'bleibt'); SELECT SCOPE_IDENTITY()"))
+        Dim meldung As String = ""
+        Using frm As New FrmAdmin
+            Dim klick = frm.GetType().GetMethod("BtnDelDef_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            ' Answered No, nothing is removed.
+            MitMeldung(Function() klick.Invoke(frm, {Nothing, EventArgs.Empty}), meldung, DialogResult.No)
+            Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mPendenzenListe WHERE PendenzenListeId = @p0", intGeloescht)))
+            MitMeldung(Function() klick.Invoke(frm, {Nothing, EventArgs.Empty}), meldung, DialogResult.Yes)
+        End Using
+        Assert.Contains("endgültig entfernt", meldung)
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mPendenzenListe WHERE PendenzenListeId = @p0", intGeloescht)))
+        Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mPendenzenListe WHERE PendenzenListeId = @p0", intOffen)))
+    End Sub
+
 End Class
