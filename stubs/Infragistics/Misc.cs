@@ -26,6 +26,28 @@ namespace Infragistics.Win.Misc
         public TextRenderingMode TextRenderingMode { get; set; }
         public void BeginInit() { }
         public void EndInit() { }
+
+        // The form's result is the button's when its Click handlers run, and a handler may set it back
+        // to None to keep a dialog open. Mono closes a modal form as soon as its result is set, so the
+        // result is put in place before the handlers without that, and handed on after them.
+        private static readonly System.Reflection.FieldInfo formResult = typeof(Form).GetField("dialog_result", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
+        private static readonly System.Reflection.FieldInfo formClosing = typeof(Form).GetField("closing", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
+        protected override void OnClick(EventArgs e)
+        {
+            Form form = FindForm();
+            DialogResult button = DialogResult;
+            if (form == null || button == DialogResult.None || formResult == null || formClosing == null) { base.OnClick(e); return; }
+            DialogResult = DialogResult.None;
+            formResult.SetValue(form, button);
+            try { base.OnClick(e); }
+            finally { DialogResult = button; }
+            var result = (DialogResult)formResult.GetValue(form);
+            if (result != DialogResult.None && !(bool)formClosing.GetValue(form) && !form.IsDisposed)
+            {
+                formResult.SetValue(form, DialogResult.None);
+                form.DialogResult = result;
+            }
+        }
     }
 
     /// <summary>Panel on a Panel; its ClientArea is the panel itself.</summary>
