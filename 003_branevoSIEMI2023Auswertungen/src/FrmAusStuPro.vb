@@ -817,9 +817,6 @@ HoleVoreinstellung:
          MsgBox("Keine Daten vorhanden!")
          Exit Sub
       End If
-      If strAnzeige.Trim.Length > 0 Then
-         strAnzeige = "Auswahl: " & strAnzeige
-      End If
 
       ' From here on, sqlString holds the GetAuswertung result for "StundenkontrollePro.lst", not
       ' SQL. It is passed to the viewer and to MdiFensterDarstellen.
