@@ -235,7 +235,9 @@ Partial Public Class AuswertungenTests
         Bereich(frm, "W23P1", "W23P3", "W23A", "W23B", #1/1/2023#, #12/31/2023#)
         frm.RbAlle.Checked = True
         frm.RbSortPro.Checked = True
-        For Each cb As CheckBox In {frm.CbFakDat, frm.CbmitBudget, frm.CbAkonto, frm.CbProMit, frm.CbProAdr, frm.CbAllePro, frm.Cbnverr}
+        frm.RbAuf.Checked = True
+        ' Unchecking the list per employee checks the budget option, so it goes first.
+        For Each cb As CheckBox In {frm.CbProMit, frm.CbFakDat, frm.CbmitBudget, frm.CbAkonto, frm.CbProAdr, frm.CbAllePro, frm.Cbnverr}
             cb.Checked = False
         Next
         frm.CmbVonLst.Text = "100000 - "
