@@ -27,8 +27,8 @@ INSERT INTO dLand (LandID, Code, Name, SpracheId, UpdatedBy, UpdatedDate) VALUES
 GO
 INSERT INTO mWaehrung (WaehrungId, FirmaId, Code, Faktor, WaehrungFlag, UpdatedBy, UpdatedDate) VALUES (1, 1, 'CHF', 1, 1, 1, GETDATE())
 GO
-INSERT INTO mAdressen (AdressenId, FirmaId, Suchschluessel, Name, Vorname, Land, SpracheId, Gesperrt, Status, UpdatedBy, UpdatedDate)
-VALUES (1, 1, 'ADMIN', 'Administrator', '', 'CH', 1, '0', '0', 1, GETDATE())
+INSERT INTO mAdressen (AdressenId, FirmaId, Suchschluessel, Name, Vorname, Land, SpracheId, Adressengruppen, Gesperrt, Status, UpdatedBy, UpdatedDate)
+VALUES (1, 1, 'ADMIN', 'Administrator', '', 'CH', 1, '', '0', '0', 1, GETDATE())
 GO
 INSERT INTO mMitarbeiter (MitarbeiterId, FirmaId, AdressenId, Kurzzeichen, Status, Stundenlohn, Monatslohn, UpdatedBy, UpdatedDate)
 VALUES (1, 1, 1, 'ADMIN', '0', 0, 1, 1, GETDATE())

@@ -371,7 +371,9 @@ namespace Infragistics.Win.UltraWinEditors
             if (boundList != null) { boundList.ListChanged -= BoundListChanged; boundList = null; }
             if (dataSource == null) return;
             IList list;
-            try { list = ListBindingHelper.GetList(dataSource, dataMember) as IList; } catch (ArgumentException) { return; }
+            // A DisplayMember "Table.Column" on a DataSet without DataMember names the list through its path.
+            string member = dataMember.Length == 0 && displayMember.IndexOf('.') > 0 ? displayMember.Substring(0, displayMember.LastIndexOf('.')) : dataMember;
+            try { list = ListBindingHelper.GetList(dataSource, member) as IList; } catch (ArgumentException) { return; }
             if (list == null) return;
             boundList = list as IBindingList;
             if (boundList != null) boundList.ListChanged += BoundListChanged;
@@ -408,7 +410,7 @@ namespace Infragistics.Win.UltraWinEditors
         private static object Member(object row, PropertyDescriptorCollection props, string member)
         {
             if (string.IsNullOrEmpty(member)) return row;
-            var p = props.Find(member, true);
+            var p = props.Find(member, true) ?? props.Find(member.Substring(member.LastIndexOf('.') + 1), true);
             int n;
             if (p == null && int.TryParse(member, out n) && n >= 0 && n < props.Count) p = props[n];
             return p == null ? row : p.GetValue(row);
