@@ -121,9 +121,6 @@ CREATE TABLE [mAdressen] (
     [FrauGeburtstag] smalldatetime NULL,
     [AHVF] varchar(14) NULL,
     [AHVFN] varchar(17) NULL,
-    [HauptID] int NULL,
-    [UnterID] int NULL,
-    [UnterAdressenCode] varchar(40) NULL,
     [AdresseSTE] int NULL
 )
 GO
@@ -182,8 +179,7 @@ CREATE TABLE [mAdressenUnterAdressen] (
     [UnterAdressenId] int NULL,
     [HauptID] int NULL,
     [UpdatedBy] int NULL,
-    [UpdatedDate] datetime NULL,
-    [AdressenId] int NULL
+    [UpdatedDate] datetime NULL
 )
 GO
 

@@ -389,7 +389,7 @@ L1:
                 strEndung = Path.GetExtension(strDir(intStep))
                 Dim arrFiles As String()
 
-                arrFiles = Split(strDir(intStep), "\")
+                arrFiles = Split(Path.GetFileName(strDir(intStep)), "\")
                 ' In this folder the file name itself must start with "Eti_", and the extension
                 ' must be exactly ".lbl". The comparison is case-sensitive.
                 If Mid(arrFiles(arrFiles.Length - 1), 1, 4) = "Eti_" And strEndung = ".lbl" Then
@@ -578,8 +578,8 @@ L1:
         PopulateEtikettenGrid()
         ' BtnOK refuses to print until this or BtnMarkierte has run at least once.
         intCheck += 1
-        ' The designer sets DialogResult Cancel on this button. Resetting it to None keeps the
-        ' form open.
+        ' The button carries no DialogResult (Mono closes a modal form as soon as one is set, before
+        ' this handler could reset it); None keeps the form open.
         Me.DialogResult = DialogResult.None
 
     End Sub
