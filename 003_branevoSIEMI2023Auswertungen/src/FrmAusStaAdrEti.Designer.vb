@@ -174,6 +174,7 @@ Partial Class FrmAusStaAdrEti
         'BtnAlle
         '
         Me.BtnAlle.ButtonStyle = Infragistics.Win.UIElementButtonStyle.WindowsVista
+        Me.BtnAlle.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.BtnAlle.Location = New System.Drawing.Point(201, 45)
         Me.BtnAlle.Name = "BtnAlle"
         Me.BtnAlle.Size = New System.Drawing.Size(128, 23)
@@ -185,6 +186,7 @@ Partial Class FrmAusStaAdrEti
         'BtnMarkierte
         '
         Me.BtnMarkierte.ButtonStyle = Infragistics.Win.UIElementButtonStyle.WindowsVista
+        Me.BtnMarkierte.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.BtnMarkierte.Location = New System.Drawing.Point(335, 45)
         Me.BtnMarkierte.Name = "BtnMarkierte"
         Me.BtnMarkierte.Size = New System.Drawing.Size(128, 23)

@@ -578,8 +578,8 @@ L1:
         PopulateEtikettenGrid()
         ' BtnOK refuses to print until this or BtnMarkierte has run at least once.
         intCheck += 1
-        ' The button carries no DialogResult (Mono closes a modal form as soon as one is set, before
-        ' this handler could reset it); None keeps the form open.
+        ' The designer sets DialogResult Cancel on this button. Resetting it to None keeps the
+        ' form open.
         Me.DialogResult = DialogResult.None
 
     End Sub
