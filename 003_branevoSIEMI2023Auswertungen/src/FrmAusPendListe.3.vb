@@ -415,7 +415,9 @@ Partial Public Class FrmAusPendListe
         Auswertung.CommandType = CommandType.Text
         If IsDate(DtpVonDat.Value) And IsDate(DtpBisDat.Value) Then
             Auswertung.Parameters.AddWithValue("@vonDat", DtpVonDat.Value)
-            Auswertung.Parameters.AddWithValue("@bisDat", DtpBisDat.Value)
+            ' DatumNeu and UpdatedDate carry the time of entry (Date.Now), so the range ends with the
+            ' last instant of the to-day that a datetime column holds; today's tasks are listed too.
+            Auswertung.Parameters.AddWithValue("@bisDat", CDate(DtpBisDat.Value).Date.AddDays(1).AddMilliseconds(-3))
         End If
         '++++++++++++++++++++++++++++
 
