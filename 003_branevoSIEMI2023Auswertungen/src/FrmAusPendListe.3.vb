@@ -173,7 +173,9 @@ Partial Public Class FrmAusPendListe
                 End If
             Loop 'Projekte table loop
 
-            strProj = Strings.Left(strProj, strProj.Length - 1)
+            ' A reversed project range finds no project; the list stays empty and the evaluation
+            ' ends with its message instead of failing here.
+            If strProj.Length > 0 Then strProj = Strings.Left(strProj, strProj.Length - 1)
 
             Command.Dispose()
             sqlReader.Close()

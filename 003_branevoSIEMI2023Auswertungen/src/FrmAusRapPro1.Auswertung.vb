@@ -174,8 +174,10 @@ Partial Public Class FrmAusRapPro1
         Try
             Using cn As New SqlConnection(myConnectionString)
                 Dim cmd As New SqlCommand(strSql, cn)
-                cmd.Parameters.Add("@vonMit", SqlDbType.VarChar, 50).Value = CmbVonMit.Text.Trim
-                cmd.Parameters.Add("@bisMit", SqlDbType.VarChar, 50).Value = CmbBisMit.Text.Trim
+                ' As in the other report evaluations, a reversed staff range is taken the right way round.
+                Dim blnMitUmgekehrt As Boolean = CmbBisMit.Text.Trim < CmbVonMit.Text.Trim
+                cmd.Parameters.Add("@vonMit", SqlDbType.VarChar, 50).Value = If(blnMitUmgekehrt, CmbBisMit, CmbVonMit).Text.Trim
+                cmd.Parameters.Add("@bisMit", SqlDbType.VarChar, 50).Value = If(blnMitUmgekehrt, CmbVonMit, CmbBisMit).Text.Trim
                 cmd.Parameters.Add("@vonLst", SqlDbType.Int).Value = CInt(Val(Split(CmbVonLst.Text, " - ")(0)))
                 cmd.Parameters.Add("@bisLst", SqlDbType.Int).Value = CInt(Val(Split(CmbBisLst.Text, " - ")(0)))
                 cmd.Parameters.Add("@vonDat", SqlDbType.DateTime).Value = CDate(DtpVonDat.Value).Date
