@@ -173,10 +173,11 @@ Partial Public Class AuswertungenTests
     End Sub
 
     <Fact>
-    Public Sub RapporteProjekte_ProjektbereichUndUmgekehrterBereich()
+    Public Sub RapporteProjekte_ProjektbereichUmgekehrteBereiche()
         RapDaten()
         Dim meldung As String = Nothing
         Dim strVon As String = "RP1", strBis As String = "RP2"
+        Dim astrMit() As String = {"ADMIN", "RPZ"}
         Dim setzen As Action(Of Func(Of String, Object)) =
             Sub(c)
                 c("RbmitBetr").Checked = True
@@ -188,8 +189,8 @@ Partial Public Class AuswertungenTests
                 c("CmbBisPro").Text = strBis
                 c("DtpVonDat").Value = #11/1/2026#
                 c("DtpBisDat").Value = #11/30/2026#
-                c("CmbVonMit").Text = "ADMIN"
-                c("CmbBisMit").Text = "RPZ"
+                c("CmbVonMit").Text = astrMit(0)
+                c("CmbBisMit").Text = astrMit(1)
                 c("CmbVonLst").Text = "121001 - Beratung"
                 c("CmbBisLst").Text = "521003 - Spesen Auto"
                 c("CmbAbteilung").Text = ""
@@ -197,6 +198,10 @@ Partial Public Class AuswertungenTests
         Dim strVorschau As String = Auswerten(New FrmAusRapPro1(), setzen, meldung)
         Assert.Equal({"21001", "21003", "21002"}, Spalte(strVorschau, "RapporteId"))
         Assert.Equal({"300", "360", "360"}, Spalte(strVorschau, "Betrag"))
+
+        ' A reversed staff range is taken the right way round, as in the other report evaluations.
+        astrMit = {"RPZ", "ADMIN"}
+        Assert.Equal({"21001", "21003", "21002"}, Spalte(Auswerten(New FrmAusRapPro1(), setzen, meldung), "RapporteId"))
 
         strVon = "RP2"
         strBis = "RP1"
@@ -328,7 +333,7 @@ Partial Public Class AuswertungenTests
     End Sub
 
     <Fact>
-    Public Sub Pendenzenliste_HeuteErfassteUndFristBisEinschliesslich()
+    Public Sub Pendenzenliste_HeuteErfassteFristBisEinschliesslichUmgekehrterBereich()
         RapDaten()
         Dim strJetzt As String = Date.Now.ToString("yyyy-MM-dd HH:mm:ss")
         Sql("DELETE FROM mPendenzenListe WHERE PendenzenListeId BETWEEN 21001 AND 21003", "DELETE FROM mPendenzArten WHERE PendenzArtenId = 21001",
@@ -342,6 +347,7 @@ Partial Public Class AuswertungenTests
         Next
         Dim meldung As String = Nothing
         Dim blnFrist As Boolean = False
+        Dim astrPro() As String = {"RP1", "RP3"}
         Dim setzen As Action(Of Func(Of String, Object)) =
             Sub(c)
                 c("RbUebersicht").Checked = True
@@ -354,8 +360,8 @@ Partial Public Class AuswertungenTests
                 c("RbFrist").Checked = blnFrist
                 c("CmbVonMit").Text = "RPZ"
                 c("CmbBisMit").Text = "RPZ"
-                c("CmbVonPro").Text = "RP1"
-                c("CmbBisPro").Text = "RP3"
+                c("CmbVonPro").Text = astrPro(0)
+                c("CmbBisPro").Text = astrPro(1)
                 c("DtpVonDat").Value = If(blnFrist, #11/1/2026#, #1/1/2020#)
                 c("DtpBisDat").Value = If(blnFrist, #11/20/2026#, Date.Today)
                 c("CmbArt").Text = ""
@@ -368,6 +374,10 @@ Partial Public Class AuswertungenTests
         ' By deadline, open and done: both ends of the period count.
         blnFrist = True
         Assert.Equal({"21001", "21002"}, Spalte(Auswerten(New FrmAusPendListe(), setzen, meldung), "PendenzenListeId"))
+        ' A reversed project range finds nothing and says so.
+        astrPro = {"RP3", "RP1"}
+        Assert.Null(Auswerten(New FrmAusPendListe(), setzen, meldung))
+        Assert.Equal("Keine Daten vorhanden!", meldung)
     End Sub
 
 End Class
