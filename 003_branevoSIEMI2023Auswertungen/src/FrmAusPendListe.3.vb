@@ -173,7 +173,9 @@ Partial Public Class FrmAusPendListe
                 End If
             Loop 'Projekte table loop
 
-            strProj = Strings.Left(strProj, strProj.Length - 1)
+            ' A reversed project range finds no project; the list stays empty and the evaluation
+            ' ends with its message instead of failing here.
+            If strProj.Length > 0 Then strProj = Strings.Left(strProj, strProj.Length - 1)
 
             Command.Dispose()
             sqlReader.Close()
@@ -415,7 +417,9 @@ Partial Public Class FrmAusPendListe
         Auswertung.CommandType = CommandType.Text
         If IsDate(DtpVonDat.Value) And IsDate(DtpBisDat.Value) Then
             Auswertung.Parameters.AddWithValue("@vonDat", DtpVonDat.Value)
-            Auswertung.Parameters.AddWithValue("@bisDat", DtpBisDat.Value)
+            ' DatumNeu and UpdatedDate carry the time of entry (Date.Now), so the range ends with the
+            ' last instant of the to-day that a datetime column holds; today's tasks are listed too.
+            Auswertung.Parameters.AddWithValue("@bisDat", CDate(DtpBisDat.Value).Date.AddDays(1).AddMilliseconds(-3))
         End If
         '++++++++++++++++++++++++++++
 
