@@ -500,9 +500,6 @@ Partial Public Class FrmRapportePendenzenListe
     Private Sub BtnPrint_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnPrint1.Click, BtnPrint2.Click, BtnPrint3.Click
         ' The task list evaluation prints the tasks.
         Cursor.Current = Cursors.AppStarting
-        gWoher = Name
-        gUeKurzz = CmbKurzzeichen.Text
-        gUeProjekt = CmbProjektCodeSuche.Text
         Dim frmAusdruck As New FrmAusPendListe()
         frmAusdruck.MdiParent = Me.MdiParent()
         frmAusdruck.Show()
