@@ -82,6 +82,16 @@ keineRegistry0:
         PopulateAbteilungen()
         ' The start date is the first open service of the from-project.
         ErsteLeistungProjektLesen()
+        ' From the invoicing window (its button Detail) the projects, period and report year
+        ' chosen there.
+        If gWoher = "FrmFakturenFakturieren" Then
+            CmbVonPro.Text = gUeProjekt
+            CmbBisPro.Text = gUeProjekt2
+            DtpVonDat.Value = gUeVonDat
+            DtpBisDat.Value = gUeBisDat
+            TxtRapZusatz.Text = gAuswahl
+            gWoher = ""
+        End If
         AnzeigeAnpassen()
 
         LblVonPro.Text = "von " & gProjektBezeichnungEZ
