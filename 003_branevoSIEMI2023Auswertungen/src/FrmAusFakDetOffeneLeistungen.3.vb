@@ -48,6 +48,7 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
         Dim DecTotalAnzahl As Double = 0
         Dim DecTotalBetrag As Double = 0
         Dim Flag As Boolean = False
+        Dim bolDaten As Boolean = False
         Dim ProjektId As Integer
         strAuswahl = ""
         myConnection.ConnectionString = myConnectionString
@@ -522,6 +523,7 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
                 ElseIf mydata.Tables.Item(0).Rows.Count = 0 And arrStrPohs.Count > 1 Then
                     Exit For
                 End If
+                bolDaten = True
                 strProGru = ProjektGruppenAnzeige()
                 strAdrGru = AdressGruppenAnzeige()
                 ' Index 22 is the last variable. Adding one means raising both bounds and filling
@@ -762,6 +764,8 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
             Next
         Next intAnz
         myConnection.Close()
+        ' Several projects, none of them with rows: the message of the single project.
+        If Not bolDaten Then MsgBox("Keine Daten vorhanden!")
         ' Flag is only set by the multi-project branch, so a merged preview appears only when at
         ' least one preview file was written.
         If Flag And Not CbDirekt.Checked And Not mydesign Then
