@@ -186,8 +186,9 @@ L1:
             dt = New DataTable
             dt.Locale = System.Globalization.CultureInfo.InvariantCulture
 
-            DataGridSQLSuchen.DataSource = dt
+            ' Bound after the fill, so the grid takes the table's columns even when no row came back.
             i = da.Fill(dt)
+            DataGridSQLSuchen.DataSource = dt
 
             If i = 0 Then
                 ToolStripStatusLabel2.Text = "Keine Einträge gefunden"

@@ -322,6 +322,46 @@ Partial Public Class AuswertungenTests
     End Sub
 
     <Fact>
+    Public Sub UebersichtFakturen_NummernkreisAusDerWahl()
+        FakDaten()
+        Sql("DELETE FROM mFunktionen WHERE Fenster = 'FrmFakturenFakturieren'")
+        ' With no number range stored the chooser opens empty and closes again.
+        Dim frmWahl As New FrmAdressenWahlSQLSuchen With {.strFenster = "FrmAusFakUe"}
+        frmWahl.Show()
+        frmWahl.Close()
+        FakSql("INSERT INTO mFunktionen (Bezeichnung, Text, Fenster) VALUES (@p0, @p1, 'FrmFakturenFakturieren')", "FAK Kreis", "22002-22003")
+        Using haupt As New FakHaupt
+            haupt.Show()
+            Dim frm As New FrmAusFakUe With {.MdiParent = haupt}
+            FakMeldungen(Sub() frm.Show())
+            Dim timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick, Sub()
+                                       Dim dlg = Application.OpenForms.OfType(Of FrmAdressenWahlSQLSuchen).FirstOrDefault()
+                                       If dlg IsNot Nothing Then
+                                           timer.Stop()
+                                           dlg.BtnOK.PerformClick()
+                                       End If
+                                   End Sub
+            timer.Start()
+            frm.BtnWahl.PerformClick()
+            timer.Dispose()
+            Assert.Equal(22002, CInt(frm.UneFakNrKreisVon.Value))
+            Assert.Equal(22003, CInt(frm.UneFakNrKreisBis.Value))
+            ' The invoices of the range alone.
+            frm.CmbVonPro.Text = "FAKA"
+            frm.CmbBisPro.Text = "FAKC"
+            frm.DtpVonDat.Value = #3/1/2026#
+            frm.DtpBisDat.Value = #5/31/2026#
+            frm.CmbAbteilung.Text = ""
+            frm.CmbZust.Text = ""
+            frm.CmbExport.Text = ""
+            frm.RbAlle.Checked = True
+            Assert.Equal({"22002", "22003"}, FakZeilen(FakAuswerten(haupt, frm.BtnOK)).Select(Function(r) r("FakturenNummer")).ToArray())
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DetailZuFakturen_AusDemFakturafensterDieRapporteDerFaktura()
         FakDaten()
         Using haupt As New FakHaupt
