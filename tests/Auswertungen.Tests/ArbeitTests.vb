@@ -10,29 +10,6 @@ Imports branevo.SIEMI2023.Common.ModuleVariablen
 ''' </summary>
 Partial Public Class AuswertungenTests
 
-    ' The main window the evaluation windows run in (MDI parent, told of each report window).
-    Private Class ArbeitHaupt
-        Inherits Form
-        Implements IFormAction
-        Public Sub New()
-            IsMdiContainer = True
-        End Sub
-        Public Sub MdiFensterDarstellen(strFenster As String) Implements IFormAction.MdiFensterDarstellen
-        End Sub
-        Public Sub RapportErfassungAnzeigen() Implements IFormAction.RapportErfassungAnzeigen
-        End Sub
-        Public Sub PendenzenListeAnzeigen() Implements IFormAction.PendenzenListeAnzeigen
-        End Sub
-        Public Sub Zugriffsrechte() Implements IFormAction.Zugriffsrechte
-        End Sub
-        Public Sub AnzeigeAktuallisieren() Implements IFormAction.AnzeigeAktuallisieren
-        End Sub
-        Public Sub AnzeigeSchnittstelle() Implements IFormAction.AnzeigeSchnittstelle
-        End Sub
-        Public Sub AnzeigeFarbe() Implements IFormAction.AnzeigeFarbe
-        End Sub
-    End Class
-
     ''' <summary>
     ''' Employees W23A (rate 1: 140) and W23B (110); projects W23P1 (budget 5000) to W23P3; services
     ''' 123001 (hours), 223001 (hours), 423001 (expenses), 923001 (not billable), 823001 (advance),
@@ -73,7 +50,7 @@ Partial Public Class AuswertungenTests
     ''' message it showed ("" when none).
     ''' </summary>
     Private Shared Function Auswerten(Of T As Form)(frm As T, einstellen As Action(Of T), ByRef strMeldung As String) As String
-        Using haupt As New ArbeitHaupt
+        Using haupt As New Hauptfenster
             haupt.Show()
             frm.MdiParent = haupt
             frm.Show()
@@ -158,7 +135,7 @@ Partial Public Class AuswertungenTests
     <Fact>
     Public Sub Arbeitsstatistik_LeistungsartFakturadatumRapportjahrUndLeereBereiche()
         ArbeitDaten()
-        Using haupt As New ArbeitHaupt
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm As New FrmAusArbGesamt With {.MdiParent = haupt}
             frm.Show()

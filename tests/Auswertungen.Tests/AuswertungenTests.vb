@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 Imports branevo.SIEMI2023.Auswertungen
+Imports branevo.SIEMI2023.Common
 Imports branevo.SIEMI2023.Common.ModuleVariablen
 <Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -19,6 +20,33 @@ Public Class AuswertungenTests
         myArrColorBackColor = {255, 240, 240, 240, 0}
         myArrColorMarkierung3 = {255, 0, 0, 200, 0}
     End Sub
+
+    ' The main window the evaluation windows run in: they find it through IFormAction, as they
+    ' find MdiSIEMI.
+    Private Class Hauptfenster
+        Inherits Form
+        Implements IFormAction
+        Public Sub New()
+            ' Messages an earlier test's windows left in the queue would end the first message box
+            ' at once.
+            Application.DoEvents()
+            IsMdiContainer = True
+        End Sub
+        Public Sub MdiFensterDarstellen(strFenster As String) Implements IFormAction.MdiFensterDarstellen
+        End Sub
+        Public Sub RapportErfassungAnzeigen() Implements IFormAction.RapportErfassungAnzeigen
+        End Sub
+        Public Sub PendenzenListeAnzeigen() Implements IFormAction.PendenzenListeAnzeigen
+        End Sub
+        Public Sub Zugriffsrechte() Implements IFormAction.Zugriffsrechte
+        End Sub
+        Public Sub AnzeigeAktuallisieren() Implements IFormAction.AnzeigeAktuallisieren
+        End Sub
+        Public Sub AnzeigeSchnittstelle() Implements IFormAction.AnzeigeSchnittstelle
+        End Sub
+        Public Sub AnzeigeFarbe() Implements IFormAction.AnzeigeFarbe
+        End Sub
+    End Class
 
     Private Shared Sub Sql(ParamArray astrSql() As String)
         Using cn As New SqlConnection(myConnectionString)
@@ -133,7 +161,7 @@ Public Class AuswertungenTests
             "INSERT INTO mMitarbeiter (MitarbeiterId, FirmaId, AdressenId, Kurzzeichen) VALUES (9401, 1, 1, 'ZZZ')")
         Daten(9401, "ARB", {9401}, {"9401;1;100;0;0;2023-05-01;1", "9401;2;100;0;0;2023-05-31;1", "9401;4;100;0;0;2023-05-31;9401",
                                     "9401;8;100;0;0;2023-04-30;1", "9401;16;100;0;0;2023-06-01;9401"})
-        Using mdi As New Form With {.IsMdiContainer = True}
+        Using mdi As New Hauptfenster
             mdi.Show()
             Dim frm As New FrmAusArbMit With {.MdiParent = mdi}
             frm.Show()

@@ -10,31 +10,6 @@ Imports branevo.SIEMI2023.Common.ModuleVariablen
 ''' </summary>
 Partial Public Class AuswertungenTests
 
-    Private Class FakHaupt
-        Inherits Form
-        Implements IFormAction
-        Public Sub New()
-            ' Messages an earlier test's windows left in the queue would end the first message box
-            ' at once.
-            Application.DoEvents()
-            IsMdiContainer = True
-        End Sub
-        Public Sub MdiFensterDarstellen(strFenster As String) Implements IFormAction.MdiFensterDarstellen
-        End Sub
-        Public Sub RapportErfassungAnzeigen() Implements IFormAction.RapportErfassungAnzeigen
-        End Sub
-        Public Sub PendenzenListeAnzeigen() Implements IFormAction.PendenzenListeAnzeigen
-        End Sub
-        Public Sub Zugriffsrechte() Implements IFormAction.Zugriffsrechte
-        End Sub
-        Public Sub AnzeigeAktuallisieren() Implements IFormAction.AnzeigeAktuallisieren
-        End Sub
-        Public Sub AnzeigeSchnittstelle() Implements IFormAction.AnzeigeSchnittstelle
-        End Sub
-        Public Sub AnzeigeFarbe() Implements IFormAction.AnzeigeFarbe
-        End Sub
-    End Class
-
     Private Shared Sub FakSql(strSql As String, ParamArray werte() As Object)
         Using cn As New SqlConnection(myConnectionString)
             cn.Open()
@@ -168,7 +143,7 @@ Partial Public Class AuswertungenTests
     <Fact>
     Public Sub UebersichtOffeneLeistungen_SummenProProjektImZeitbereich()
         FakDaten()
-        Using haupt As New FakHaupt
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm As New FrmAusFakUeOffeneLeistungen With {.MdiParent = haupt}
             FakMeldungen(Sub() frm.Show())
@@ -224,7 +199,7 @@ Partial Public Class AuswertungenTests
     <Fact>
     Public Sub DetailOffeneLeistungen_AusDerFakturierungMitDerenAuswahl_ProformaNachLeistung()
         FakDaten()
-        Using haupt As New FakHaupt
+        Using haupt As New Hauptfenster
             haupt.Show()
             ' The button Detail of the invoicing window hands on its projects and period.
             gWoher = "FrmFakturenFakturieren"
@@ -276,7 +251,7 @@ Partial Public Class AuswertungenTests
     <Fact>
     Public Sub UebersichtFakturen_SaldoNachZahlungenUndZustand()
         FakDaten()
-        Using haupt As New FakHaupt
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm As New FrmAusFakUe With {.MdiParent = haupt}
             FakMeldungen(Sub() frm.Show())
@@ -330,7 +305,7 @@ Partial Public Class AuswertungenTests
         frmWahl.Show()
         frmWahl.Close()
         FakSql("INSERT INTO mFunktionen (Bezeichnung, Text, Fenster) VALUES (@p0, @p1, 'FrmFakturenFakturieren')", "FAK Kreis", "22002-22003")
-        Using haupt As New FakHaupt
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm As New FrmAusFakUe With {.MdiParent = haupt}
             FakMeldungen(Sub() frm.Show())
@@ -364,7 +339,7 @@ Partial Public Class AuswertungenTests
     <Fact>
     Public Sub DetailZuFakturen_AusDemFakturafensterDieRapporteDerFaktura()
         FakDaten()
-        Using haupt As New FakHaupt
+        Using haupt As New Hauptfenster
             haupt.Show()
             gWoher = "FrmFakturenBearbeiten"
             gUeFakpNr = 22001
@@ -387,7 +362,7 @@ Partial Public Class AuswertungenTests
     <Fact>
     Public Sub Mahnliste_OffeneFakturenBisZumStichdatumMitSaldoUndTagen()
         FakDaten()
-        Using haupt As New FakHaupt
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm As New FrmAusFakMahn With {.MdiParent = haupt}
             FakMeldungen(Sub() frm.Show())

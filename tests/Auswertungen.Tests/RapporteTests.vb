@@ -11,29 +11,6 @@ Imports branevo.SIEMI2023.Common.ModuleVariablen
 ''' </summary>
 Partial Public Class AuswertungenTests
 
-    ' The main window: the forms find it through IFormAction, as they find MdiSIEMI.
-    Private Class RapHauptfenster
-        Inherits Form
-        Implements IFormAction
-        Public Sub New()
-            IsMdiContainer = True
-        End Sub
-        Public Sub MdiFensterDarstellen(strFenster As String) Implements IFormAction.MdiFensterDarstellen
-        End Sub
-        Public Sub RapportErfassungAnzeigen() Implements IFormAction.RapportErfassungAnzeigen
-        End Sub
-        Public Sub PendenzenListeAnzeigen() Implements IFormAction.PendenzenListeAnzeigen
-        End Sub
-        Public Sub Zugriffsrechte() Implements IFormAction.Zugriffsrechte
-        End Sub
-        Public Sub AnzeigeAktuallisieren() Implements IFormAction.AnzeigeAktuallisieren
-        End Sub
-        Public Sub AnzeigeSchnittstelle() Implements IFormAction.AnzeigeSchnittstelle
-        End Sub
-        Public Sub AnzeigeFarbe() Implements IFormAction.AnzeigeFarbe
-        End Sub
-    End Class
-
     ''' <summary>
     ''' Reports "id;staff id;project id;service id;quantity;rate;discount;invoice no.;date" of
     ''' November 2026 and around it, as the report entry writes them (number, year, not yet billed).
@@ -85,7 +62,7 @@ Partial Public Class AuswertungenTests
                                End Sub
         timer.Start()
         Try
-            Using haupt As New RapHauptfenster
+            Using haupt As New Hauptfenster
                 haupt.Show()
                 frm.MdiParent = haupt
                 frm.Show()
@@ -109,7 +86,7 @@ Partial Public Class AuswertungenTests
     End Function
 
     ''' <summary>The rows of the table Auswertung in a preview, each by column name.</summary>
-    Private Shared Function Zeilen(strVorschau As String) As List(Of Dictionary(Of String, String))
+    Private Shared Function RapZeilen(strVorschau As String) As List(Of Dictionary(Of String, String))
         Dim astrZeilen() As String = strVorschau.Replace(vbCr, "").Split(ChrW(10))
         Dim i As Integer = Array.FindIndex(astrZeilen, Function(s) s.StartsWith("Table: Auswertung"))
         Dim astrKopf() As String = astrZeilen(i + 1).Substring(2).Split(ChrW(9))
@@ -122,7 +99,7 @@ Partial Public Class AuswertungenTests
     End Function
 
     Private Shared Function Spalte(strVorschau As String, strSpalte As String) As String()
-        Return Zeilen(strVorschau).Select(Function(z) z(strSpalte)).ToArray()
+        Return RapZeilen(strVorschau).Select(Function(z) z(strSpalte)).ToArray()
     End Function
 
     <Fact>
@@ -154,11 +131,11 @@ Partial Public Class AuswertungenTests
         Dim strVorschau As String = Auswerten(New FrmAusRapMit1(), setzen, meldung)
         ' Both ends of the period count, the days before and after do not.
         Assert.Equal({"21001", "21004", "21002", "21003"}, Spalte(strVorschau, "RapporteId"))
-        Dim betrag = Zeilen(strVorschau).ToDictionary(Function(z) z("RapporteId"), Function(z) CDbl(z("Betrag")))
+        Dim betrag = RapZeilen(strVorschau).ToDictionary(Function(z) z("RapporteId"), Function(z) CDbl(z("Betrag")))
         Assert.Equal(300, betrag("21001"))   ' quantity x rate
         Assert.Equal(360, betrag("21003"))   ' less 10 percent discount
         Assert.Equal(50, betrag("21004"))    ' expenses (400000-699999): the quantity, no rate
-        Assert.Equal("21002", Zeilen(strVorschau).Single(Function(z) z("RapporteId") = "21002")("FakturenArt1"))
+        Assert.Equal("21002", RapZeilen(strVorschau).Single(Function(z) z("RapporteId") = "21002")("FakturenArt1"))
 
         ' By report number the period is not looked at.
         blnNachNummer = True
@@ -290,7 +267,7 @@ Partial Public Class AuswertungenTests
                 c("TxtRapZusatz").Text = ""
                 c("CmbAbteilung").Text = ""
             End Sub
-        Dim detail = Zeilen(Auswerten(New frmAusRapArbD(), setzen, meldung))
+        Dim detail = RapZeilen(Auswerten(New frmAusRapArbD(), setzen, meldung))
         ' The reports of the chosen months, each with the target time of its business year.
         Assert.Equal({"21001", "21003", "21004"}, detail.Select(Function(z) z("RapporteId")).OrderBy(Function(s) s).ToArray())
         Assert.All(detail, Sub(z)
