@@ -73,6 +73,8 @@ Public Class AuswertungTests
             Dim frm As New FrmAusStaLeistung With {.MdiParent = haupt}
             frm.Show()
             Application.DoEvents()
+            ' The list last chosen comes back from the registry; the overview is asked for here.
+            CType(frm.Controls.Find("RbUeber", True)(0), RadioButton).Checked = True
             CType(frm.Controls.Find("BtnOK", True)(0), Button).PerformClick()
             Application.DoEvents()
 
