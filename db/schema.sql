@@ -224,8 +224,8 @@ CREATE TABLE [mAnhangDaten] (
 GO
 
 CREATE TABLE [mBank] (
-    [BankID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-    [BankCode] int NULL,
+    [BankID] int NULL,
+    [BankCode] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [BankNummer] varchar(20) NULL,
     [Bank] varchar(50) NULL,
     [IBAN] varchar(50) NULL,
