@@ -376,11 +376,10 @@ Partial Public Class FrmAdressen
             .Locale = System.Globalization.CultureInfo.InvariantCulture
         }
 
-        ' The table is bound before Fill, so the grid shows the rows as they are added.
-        DataGridUnterAdressen.DataSource = MyDataTable
-
         ' Fill returns the number of rows it added, and that count drives the status text.
         Dim intZD As Integer = MyDataAdapter.Fill(MyDataTable)
+        ' Bound once filled: Mono's grid makes no columns for a table that gets them after binding.
+        DataGridUnterAdressen.DataSource = MyDataTable
         If intZD = 0 Then
             ToolStripStatusLabel2.Text = "Keine Einträge gefunden"
         ElseIf intZD > 1 Then
@@ -458,9 +457,9 @@ Partial Public Class FrmAdressen
             .Locale = System.Globalization.CultureInfo.InvariantCulture
         }
 
-        DataGridAdressenGruppen.DataSource = MyDataTable
-
         Dim intZD As Integer = MyDataAdapter.Fill(MyDataTable)
+        ' Bound once filled: Mono's grid makes no columns for a table that gets them after binding.
+        DataGridAdressenGruppen.DataSource = MyDataTable
         If intZD = 0 Then
             ToolStripStatusLabel2.Text = "Keine Einträge gefunden"
         ElseIf intZD > 1 Then

@@ -73,11 +73,10 @@ Partial Public Class FrmAdressen
             ' Create a new DataTable
             Dim t As New DataTable
             t.Locale = System.Globalization.CultureInfo.InvariantCulture
-            ' The grid is bound before Fill, so it shows the rows as the table is filled.
-            DataGridBemerkung.DataSource = t
-
             ' Fill the DataTable
             Dim r As Integer = myAdapter.Fill(t)
+            ' Bound once filled: Mono's grid makes no columns for a table that gets them after binding.
+            DataGridBemerkung.DataSource = t
             ' The status text covers 0 (none found), 1 (singular) and more than 1 (plural).
             If r = 0 Then
                 ToolStripStatusLabel2.Text = "Keine Einträge gefunden"

@@ -136,9 +136,10 @@ NimmVorgabewerte:
 
         dt.Locale = System.Globalization.CultureInfo.InvariantCulture
 
-        DataGridPLZOrt.DataSource = dt
         ' Fill opens the closed connection itself and closes it again afterwards.
         Dim rows As Integer = da.Fill(dt)
+        ' Bound once filled: Mono's grid makes no columns for a table that gets them after binding.
+        DataGridPLZOrt.DataSource = dt
         ' No rows gives "Keine", one row the singular text, and more rows the plural text.
         If rows = 0 Then
             ToolStripStatusLabel2.Text = "Keine Einträge gefunden"
@@ -256,7 +257,7 @@ NimmVorgabewerte:
         ' are expected.
         If dg.ColumnCount > 0 Then
             dg.Columns(0).HeaderText = "ID"
-            dg.Columns(0).Width = intSpalten(0)
+            dg.Columns(0).Width = Math.Max(intSpalten(0), dg.Columns(0).MinimumWidth)
             dg.Columns(0).Visible = False
             dg.Columns(1).HeaderText = "PLZ"
             dg.Columns(1).Width = intSpalten(1)

@@ -638,11 +638,11 @@ Partial Public Class FrmProjekte
         'Second, bind the DataGrid directly to the resulting DataSet
         objTablePro = New DataTable()
         objTablePro.Locale = System.Globalization.CultureInfo.InvariantCulture
-        ' The table is bound before Fill, so the grid shows the rows Fill adds.
-        DataGridProjektGruppen.DataSource = objTablePro
         'Fill DataSet with customer data
         'ADO.NET Manages connection automatically
         RecCount = da.Fill(objTablePro)
+        ' Bound once filled: Mono's grid makes no columns for a table that gets them after binding.
+        DataGridProjektGruppen.DataSource = objTablePro
 
         'Statuszeile
         '-----------
