@@ -187,12 +187,14 @@ Partial Public Class FrmAdressen
                 cmd.ExecuteNonQuery()
             End Using
         End Using
-        strSuchschluessel = TxtSuchschluessel.Text
-        intAdressenId = AdressenIdLesen(strSuchschluessel)
+        ' Kept here: refilling the list may read its first row into the form (and strSuchschluessel).
+        Dim strGespeichert As String = TxtSuchschluessel.Text
+        strSuchschluessel = strGespeichert
+        intAdressenId = AdressenIdLesen(strGespeichert)
         strModeA = ""
         PopulateAdressen()
-        ZeileMarkierenAdresse(strSuchschluessel)
-        DatenLesen(strSuchschluessel)
+        ZeileMarkierenAdresse(strGespeichert)
+        DatenLesen(strGespeichert)
         Return True
     End Function
 
