@@ -73,6 +73,18 @@ Public Class FrmLeistungen
         End If
     End Sub
 
+    ''' <summary>
+    ''' A grid on a page not yet shown gets its columns only when it is bound (Mono); the id column
+    ''' is hidden then as well.
+    ''' </summary>
+    Private Sub Gitter_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles DataGridLeistungen.DataBindingComplete, DataGridTextKons.DataBindingComplete, DataGridWaehrung.DataBindingComplete
+        Dim dg As DataGridView = CType(sender, DataGridView)
+        If dg.ColumnCount > 2 Then
+            dg.Columns(0).Visible = False
+            dg.Columns(2).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+        End If
+    End Sub
+
     Private Sub TxtSuche_TextChanged(sender As Object, e As EventArgs) Handles TxtSuche.TextChanged
         PopulateDataGrid()
     End Sub

@@ -31,7 +31,7 @@ Public Class FrmTextKonsWahl
         If dt.Rows.Count = 0 Then
             ToolStripStatusLabel1.Text = "Keine Einträge gefunden"
         Else
-            ToolStripStatusLabel1.Text = dt.Rows.Count & " Einträge gefunden"
+            ToolStripStatusLabel1.Text = dt.Rows.Count & If(dt.Rows.Count = 1, " Eintrag gefunden", " Einträge gefunden")
         End If
     End Sub
 
