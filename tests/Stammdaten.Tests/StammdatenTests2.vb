@@ -1,0 +1,121 @@
+''' <summary>
+''' Master-data screens and their choosers as a new user meets them: banks, the place chooser,
+''' the address list after a save, the address groups list, the company settings' checks.
+''' </summary>
+Public Class StammdatenTests2
+
+    <Fact>
+    Public Sub Banken_ANewBankGetsItsNumberAndOnlyBanksAfterTheThirdCanBeDeleted()
+        Anmelden()
+        ' The first three bank numbers are protected; fillers make sure the new bank comes after them.
+        While CInt(Wert("SELECT COUNT(*) FROM mBank")) < 3
+            Wert("INSERT INTO mBank (BankNummer, Bank) VALUES ('0', 'Füller')")
+        End While
+        Dim strName As String = "Bank " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim meldung As String = ""
+        Using frm As New FrmBanken
+            Dim btnNeu = Feld(Of Button)(frm, "BtnNeu1")
+            btnNeu.InvokeOnClick()
+            Feld(Of Control)(frm, "TxtBankNummer").Text = "1020"
+            Feld(Of Control)(frm, "TxtBank").Text = strName
+            btnNeu.InvokeOnClick()
+            Dim intCode As Integer = CInt(Feld(Of Label)(frm, "LblBankCode").Text)
+            Assert.True(intCode > 3)
+            Assert.Equal(intCode, CInt(Wert("SELECT BankCode FROM dBank WHERE Bank = @p0", strName)))
+            Assert.Equal(strName, Wert("SELECT Bank FROM mBank WHERE BankCode = @p0", intCode))
+
+            Dim btnLoeschen = Feld(Of Button)(frm, "BtnDelete1")
+            Feld(Of Label)(frm, "LblBankCode").Text = "2"
+            MitMeldung(Function() btnLoeschen.InvokeOnClick(), meldung)
+            Assert.Contains("Die ersten drei Banken können nicht gelöscht werden!", meldung)
+
+            Feld(Of Label)(frm, "LblBankCode").Text = CStr(intCode)
+            MitMeldung(Function() btnLoeschen.InvokeOnClick(), meldung, DialogResult.Yes)
+            Assert.Contains("definitiv löschen", meldung)
+            Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM dBank WHERE BankCode = @p0", intCode)))
+            Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mBank WHERE BankCode = @p0", intCode)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PLZOrtWahl_ListsThePlacesOfAPostcodeAndHandsBackTheChosenOne()
+        Anmelden()
+        Dim strPLZ As String = CStr(New Random().Next(90000, 99999))
+        Wert("INSERT INTO dPost (PLZ, Ort, Kanton) VALUES (@p0, 'Adorf', 'GR')", strPLZ)
+        Wert("INSERT INTO dPost (PLZ, Ort, Kanton) VALUES (@p0, 'Bdorf', 'GR')", strPLZ)
+        Using frm As New FrmPLZOrtWahl
+            frm.strSQL = "SELECT ID,PLZ,Ort from dPost WHERE PLZ = @PLZ "
+            frm.strPLZ = strPLZ
+            frm.strOrt = ""
+            frm.Show()
+            Assert.Equal(2, frm.DataGridPLZOrt.Rows.Count)
+
+            frm.DataGridPLZOrt.CurrentCell = frm.DataGridPLZOrt.Rows(1).Cells(1)
+            Feld(Of Button)(frm, "BtnOK").PerformClick()
+            Assert.Equal(DialogResult.OK, frm.DialogResult)
+            Assert.Equal("Bdorf", frm.strOrt)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Adressen_AfterSavingTheFormShowsTheSavedAddressAndTheGroupListItsRows()
+        Anmelden()
+        Dim strKey As String = "AS" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+        ' Codes are short (place and letter, e.g. 01K); the search field takes three characters.
+        Dim strCode As String = "9" & Guid.NewGuid.ToString("N").Substring(0, 2).ToUpper
+        Wert("INSERT INTO mAdressenGruppen (Code, Beschreibung, FirmaID) VALUES (@p0, 'Gruppe', @p1)", strCode, gFirma)
+        Using frm As New FrmAdressen
+            frm.Show()
+            Application.DoEvents()
+            frm.FelderNeu()
+            frm.strModeA = "Neu"
+            Feld(Of TextBox)(frm, "TxtSuchschluessel").Text = strKey
+            Feld(Of TextBox)(frm, "TxtName").Text = "Neue Adresse"
+            Assert.True(frm.DatenSpeichern())
+            Application.DoEvents()
+            Assert.Equal(strKey, Feld(Of TextBox)(frm, "TxtSuchschluessel").Text)
+            Assert.Equal("Neue Adresse", Feld(Of TextBox)(frm, "TxtName").Text)
+
+            Feld(Of TabControl)(frm, "TabControl1").SelectedIndex = 6
+            Feld(Of Control)(frm, "TxtSucheCode").Text = strCode
+            Assert.Contains(frm.DataGridAdressenGruppen.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells(1).Value) = strCode)
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FirmaBearbeiten_EverySaveAsksForTheCompanysPlaceAndTheUnregisteredNameSavesNothing()
+        Anmelden()
+        Dim strOrtVorher As Object = Wert("SELECT Ort FROM mFirma2012 WHERE FirmaId = @p0", gFirma)
+        Dim meldung As String = ""
+        gVersionDB = Strings.Right(gSoftware, 4)
+        Using frm As New FrmFirmaBearbeiten
+            ' Read as the form's Load does (the form is not shown: it closes into the main window).
+            frm.GetType().GetMethod("DatenLesen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, Nothing)
+            Assert.Equal("UNREGISTRIETE VERSION", Feld(Of Control)(frm, "txtFirmaName").Text)
+            Feld(Of Control)(frm, "TxtOrt").Text = ""
+            Feld(Of CheckBox)(frm, "cbProjektNrAktiv").Checked = True
+            Dim btnSpeichern1 = Feld(Of Button)(frm, "BtnSpeichern1")
+            MitMeldung(Function() btnSpeichern1.InvokeOnClick(), meldung)
+            Assert.Contains("Bitte Ort für Firma erfassen!", meldung)
+
+            ' The seed company is the unregistered version: its settings stay as they are.
+            Feld(Of Control)(frm, "TxtOrt").Text = "Chur"
+            MitMeldung(Function() btnSpeichern1.InvokeOnClick(), meldung)
+            Assert.Contains("Bitte Firmenname und Lizenz eingeben!", meldung)
+        End Using
+        Assert.Equal(strOrtVorher, Wert("SELECT Ort FROM mFirma2012 WHERE FirmaId = @p0", gFirma))
+    End Sub
+
+End Class
+
+Friend Module Klick
+
+    ''' <summary>Clicks the button as the user does, also when its page is not the one shown.</summary>
+    <Runtime.CompilerServices.Extension>
+    Friend Function InvokeOnClick(btn As Button) As Boolean
+        btn.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(btn, {EventArgs.Empty})
+        Return True
+    End Function
+
+End Module
