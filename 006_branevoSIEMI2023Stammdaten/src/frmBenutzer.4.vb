@@ -284,8 +284,9 @@ Partial Public Class FrmBenutzer
                 intUser9 = FunkStatus("User9", menuId, "SIEMI")
 
                 If menuId > 0 Then
-                    DataGridStatus.Rows.Add(New Object() {menuId, strAnzeige1, strAnzeige2, strAnzeige3, intUser0, intUser1, intUser2, intUser3,
-                        intUser4, intUser5, intUser6, intUser7, intUser8, intUser9})
+                    ' The flags go in as Boolean: Mono's check box cell shows an Integer -1 unticked.
+                    DataGridStatus.Rows.Add(New Object() {menuId, strAnzeige1, strAnzeige2, strAnzeige3, CBool(intUser0), CBool(intUser1), CBool(intUser2), CBool(intUser3),
+                        CBool(intUser4), CBool(intUser5), CBool(intUser6), CBool(intUser7), CBool(intUser8), CBool(intUser9)})
 
                     intZaehler = intZaehler + 1
                 End If
