@@ -12,6 +12,15 @@ VALUES (1, 1, N'UNREGISTRIETE VERSION', 2023, 0, NULL, '01.01.2023', '1', '1', '
 GO
 INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (1, 'Admin', '1')
 INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (2, 'Benutzer', '0')
+INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (3, 'User1', '0')
+INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (4, 'User2', '0')
+INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (5, 'User3', '0')
+INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (6, 'User4', '0')
+INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (7, 'User5', '0')
+INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (8, 'User6', '0')
+INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (9, 'User7', '0')
+INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (10, 'User8', '0')
+INSERT INTO mStatus (StatusId, StatusName, StatusFlag) VALUES (11, 'User9', '0')
 GO
 INSERT INTO mSprache (SpracheId, SpracheName, Status) VALUES (1, 'Deutsch', '0')
 INSERT INTO mSprache (SpracheId, SpracheName, Status) VALUES (2, 'Französisch', '0')

@@ -107,6 +107,31 @@ Public Class StammdatenTests2
         Assert.Equal(strOrtVorher, Wert("SELECT Ort FROM mFirma2012 WHERE FirmaId = @p0", gFirma))
     End Sub
 
+    <Fact>
+    Public Sub Benutzer_TheRightsGridShowsAndSavesTheRightsOfEachUserGroup()
+        Anmelden()
+        Using frm As New FrmBenutzer
+            Dim dg = Feld(Of DataGridView)(frm, "DataGridStatus")
+            Dim fuellen = frm.GetType().GetMethod("PopulateStatusGrid", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            fuellen.Invoke(frm, Nothing)
+            Assert.True(dg.Rows.Count > 0)
+            ' The Admin column is always ticked.
+            Assert.Equal(True, dg.Rows(0).Cells(4).FormattedValue)
+
+            ' User2 (column 6) gets the first menu, User1 (column 5) loses it.
+            dg.Rows(0).Cells(5).Value = False
+            dg.Rows(0).Cells(6).Value = True
+            Assert.True(frm.DatenStatusSpeichern())
+            Dim intMenu As Integer = CInt(dg.Rows(0).Cells(0).Value)
+            Assert.Equal("1", Wert("SELECT StatusFlag FROM mStatusFunktion2 WHERE StatusId = @p0 AND MenuId = @p1", StatusIdLesen("User2"), intMenu))
+            Assert.Equal("0", Wert("SELECT StatusFlag FROM mStatusFunktion2 WHERE StatusId = @p0 AND MenuId = @p1", StatusIdLesen("User1"), intMenu))
+
+            fuellen.Invoke(frm, Nothing)
+            Assert.Equal(True, dg.Rows(0).Cells(6).FormattedValue)
+            Assert.Equal(False, dg.Rows(0).Cells(5).FormattedValue)
+        End Using
+    End Sub
+
 End Class
 
 Friend Module Klick
