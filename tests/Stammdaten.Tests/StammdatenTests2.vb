@@ -132,6 +132,35 @@ Public Class StammdatenTests2
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PendenzArten_SavesATaskTypeRefusesAnEmptyOrTakenNameAndDeletesIt()
+        Anmelden()
+        Dim strArt As String = "Art " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim meldung As String = ""
+        Using frm As New FrmPendenzArten
+            Dim btnNeu = Feld(Of Button)(frm, "BtnNeu1")
+            btnNeu.InvokeOnClick()
+            MitMeldung(Function() btnNeu.InvokeOnClick(), meldung)
+            Assert.Contains("Bitte Pendenzart erfassen!", meldung)
+
+            Feld(Of Control)(frm, "TxtPendenzArt").Text = strArt
+            btnNeu.InvokeOnClick()
+            Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mPendenzArten WHERE Art = @p0", strArt)))
+            Assert.Equal("Neu", btnNeu.Text)
+
+            btnNeu.InvokeOnClick()
+            Feld(Of Control)(frm, "TxtPendenzArt").Text = strArt
+            MitMeldung(Function() btnNeu.InvokeOnClick(), meldung)
+            Assert.Contains("Pendenzart bereits vorhanden!", meldung)
+
+            Feld(Of Button)(frm, "BtnClose1").InvokeOnClick()
+            Feld(Of Control)(frm, "TxtPendenzArt").Text = strArt
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnDelete1").InvokeOnClick(), meldung, DialogResult.Yes)
+            Assert.Contains("wirklich löschen", meldung)
+        End Using
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mPendenzArten WHERE Art = @p0", strArt)))
+    End Sub
+
 End Class
 
 Friend Module Klick
