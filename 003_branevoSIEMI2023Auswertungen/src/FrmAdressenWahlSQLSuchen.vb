@@ -186,8 +186,9 @@ L1:
             dt = New DataTable
             dt.Locale = System.Globalization.CultureInfo.InvariantCulture
 
-            DataGridSQLSuchen.DataSource = dt
             i = da.Fill(dt)
+            ' Bound once filled: Mono's grid makes no columns for a table that gets them after binding.
+            DataGridSQLSuchen.DataSource = dt
 
             If i = 0 Then
                 ToolStripStatusLabel2.Text = "Keine Einträge gefunden"

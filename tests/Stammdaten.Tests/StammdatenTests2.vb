@@ -161,6 +161,28 @@ Public Class StammdatenTests2
         Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mPendenzArten WHERE Art = @p0", strArt)))
     End Sub
 
+    <Fact>
+    Public Sub AdressenWahlSQLSuchen_ListsTheSavedQueriesOfTheWindowAndHandsBackTheChosenOne()
+        Anmelden()
+        Dim strFenster As String = "Fenster" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Wert("INSERT INTO mFunktionen (Bezeichnung, Text, Fenster) VALUES ('A-Abfrage', 'SELECT 1', @p0)", strFenster)
+        Wert("INSERT INTO mFunktionen (Bezeichnung, Text, Fenster) VALUES ('B-Abfrage', 'SELECT 2', @p0)", strFenster)
+        ' The chooser's copy in the evaluations part is the one built; the program reaches it there.
+        Dim typ As Type = Reflection.Assembly.Load("branevo.SIEMI2023.Auswertungen").GetType("branevo.SIEMI2023.Auswertungen.FrmAdressenWahlSQLSuchen")
+        Using frm As Form = CType(Activator.CreateInstance(typ), Form)
+            typ.GetField("strFenster").SetValue(frm, strFenster)
+            frm.Show()
+            Dim dg = CType(typ.GetField("DataGridSQLSuchen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), DataGridView)
+            Assert.Equal(2, dg.Rows.Count)
+
+            dg.CurrentCell = dg.Rows(1).Cells(1)
+            Feld(Of Button)(frm, "BtnOK").InvokeOnClick()
+            Assert.Equal(DialogResult.OK, frm.DialogResult)
+            Assert.Equal("B-Abfrage", typ.GetField("strSQLSuchen").GetValue(frm))
+            Assert.Equal("SELECT 2", typ.GetField("strSQLText").GetValue(frm))
+        End Using
+    End Sub
+
 End Class
 
 Friend Module Klick
