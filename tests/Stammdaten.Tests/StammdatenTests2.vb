@@ -41,6 +41,7 @@ Public Class StammdatenTests2
     Public Sub PLZOrtWahl_ListsThePlacesOfAPostcodeAndHandsBackTheChosenOne()
         Anmelden()
         Dim strPLZ As String = CStr(New Random().Next(90000, 99999))
+        Wert("DELETE FROM dPost WHERE PLZ = @p0", strPLZ)
         Wert("INSERT INTO dPost (PLZ, Ort, Kanton) VALUES (@p0, 'Adorf', 'GR')", strPLZ)
         Wert("INSERT INTO dPost (PLZ, Ort, Kanton) VALUES (@p0, 'Bdorf', 'GR')", strPLZ)
         Using frm As New FrmPLZOrtWahl
