@@ -87,7 +87,8 @@ namespace Infragistics.Win.UltraWinGrid
             View.KeyDown += (s, e) => OnKeyDown(e);
             View.KeyUp += (s, e) => OnKeyUp(e);
             View.KeyPress += (s, e) => OnKeyPress(e);
-            View.SelectionChanged += (s, e) => AfterSelectChange?.Invoke(this, new AfterSelectChangeEventArgs());
+            // The grid view selects its first row again when it is bound; the control reports only other changes.
+            View.SelectionChanged += (s, e) => { if (rebinding == 0) AfterSelectChange?.Invoke(this, new AfterSelectChangeEventArgs()); };
             View.Sorted += (s, e) => { if (!SortingByCode) AfterSortChange?.Invoke(this, new BandEventArgs(DisplayLayout.Bands[0])); };
             View.ColumnWidthChanged += (s, e) => AfterColPosChanged?.Invoke(this, new AfterColPosChangedEventArgs(GetColumn(e.Column)));
             View.ColumnDisplayIndexChanged += (s, e) => AfterColPosChanged?.Invoke(this, new AfterColPosChangedEventArgs(GetColumn(e.Column)));
@@ -129,9 +130,7 @@ namespace Infragistics.Win.UltraWinGrid
         {
             if (BindingContext == null) BindingContext = new BindingContext();
             DisplayLayout.Bands[0].SortedColumns.Reset();
-            View.DataSource = null;
-            View.DataSource = dataSource;
-            if (View.DataMember != DataMember) View.DataMember = DataMember;
+            Rebind();
             WatchList();
             DisplayLayout.ApplyToColumns();
         }
@@ -153,10 +152,20 @@ namespace Infragistics.Win.UltraWinGrid
                 || e.ListChangedType == ListChangedType.PropertyDescriptorChanged
                 || (e.ListChangedType == ListChangedType.Reset && ListBindingHelper.GetListItemProperties(sender).Count != View.Columns.Count);
             if (!columnsChanged || !View.AutoGenerateColumns) return;
-            View.DataSource = null;
-            View.DataSource = dataSource;
-            if (View.DataMember != DataMember) View.DataMember = DataMember;
+            Rebind();
             DisplayLayout.ApplyToColumns();
+        }
+        private int rebinding;
+        private void Rebind()
+        {
+            rebinding++;
+            try
+            {
+                View.DataSource = null;
+                View.DataSource = dataSource;
+                if (View.DataMember != DataMember) View.DataMember = DataMember;
+            }
+            finally { rebinding--; }
         }
 
         public UltraGridRow ActiveRow
