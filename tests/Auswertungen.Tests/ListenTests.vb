@@ -182,6 +182,13 @@ Partial Public Class AuswertungenTests
 
             ListenFeld(Of CheckBox)(frm, "CbAdressgruppen1oder").Checked = True
             Assert.Equal({"LIS-A", "LIS-B", "LIS-C"}, ListenSpalte(ListeAuswerten(haupt, frm, strMeldung), "Suchschluessel").OrderBy(Function(s) s).ToArray())
+
+            ' Customers "and not" suppliers (the second group set).
+            ListenFeld(Of ListBox)(frm, "LbAdressgruppen").Items.Clear()
+            ListenFeld(Of ListBox)(frm, "LbAdressgruppen").Items.Add("01A" & vbTab & "Kunden")
+            ListenFeld(Of ListBox)(frm, "LbAdressgruppen2").Items.Add("02B" & vbTab & "Lieferanten")
+            ListenFeld(Of RadioButton)(frm, "Rbundnicht1").Checked = True
+            Assert.Equal({"LIS-A"}, ListenSpalte(ListeAuswerten(haupt, frm, strMeldung), "Suchschluessel"))
         End Using
     End Sub
 
