@@ -10,29 +10,6 @@ Imports branevo.SIEMI2023.Common.ModuleVariablen
 ''' </summary>
 Partial Public Class AuswertungenTests
 
-    ' The main window the forms run in (MDI parent, notified through IFormAction).
-    Private Class ListenFenster
-        Inherits Form
-        Implements IFormAction
-        Public Sub New()
-            IsMdiContainer = True
-        End Sub
-        Public Sub MdiFensterDarstellen(strFenster As String) Implements IFormAction.MdiFensterDarstellen
-        End Sub
-        Public Sub RapportErfassungAnzeigen() Implements IFormAction.RapportErfassungAnzeigen
-        End Sub
-        Public Sub PendenzenListeAnzeigen() Implements IFormAction.PendenzenListeAnzeigen
-        End Sub
-        Public Sub Zugriffsrechte() Implements IFormAction.Zugriffsrechte
-        End Sub
-        Public Sub AnzeigeAktuallisieren() Implements IFormAction.AnzeigeAktuallisieren
-        End Sub
-        Public Sub AnzeigeSchnittstelle() Implements IFormAction.AnzeigeSchnittstelle
-        End Sub
-        Public Sub AnzeigeFarbe() Implements IFormAction.AnzeigeFarbe
-        End Sub
-    End Class
-
     ''' <summary>Addresses, staff, projects, services and groups of the list tests.</summary>
     Private Shared Sub ListenDaten()
         ' The report projects are found beside the documents folder: 007_SIEMI2023/src/Auswertungen.
@@ -76,7 +53,7 @@ Partial Public Class AuswertungenTests
     ''' Clicks OK on the evaluation form; returns the preview of the viewer it opened ("" when none)
     ''' and in strMeldung the text of a message box it showed.
     ''' </summary>
-    Private Shared Function ListeAuswerten(haupt As ListenFenster, frm As Form, ByRef strMeldung As String) As String
+    Private Shared Function ListeAuswerten(haupt As Hauptfenster, frm As Form, ByRef strMeldung As String) As String
         Dim vorher = haupt.MdiChildren.OfType(Of FrmViewControlLL)().ToList()
         Dim text As String = ""
         Dim timer As New Timer With {.Interval = 200}
@@ -125,7 +102,7 @@ Partial Public Class AuswertungenTests
         Return zeilen.Skip(1).Select(Function(z) z(i)).ToArray()
     End Function
 
-    Private Shared Function ListenForm(Of T As {Form, New})(haupt As ListenFenster) As T
+    Private Shared Function ListenForm(Of T As {Form, New})(haupt As Hauptfenster) As T
         Dim frm As New T With {.MdiParent = haupt}
         frm.Show()
         Application.DoEvents()
@@ -136,7 +113,7 @@ Partial Public Class AuswertungenTests
     Public Sub Adressliste_BereichOhneGesperrteUndUmgekehrtMeldung()
         ListenDaten()
         Dim strMeldung As String = ""
-        Using haupt As New ListenFenster
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm = ListenForm(Of FrmAusStaAdr)(haupt)
             ' The range boxes offer the search keys of the addresses.
@@ -165,7 +142,7 @@ Partial Public Class AuswertungenTests
     Public Sub Adressliste_GruppenUndOderVerknuepft()
         ListenDaten()
         Dim strMeldung As String = ""
-        Using haupt As New ListenFenster
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm = ListenForm(Of FrmAusStaAdr)(haupt)
             ListenFeld(Of RadioButton)(frm, "RbListeTelefon").Checked = True
@@ -196,7 +173,7 @@ Partial Public Class AuswertungenTests
     Public Sub Adressliste_UnteradressenUndGeburtstageMitPartner()
         ListenDaten()
         Dim strMeldung As String = ""
-        Using haupt As New ListenFenster
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm = ListenForm(Of FrmAusStaAdr)(haupt)
             ListenFeld(Of CheckBox)(frm, "CbMitGesp").Checked = False
@@ -227,7 +204,7 @@ Partial Public Class AuswertungenTests
         ListenDaten()
         Dim strMeldung As String = ""
         Dim bolOffen As Boolean
-        Using haupt As New ListenFenster
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm = ListenForm(Of FrmAusStaAdr)(haupt)
             ListenFeld(Of CheckBox)(frm, "CbMitGesp").Checked = False
@@ -270,7 +247,7 @@ Partial Public Class AuswertungenTests
     Public Sub Mitarbeiterliste_AbteilungGesperrteUndBereich()
         ListenDaten()
         Dim strMeldung As String = ""
-        Using haupt As New ListenFenster
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm = ListenForm(Of FrmAusStaMit)(haupt)
             ListenFeld(Of RadioButton)(frm, "RbDetail").Checked = True
@@ -301,7 +278,7 @@ Partial Public Class AuswertungenTests
     Public Sub Projektliste_EroeffnungInklusiveGesperrteUndLetzterRapport()
         ListenDaten()
         Dim strMeldung As String = ""
-        Using haupt As New ListenFenster
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm = ListenForm(Of FrmAusStaPro)(haupt)
             ListenFeld(Of RadioButton)(frm, "RbUeberRap").Checked = True
@@ -336,7 +313,7 @@ Partial Public Class AuswertungenTests
     Public Sub Leistungsliste_CodebereichOhneGesperrte()
         ListenDaten()
         Dim strMeldung As String = ""
-        Using haupt As New ListenFenster
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm = ListenForm(Of FrmAusStaLeistung)(haupt)
             ListenFeld(Of RadioButton)(frm, "RbStdAnsaetze").Checked = True
@@ -361,7 +338,7 @@ Partial Public Class AuswertungenTests
     Public Sub Leistungsgruppenliste_LeistungenDerGruppenImBereich()
         ListenDaten()
         Dim strMeldung As String = ""
-        Using haupt As New ListenFenster
+        Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm = ListenForm(Of FrmAusStaLeistungsGruppen)(haupt)
             ListenFeld(Of Control)(frm, "CmbVonLstGru").Text = "LIS-Gruppe A"
