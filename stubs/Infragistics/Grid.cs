@@ -87,8 +87,13 @@ namespace Infragistics.Win.UltraWinGrid
             View.KeyDown += (s, e) => OnKeyDown(e);
             View.KeyUp += (s, e) => OnKeyUp(e);
             View.KeyPress += (s, e) => OnKeyPress(e);
-            // The grid view selects its first row again when it is bound; the control reports only other changes.
-            View.SelectionChanged += (s, e) => { if (rebinding == 0) AfterSelectChange?.Invoke(this, new AfterSelectChangeEventArgs()); };
+            // The grid view selects its first row again when it is bound or sorted; the control reports only other changes.
+            // While a row is made active, the grid view reports before its current row has moved: reported once it has.
+            View.SelectionChanged += (s, e) =>
+            {
+                if (Rebinding > 0) return;
+                if (activating > 0) selectionMoved = true; else AfterSelectChange?.Invoke(this, new AfterSelectChangeEventArgs());
+            };
             View.Sorted += (s, e) => { if (!SortingByCode) AfterSortChange?.Invoke(this, new BandEventArgs(DisplayLayout.Bands[0])); };
             View.ColumnWidthChanged += (s, e) => AfterColPosChanged?.Invoke(this, new AfterColPosChangedEventArgs(GetColumn(e.Column)));
             View.ColumnDisplayIndexChanged += (s, e) => AfterColPosChanged?.Invoke(this, new AfterColPosChangedEventArgs(GetColumn(e.Column)));
@@ -155,17 +160,32 @@ namespace Infragistics.Win.UltraWinGrid
             Rebind();
             DisplayLayout.ApplyToColumns();
         }
-        private int rebinding;
+        internal int Rebinding;
         private void Rebind()
         {
-            rebinding++;
+            Rebinding++;
             try
             {
                 View.DataSource = null;
                 View.DataSource = dataSource;
                 if (View.DataMember != DataMember) View.DataMember = DataMember;
             }
-            finally { rebinding--; }
+            finally { Rebinding--; }
+        }
+
+        private int activating;
+        private bool selectionMoved;
+        /// <summary>Makes the cell current; a selection that moves with it is reported with the new active row.</summary>
+        internal void MakeCurrent(DataGridViewCell cell)
+        {
+            activating++;
+            try { View.CurrentCell = cell; }
+            finally { activating--; }
+            if (activating == 0 && selectionMoved)
+            {
+                selectionMoved = false;
+                AfterSelectChange?.Invoke(this, new AfterSelectChangeEventArgs());
+            }
         }
 
         public UltraGridRow ActiveRow
@@ -182,6 +202,8 @@ namespace Infragistics.Win.UltraWinGrid
         internal UltraGridColumn GetColumn(DataGridViewColumn c) { return columns.GetValue(c, x => new UltraGridColumn(this, x)); }
 
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); View.Focus(); }
+        /// <summary>The grid view drops its rows when it is disposed: not a selection change.</summary>
+        protected override void Dispose(bool disposing) { Rebinding++; base.Dispose(disposing); }
         protected override void OnEnabledChanged(EventArgs e) { base.OnEnabledChanged(e); View.Enabled = Enabled; }
         public void BeginInit() { }
         public void EndInit() { }
@@ -352,6 +374,7 @@ namespace Infragistics.Win.UltraWinGrid
             var v = grid.View;
             if (v.DataSource == null) return;
             grid.SortingByCode = true;
+            grid.Rebinding++;
             try
             {
                 DataView dv = null;
@@ -369,7 +392,7 @@ namespace Infragistics.Win.UltraWinGrid
                     v.Sort(list[0].Column, descending[0] ? ListSortDirection.Descending : ListSortDirection.Ascending);
             }
             catch (InvalidOperationException) { }
-            finally { grid.SortingByCode = false; }
+            finally { grid.SortingByCode = false; grid.Rebinding--; }
         }
         public IEnumerator GetEnumerator() { Prune(); return list.GetEnumerator(); }
     }
@@ -504,7 +527,7 @@ namespace Infragistics.Win.UltraWinGrid
         public bool Activate()
         {
             foreach (DataGridViewCell c in Row.Cells)
-                if (c.Visible) { grid.View.CurrentCell = c; return true; }
+                if (c.Visible) { grid.MakeCurrent(c); return true; }
             return false;
         }
         public void Refresh() { grid.View.InvalidateRow(Row.Index); }
@@ -541,7 +564,7 @@ namespace Infragistics.Win.UltraWinGrid
             }
         }
         public Activation Activation { get { return Cell.ReadOnly ? Activation.NoEdit : Activation.AllowEdit; } set { Cell.ReadOnly = value != Activation.AllowEdit; } }
-        public bool Activate() { Row.Grid.View.CurrentCell = Cell; return true; }
+        public bool Activate() { Row.Grid.MakeCurrent(Cell); return true; }
     }
 
     /// <summary>What is selected in the grid.</summary>

@@ -184,6 +184,48 @@ Public Class StammdatenTests2
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Mitarbeiter_AfterSavingANewEmployeeTheDetailPageShowsTheSavedOne()
+        Anmelden()
+        Dim strKurzz As String = "M" & New Random().Next(1000, 9999).ToString()
+        Dim strGezeigt As String = "", strZeile As String = ""
+        ' The unregistered company's licence message may come with each employee read.
+        NurMeldungenSchliessen(Sub()
+                                   Using frm As New FrmMitarbeiter
+                                       frm.Show()
+                                       Application.DoEvents()
+                                       Feld(Of TabControl)(frm, "TabControl1").SelectedIndex = 1
+                                       Dim btnNeu = Feld(Of Button)(frm, "BtnNeu1")
+                                       btnNeu.InvokeOnClick()
+                                       Feld(Of Control)(frm, "TxtKurzzeichen").Text = strKurzz
+                                       ' The address as "Adresse wählen" hands it back.
+                                       frm.GetType().GetField("intAdressenId", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, 1)
+                                       btnNeu.InvokeOnClick()
+                                       Application.DoEvents()
+                                       strGezeigt = Feld(Of Control)(frm, "TxtKurzzeichen").Text
+                                       Dim grid = CType(frm.GetType().GetField("DataGridMitarbeiter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), Infragistics.Win.UltraWinGrid.UltraGrid)
+                                       strZeile = CStr(grid.ActiveRow.Cells(2).Value)
+                                       frm.Close()
+                                   End Using
+                               End Sub)
+        Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mMitarbeiter WHERE Kurzzeichen = @p0", strKurzz)))
+        Assert.Equal(strKurzz, strGezeigt)
+        Assert.Equal(strKurzz, strZeile)
+    End Sub
+
+    ''' <summary>Runs aufruf and closes each message box it shows (the form itself stays open).</summary>
+    Private Shared Sub NurMeldungenSchliessen(aufruf As Action)
+        Using timer As New Timer With {.Interval = 300}
+            AddHandler timer.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                           If f.GetType().Name = "MessageBoxForm" Then f.Close()
+                                       Next
+                                   End Sub
+            timer.Start()
+            aufruf()
+        End Using
+    End Sub
+
 End Class
 
 Friend Module Klick
