@@ -205,7 +205,6 @@ Public Class StammdatenTests2
                                        strGezeigt = Feld(Of Control)(frm, "TxtKurzzeichen").Text
                                        Dim grid = CType(frm.GetType().GetField("DataGridMitarbeiter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), Infragistics.Win.UltraWinGrid.UltraGrid)
                                        strZeile = CStr(grid.ActiveRow.Cells(2).Value)
-                                       frm.Close()
                                    End Using
                                End Sub)
         Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mMitarbeiter WHERE Kurzzeichen = @p0", strKurzz)))
