@@ -9,17 +9,7 @@ Partial Public Class FrmAdmin
     ''' addresses in search-key order from TxtAdrSageId on (FAdressenId).
     ''' </summary>
     Private Sub BtnAdrId_Click(sender As Object, e As EventArgs) Handles BtnAdrId.Click
-        Dim lstIds As List(Of Integer) = IdsLesen("SELECT AdressenId FROM mAdressen WHERE FirmaId = @FirmaId ORDER BY Suchschluessel")
-        Dim intNr As Integer = CInt(TxtAdrSageId.Value)
-        If intNr <= 0 Then
-            MsgBox("Bitte die erste Nummer eingeben!", MsgBoxStyle.Exclamation, "SIEMI")
-            Exit Sub
-        End If
-        For Each intId As Integer In lstIds
-            UpdateAdressId(intId, intNr)
-            intNr += 1
-        Next
-        TxtInfo2.Text = lstIds.Count & " Adressen nummeriert."
+        Nummerieren("SELECT AdressenId FROM mAdressen WHERE FirmaId = @FirmaId ORDER BY Suchschluessel", CInt(TxtAdrSageId.Value), AddressOf UpdateAdressId, " Adressen nummeriert.")
     End Sub
 
     ''' <summary>
@@ -27,17 +17,21 @@ Partial Public Class FrmAdmin
     ''' projects in code order from TxtPKNr on (PersonenKonto).
     ''' </summary>
     Private Sub BtnPKNr_Click(sender As Object, e As EventArgs) Handles BtnPKNr.Click
-        Dim lstIds As List(Of Integer) = IdsLesen("SELECT ProjekteId FROM mProjekte WHERE FirmaId = @FirmaId ORDER BY ProjekteCode")
-        Dim intNr As Integer = CInt(TxtPKNr.Value)
+        Nummerieren("SELECT ProjekteId FROM mProjekte WHERE FirmaId = @FirmaId ORDER BY ProjekteCode", CInt(TxtPKNr.Value), AddressOf UpdatePersKonto, " Projekte nummeriert.")
+    End Sub
+
+    ''' <summary>Gives the rows that strSql lists the numbers from intNr on, in its order.</summary>
+    Private Sub Nummerieren(strSql As String, intNr As Integer, schreiben As Action(Of Integer, Integer), strText As String)
+        Dim lstIds As List(Of Integer) = IdsLesen(strSql)
         If intNr <= 0 Then
             MsgBox("Bitte die erste Nummer eingeben!", MsgBoxStyle.Exclamation, "SIEMI")
             Exit Sub
         End If
         For Each intId As Integer In lstIds
-            UpdatePersKonto(intId, intNr)
+            schreiben(intId, intNr)
             intNr += 1
         Next
-        TxtInfo2.Text = lstIds.Count & " Projekte nummeriert."
+        TxtInfo2.Text = lstIds.Count & strText
     End Sub
 
     ''' <summary>
