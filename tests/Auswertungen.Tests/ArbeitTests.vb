@@ -56,49 +56,13 @@ Partial Public Class AuswertungenTests
             frm.Show()
             Application.DoEvents()
             einstellen(frm)
-            strMeldung = Meldung(Sub() CObj(frm.Controls.Find("BtnOK", True)(0)).PerformClick())
+            strMeldung = Meldungen(Sub() CObj(frm.Controls.Find("BtnOK", True)(0)).PerformClick())
             Application.DoEvents()
             Dim viewer As FrmViewControlLL = haupt.MdiChildren.OfType(Of FrmViewControlLL)().SingleOrDefault()
             If viewer Is Nothing Then Return ""
             Dim vorschau As Object = viewer.Controls.Find("ListLabelPreviewControl1", True)(0)
             Return File.ReadAllText(CStr(vorschau.FileName).Replace("\"c, Path.DirectorySeparatorChar))
         End Using
-    End Function
-
-    ''' <summary>Runs aufruf, closing the message boxes it shows; hands back their texts.</summary>
-    Private Shared Function Meldung(aufruf As Action) As String
-        Dim strText As String = ""
-        Dim timer As New Timer With {.Interval = 200}
-        AddHandler timer.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().DeclaringType Is GetType(MessageBox)).ToList()
-                                       For Each fi In f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(x) x.FieldType Is GetType(String))
-                                           strText &= CStr(fi.GetValue(f)) & "|"
-                                       Next
-                                       f.Close()
-                                   Next
-                               End Sub
-        timer.Start()
-        Try
-            aufruf()
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-        Return strText
-    End Function
-
-    ''' <summary>The rows of the preview's table, each as column name to value.</summary>
-    Private Shared Function Zeilen(strVorschau As String) As List(Of Dictionary(Of String, String))
-        Dim astrZeilen() As String = strVorschau.Split({vbCrLf, vbLf}, StringSplitOptions.None)
-        Dim i As Integer = Array.FindIndex(astrZeilen, Function(s) s.StartsWith("Table: "))
-        Dim liste As New List(Of Dictionary(Of String, String))
-        If i < 0 Then Return liste
-        Dim astrSpalten() As String = astrZeilen(i + 1).Trim.Split(ControlChars.Tab)
-        For Each strZeile As String In astrZeilen.Skip(i + 2).TakeWhile(Function(s) s.StartsWith("  "))
-            Dim astrWerte() As String = strZeile.Substring(2).Split(ControlChars.Tab)
-            liste.Add(Enumerable.Range(0, astrSpalten.Length).ToDictionary(Function(k) astrSpalten(k), Function(k) If(k < astrWerte.Length, astrWerte(k), "")))
-        Next
-        Return liste
     End Function
 
     Private Shared Sub Bereich(frm As Form, strVonPro As String, strBisPro As String, strVonMit As String, strBisMit As String, datVon As Date, datBis As Date)
@@ -162,9 +126,9 @@ Partial Public Class AuswertungenTests
             frm.TxtRapZusatz.Text = ""
             ' A reversed period finds no reports, a reversed project range no projects.
             Bereich(frm, "W23P1", "W23P3", "W23A", "W23B", #12/31/2023#, #1/1/2023#)
-            Assert.Contains("Keine Daten vorhanden!", Meldung(Sub() Assert.Null(frm.ArbeitsstatistikLesen(""))))
+            Assert.Contains("Keine Daten vorhanden!", Meldungen(Sub() Assert.Null(frm.ArbeitsstatistikLesen(""))))
             Bereich(frm, "W23P3", "W23P1", "W23A", "W23B", #1/1/2023#, #12/31/2023#)
-            Assert.Contains("Keine Daten zu den gewählten Kriterien gefunden!", Meldung(Sub() Assert.Null(frm.ArbeitsstatistikLesen(""))))
+            Assert.Contains("Keine Daten zu den gewählten Kriterien gefunden!", Meldungen(Sub() Assert.Null(frm.ArbeitsstatistikLesen(""))))
             frm.Close()
         End Using
     End Sub

@@ -48,6 +48,51 @@ Public Class AuswertungenTests
         End Sub
     End Class
 
+    ''' <summary>
+    ''' The rows of a table in a preview (the first, or the one named strTabelle), each as column
+    ''' name to value.
+    ''' </summary>
+    Private Shared Function Zeilen(strVorschau As String, Optional strTabelle As String = "") As List(Of Dictionary(Of String, String))
+        Dim astrZeilen() As String = strVorschau.Replace(vbCr, "").Split(ChrW(10))
+        Dim i As Integer = Array.FindIndex(astrZeilen, Function(s) s.StartsWith("Table: " & strTabelle))
+        Dim liste As New List(Of Dictionary(Of String, String))
+        If i < 0 Then Return liste
+        Dim astrSpalten() As String = astrZeilen(i + 1).Substring(2).Split(ControlChars.Tab)
+        For Each strZeile As String In astrZeilen.Skip(i + 2).TakeWhile(Function(s) s.StartsWith("  "))
+            Dim astrWerte() As String = strZeile.Substring(2).Split(ControlChars.Tab)
+            liste.Add(Enumerable.Range(0, astrSpalten.Length).ToDictionary(Function(k) astrSpalten(k), Function(k) If(k < astrWerte.Length, astrWerte(k), "")))
+        Next
+        Return liste
+    End Function
+
+    ''' <summary>The value of a report variable in a preview.</summary>
+    Private Shared Function Variable(strVorschau As String, strName As String) As String
+        Return strVorschau.Split(vbLf(0)).Select(Function(z) z.TrimEnd(vbCr(0))).First(Function(z) z.StartsWith("  " & strName & " = ")).Substring(strName.Length + 5)
+    End Function
+
+    ''' <summary>Runs aufruf, closing the message boxes it shows; hands back their texts.</summary>
+    Private Shared Function Meldungen(aufruf As Action) As String
+        Dim strText As String = ""
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                       If fld IsNot Nothing Then
+                                           strText &= CStr(fld.GetValue(f)) & "|"
+                                           f.Close()
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            aufruf()
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+        Return strText
+    End Function
+
     Private Shared Sub Sql(ParamArray astrSql() As String)
         Using cn As New SqlConnection(myConnectionString)
             cn.Open()

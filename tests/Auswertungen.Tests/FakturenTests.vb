@@ -72,29 +72,6 @@ Partial Public Class AuswertungenTests
         FakSql("UPDATE mFirma2012 SET PfadDokumente = @p0", strBasis.Replace("/", "\") & "\Dokumente\")
     End Sub
 
-    ''' <summary>Runs the call, closing the message boxes it opens; returns their texts.</summary>
-    Private Shared Function FakMeldungen(aufruf As Action) As String
-        Dim strText As String = ""
-        Dim timer As New Timer With {.Interval = 200}
-        AddHandler timer.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                       If fld IsNot Nothing Then
-                                           strText &= CStr(fld.GetValue(f)) & "|"
-                                           f.Close()
-                                       End If
-                                   Next
-                               End Sub
-        timer.Start()
-        Try
-            aufruf()
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-        Return strText
-    End Function
-
     ''' <summary>
     ''' Clicks OK and returns the text the viewer shows (variables and the rows of every table),
     ''' or the messages shown instead when no viewer opens.
@@ -103,7 +80,7 @@ Partial Public Class AuswertungenTests
         For Each f As Form In haupt.MdiChildren
             If f.GetType().Name.StartsWith("FrmViewControlLL") Then f.Close()
         Next
-        Dim strMeldung As String = FakMeldungen(Sub() btnOK.GetType().GetMethod("PerformClick").Invoke(btnOK, Nothing))
+        Dim strMeldung As String = Meldungen(Sub() btnOK.GetType().GetMethod("PerformClick").Invoke(btnOK, Nothing))
         Dim viewer As Form = haupt.MdiChildren.LastOrDefault(Function(f) f.GetType().Name.StartsWith("FrmViewControlLL"))
         If viewer Is Nothing Then Return "Meldung: " & strMeldung
         Dim vorschau As Object = FakSteuerelemente(viewer).First(Function(c) c.GetType().Name = "ListLabelPreviewControl")
@@ -134,19 +111,13 @@ Partial Public Class AuswertungenTests
         Next
         Return zeilen
     End Function
-
-    Private Shared Function FakVariable(strText As String, strName As String) As String
-        Dim strZeile As String = strText.Replace(vbCr, "").Split(vbLf(0)).First(Function(z) z.StartsWith("  " & strName & " = "))
-        Return strZeile.Substring(strName.Length + 5)
-    End Function
-
     <Fact>
     Public Sub UebersichtOffeneLeistungen_SummenProProjektImZeitbereich()
         FakDaten()
         Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm As New FrmAusFakUeOffeneLeistungen With {.MdiParent = haupt}
-            FakMeldungen(Sub() frm.Show())
+            Meldungen(Sub() frm.Show())
             frm.CmbVonPro.Text = "FAKA"
             frm.CmbBisPro.Text = "FAKC"
             frm.DtpVonDat.Value = #3/1/2026#
@@ -209,7 +180,7 @@ Partial Public Class AuswertungenTests
             gUeBisDat = #3/31/2026#
             gAuswahl = ""
             Dim frm As New FrmAusFakDetOffeneLeistungen With {.MdiParent = haupt}
-            FakMeldungen(Sub() frm.Show())
+            Meldungen(Sub() frm.Show())
             Assert.Equal("FAKA", frm.CmbBisPro.Text)
             Assert.Equal(#3/1/2026#, CDate(frm.DtpVonDat.Value))
             Assert.Equal(#3/31/2026#, CDate(frm.DtpBisDat.Value))
@@ -229,8 +200,8 @@ Partial Public Class AuswertungenTests
             Assert.Equal(-20, betrag(700322))    ' deductions and advances subtracted
             Assert.Equal(-500, betrag(822001))
             Assert.Equal(100, betrag(922001))
-            Assert.Equal(3, CDbl(FakVariable(strText, "TotalAnzahl")))
-            Assert.Equal(637.5, CDbl(FakVariable(strText, "TotalBetrag")))   ' without the advance
+            Assert.Equal(3, CDbl(Variable(strText, "TotalAnzahl")))
+            Assert.Equal(637.5, CDbl(Variable(strText, "TotalBetrag")))   ' without the advance
 
             ' The detail lists the open reports of the period, both ends included.
             frm.RbDetail.Checked = True
@@ -254,7 +225,7 @@ Partial Public Class AuswertungenTests
         Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm As New FrmAusFakUe With {.MdiParent = haupt}
-            FakMeldungen(Sub() frm.Show())
+            Meldungen(Sub() frm.Show())
             frm.CmbVonPro.Text = "FAKA"
             frm.CmbBisPro.Text = "FAKC"
             frm.DtpVonDat.Value = #3/1/2026#
@@ -308,7 +279,7 @@ Partial Public Class AuswertungenTests
         Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm As New FrmAusFakUe With {.MdiParent = haupt}
-            FakMeldungen(Sub() frm.Show())
+            Meldungen(Sub() frm.Show())
             Dim timer As New Timer With {.Interval = 200}
             AddHandler timer.Tick, Sub()
                                        Dim dlg = Application.OpenForms.OfType(Of FrmAdressenWahlSQLSuchen).FirstOrDefault()
@@ -344,7 +315,7 @@ Partial Public Class AuswertungenTests
             gWoher = "FrmFakturenBearbeiten"
             gUeFakpNr = 22001
             Dim frm As New FrmAusFakDetZuFak With {.MdiParent = haupt}
-            FakMeldungen(Sub() frm.Show())
+            Meldungen(Sub() frm.Show())
             Assert.Equal(22001, CInt(frm.UneBisFakNr.Value))
             frm.RbMandantenliste.Checked = True
             frm.CbOhne9000.Checked = False
@@ -365,7 +336,7 @@ Partial Public Class AuswertungenTests
         Using haupt As New Hauptfenster
             haupt.Show()
             Dim frm As New FrmAusFakMahn With {.MdiParent = haupt}
-            FakMeldungen(Sub() frm.Show())
+            Meldungen(Sub() frm.Show())
             frm.DtpVonDat.Value = #4/30/2026#
             frm.CmbAbteilung.Text = "FAKABT"
             frm.CmbExport.Text = ""

@@ -89,17 +89,9 @@ Partial Public Class AuswertungenTests
         Return Nothing
     End Function
 
-    ''' <summary>The value of a report variable in a preview.</summary>
-    Private Shared Function ListenVariable(strVorschau As String, strName As String) As String
-        Return strVorschau.Split(vbLf(0)).Select(Function(z) z.TrimEnd(vbCr(0))).First(Function(z) z.StartsWith("  " & strName & " = ")).Substring(strName.Length + 5)
-    End Function
-
     ''' <summary>The values of one column of the first table in a preview, in row order.</summary>
     Private Shared Function ListenSpalte(strVorschau As String, strSpalte As String) As String()
-        Dim zeilen = strVorschau.Split({vbCrLf, vbLf}, StringSplitOptions.None).SkipWhile(Function(z) Not z.StartsWith("Table:")).Skip(1).
-            TakeWhile(Function(z) z.StartsWith("  ")).Select(Function(z) z.Substring(2).Split(vbTab(0))).ToList()
-        Dim i As Integer = Array.IndexOf(zeilen(0), strSpalte)
-        Return zeilen.Skip(1).Select(Function(z) z(i)).ToArray()
+        Return Zeilen(strVorschau).Select(Function(z) z(strSpalte)).ToArray()
     End Function
 
     Private Shared Function ListenForm(Of T As {Form, New})(haupt As Hauptfenster) As T
@@ -126,7 +118,7 @@ Partial Public Class AuswertungenTests
             ListenFeld(Of Control)(frm, "CmbBisAdr").Text = "LIS-D"
             Dim strVorschau = ListeAuswerten(haupt, frm, strMeldung)
             Assert.Equal({"LIS-A", "LIS-C", "LIS-D"}, ListenSpalte(strVorschau, "Suchschluessel"))
-            Assert.EndsWith("ohne gesperrte Adressen", ListenVariable(strVorschau, "Kriterien"))
+            Assert.EndsWith("ohne gesperrte Adressen", Variable(strVorschau, "Kriterien"))
 
             ListenFeld(Of CheckBox)(frm, "CbMitGesp").Checked = True
             Assert.Equal({"LIS-A", "LIS-B", "LIS-C", "LIS-D"}, ListenSpalte(ListeAuswerten(haupt, frm, strMeldung), "Suchschluessel"))
@@ -155,7 +147,7 @@ Partial Public Class AuswertungenTests
             ListenFeld(Of CheckBox)(frm, "CbAdressgruppen1oder").Checked = False
             Dim strVorschau = ListeAuswerten(haupt, frm, strMeldung)
             Assert.Equal({"LIS-B"}, ListenSpalte(strVorschau, "Suchschluessel"))
-            Assert.Equal("Kunden / Lieferanten", ListenVariable(strVorschau, "AdressGruppen"))
+            Assert.Equal("Kunden / Lieferanten", Variable(strVorschau, "AdressGruppen"))
 
             ListenFeld(Of CheckBox)(frm, "CbAdressgruppen1oder").Checked = True
             Assert.Equal({"LIS-A", "LIS-B", "LIS-C"}, ListenSpalte(ListeAuswerten(haupt, frm, strMeldung), "Suchschluessel").OrderBy(Function(s) s).ToArray())
@@ -258,13 +250,13 @@ Partial Public Class AuswertungenTests
             ' One row per employee and year, newest first; Anzahl counts the employees.
             Assert.Equal({"LIS1", "LIS1"}, ListenSpalte(strVorschau, "Kurzzeichen"))
             Assert.Equal({"2024", "2023"}, ListenSpalte(strVorschau, "GJahr"))
-            Assert.Equal("1", ListenVariable(strVorschau, "Anzahl"))
+            Assert.Equal("1", Variable(strVorschau, "Anzahl"))
 
             ListenFeld(Of CheckBox)(frm, "CbGesperrt").Checked = False
             ListenFeld(Of Control)(frm, "CmbAbteilung").Text = "LIS-Verwaltung"
             strVorschau = ListeAuswerten(haupt, frm, strMeldung)
             Assert.Equal({"LIS2"}, ListenSpalte(strVorschau, "Kurzzeichen"))
-            Assert.StartsWith("Auswahl: Abteilung(en): LIS-Verwaltung", ListenVariable(strVorschau, "Kriterien"))
+            Assert.StartsWith("Auswahl: Abteilung(en): LIS-Verwaltung", Variable(strVorschau, "Kriterien"))
 
             ListenFeld(Of Control)(frm, "CmbAbteilung").Text = "Alle"
             ListenFeld(Of Control)(frm, "CmbVonMit").Text = "LIS2"
@@ -346,7 +338,7 @@ Partial Public Class AuswertungenTests
             Dim strVorschau = ListeAuswerten(haupt, frm, strMeldung)
             Assert.Equal({"201001", "201002"}, ListenSpalte(strVorschau, "LeistungenCode").OrderBy(Function(s) s).ToArray())
             Assert.Equal({"LIS-Gruppe A", "LIS-Gruppe A"}, ListenSpalte(strVorschau, "Bezeichnung"))
-            Assert.Equal("2", ListenVariable(strVorschau, "Anzahl"))
+            Assert.Equal("2", Variable(strVorschau, "Anzahl"))
         End Using
     End Sub
 

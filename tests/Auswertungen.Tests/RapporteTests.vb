@@ -85,21 +85,8 @@ Partial Public Class AuswertungenTests
         End Try
     End Function
 
-    ''' <summary>The rows of the table Auswertung in a preview, each by column name.</summary>
-    Private Shared Function RapZeilen(strVorschau As String) As List(Of Dictionary(Of String, String))
-        Dim astrZeilen() As String = strVorschau.Replace(vbCr, "").Split(ChrW(10))
-        Dim i As Integer = Array.FindIndex(astrZeilen, Function(s) s.StartsWith("Table: Auswertung"))
-        Dim astrKopf() As String = astrZeilen(i + 1).Substring(2).Split(ChrW(9))
-        Dim liste As New List(Of Dictionary(Of String, String))
-        For Each strZeile As String In astrZeilen.Skip(i + 2).TakeWhile(Function(s) s.StartsWith("  "))
-            Dim astrWerte() As String = strZeile.Substring(2).Split(ChrW(9))
-            liste.Add(Enumerable.Range(0, astrKopf.Length).ToDictionary(Function(k) astrKopf(k), Function(k) astrWerte(k)))
-        Next
-        Return liste
-    End Function
-
     Private Shared Function Spalte(strVorschau As String, strSpalte As String) As String()
-        Return RapZeilen(strVorschau).Select(Function(z) z(strSpalte)).ToArray()
+        Return Zeilen(strVorschau, "Auswertung").Select(Function(z) z(strSpalte)).ToArray()
     End Function
 
     <Fact>
@@ -131,11 +118,11 @@ Partial Public Class AuswertungenTests
         Dim strVorschau As String = Auswerten(New FrmAusRapMit1(), setzen, meldung)
         ' Both ends of the period count, the days before and after do not.
         Assert.Equal({"21001", "21004", "21002", "21003"}, Spalte(strVorschau, "RapporteId"))
-        Dim betrag = RapZeilen(strVorschau).ToDictionary(Function(z) z("RapporteId"), Function(z) CDbl(z("Betrag")))
+        Dim betrag = Zeilen(strVorschau, "Auswertung").ToDictionary(Function(z) z("RapporteId"), Function(z) CDbl(z("Betrag")))
         Assert.Equal(300, betrag("21001"))   ' quantity x rate
         Assert.Equal(360, betrag("21003"))   ' less 10 percent discount
         Assert.Equal(50, betrag("21004"))    ' expenses (400000-699999): the quantity, no rate
-        Assert.Equal("21002", RapZeilen(strVorschau).Single(Function(z) z("RapporteId") = "21002")("FakturenArt1"))
+        Assert.Equal("21002", Zeilen(strVorschau, "Auswertung").Single(Function(z) z("RapporteId") = "21002")("FakturenArt1"))
 
         ' By report number the period is not looked at.
         blnNachNummer = True
@@ -267,7 +254,7 @@ Partial Public Class AuswertungenTests
                 c("TxtRapZusatz").Text = ""
                 c("CmbAbteilung").Text = ""
             End Sub
-        Dim detail = RapZeilen(Auswerten(New frmAusRapArbD(), setzen, meldung))
+        Dim detail = Zeilen(Auswerten(New frmAusRapArbD(), setzen, meldung), "Auswertung")
         ' The reports of the chosen months, each with the target time of its business year.
         Assert.Equal({"21001", "21003", "21004"}, detail.Select(Function(z) z("RapporteId")).OrderBy(Function(s) s).ToArray())
         Assert.All(detail, Sub(z)
