@@ -55,24 +55,10 @@ Partial Public Class AuswertungenTests
     ''' </summary>
     Private Shared Function ListeAuswerten(haupt As Hauptfenster, frm As Form, ByRef strMeldung As String) As String
         Dim vorher = haupt.MdiChildren.OfType(Of FrmViewControlLL)().ToList()
-        Dim text As String = ""
-        Dim timer As New Timer With {.Interval = 200}
-        AddHandler timer.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().DeclaringType Is GetType(MessageBox)).ToList()
-                                       Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                       text &= If(fld IsNot Nothing, CStr(fld.GetValue(f)), f.Text)
-                                       f.Close()
-                                   Next
-                               End Sub
-        timer.Start()
-        Try
-            ListenFeld(Of Button)(frm, "BtnOK").PerformClick()
-            Application.DoEvents()
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-        strMeldung = text
+        strMeldung = Meldungen(Sub()
+                                   ListenFeld(Of Button)(frm, "BtnOK").PerformClick()
+                                   Application.DoEvents()
+                               End Sub).TrimEnd("|"c)
         Dim viewer = haupt.MdiChildren.OfType(Of FrmViewControlLL)().FirstOrDefault(Function(v) Not vorher.Contains(v))
         If viewer Is Nothing Then Return ""
         Return ListenVorschau(viewer)
