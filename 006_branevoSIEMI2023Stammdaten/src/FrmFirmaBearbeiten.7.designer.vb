@@ -238,6 +238,8 @@ Partial Class FrmFirmaBearbeiten
         Me.tpLizenz.Controls.Add(lblCap8)
         Me.txtMaxUsers.Location = New System.Drawing.Point(140, 244)
         Me.txtMaxUsers.Size = New System.Drawing.Size(200, 20)
+        ' Licence values: only the licence dialog (FrmFirmaBearbeitenName) changes them.
+        Me.txtMaxUsers.Enabled = False
         Me.tpLizenz.Controls.Add(Me.txtMaxUsers)
         Dim lblCap9 As New System.Windows.Forms.Label() With {.Text = "Linie", .Location = New System.Drawing.Point(10, 272), .Size = New System.Drawing.Size(125, 18)}
         Me.tpLizenz.Controls.Add(lblCap9)
@@ -247,26 +249,31 @@ Partial Class FrmFirmaBearbeiten
         Me.uosLinie.Items.Add(3, "Expert")
         Me.uosLinie.Location = New System.Drawing.Point(140, 270)
         Me.uosLinie.Size = New System.Drawing.Size(200, 88)
+        Me.uosLinie.Enabled = False
         Me.tpLizenz.Controls.Add(Me.uosLinie)
         Dim lblCap10 As New System.Windows.Forms.Label() With {.Text = "Gruppen NA", .Location = New System.Drawing.Point(0, 2), .Size = New System.Drawing.Size(125, 18)}
         Me.PanelTAXSOFT.Controls.Add(lblCap10)
         Me.uneGRNA.Location = New System.Drawing.Point(130, 0)
         Me.uneGRNA.Size = New System.Drawing.Size(200, 20)
+        Me.uneGRNA.Enabled = False
         Me.PanelTAXSOFT.Controls.Add(Me.uneGRNA)
         Dim lblCap11 As New System.Windows.Forms.Label() With {.Text = "Gruppen JU", .Location = New System.Drawing.Point(0, 28), .Size = New System.Drawing.Size(125, 18)}
         Me.PanelTAXSOFT.Controls.Add(lblCap11)
         Me.uneGRJU.Location = New System.Drawing.Point(130, 26)
         Me.uneGRJU.Size = New System.Drawing.Size(200, 20)
+        Me.uneGRJU.Enabled = False
         Me.PanelTAXSOFT.Controls.Add(Me.uneGRJU)
         Dim lblCap12 As New System.Windows.Forms.Label() With {.Text = "Plätze NA", .Location = New System.Drawing.Point(0, 54), .Size = New System.Drawing.Size(125, 18)}
         Me.PanelTAXSOFT.Controls.Add(lblCap12)
         Me.unePlaetzeNA.Location = New System.Drawing.Point(130, 52)
         Me.unePlaetzeNA.Size = New System.Drawing.Size(200, 20)
+        Me.unePlaetzeNA.Enabled = False
         Me.PanelTAXSOFT.Controls.Add(Me.unePlaetzeNA)
         Dim lblCap13 As New System.Windows.Forms.Label() With {.Text = "Plätze JU", .Location = New System.Drawing.Point(0, 80), .Size = New System.Drawing.Size(125, 18)}
         Me.PanelTAXSOFT.Controls.Add(lblCap13)
         Me.unePlaetzeJU.Location = New System.Drawing.Point(130, 78)
         Me.unePlaetzeJU.Size = New System.Drawing.Size(200, 20)
+        Me.unePlaetzeJU.Enabled = False
         Me.PanelTAXSOFT.Controls.Add(Me.unePlaetzeJU)
         Me.PanelTAXSOFT.Location = New System.Drawing.Point(370, 10)
         Me.PanelTAXSOFT.Size = New System.Drawing.Size(350, 108)
@@ -275,21 +282,25 @@ Partial Class FrmFirmaBearbeiten
         Me.tpLizenz.Controls.Add(lblCap14)
         Me.cbFristen.Location = New System.Drawing.Point(500, 118)
         Me.cbFristen.Size = New System.Drawing.Size(200, 20)
+        Me.cbFristen.Enabled = False
         Me.tpLizenz.Controls.Add(Me.cbFristen)
         Dim lblCap15 As New System.Windows.Forms.Label() With {.Text = "Spezialformulare", .Location = New System.Drawing.Point(370, 146), .Size = New System.Drawing.Size(125, 18)}
         Me.tpLizenz.Controls.Add(lblCap15)
         Me.cbSpez.Location = New System.Drawing.Point(500, 144)
         Me.cbSpez.Size = New System.Drawing.Size(200, 20)
+        Me.cbSpez.Enabled = False
         Me.tpLizenz.Controls.Add(Me.cbSpez)
         Dim lblCap16 As New System.Windows.Forms.Label() With {.Text = "Option VST", .Location = New System.Drawing.Point(370, 172), .Size = New System.Drawing.Size(125, 18)}
         Me.tpLizenz.Controls.Add(lblCap16)
         Me.cbVST.Location = New System.Drawing.Point(500, 170)
         Me.cbVST.Size = New System.Drawing.Size(200, 20)
+        Me.cbVST.Enabled = False
         Me.tpLizenz.Controls.Add(Me.cbVST)
         Dim lblCap17 As New System.Windows.Forms.Label() With {.Text = "Option 4", .Location = New System.Drawing.Point(370, 198), .Size = New System.Drawing.Size(125, 18)}
         Me.tpLizenz.Controls.Add(lblCap17)
         Me.cbTaxware.Location = New System.Drawing.Point(500, 196)
         Me.cbTaxware.Size = New System.Drawing.Size(200, 20)
+        Me.cbTaxware.Enabled = False
         Me.tpLizenz.Controls.Add(Me.cbTaxware)
         Me.btnFirmaAendern.Text = "Firmenname / Lizenz ändern"
         Me.btnFirmaAendern.Location = New System.Drawing.Point(500, 222)

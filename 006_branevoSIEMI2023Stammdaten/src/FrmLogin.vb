@@ -150,7 +150,8 @@ Public Class FrmLogin
                     frmFreigabe.ShowDialog(Me)
                 End Using
             End If
-            DialogResult = DialogResult.OK
+            ' Only the release takes the user out of the login list; without it the login stays.
+            DialogResult = If(BenutzerEingeloggt(), DialogResult.None, DialogResult.OK)
         Else
             DialogResult = DialogResult.None
             MsgBox(strFehler, MsgBoxStyle.Exclamation, "SIEMI")
