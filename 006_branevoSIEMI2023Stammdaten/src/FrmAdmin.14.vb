@@ -122,4 +122,69 @@ Partial Public Class FrmAdmin
         End Using
     End Sub
 
+    ''' <summary>
+    ''' "PK einlesen" (Debitoren von Infoniqa ONE 50 einlesen): reads the debtors' personal accounts
+    ''' of the accounting mandant (gMandantBuchhaltung, password TxtPW) and their addresses, as
+    ''' PKerstellen writes them there, into the company's addresses and, unless "nur Adressen" is
+    ''' ticked, each account's number into the project it is named after (mProjekte.PersonenKonto).
+    ''' </summary>
+    Private Sub BtnSageDebi_Click(sender As Object, e As EventArgs) Handles BtnSageDebi.Click
+        Dim sesam As New SesamFibuSDK.OMandant
+        If sesam.Login(2, gMandantBuchhaltung, TxtPW.Text.Trim) <> 0 Then
+            MsgBox("Sage Mandant konnte nicht geöffnet werden!", MsgBoxStyle.Critical, "SIEMI")
+            Exit Sub
+        End If
+        Dim sesampk As SesamFibuSDK.OPkSet = sesam.NeuPK
+        Dim sesamadr As SesamFibuSDK.OAdres = sesam.NeuAdresse
+        Dim intAdressen As Integer = 0
+        Dim intProjekte As Integer = 0
+        Using cnn As New SqlConnection(myConnectionString)
+            cnn.Open()
+            Dim intGefunden As Integer = sesampk.LesenErstes
+            Do While intGefunden = 0
+                If sesamadr.Lesen(sesampk.AdressID) = 0 Then
+                    AdresseEinlesen(cnn, sesamadr)
+                    intAdressen += 1
+                End If
+                If Not CbnurAdressen.Checked Then
+                    Using cmd As New SqlCommand("UPDATE mProjekte SET PersonenKonto = @PersonenKonto WHERE FirmaId = @FirmaId AND ProjekteCode = @ProjekteCode", cnn)
+                        cmd.Parameters.Add("@PersonenKonto", SqlDbType.Int, 4, "PersonenKonto").Value = sesampk.PkNr
+                        cmd.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
+                        cmd.Parameters.Add("@ProjekteCode", SqlDbType.VarChar, 50, "ProjekteCode").Value = If(sesampk.Bezeichnung, "")
+                        intProjekte += cmd.ExecuteNonQuery()
+                    End Using
+                End If
+                intGefunden = sesampk.LesenNaechstes
+            Loop
+        End Using
+        TxtInfo2.Text = intAdressen & " Adressen eingelesen" & If(CbnurAdressen.Checked, ".", ", " & intProjekte & " Projekten das Personenkonto zugewiesen.")
+    End Sub
+
+    ''' <summary>
+    ''' Takes an accounting address into the company's address of the same number (FAdressenId), or
+    ''' adds it with its search key, name and language when there is none.
+    ''' </summary>
+    Private Sub AdresseEinlesen(cnn As SqlConnection, adr As SesamFibuSDK.OAdres)
+        Dim werte As New Dictionary(Of String, String) From {{"Anrede", adr.Anrede}, {"Briefanrede1", adr.Briefanrede}, {"Strasse", adr.Strasse},
+            {"Land", adr.Land}, {"PLZ", adr.PLZ}, {"Ort", adr.Ort}, {"Tel1", adr.Telefon1}, {"Tel2", adr.Telefon2}, {"Tel3", adr.Telefon3}, {"Tel4", adr.Telefon4},
+            {"Zusatz1", adr.Zusatz1}, {"Zusatz2", adr.Zusatz2}, {"Homepage", adr.Homepage}, {"Email1", adr.EMail}}
+        Using cmd As New SqlCommand("UPDATE mAdressen SET " & String.Join(", ", werte.Keys.Select(Function(k) k & " = @" & k)) &
+                                    " WHERE FirmaId = @FirmaId AND FAdressenId = @FAdressenId", cnn)
+            For Each kv As KeyValuePair(Of String, String) In werte
+                cmd.Parameters.AddWithValue("@" & kv.Key, If(kv.Value, ""))
+            Next
+            cmd.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
+            cmd.Parameters.Add("@FAdressenId", SqlDbType.VarChar, 16, "FAdressenId").Value = adr.ID
+            If cmd.ExecuteNonQuery() > 0 Then Exit Sub
+            cmd.Parameters.Add("@Suchschluessel", SqlDbType.VarChar, 50, "Suchschluessel").Value = If(adr.SortID, "")
+            cmd.Parameters.Add("@Name", SqlDbType.VarChar, 81, "Name").Value = If(adr.Firma, "")
+            ' The language's one-letter code (D, F, I, E) is the first letter of its name.
+            cmd.Parameters.Add("@Sprache", SqlDbType.VarChar, 21, "Sprache").Value = If(adr.Sprache, "") & "%"
+            cmd.CommandText = "INSERT INTO mAdressen (FirmaId, Status, FAdressenId, Suchschluessel, Name, SpracheId, " & String.Join(", ", werte.Keys) &
+                ") VALUES (@FirmaId, '0', @FAdressenId, @Suchschluessel, @Name, (SELECT MIN(SpracheId) FROM mSprache WHERE SpracheName LIKE @Sprache), @" &
+                String.Join(", @", werte.Keys) & ")"
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
 End Class

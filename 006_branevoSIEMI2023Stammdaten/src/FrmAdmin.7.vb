@@ -451,7 +451,7 @@ Partial Public Class FrmAdmin
         Try
             lVonFakNr = CInt(Me.CmbVonFakNr.Text)
             lBisFakNr = CInt(Me.CmbBisFakNr.Text)
-        Catch ex2 As System.FormatException
+        Catch ex2 As System.InvalidCastException
             lVonFakNr = 0
             lBisFakNr = 0
         End Try

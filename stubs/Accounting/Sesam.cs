@@ -1,11 +1,15 @@
 // Stand-in for the Sesam/Sage accounting SDK (SesamFibuSDK), a host program not available here:
 // a plain stand-in that accepts what the exports hand it and writes it to the journal (see
-// Journal.cs). Addresses and personal accounts written in this process are kept, so reading them
-// again finds them; ledger accounts, VAT codes and payment terms are accepted as given.
+// Journal.cs). Addresses and personal accounts are kept as the mandant's own store, a file
+// Sesam-Mandant.txt in the mandant folder (the journal's folder when the path names no folder here),
+// so reading them again, also in a later run, finds them; ledger accounts, VAT codes and payment
+// terms are accepted as given.
 // Return codes: 0 = done, 1 = not found. Only the members the program calls.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
+using System.IO;
+using System.Linq;
 using System.Text;
 using AccountingStandIns;
 
@@ -15,6 +19,7 @@ namespace SesamFibuSDK
     {
         internal static readonly Dictionary<string, OAdres> Addresses = new Dictionary<string, OAdres>();
         internal static readonly Dictionary<string, OPkSet> Accounts = new Dictionary<string, OPkSet>();
+        private static string storeFile;
         private int lastBeleg;
 
         public string Pfad { get; private set; } = "";
@@ -25,7 +30,35 @@ namespace SesamFibuSDK
         {
             Pfad = string.IsNullOrEmpty(path) ? Journal.Folder : path;
             Journal.Write("Sesam", "Login", mode, Pfad);
+            storeFile = Path.Combine(Directory.Exists(Pfad) ? Pfad : Journal.Folder, "Sesam-Mandant.txt");
+            Addresses.Clear();
+            Accounts.Clear();
+            if (File.Exists(storeFile))
+                foreach (string line in File.ReadAllLines(storeFile, Encoding.UTF8))
+                {
+                    string[] f = line.Split('\t');
+                    if (f[0] == "A") Addresses[f[1]] = Fill(new OAdres(), f);
+                    else if (f[0] == "P") Accounts[f[1]] = Fill(new OPkSet(), f);
+                }
             return 0;
+        }
+
+        /// <summary>Adds a record to the store: kind, key, then every property in declaration order (URI-escaped).</summary>
+        internal static void Keep(string kind, string key, object record)
+        {
+            var fields = record.GetType().GetProperties().Select(p => Uri.EscapeDataString(Convert.ToString(p.GetValue(record, null), CultureInfo.InvariantCulture) ?? ""));
+            if (storeFile != null) File.AppendAllText(storeFile, kind + "\t" + key + "\t" + string.Join("\t", fields) + Environment.NewLine, Encoding.UTF8);
+        }
+
+        private static T Fill<T>(T record, string[] f)
+        {
+            var props = typeof(T).GetProperties();
+            for (int i = 0; i < props.Length && i + 2 < f.Length; i++)
+            {
+                string v = Uri.UnescapeDataString(f[i + 2]);
+                props[i].SetValue(record, Convert.ChangeType(v.Length == 0 && props[i].PropertyType != typeof(string) ? "0" : v, props[i].PropertyType, CultureInfo.InvariantCulture), null);
+            }
+            return record;
         }
 
         public OAdres NeuAdresse() { return new OAdres(); }
@@ -101,6 +134,7 @@ namespace SesamFibuSDK
             var copy = new OAdres();
             foreach (var p in typeof(OAdres).GetProperties()) p.SetValue(copy, p.GetValue(this, null), null);
             OMandant.Addresses[ID ?? ""] = copy;
+            OMandant.Keep("A", ID ?? "", copy);
             Journal.Write("Sesam", record, ID, SortID, Anrede, Firma, Strasse, PLZ, Ort, Land, EMail, Telefon1);
             return 0;
         }
@@ -135,6 +169,18 @@ namespace SesamFibuSDK
         public string AdressID { get; private set; }
         public string KontoNr { get; private set; }
 
+        /// <summary>Reads the personal account with the lowest number; 1 when there is none.</summary>
+        public int LesenErstes() { return LesenNach(int.MinValue); }
+
+        /// <summary>Reads the personal account after this one in number order; 1 after the last.</summary>
+        public int LesenNaechstes() { return LesenNach(PkNr); }
+
+        private int LesenNach(int pkNr)
+        {
+            var next = OMandant.Accounts.Values.Where(a => a.PkNr > pkNr).OrderBy(a => a.PkNr).FirstOrDefault();
+            return next == null ? 1 : Lesen(next.PkNr);
+        }
+
         public int Lesen(object pkNr)
         {
             OPkSet a;
@@ -160,6 +206,7 @@ namespace SesamFibuSDK
         {
             var copy = (OPkSet)MemberwiseClone();
             OMandant.Accounts[Convert.ToString(PkNr, CultureInfo.InvariantCulture)] = copy;
+            OMandant.Keep("P", Convert.ToString(PkNr, CultureInfo.InvariantCulture), copy);
             Journal.Write("Sesam", record, PkNr, Bezeichnung, Code, AdressID, KontoNr);
             return 0;
         }
