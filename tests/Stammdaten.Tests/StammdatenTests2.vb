@@ -187,6 +187,7 @@ Public Class StammdatenTests2
     <Fact>
     Public Sub Mitarbeiter_AfterSavingANewEmployeeTheDetailPageShowsTheSavedOne()
         Anmelden()
+        gAnzMit = "1000" ' the licence's employee count, set for this test alone
         Dim strKurzz As String = "M" & New Random().Next(1000, 9999).ToString()
         Dim strGezeigt As String = "", strZeile As String = ""
         ' The unregistered company's licence message may come with each employee read.
