@@ -177,14 +177,8 @@ namespace ExpTreeLib
         public bool AllowFolderRename { get; set; }
         public bool ShowRootLines { get { return tree.ShowRootLines; } set { tree.ShowRootLines = value; } }
 
+        // The tree shows nothing and selects nothing until the program sets RootItem.
         public StartDir StartUpDirectory { get; set; }
-
-        // Without a root set by the program, the tree starts at the top of the file system.
-        protected override void OnHandleCreated(EventArgs e)
-        {
-            base.OnHandleCreated(e);
-            if (rootItem == null && !DesignMode) RootItem = CShItem.GetDeskTop();
-        }
 
         [Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
         public CShItem RootItem
