@@ -17,8 +17,8 @@ Partial Public Class FrmAdressen
     ''' row the fields stay empty and intAdressenId is -1.
     ''' </summary>
     Public Sub DatenLesen(ByVal strSuche As String)
-        bolChange = False
         FelderNeu()
+        bolChange = False
         If strSuche Is Nothing OrElse strSuche.Trim.Length = 0 Then
             bolChange = True
             Exit Sub
@@ -94,16 +94,12 @@ Partial Public Class FrmAdressen
     End Sub
 
     ''' <summary>
-    ''' Saves the detail page: an insert in mode "Neu", else an update of intAdressenId. The search
-    ''' key is required and may stand only once in the company.
+    ''' Saves the detail page: an insert in mode "Neu", else an update of intAdressenId. The fields
+    ''' pass DatenUeberpruefung first, and the search key may stand only once in the company.
     ''' </summary>
     Public Function DatenSpeichern() As Boolean
         TxtSuchschluessel.Text = FncText(TxtSuchschluessel.Text.Trim)
-        If TxtSuchschluessel.Text.Length = 0 Then
-            MsgBox("Bitte Suchschlüssel eingeben!", MsgBoxStyle.Exclamation, gSoftwareText)
-            TxtSuchschluessel.Focus()
-            Return False
-        End If
+        If Not DatenUeberpruefung() Then Return False
         Dim bolNeu As Boolean = (strModeA = "Neu" Or intAdressenId <= 0)
         Using cnn As New SqlConnection(myConnectionString)
             cnn.Open()
@@ -301,8 +297,8 @@ Partial Public Class FrmAdressen
     ''' Loads the sub-address link intId (mAdressenUnterAdressen) into the sub-address page.
     ''' </summary>
     Private Sub DatenLesen5(ByVal intId As Integer)
-        bolChange = False
         FelderNeu5()
+        bolChange = False
         Using cnn As New SqlConnection(myConnectionString)
             cnn.Open()
             Using cmd As New SqlCommand("SELECT UnterId, UnterAdressenCode FROM mAdressenUnterAdressen WHERE UnterAdressenId = @UnterAdressenId", cnn)
