@@ -1244,7 +1244,7 @@ Fenster:
         strText = RbAdresse.Checked & "¦" & RbAscii.Checked & "¦" & RbExcel.Checked & "¦" & CbZusatz.Checked & "¦" & TxtTrennZ.Text & "¦" & TxtFileName.Text & "¦"
         strText = strText & TxtDateiName.Text & "¦" & CmbVonAdr.Text & "¦" & CmbBisAdr.Text & "¦" & CmbCode.Text & "¦"
         strText = strText & CbMitGesp.Checked & "¦" & strAdressgruppen & "¦" & Rboder1.Checked & "¦" & strAdressgruppen2 & "¦" & Rboder2.Checked & "¦" & strAdressgruppen3 & "¦"
-        strText = strText & LbSQL.Text
+        strText = strText & String.Join(vbCrLf, LbSQL.Items.Cast(Of Object))
 
         'Code
         strBez = TxtBez.Text
@@ -1370,6 +1370,7 @@ Fenster:
             LbAdressgruppen.Items.Clear()
             LbAdressgruppen2.Items.Clear()
             LbAdressgruppen3.Items.Clear()
+            LbSQL.Items.Clear()
             TxtBez.Text = frmFunk.strSQLSuchen
             strZwa2 = Split(frmFunk.strSQLText, "¦")
             For intY = 0 To strZwa2.Length - 1
@@ -1464,7 +1465,9 @@ Fenster:
                             End If
                         End If
                     Case 16
-                        LbSQL.Text = strZwa2(16)
+                        For Each strZeile As String In Split(strZwa2(16), vbCrLf)
+                            If Len(strZeile) > 0 Then LbSQL.Items.Add(strZeile)
+                        Next
                 End Select
             Next
         End If

@@ -366,6 +366,8 @@ Partial Public Class FrmBanken
                     myCommand.Parameters.Add("@Updatedby", SqlDbType.Int, 4, "UpdatedBy").Value = gUserId
                     myCommand.Parameters.Add("@UpdatedDate", SqlDbType.DateTime, 8, "UpdatedDate").Value = datetime
                     myCommand.ExecuteNonQuery()
+                    ' The new row's key, so that a change saved next updates this bank.
+                    intBankId = BankIdLesen(intBankCode)
                     ' This is set only when the dBank insert succeeded. On a form opened with
                     ' ShowDialog, setting DialogResult closes it.
                     DialogResult = System.Windows.Forms.DialogResult.OK

@@ -134,12 +134,13 @@ Public Class FrmLeistungen
 
     ''' <summary>
     ''' Saves the detail page: an insert when intLeistungenId is 0, else an update. Code and
-    ''' description are required, and a code may stand only once in the company.
+    ''' description are required, and a code may stand only once in the company. The code has six
+    ''' digits, as the reports, projects and evaluations read it (Left(text, 6)).
     ''' </summary>
     Public Function DatenSpeichern() As Boolean
         Dim intCode As Integer = CInt(UneCode.Value)
-        If intCode <= 0 Then
-            MsgBox("Bitte Leistungscode eingeben!", MsgBoxStyle.Exclamation, gSoftwareText)
+        If intCode < 100000 Or intCode > 999999 Then
+            MsgBox("Bitte Leistungscode von 100000 bis 999999 eingeben!", MsgBoxStyle.Exclamation, gSoftwareText)
             Return False
         End If
         If TxtBezeichnung.Text.Trim.Length = 0 Then
