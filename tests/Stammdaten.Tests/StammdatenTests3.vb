@@ -1,0 +1,103 @@
+''' <summary>
+''' Master data as a new user meets it: reading and saving addresses, service codes, a bank
+''' changed after its insert, the seed's statuses, rights, VAT rates and company versions, and
+''' the saved queries of the address export.
+''' </summary>
+Public Class StammdatenTests3
+
+    <Fact>
+    Public Sub Adressen_ReadingAnAddressIsNoChangeAndTheSaveChecksTheName()
+        Anmelden()
+        Dim strKey As String = "AL" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+        Wert("INSERT INTO mAdressen (FirmaId, Suchschluessel, Name, Land, Gesperrt, Status) VALUES (@p0, @p1, 'Lesen AG', 'CH', '0', '0')", gFirma, strKey)
+        Dim meldung As String = ""
+        Using frm As New FrmAdressen
+            frm.Show()
+            Application.DoEvents()
+            frm.DatenLesen(strKey)
+            Assert.Equal("Lesen AG", Feld(Of TextBox)(frm, "TxtName").Text)
+            Assert.NotEqual("Edit", frm.strModeA)
+            Assert.True(Feld(Of Button)(frm, "BtnNext1").Enabled)
+
+            Feld(Of TextBox)(frm, "TxtName").Text = ""
+            Assert.False(MitMeldung(Function() frm.DatenSpeichern(), meldung))
+            Assert.Contains("Bitte Suchschlüssel und Namen erfassen!", meldung)
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Leistungen_TheCodeTakesSixDigitsOnly()
+        Anmelden()
+        Dim meldung As String = ""
+        Using frm As New FrmLeistungen
+            frm.FelderNeu()
+            Feld(Of Infragistics.Win.UltraWinEditors.UltraNumericEditor)(frm, "UneCode").Value = 100
+            Feld(Of Control)(frm, "TxtBezeichnung").Text = "Beratung"
+            Assert.False(MitMeldung(Function() frm.DatenSpeichern(), meldung))
+            Assert.Contains("100000 bis 999999", meldung)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Banken_AChangeRightAfterTheInsertIsSaved()
+        Anmelden()
+        Dim strName As String = "Bank " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Using frm As New FrmBanken
+            Dim btnNeu = Feld(Of Button)(frm, "BtnNeu1")
+            btnNeu.InvokeOnClick()
+            Feld(Of Control)(frm, "TxtBankNummer").Text = "1030"
+            Feld(Of Control)(frm, "TxtBank").Text = strName
+            btnNeu.InvokeOnClick()
+            Feld(Of Control)(frm, "TxtBank").Text = strName & " neu"
+            btnNeu.InvokeOnClick()
+        End Using
+        Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM dBank WHERE Bank = @p0", strName & " neu")))
+    End Sub
+
+    <Fact>
+    Public Sub Seed_StatusNamesAreFoundAndTheDefaultRightsLetEveryUserQuit()
+        Anmelden()
+        Using cnn As New SqlClient.SqlConnection(myConnectionString)
+            cnn.Open()
+            Using rdr = New SqlClient.SqlCommand("SELECT StatusId, StatusName FROM mStatus", cnn).ExecuteReader()
+                While rdr.Read()
+                    Assert.Equal(rdr.GetInt32(0), StatusIdLesen(rdr.GetString(1)))
+                End While
+            End Using
+        End Using
+        Dim meldung As String = ""
+        Using frm As New FrmBenutzer
+            frm.Show()
+            frm.GetType().GetMethod("PopulateStatusGrid", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, Nothing)
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnDefault").InvokeOnClick(), meldung, DialogResult.Yes)
+            Assert.Contains("Defaultwerte", meldung)
+        End Using
+        Assert.Equal("1", Wert("SELECT StatusFlag FROM mStatusFunktion2 INNER JOIN mMenu2 ON mStatusFunktion2.MenuId = mMenu2.MenuId WHERE StatusId = 3 AND MenuName = 'mnuBeenden'"))
+    End Sub
+
+    <Fact>
+    Public Sub Seed_TheCompanyHasItsVatRatesAndBothVersionRows()
+        Anmelden()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-CH")
+        Assert.Equal(7.7, LesenMWSTSatz(3, #12/31/2023#))
+        Assert.Equal(8.1, LesenMWSTSatz(3, #1/1/2024#))
+        Assert.Equal(2.6, LesenMWSTSatz(4, #1/1/2024#))
+        Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mFirma2012 WHERE FirmaId = @p0 AND Version = 2020", gFirma)))
+        Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mFirma2012 WHERE FirmaId = @p0 AND Version = 2023", gFirma)))
+    End Sub
+
+    <Fact>
+    Public Sub AdressenExport_ASavedQueryKeepsAllItsConditions()
+        Anmelden()
+        Dim strBez As String = "Abfrage " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim meldung As String = ""
+        Using frm As New FrmAdressenExport
+            Feld(Of ListBox)(frm, "LbSQL").Items.AddRange({"AND Ort = 'Chur'", "OR PLZ = '7000'"})
+            Feld(Of Control)(frm, "TxtBez").Text = strBez
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnSaveFunk").InvokeOnClick(), meldung, DialogResult.OK)
+        End Using
+        Assert.EndsWith("¦AND Ort = 'Chur'" & vbCrLf & "OR PLZ = '7000'", CStr(Wert("SELECT Text FROM mFunktionen WHERE Bezeichnung = @p0", strBez)))
+    End Sub
+
+End Class
