@@ -24,6 +24,7 @@ Public Class Firma
         gLeitWaehrung = "CHF" : gWoerterbuchAus = 1
         myArrColorBackColor = {255, 240, 251, 255} : myArrColorMarkierung1 = {255, 255, 200, 200}
         myArrColorMarkierung2 = {255, 200, 255, 200} : myArrColorMarkierung3 = {255, 0, 0, 255}
+        Sql("DELETE FROM dMWST") ' the test's own rates in place of the seed's
         Sql("INSERT INTO dMWST (Mwstid, MWSTCode, Satz, Satz2, InklExkl, FirmaId) VALUES (1, 1, 8.1, 8.1, 'E', 1)")
         Sql("INSERT INTO dMWST (Mwstid, MWSTCode, Satz, Satz2, InklExkl, FirmaId) VALUES (2, 2, 8.1, 8.1, 'I', 1)")
         Sql("INSERT INTO mLeistungen (LeistungenId, LeistungenCode, Bezeichnung, FirmaId, gesperrt, Einheit, StundenAnsatz1, StundenAnsatzNr, Faktor, MWSTId, Status) VALUES (1, 100100, 'Beratung', 1, '0', 'Std', 150, 1, 1, 1, '0')")

@@ -118,7 +118,7 @@ Public Class StammdatenTests
             frm.FelderNeu()
             frm.strModeA = "Neu"
             Assert.False(MitMeldung(Function() frm.DatenSpeichern(), meldung))
-            Assert.Contains("Bitte Suchschlüssel eingeben!", meldung)
+            Assert.Contains("Bitte Suchschlüssel und Namen erfassen!", meldung)
 
             Feld(Of TextBox)(frm, "TxtSuchschluessel").Text = strKey
             Feld(Of TextBox)(frm, "TxtName").Text = "Muster"
