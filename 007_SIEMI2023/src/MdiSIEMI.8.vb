@@ -338,7 +338,7 @@ Partial Public Class MdiSIEMI
 
         Dim Mnu1ItemMnu As New ToolStripMenuItem()
 
-        Mnu1ItemMnu = CType(Mnu1.Items(6), ToolStripMenuItem)
+        Mnu1ItemMnu = MnuFenster
         If Mnu1ItemMnu.Name = "MnuFenster" Then
           If Mnu1ItemMnu.HasDropDownItems Then
             For i = CShort(Mnu1ItemMnu.DropDownItems.Count - 1) To 0 Step -1
@@ -388,7 +388,7 @@ Partial Public Class MdiSIEMI
     If MdiChildren.Length > 0 Then
       For i = 0 To MdiChildren.Length - 1
         If MdiChildren(i).Text = FmName Then
-          MdiChildren(i).Focus()
+          MdiChildren(i).Activate()
           Exit Sub
         Else
           MdiChildren(i).Refresh()
@@ -396,7 +396,7 @@ Partial Public Class MdiSIEMI
       Next
       For i = MdiChildren.Length - 1 To 0 Step -1
         If Mid(MdiChildren(i).Text, 1, FmName.Length) = FmName Then
-          MdiChildren(i).Focus()
+          MdiChildren(i).Activate()
           Exit For
         End If
       Next

@@ -68,6 +68,12 @@ Namespace My
             IO.Directory.CreateDirectory(LesenPfadDokumente())
         End Sub
 
+        'Ein Fehler, den kein Aufrufer fängt, wird gemeldet; das Programm läuft weiter
+        Private Sub MyApplication_UnhandledException(sender As Object, e As ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
+            MsgBox(e.Exception.Message, MsgBoxStyle.Critical, "SIEMI")
+            e.ExitApplication = False
+        End Sub
+
         Private Shared Sub FarbeLesen(rk As RegistryKey, strName As String, arrFarbe() As Integer, ParamArray arrDefault() As Integer)
             For i = 0 To 3
                 arrFarbe(i) = If(rk Is Nothing, arrDefault(i), CInt(rk.GetValue(strName & "ARGB".Chars(i), arrDefault(i))))
