@@ -127,13 +127,12 @@ Public Class FrmAusFakDetZuFak
         Dim intVon As Integer = CInt(Val(UneVonFakNr.Value))
         Dim intBis As Integer = CInt(Val(UneBisFakNr.Value))
         Dim strKriterien As String = ""
-        Dim ds As DataSet = DetailLesen(intVon, intBis, Liste(), CbOhne9000.Checked, CbOhneBar.Checked, CbProProjekt.Checked, CbMitGruppen.Checked, strKriterien)
+        Dim ds As DataSet = DetailLesen(intVon, intBis, Liste(), CbOhne9000.Checked, CbOhneBar.Checked, CbZuAb.Checked, CbProProjekt.Checked, CbMitGruppen.Checked, strKriterien)
         If ds Is Nothing Then Exit Sub
         If ds.Tables(0).Rows.Count = 0 Then
             MsgBox("Keine Daten vorhanden!")
             Exit Sub
         End If
-        If CbZuAb.Checked Then strKriterien = If(strKriterien.Length > 0, strKriterien & ", ohne Zu-/Abschläge", "Auswahl: Ohne Zu-/Abschläge")
 
         Dim strDatei As String
         Dim strTitel As String = "Fakturen - Detail zu Fakturen"
@@ -214,7 +213,7 @@ Public Class FrmAusFakDetZuFak
     ''' its invoice. Only invoices and reports of type 1 or 2 count. strKriterien receives the text
     ''' of the chosen restrictions. Nothing after an error message.
     ''' </summary>
-    Friend Shared Function DetailLesen(intVon As Integer, intBis As Integer, intListe As Integer, bolOhne9000 As Boolean, bolOhneBar As Boolean,
+    Friend Shared Function DetailLesen(intVon As Integer, intBis As Integer, intListe As Integer, bolOhne9000 As Boolean, bolOhneBar As Boolean, bolOhneZuAb As Boolean,
                                        bolProProjekt As Boolean, bolMitGruppen As Boolean, ByRef strKriterien As String) As DataSet
         Dim strSql As String
         If intListe = 5 Then
@@ -257,6 +256,11 @@ Public Class FrmAusFakDetZuFak
             ' Drops the cash outlays, 400000 to 599999 and 700000 to 700099.
             strSql &= "AND (mLeistungen.LeistungenCode < 400000 OR (mLeistungen.LeistungenCode >= 600000 AND mLeistungen.LeistungenCode < 700000) OR mLeistungen.LeistungenCode > 700099) "
             strKriterien = If(strKriterien.Length > 0, strKriterien & ", ohne Barauslagen", "Auswahl: Ohne Barauslagen")
+        End If
+        If bolOhneZuAb Then
+            ' Drops the surcharges and deductions, 700100 to 700299, as the invoice leaves them out.
+            strSql &= "AND (mLeistungen.LeistungenCode < 700100 OR mLeistungen.LeistungenCode > 700299) "
+            strKriterien = If(strKriterien.Length > 0, strKriterien & ", ohne Zu-/Abschläge", "Auswahl: Ohne Zu-/Abschläge")
         End If
         If intListe = 5 Then
             strSql &= "GROUP BY mLeistungen.LeistungenCode, mLeistungen.Bezeichnung, mLeistungen.FibuKonto, mLeistungen.Gruppe, mLeistungen.Einheit, mLeistungen.Deutsch "

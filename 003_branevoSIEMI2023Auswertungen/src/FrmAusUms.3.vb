@@ -127,6 +127,8 @@ ErrorHandler:
 
 EndRegLesen:
         On Error GoTo 0
+        ModuleVariablen.gSoftware = strSoftware
+        ModuleVariablen.gPfadReg = strPfadReg
 
         If shtTop < 0 Or shtTop > (Me.Parent.Height - 100) Then shtTop = 0
         If shtLeft < 0 Or shtLeft > (Me.Parent.Width - 100) Then shtLeft = 0

@@ -131,11 +131,11 @@ Public Class AuswertungenTests
     Public Sub DetailZuFakturen_ZeigtDieRapporteDerFakturenImBereich()
         Daten(9101, "DZF", {101}, {"101;1;100;0;9101;2023-03-01;1", "101;2;100;0;9102;2023-03-02;1", "101;3;100;0;9103;2023-03-03;1"})
         Dim strKrit As String = ""
-        Dim ds As DataSet = FrmAusFakDetZuFak.DetailLesen(9101, 9102, 1, False, False, False, False, strKrit)
+        Dim ds As DataSet = FrmAusFakDetZuFak.DetailLesen(9101, 9102, 1, False, False, False, False, False, strKrit)
         Dim aintFak = ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CInt(r("FAK_NR"))).ToArray()
         Assert.Equal({9101, 9102}, aintFak)
         ' A reversed range finds nothing.
-        Assert.Equal(0, FrmAusFakDetZuFak.DetailLesen(9102, 9101, 1, False, False, False, False, strKrit).Tables(0).Rows.Count)
+        Assert.Equal(0, FrmAusFakDetZuFak.DetailLesen(9102, 9101, 1, False, False, False, False, False, strKrit).Tables(0).Rows.Count)
     End Sub
 
     <Fact>
@@ -162,7 +162,7 @@ Public Class AuswertungenTests
               {"100;2;150;10;9201;2023-04-01;1", "400001;50;0;0;9201;2023-04-01;1", "700100;10;0;0;9201;2023-04-01;1",
                "700300;20;0;0;9201;2023-04-01;1", "800001;100;0;0;9201;2023-04-01;1", "900001;3;100;0;9201;2023-04-01;1"})
         Dim strKrit As String = ""
-        Dim dt As DataTable = FrmAusFakDetZuFak.DetailLesen(9201, 9201, 5, False, False, False, False, strKrit).Tables(0)
+        Dim dt As DataTable = FrmAusFakDetZuFak.DetailLesen(9201, 9201, 5, False, False, False, False, False, strKrit).Tables(0)
         Dim betrag = dt.Rows.Cast(Of DataRow).ToDictionary(Function(r) CInt(r("LeistungenCode")), Function(r) Math.Round(CDbl(r("Betrag")), 2))
         Assert.Equal(270, betrag(100))       ' quantity x rate x factor x (100 - discount) / 100
         Assert.Equal(50, betrag(400001))     ' no rate
@@ -175,7 +175,7 @@ Public Class AuswertungenTests
         Assert.Equal(5, dblAnzahl)            ' only services below 400000 and from 900000
         Assert.Equal(610, Math.Round(dblBetrag, 2)) ' advances left out
         ' "nur verrechenbare Leistungen" drops the services from 900000 up.
-        Dim dtOhne As DataTable = FrmAusFakDetZuFak.DetailLesen(9201, 9201, 5, True, False, False, False, strKrit).Tables(0)
+        Dim dtOhne As DataTable = FrmAusFakDetZuFak.DetailLesen(9201, 9201, 5, True, False, False, False, False, strKrit).Tables(0)
         Assert.DoesNotContain(dtOhne.Rows.Cast(Of DataRow), Function(r) CInt(r("LeistungenCode")) >= 900000)
         Assert.Equal("Auswahl: Nur verr. Leistungen", strKrit)
     End Sub
