@@ -699,7 +699,7 @@ CREATE TABLE [mRechnung] (
     [DatumBis] varchar(8) NULL,
     [MWSTB4] float NULL,
     [Transfer] varchar(50) NULL,
-    [FakturenId] int NULL,
+    [FakturenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [AdressenId] int NULL
 )
 GO
