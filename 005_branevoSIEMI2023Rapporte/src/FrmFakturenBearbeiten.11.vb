@@ -35,7 +35,7 @@ Partial Public Class FrmFakturenBearbeiten
             & "LEFT OUTER JOIN dMWST ON mRapporte.MWSTId = dMWST.MWSTId " _
             & "LEFT OUTER JOIN mWaehrung ON mRapporte.WaehrungId = mWaehrung.WaehrungId " _
             & "LEFT OUTER JOIN mMitarbeiter ON mRapporte.MitarbeiterId = mMitarbeiter.MitarbeiterId " _
-            & "LEFT OUTER JOIN mRechnung ON mRechnung.FakturenNummer = mRapporte.FakturenNummer " _
+            & "LEFT OUTER JOIN mRechnung ON mRechnung.FakturenNummer = mRapporte.FakturenNummer AND mRechnung.FakturenArt = mRapporte.FakturenArt " _
             & "LEFT OUTER JOIN mAdressen ON mAdressen.AdressenId = " & CInt(intAdressenId) & " " _
             & "WHERE mRapporte.FakturenNummer = " & CLng(strFakNr) & " AND (mRapporte.FakturenArt = '1' OR mRapporte.FakturenArt = '2')"
         If strWhere.Trim.Length > 0 Then strSQL &= " AND " & strWhere
