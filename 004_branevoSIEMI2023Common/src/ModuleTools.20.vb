@@ -357,7 +357,7 @@ Partial Public Module ModuleTools
                     Case 3
                         strSuffix = "PDF"
                     Case 4
-                        strSuffix = "ll"
+                        strSuffix = "LL"
                     Case 5
                         strSuffix = "Detail1"
                     Case Else
@@ -368,16 +368,16 @@ Partial Public Module ModuleTools
 
                     Select Case intEndungen
                         Case 0
-                            strEndung = ".doc"
+                            strEndung = ".DOC"
                         Case 1
-                            strEndung = ".docx"
+                            strEndung = ".DOCX"
                         Case Else
-                            strEndung = ".pdf"
+                            strEndung = ".PDF"
                     End Select
 
                     ' gstrHauptPfad is joined without a separator, so it must end with a
-                    ' backslash. Example: invoice 1234 with suffix "e" and ".pdf" gives
-                    ' <HauptPfad><Mitarbeiter>\Fakturen\RE1234e.pdf.
+                    ' backslash. Example: invoice 1234 with suffix "e" and ".PDF" gives
+                    ' <HauptPfad><Mitarbeiter>\Fakturen\RE1234e.PDF.
                     strDatei = gstrHauptPfad & strMitarbeiter & "\" & "Fakturen" & "\" & strPrefix & strFakNr & strSuffix & strEndung
 
                     If File.Exists(strDatei) Then
