@@ -16,6 +16,7 @@ Partial Public Class FrmRapporteUebersicht
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.AppStarting
         gRapporteId = 0
         Me.DataGridRapport.Selected.Rows.Clear()
+        SeiteFrei()
         BtnNeuSave.Text = "&Speichern"
         Me.DatenAnzeigeLoeschen()
         Me.AnzeigeBearbeitenAnpassen()
@@ -130,12 +131,16 @@ Partial Public Class FrmRapporteUebersicht
                         ' overwriting the one just saved.
                         gRapporteId = 0
                         intRapporteIdEdit = 0
+                        ' The overview is free again; the next entry is still saved as a new one.
+                        Call SeiteFrei()
+                        Me.BtnNeuSave.Text = "&Speichern"
+                        Me.BtnQuit.Enabled = True
                         AnzeigeTagessaldo()
                         Me.DtpRapDat.Focus()
                     Else
                         ' In edit mode the saved report stays shown and selected. Quit is disabled
                         ' because there is no pending new entry to discard.
-                        Me.strMode = ""
+                        Call SeiteFrei()
                         Call DatenAnzeigeLoeschen()
                         Call AnzeigeBearbeitenAnpassen()
                         gRapporteId = intGridId
