@@ -1,0 +1,95 @@
+Imports System.Data.SqlClient
+Imports System.IO
+Imports branevo.SIEMI2023.Rapporte
+Imports branevo.SIEMI2023.Common.ModuleVariablen
+Imports branevo.SIEMI2023.Common.ModuleTools
+
+''' <summary>
+''' Invoice 7 of project 1 (address ADMIN) with a payment, its document files, and the report
+''' overview's lock while a report is entered.
+''' </summary>
+<Collection("rapporte")>
+Public Class FakturenTests
+
+    Private Shared Sub FakturaMitZahlung()
+        Dim strDatum As String = "'" & Date.Today.ToString("yyyy-MM-dd") & "'"
+        ' The payment is written first, so the invoice's own row gets FakturenId 2.
+        Firma.Sql("INSERT INTO mRechnung (FakturenNummer, FakturenArt, FakturenDatum, FakturenBetrag, FakturenBetragFW, ProjekteId, WaehrungId) VALUES (7, '3', " & strDatum & ", 100, 0, 1, 1)")
+        Firma.Sql("INSERT INTO mRechnung (FakturenNummer, FakturenArt, FakturenDatum, FakturenBetrag, FakturenBetragFW, ProjekteId, WaehrungId) VALUES (7, '1', " & strDatum & ", 300, 0, 1, 1)")
+    End Sub
+
+    <Fact>
+    Public Sub Jede_Zeile_einer_Faktura_hat_ihre_Id()
+        Dim objFirma As New Firma()
+        FakturaMitZahlung()
+        ' The payments window and the exports find a row by its FakturenId.
+        Assert.Equal(2, LesenFakturenID(7))
+    End Sub
+
+    <Fact>
+    Public Sub Rechnungszeilen_ohne_Zahlungen()
+        Dim objFirma As New Firma()
+        FakturaMitZahlung()
+        Firma.Rapport(1, 1, 1, 2, 150, 0)
+        Firma.Sql("UPDATE mRapporte SET FakturenArt = '1', FakturenNummer = 7")
+        Dim frm As New FrmFakturenBearbeiten()
+        Dim strSQL As String = CStr(Firma.Aufruf(frm, "SQLFakturaDetail", "", "7", Date.Today, 1, ""))
+        Dim tbl As New DataTable()
+        Using da As New SqlDataAdapter(strSQL, myConnectionString)
+            da.Fill(tbl)
+        End Using
+        Assert.Equal(1, tbl.Rows.Count)
+        Assert.Equal(300.0, CDbl(tbl.Rows(0)("FakturenBetrag")), 2)
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Rechnungsdokumente_werden_geloescht()
+        Dim objFirma As New Firma()
+        FakturaMitZahlung()
+        Dim strOrdner As String = Path.Combine(Path.GetTempPath(), myDB)
+        Directory.CreateDirectory(Path.Combine(strOrdner, "ADMIN", "Fakturen"))
+        gstrHauptPfad = strOrdner & Path.DirectorySeparatorChar
+        ' The names the invoice document writes (Gem.Faktura_Erstellen).
+        For Each strName As String In {"RE7.DOCX", "RE7PDF.DOCX", "RE7.PDF", "RE7LL.PDF"}
+            File.WriteAllText(Path.Combine(strOrdner, "ADMIN", "Fakturen", strName), "")
+        Next
+        FakturaDateienLoeschen(7)
+        Assert.Empty(Directory.GetFiles(Path.Combine(strOrdner, "ADMIN", "Fakturen")))
+        Directory.Delete(strOrdner, True)
+    End Sub
+
+    <Fact>
+    Public Sub Report_Rechnung_hat_ihre_Vorlage()
+        Dim strWurzel As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(strWurzel, "007_SIEMI2023"))
+            strWurzel = Path.GetDirectoryName(strWurzel.TrimEnd(Path.DirectorySeparatorChar))
+        End While
+        Dim strLst As String = INIFileInteropVB.INIWrapper.GetINIValue(Path.Combine(strWurzel, "005_branevoSIEMI2023Rapporte", "src", "Vorlagen", "Rechnung.ini"), "Texte", "tLLVorlage")
+        Assert.True(File.Exists(Path.Combine(strWurzel, "007_SIEMI2023", "src", "Auswertungen", strLst)))
+    End Sub
+
+    <Fact>
+    Public Sub Rapporte_Uebersicht_wird_nach_Speichern_und_Abbrechen_frei()
+        Dim objFirma As New Firma()
+        Dim frm As FrmRapporteUebersicht = Firma.Zeigen(New FrmRapporteUebersicht())
+        Dim pnl As Control = Firma.Feld(frm, "PanelUebersicht")
+        Firma.Feld(frm, "CmbProjekteCode").Text = "P1"
+        Firma.Aufruf(frm, "SetProjekteNummerItem")
+        Firma.Aufruf(frm, "PopulateLeistungen")
+        Firma.Feld(frm, "CmbLeistungsCode").SelectedIndex = 0
+        Firma.Feld(frm, "UneAnzahl").Value = 2
+        ' A changed field locks the overview, as the form's change handlers do.
+        Firma.Aufruf(frm, "SeiteGeaendert")
+        Assert.False(pnl.Enabled)
+        Firma.Aufruf(frm, "BtnNeuSave_Click", frm, EventArgs.Empty)
+        Assert.Equal(1, CInt(Firma.Wert("SELECT COUNT(*) FROM mRapporte")))
+        Assert.True(pnl.Enabled)
+        Firma.Aufruf(frm, "SeiteGeaendert")
+        Assert.False(pnl.Enabled)
+        Firma.Aufruf(frm, "BtnQuit_Click", frm, EventArgs.Empty)
+        Assert.True(pnl.Enabled)
+        frm.Dispose()
+    End Sub
+
+End Class
