@@ -401,6 +401,7 @@ Partial Public Class FrmFakturenBearbeiten
             End If
 
             If bollZuAb Then
+                strsqldetail += " and (mLeistungen.LeistungenCode < 700100 or mLeistungen.LeistungenCode > 700299)"
                 If strFaktorysumText.Length > 0 Then
                     strFaktorysumText += ", ohne Zu-/Abschläge"
                 Else
