@@ -68,8 +68,11 @@ Namespace My
             IO.Directory.CreateDirectory(LesenPfadDokumente())
         End Sub
 
-        'Ein Fehler, den kein Aufrufer fängt, wird gemeldet; das Programm läuft weiter
+        'Ein Fehler, den kein Aufrufer fängt, wird gemeldet; das Programm läuft weiter. Nach dem Schliessen
+        'des Hauptfensters (Mono: Beenden mit offenem MDI-Fenster) endet es ohne Meldung, deren Schleife
+        'sonst die Beenden-Nachricht schluckt
         Private Sub MyApplication_UnhandledException(sender As Object, e As ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
+            If MainForm IsNot Nothing AndAlso MainForm.IsDisposed Then Exit Sub
             MsgBox(e.Exception.Message, MsgBoxStyle.Critical, "SIEMI")
             e.ExitApplication = False
         End Sub
