@@ -1608,8 +1608,6 @@ LoadSettingsEnd:
 
         strSql = strSql & " Where RapporteId in (" & IdListe(strRapporteIdF) & ")"
         strSql = strSql & " AND ProjekteId in (" & IdListe(strProjekteIdF) & ")"
-        strSql = strSql & " AND MitarbeiterId in (" & IdListe(strMitarbeiterIdF) & ")"
-        strSql = strSql & " AND LeistungenId in (" & IdListe(strLeistungenId) & ")"
         strSql = strSql & " AND mRapporte.FakturenArt = '0'"        'nur unfakturierte sind interessant
 
         Try
