@@ -968,6 +968,8 @@ L1:
                 End If
             ElseIf TabControl1.SelectedIndex = 1 Then
                 System.Windows.Forms.Cursor.Current = Cursors.AppStarting
+                ' On the detail tab, Löschen takes the code shown in the detail field.
+                intTabWoher = 1
                 Me.CancelButton = BtnClose1
                 Me.AcceptButton = BtnNeu1
                 FelderNeu()

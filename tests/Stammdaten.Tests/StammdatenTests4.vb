@@ -1,0 +1,27 @@
+''' <summary>
+''' Master data as a new user meets it: the codes' detail page deletes the code it shows.
+''' </summary>
+Public Class StammdatenTests4
+
+    <Fact>
+    Public Sub Code_DeleteOnTheDetailPageTakesTheCodeJustSaved()
+        Anmelden()
+        Dim strErster As String = "A" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim strNeu As String = "Z" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Wert("INSERT INTO mCode (Code, Ansprechperson, Unteradresse) VALUES (@p0, 1, 1)", strErster)
+        Dim meldung As String = ""
+        Using frm As New FrmCode
+            frm.Show()
+            Application.DoEvents()
+            Feld(Of Button)(frm, "BtnNeu").InvokeOnClick()
+            Feld(Of Control)(frm, "TxtCode").Text = strNeu
+            Feld(Of Button)(frm, "BtnNeu1").InvokeOnClick()
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnDelete1").InvokeOnClick(), meldung, DialogResult.Yes)
+            frm.Close()
+        End Using
+        Assert.Contains(strNeu, meldung)
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mCode WHERE Code = @p0", strNeu)))
+        Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mCode WHERE Code = @p0", strErster)))
+    End Sub
+
+End Class
