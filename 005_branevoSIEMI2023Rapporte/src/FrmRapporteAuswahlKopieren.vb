@@ -27,6 +27,7 @@ Public Class FrmRapporteAuswahlKopieren
     ''' </summary>
     Public Sub PopulateDaten()
         'text felder vorbesetzen
+        TxtVonMit.Text = gRapporteKurzzF
         UneVonRapNr.Value = gRapporteNrF
         UneNachRapNr.Value = gRapporteNrF
         UneJahr.Value = 0

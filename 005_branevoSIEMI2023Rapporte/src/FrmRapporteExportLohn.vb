@@ -357,9 +357,11 @@ Fortsetzen:
                 End If
                 Try
                     ' sqlDat applies the period and the unflagged-only filter inside each
-                    ' subquery. It reuses @vonDat and @bisDat, which are only added at the date
-                    ' check below, so the command must not run without that branch.
-                    sqlDat = "  and (r2.RapporteDatum >= @vonDat and r2.RapporteDatum <= @bisDat) " & " and (r2.LohnFlag = 0 or r2.LohnFlag is Null) "
+                    ' subquery, and the row's factor, which is a group of its own, so that hours
+                    ' of one service at two factors are summed once each. It reuses @vonDat and
+                    ' @bisDat, which are only added at the date check below, so the command must
+                    ' not run without that branch.
+                    sqlDat = " and ISNULL(R2.LeistungenFaktor, 0) = ISNULL(R.LeistungenFaktor, 0) and (r2.RapporteDatum >= @vonDat and r2.RapporteDatum <= @bisDat) " & " and (r2.LohnFlag = 0 or r2.LohnFlag is Null) "
 
                     sql = "Select m.Kurzzeichen As Kurzzeichen, m.Personalnummer, m.Stundenlohn, m.Monatslohn, L.LeistungenCode As Code, l.LeistungenId, L.Lohnartenschluessel as LSchluessel, R.LeistungenFaktor, L.LohnAnsatz, "
                     sql = sql & "(select Sum(R2.Anzahl) from mRapporte as R2 inner join mMitarbeiter as M2 on R2.MitarbeiterId=M2.MitarbeiterId where (R2.MitarbeiterId=M.MitarbeiterId And R2.LeistungenId=L.LeistungenId" & sqlDat & ")) as Anzahl, "

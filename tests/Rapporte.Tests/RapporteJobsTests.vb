@@ -1,0 +1,51 @@
+Imports System.IO
+Imports branevo.SIEMI2023.Rapporte
+Imports branevo.SIEMI2023.Common.ModuleVariablen
+
+''' <summary>
+''' Jobs of the reports menu that were mended: the payroll export and the copy of chosen reports.
+''' </summary>
+<Collection("rapporte")>
+Public Class RapporteJobsTests
+
+    <Fact>
+    Public Sub Lohnexport_zaehlt_Stunden_einer_Leistung_mit_zwei_Faktoren_einmal()
+        Dim objFirma As New Firma()
+        Firma.Sql("UPDATE mFirma2012 SET Lohnartenschluessel_m = 1000 WHERE Version = 2020")
+        ' 4 hours at factor 1 and 2 hours at factor 0.8 (as "Leistungsfaktor anpassen" leaves them).
+        Firma.Rapport(1, 1, 1, 4, 150, 0)
+        Firma.Rapport(2, 1, 1, 2, 150, 0)
+        Firma.Sql("UPDATE mRapporte SET LeistungenFaktor = 0.8 WHERE RapporteId = 2")
+        Dim strOrdner As String = Path.Combine(Path.GetTempPath(), "lohn_" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(strOrdner)
+        ' Every question is answered with Yes, every note closed.
+        Dim tmr As New Timer With {.Interval = 300}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms
+                                     If f.GetType().Name.Contains("MessageBox") Then f.DialogResult = DialogResult.Yes : Exit For
+                                 Next
+                             End Sub
+        tmr.Start()
+        Dim frm As FrmRapporteExportLohn = Firma.Zeigen(New FrmRapporteExportLohn())
+        Firma.Feld(frm, "txtOrdner").Text = strOrdner
+        Firma.Feld(frm, "cbMonatsloehne").Checked = True
+        Firma.Feld(frm, "cbStunden").Checked = True
+        Firma.Feld(frm, "dtpBisDat").Value = Date.Today
+        Firma.Feld(frm, "btnOK").PerformClick()
+        tmr.Stop()
+        Assert.Equal("0,1000,6,,,,,,", File.ReadAllText(Directory.GetFiles(strOrdner)(0)).Trim(ChrW(&HFEFF), ChrW(13), ChrW(10)))
+        Assert.Equal(2, CInt(Firma.Wert("SELECT COUNT(*) FROM mRapporte WHERE LohnFlag = '1'")))
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Kopieren_zeigt_den_Mitarbeiter_der_Quelle()
+        Dim objFirma As New Firma()
+        gRapporteKurzzF = "ADMIN" : gRapporteNrF = "20260105"
+        Dim frm As New FrmRapporteAuswahlKopieren With {.strRapporteIds = "1"}
+        frm.PopulateDaten()
+        Assert.Equal("ADMIN", Firma.Feld(frm, "TxtVonMit").Text)
+        frm.Dispose()
+    End Sub
+
+End Class
