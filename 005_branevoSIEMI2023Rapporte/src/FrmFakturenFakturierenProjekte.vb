@@ -1369,13 +1369,13 @@ LoadSettingsEnd:
                             dblMWSTB2 = dblMWSTB2 + -1 * (dblAnsatzSatz / 100) * dblRabatt1
                         End If
                         If intMWSTID = 8 Then    'mehrwertsteuerbefreit
-                            dblMWSTB3 = dblMWSTB3 + dblAnsatzBetragR
+                            dblMWSTB3 = dblMWSTB3 - dblAnsatzBetragR
                         End If
                         dblAnsatz = -1 * (dblAnsatzSatz / 100) * dblRabatt1
                         dblLeistungenBetrag = dblLeistungenBetrag + dblAnsatz  'Summe Kosten für Projekt
                     Else
                         dblRabatt1 = dblAnsatzBetragR
-                        dblMWSTB3 = dblMWSTB3 + dblAnsatzBetragR
+                        dblMWSTB3 = dblMWSTB3 - dblAnsatzBetragR
                     End If
                     If Math.Abs(dblAnzahl) > 0 Then
                         'Nur ausfüllen, wenn Betrag grösser 0
@@ -1498,13 +1498,13 @@ LoadSettingsEnd:
                             dblMWSTB2 = dblMWSTB2 + -1 * (dblAnsatzSatz / 100) * dblSkonto
                         End If
                         If intMWSTID = 8 Then    'mehrwertsteuerbefreit
-                            dblMWSTB3 = dblMWSTB3 + dblAnsatzBetragS
+                            dblMWSTB3 = dblMWSTB3 - dblAnsatzBetragS
                         End If
                         dblAnsatz = -1 * (dblAnsatzSatz / 100) * dblSkonto
                         dblLeistungenBetrag = dblLeistungenBetrag + dblAnsatz  'Summe Kosten für Projekt
                     Else
                         dblSkonto = dblAnsatzBetragS
-                        dblMWSTB3 = dblMWSTB3 + dblAnsatzBetragS
+                        dblMWSTB3 = dblMWSTB3 - dblAnsatzBetragS
                     End If
                     If Math.Abs(dblAnzahl) > 0 Then
                         'Nur ausfüllen, wenn Betrag grösser 0

@@ -727,13 +727,13 @@ L0:
                             strUpdatedByVar = "@UpdatedBy" + CStr(intCornerZaehler)
                             strUpdatedDateVar = "@UpdatedDate" + CStr(intCornerZaehler)
                             strFakturaTextVar = "@FakturenText" + CStr(intCornerZaehler)
-                            dblBetragOffen = FakturenBetragLesenOffen(intTransferNummer)
+                            dblBetragOffen = Round(FakturenBetragLesenOffen(intTransferNummer), 2)
 
                             boolNochNichtBezahlt = False
                             boolMehrBezahlt = False
-                            ' The payment is compared with the open amount before it is booked.
-                            ' Only exact equality of the doubles counts as fully paid. Any smaller
-                            ' payment is booked and marked as partial with "**".
+                            ' The payment is compared with the open amount, rounded to cents,
+                            ' before it is booked. An equal payment counts as fully paid. Any
+                            ' smaller payment is booked and marked as partial with "**".
                             If dblAmt > dblBetragOffen Then
                                 If dblBetragOffen <= 0 Then
                                     If CbVorschau.Checked Then
