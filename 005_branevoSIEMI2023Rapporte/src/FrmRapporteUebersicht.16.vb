@@ -287,6 +287,7 @@ Partial Public Class FrmRapporteUebersicht
                     If Me.ParentForm.MdiChildren(i).Name = "FrmRapporteUebersichtProjekt" Then
                         CType(Me.ParentForm.MdiChildren(i), FrmRapporteUebersichtProjekt).intProjekteId = intProjekteId
                         CType(Me.ParentForm.MdiChildren(i), FrmRapporteUebersichtProjekt).PopulateRapporteGrid()
+                        GetMIDParent(Parent).MdiFensterDarstellen("")
                         Exit Sub
                     End If
                 Next
@@ -296,6 +297,8 @@ Partial Public Class FrmRapporteUebersicht
             frmChildForm.MdiParent = Me.ParentForm
             frmChildForm.intProjekteId = intProjekteId
             frmChildForm.Show()
+            ' The window list shows the preview under its new title.
+            GetMIDParent(Parent).MdiFensterDarstellen("")
         End If
     End Sub
 

@@ -355,7 +355,7 @@ Partial Public Class MdiSIEMI
                   bolVst = True
                   Me.Refresh()
 
-                  If Mid(scrMenuName, 1, 12) = "Auswertungen" And Mid(scrMenuName, scrMenuName.Length - 1, 2) = "LL" Then
+                  If Mid(scrMenuName, scrMenuName.Length - 1, 2) = "LL" Then
                     MnuDrucken.Visible = True
                   End If
                 Else

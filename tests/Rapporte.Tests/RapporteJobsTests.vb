@@ -3,7 +3,8 @@ Imports branevo.SIEMI2023.Rapporte
 Imports branevo.SIEMI2023.Common.ModuleVariablen
 
 ''' <summary>
-''' Jobs of the reports menu that were mended: the payroll export and the copy of chosen reports.
+''' Jobs of the reports menu that were mended: the payroll export, the copy of chosen reports and the
+''' project preview in the window list.
 ''' </summary>
 <Collection("rapporte")>
 Public Class RapporteJobsTests
@@ -46,6 +47,45 @@ Public Class RapporteJobsTests
         frm.PopulateDaten()
         Assert.Equal("ADMIN", Firma.Feld(frm, "TxtVonMit").Text)
         frm.Dispose()
+    End Sub
+
+    ''' <summary>The main window's window list, as MdiSIEMI builds it from its children's titles.</summary>
+    Private Class Hauptfenster
+        Inherits Form
+        Implements branevo.SIEMI2023.Common.IFormAction
+        Public Fensterliste As New List(Of String)
+        Public Sub New()
+            IsMdiContainer = True
+        End Sub
+        Public Sub MdiFensterDarstellen(strFenster As String) Implements branevo.SIEMI2023.Common.IFormAction.MdiFensterDarstellen
+            Fensterliste = MdiChildren.Select(Function(f) f.Text).ToList()
+        End Sub
+        Public Sub RapportErfassungAnzeigen() Implements branevo.SIEMI2023.Common.IFormAction.RapportErfassungAnzeigen
+        End Sub
+        Public Sub PendenzenListeAnzeigen() Implements branevo.SIEMI2023.Common.IFormAction.PendenzenListeAnzeigen
+        End Sub
+        Public Sub Zugriffsrechte() Implements branevo.SIEMI2023.Common.IFormAction.Zugriffsrechte
+        End Sub
+        Public Sub AnzeigeAktuallisieren() Implements branevo.SIEMI2023.Common.IFormAction.AnzeigeAktuallisieren
+        End Sub
+        Public Sub AnzeigeSchnittstelle() Implements branevo.SIEMI2023.Common.IFormAction.AnzeigeSchnittstelle
+        End Sub
+        Public Sub AnzeigeFarbe() Implements branevo.SIEMI2023.Common.IFormAction.AnzeigeFarbe
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub Projektvorschau_steht_in_der_Fensterliste()
+        Dim objFirma As New Firma()
+        Firma.Rapport(1, 1, 1, 4, 150, 0)
+        Dim mdi As New Hauptfenster()
+        mdi.Show()
+        Dim frm As New FrmRapporteUebersicht With {.MdiParent = mdi}
+        gProVorschauAusEin = True
+        Firma.Aufruf(frm, "LetzteProjektLeistungenAnzeigen", 1)
+        gProVorschauAusEin = False
+        Assert.Contains("Letzte Rapporteinträge für P1", mdi.Fensterliste)
+        mdi.Dispose()
     End Sub
 
 End Class
