@@ -529,6 +529,7 @@ Fortfahren:
             Else
                 DataGridLaender.ActiveRowScrollRegion.ScrollRowIntoView(DataGridLaender.Rows.Item(gIntRow))
             End If
+            DataGridLaender.ActiveRow = DataGridLaender.Rows.Item(gIntRow)
             DataGridLaender.Rows.Item(gIntRow).Selected = True
             Me.Text = "Länder bearbeiten - " & TxtCode.Text & " " & CmbSprache.Text & " " & TxtName.Text
         Else
@@ -622,6 +623,7 @@ Fortfahren:
                         Else
                             DataGridLaender.ActiveRowScrollRegion.ScrollRowIntoView(DataGridLaender.Rows.Item(intZeilenNr))
                         End If
+                        DataGridLaender.ActiveRow = DataGridLaender.Rows.Item(intZeilenNr)
                         DataGridLaender.Rows.Item(intZeilenNr).Selected = True
                     End If
                 Else
@@ -942,6 +944,7 @@ Fortfahren:
             strName = TxtName.Text.Trim
             intLandId = LandIdLesen(strCode, intSpracheId)
             gIntRow = LesenZeilenNr(strCode, intSpracheId)
+            intAnzahl = DataGridLaender.Rows.Count
         End If
         If strCode.Trim.Length = 0 Then
             MsgBox("Bitte Code wählen!", MsgBoxStyle.Critical, "SIEMI Fehlermeldung")
@@ -975,9 +978,8 @@ Fortfahren:
                 myConnection.Close()
                 myConnection.Dispose()
                 PopulateDataGridLaender()
-                ' intAnzahl is the pre-delete count on the list path and 0 on the detail path,
-                ' where gIntRow is left as found. Example: deleting row 5 from the list moves to
-                ' row 4, and deleting row 1 moves to row 0.
+                ' intAnzahl is the pre-delete count. Example: deleting row 5 moves to row 4, and
+                ' deleting row 1 moves to row 0.
                 If gIntRow - 1 > 0 And intAnzahl > 0 Then
                     gIntRow -= 1
                 ElseIf intAnzahl > 0 Then
@@ -993,6 +995,7 @@ Fortfahren:
                     Else
                         DataGridLaender.ActiveRowScrollRegion.ScrollRowIntoView(DataGridLaender.Rows.Item(gIntRow))
                     End If
+                    DataGridLaender.ActiveRow = DataGridLaender.Rows.Item(gIntRow)
                     DataGridLaender.Rows.Item(gIntRow).Selected = True
                 Else
                     If intAnzahl > 0 Then
