@@ -24,4 +24,24 @@ Public Class StammdatenTests4
         Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mCode WHERE Code = @p0", strErster)))
     End Sub
 
+    <Fact>
+    Public Sub Land_AfterSavingANewCountryTheDetailPageKeepsIt()
+        Anmelden()
+        Dim strCode As String = "Z" & Guid.NewGuid.ToString("N").Substring(0, 2).ToUpper
+        Using frm As New FrmLaender
+            frm.Show()
+            Application.DoEvents()
+            Feld(Of Button)(frm, "BtnNeu").InvokeOnClick()
+            Feld(Of Control)(frm, "TxtCode").Text = strCode
+            Feld(Of Control)(frm, "TxtName").Text = "Neu " & strCode
+            Feld(Of Button)(frm, "BtnNeu1").InvokeOnClick()
+            Assert.Equal(strCode, Feld(Of Control)(frm, "TxtCode").Text)
+            Feld(Of Control)(frm, "TxtName").Text = "Geändert " & strCode
+            Feld(Of Button)(frm, "BtnNeu1").InvokeOnClick()
+            frm.Close()
+        End Using
+        Assert.Equal("Geändert " & strCode, CStr(Wert("SELECT Name FROM dLand WHERE Code = @p0", strCode)))
+        Wert("DELETE FROM dLand WHERE Code = @p0", strCode)
+    End Sub
+
 End Class
