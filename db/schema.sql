@@ -698,7 +698,7 @@ CREATE TABLE [mRechnung] (
     [DatumVon] varchar(8) NULL,
     [DatumBis] varchar(8) NULL,
     [MWSTB4] float NULL,
-    [Transfer] varchar(50) NULL,
+    [Transfer] bit NULL DEFAULT 0,
     [FakturenId] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [AdressenId] int NULL
 )
