@@ -24,11 +24,10 @@ Partial Public Class MdiSIEMI
         If Me.MdiChildren.Length > 0 Then
             For intIndex = 0 To (Me.MdiChildren.Length - 1)
                 ' The names of every debtor-export variant are checked, so at most one such window
-                ' exists whatever the interface setting; the match is on Form.Name, so an open
-                ' window is only found if its Name equals one of these strings.
+                ' exists whatever the interface setting; the match is on Form.Name.
                 If Me.MdiChildren(intIndex).Name = "FrmFakturenExportDebi" Or Me.MdiChildren(intIndex).Name = "FrmFakturenExportDebiTopal" Or Me.MdiChildren(intIndex).Name = "FrmFakturenExportDebiTAF" _
-                    Or Me.MdiChildren(intIndex).Name = "FrmFakturenAbacus" Or Me.MdiChildren(intIndex).Name = "FrmFakturenPharos" _
-                    Or Me.MdiChildren(intIndex).Name = "FrmFakturenBuspro" Then
+                    Or Me.MdiChildren(intIndex).Name = "FrmFakturenAbacus" Or Me.MdiChildren(intIndex).Name = "FrmFakturenExportPharos" _
+                    Or Me.MdiChildren(intIndex).Name = "FrmFakturenExportDebiBuspro" Then
                     Me.MdiChildren(intIndex).Focus()
                     Exit Sub
                 End If
