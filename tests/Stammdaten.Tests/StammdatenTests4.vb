@@ -40,6 +40,7 @@ Public Class StammdatenTests4
             Feld(Of Button)(frm, "BtnNeu1").InvokeOnClick()
             frm.Close()
         End Using
+        Application.DoEvents()
         Assert.Equal("Geändert " & strCode, CStr(Wert("SELECT Name FROM dLand WHERE Code = @p0", strCode)))
         Wert("DELETE FROM dLand WHERE Code = @p0", strCode)
     End Sub
