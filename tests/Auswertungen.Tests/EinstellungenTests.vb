@@ -16,10 +16,7 @@ Partial Public Class AuswertungenTests
                "VALUES (22001, 22006, 1, 30, 0, 0, @p0, '1', 22001, 1, 1, 1, '2026', 0)", #3/20/2026#)
         Using haupt As New Hauptfenster
             haupt.Show()
-            gWoher = "FrmFakturenBearbeiten"
-            gUeFakpNr = 22001
-            Dim frm As New FrmAusFakDetZuFak With {.MdiParent = haupt}
-            Meldungen(Sub() frm.Show())
+            Dim frm As FrmAusFakDetZuFak = DetailZuFaktura22001(haupt)
             For Each cb As CheckBox In {frm.CbOhne9000, frm.CbOhneBar, frm.CbProProjekt, frm.CbMitGruppen, frm.CbZuAb}
                 cb.Checked = False
             Next

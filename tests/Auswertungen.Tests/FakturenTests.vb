@@ -72,6 +72,15 @@ Partial Public Class AuswertungenTests
         FakSql("UPDATE mFirma2012 SET PfadDokumente = @p0", strBasis.Replace("/", "\") & "\Dokumente\")
     End Sub
 
+    ''' <summary>Detail zu Fakturen as the invoice window (FrmFakturenBearbeiten) opens it for invoice 22001.</summary>
+    Private Shared Function DetailZuFaktura22001(haupt As Form) As FrmAusFakDetZuFak
+        gWoher = "FrmFakturenBearbeiten"
+        gUeFakpNr = 22001
+        Dim frm As New FrmAusFakDetZuFak With {.MdiParent = haupt}
+        Meldungen(Sub() frm.Show())
+        Return frm
+    End Function
+
     ''' <summary>
     ''' Clicks OK and returns the text the viewer shows (variables and the rows of every table),
     ''' or the messages shown instead when no viewer opens.
@@ -312,10 +321,7 @@ Partial Public Class AuswertungenTests
         FakDaten()
         Using haupt As New Hauptfenster
             haupt.Show()
-            gWoher = "FrmFakturenBearbeiten"
-            gUeFakpNr = 22001
-            Dim frm As New FrmAusFakDetZuFak With {.MdiParent = haupt}
-            Meldungen(Sub() frm.Show())
+            Dim frm As FrmAusFakDetZuFak = DetailZuFaktura22001(haupt)
             Assert.Equal(22001, CInt(frm.UneBisFakNr.Value))
             frm.RbMandantenliste.Checked = True
             frm.CbOhne9000.Checked = False

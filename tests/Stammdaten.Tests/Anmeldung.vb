@@ -33,6 +33,30 @@ Friend Module Anmeldung
         Assert.Equal("", Login("Admin", "admin"))
     End Sub
 
+    ''' <summary>
+    ''' Leaves Admin's row in the login list, as a session that was not closed does, then logs in
+    ''' through FrmLogin while a timer calls beiTick every 300 ms (it answers the release dialog and
+    ''' the messages); hands back the login's DialogResult.
+    ''' </summary>
+    Friend Function LoginMitOffenerSitzung(beiTick As Action) As DialogResult
+        Wert("DELETE FROM mLogin WHERE BenutzerName = @p0", "Admin")
+        Wert("INSERT INTO mLogin (FirmaId, BenutzerName, StartZeit, Produkt) VALUES (@p0, @p1, @p2, @p3)", gFirma, "Admin", Now, gSoftware)
+        Using timer As New Timer With {.Interval = 300}
+            AddHandler timer.Tick, Sub() beiTick()
+            Using frm As New FrmLogin
+                frm.Show()
+                frm.FirmenLesen()
+                Feld(Of ComboBox)(frm, "CmbFirma").Text = Katalog
+                Feld(Of TextBox)(frm, "TxtBenutzer").Text = "Admin"
+                Feld(Of TextBox)(frm, "TxtPasswort").Text = "admin"
+                timer.Start()
+                Feld(Of Button)(frm, "BtnOK").PerformClick()
+                timer.Stop()
+                Return frm.DialogResult
+            End Using
+        End Using
+    End Function
+
     ''' <summary>First column of the first row of a query with parameters @p0, @p1, ...</summary>
     Friend Function Wert(strSql As String, ParamArray werte() As Object) As Object
         Using cnn As New SqlConnection(myConnectionString)

@@ -38,27 +38,13 @@ Public Class LizenzTests
     <Fact>
     Public Sub Login_ACancelledReleaseDoesNotLogIn()
         Anmelden()
-        Wert("DELETE FROM mLogin WHERE BenutzerName = @p0", "Admin")
-        Wert("INSERT INTO mLogin (FirmaId, BenutzerName, StartZeit, Produkt) VALUES (@p0, @p1, @p2, @p3)", gFirma, "Admin", Now, gSoftware)
         Dim bolFreigabe As Boolean = False
-        Using timer As New Timer With {.Interval = 300}
-            AddHandler timer.Tick, Sub()
-                                       For Each f As FrmBenutzerfreigabe In Application.OpenForms.OfType(Of FrmBenutzerfreigabe).ToList()
-                                           bolFreigabe = True
-                                           f.BeginInvoke(Sub() Feld(Of Button)(f, "btnQuit").PerformClick())
-                                       Next
-                                   End Sub
-            Using frm As New FrmLogin
-                frm.Show()
-                frm.FirmenLesen()
-                Feld(Of ComboBox)(frm, "CmbFirma").Text = Katalog
-                Feld(Of TextBox)(frm, "TxtBenutzer").Text = "Admin"
-                Feld(Of TextBox)(frm, "TxtPasswort").Text = "admin"
-                timer.Start()
-                Feld(Of Button)(frm, "BtnOK").PerformClick()
-                Assert.Equal(DialogResult.None, frm.DialogResult)
-            End Using
-        End Using
+        Assert.Equal(DialogResult.None, LoginMitOffenerSitzung(Sub()
+                                                                   For Each f As FrmBenutzerfreigabe In Application.OpenForms.OfType(Of FrmBenutzerfreigabe).ToList()
+                                                                       bolFreigabe = True
+                                                                       f.BeginInvoke(Sub() Feld(Of Button)(f, "btnQuit").PerformClick())
+                                                                   Next
+                                                               End Sub))
         Assert.True(bolFreigabe)
         Wert("DELETE FROM mLogin WHERE BenutzerName = @p0", "Admin")
     End Sub

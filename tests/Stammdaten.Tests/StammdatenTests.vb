@@ -191,14 +191,11 @@ Public Class StammdatenTests
     <Fact>
     Public Sub Login_OffersTheReleaseOfAUserLeftInTheLoginList()
         Anmelden()
-        ' A session that was not closed leaves its row in the login list.
-        Wert("DELETE FROM mLogin WHERE BenutzerName = @p0", "Admin")
-        Wert("INSERT INTO mLogin (FirmaId, BenutzerName, StartZeit, Produkt) VALUES (@p0, @p1, @p2, @p3)", gFirma, "Admin", Now, gSoftware)
         Dim strCode As String = CStr((Year(Today) + Month(Today) + DateAndTime.Day(Today)) * (Year(Today) + Month(Today)) * 3)
         Dim meldungen As New List(Of String)
         Dim bolFreigabe As Boolean = False
-        Dim timer As New Timer With {.Interval = 300}
-        AddHandler timer.Tick, Sub()
+        ' A session that was not closed left its row in the login list: the release answers it.
+        Assert.Equal(DialogResult.OK, LoginMitOffenerSitzung(Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                        If TypeOf f Is FrmBenutzerfreigabe Then
                                            If Not bolFreigabe Then
@@ -212,18 +209,7 @@ Public Class StammdatenTests
                                            f.DialogResult = DialogResult.OK
                                        End If
                                    Next
-                               End Sub
-        Using frm As New FrmLogin
-            frm.Show()
-            frm.FirmenLesen()
-            Feld(Of ComboBox)(frm, "CmbFirma").Text = Katalog
-            Feld(Of TextBox)(frm, "TxtBenutzer").Text = "Admin"
-            Feld(Of TextBox)(frm, "TxtPasswort").Text = "admin"
-            timer.Start()
-            Feld(Of Button)(frm, "BtnOK").PerformClick()
-            timer.Stop()
-            Assert.Equal(DialogResult.OK, frm.DialogResult)
-        End Using
+                               End Sub))
         Assert.True(bolFreigabe)
         Assert.Contains(meldungen, Function(m) m.StartsWith("Soll der Benutzer Admin"))
         Assert.Contains("Benutzer gelöscht!", meldungen)
