@@ -40,10 +40,9 @@ Public Module ModuleDatenbank
                     If Not reader.IsDBNull(i) Then dblBetraege(i) = CDbl(reader.GetValue(i))
                 Next
                 If Not reader.IsDBNull(7) Then dtSatz = reader.GetDateTime(7)
-                If Not reader.IsDBNull(6) Then
-                    Date.TryParseExact(CStr(reader.GetValue(6)).Trim, {"dd.MM.yy", "dd.MM.yyyy"},
-                                       CultureInfo.InvariantCulture, DateTimeStyles.None, dtSatz)
-                End If
+                Dim dtBis As Date
+                If Not reader.IsDBNull(6) AndAlso Date.TryParseExact(CStr(reader.GetValue(6)).Trim, {"dd.MM.yy", "dd.MM.yyyy"},
+                                       CultureInfo.InvariantCulture, DateTimeStyles.None, dtBis) Then dtSatz = dtBis
             End If
             reader.Close()
 

@@ -273,6 +273,7 @@ TabProNrDefault:
 
         ' If an exception other than SqlException escapes the Try, this Close is skipped.
         myConnection2.Close()
+        LesenUID()
 
     End Sub
 

@@ -13,11 +13,14 @@ Public Class MdiSIEMITests
         Anmelden()
         gSIEMI_Linie = 0
         Sql("DELETE FROM mLogin")
+        Sql("UPDATE mFirma2012 SET UID = 'CHE-123.456.788'")
+        gUIDNummer = Nothing
         Using frm As New MdiSIEMI
             frm.Show()
             Application.DoEvents()
-            ' Shown reads the company (product line 0 of the seed) and the user's rights.
+            ' Shown reads the company (product line 0 of the seed, its UID for the QR bill) and the user's rights.
             Assert.Equal("SIEMI 2023 - " & gFirmaName, frm.Text)
+            Assert.Equal("CHE-123.456.788", gUIDNummer)
             Assert.Equal("Admin", Feld(Of StatusStrip)(frm, "StatusStrip1").Items("ToolStripStatusLabel2").Text)
             Assert.True(Menu(frm, "MnuAdressen").Enabled)
             Assert.True(Menu(frm, "TblAdressen").Enabled)

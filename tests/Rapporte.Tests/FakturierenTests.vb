@@ -1,4 +1,5 @@
 Imports branevo.SIEMI2023.Rapporte
+Imports System.IO
 Imports branevo.SIEMI2023.Common.ModuleVariablen
 
 Public Class FakturierenTests
@@ -22,6 +23,57 @@ Public Class FakturierenTests
         Assert.Equal(445.45, CDbl(Firma.Wert("SELECT MWSTB3 FROM mRechnung WHERE FakturenNummer = 1")), 2)
         Assert.Equal(4, CInt(Firma.Wert("SELECT COUNT(*) FROM mRapporte WHERE FakturenNummer = 1 AND FakturenArt = '1'")))
         frm.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' The invoice document (Fakturen bearbeiten, Worddatei) of invoice 1 written from the shipped
+    ''' Rechnung.ini and SIEMI.DOCX: every total line carries its label from the template.
+    ''' </summary>
+    <Fact>
+    Public Sub Rechnungsdokument_beschriftet_jedes_Total()
+        Dim objFirma As New Firma()
+        gSIEMI_Linie = 1
+        ' Normal rate (VAT code 3): 8.1 % up to 2023 and from 2024, as in the seed.
+        Firma.Sql("INSERT INTO dMWST (Mwstid, MWSTCode, Satz, VonDatumSatz, BisDatumSatz, Satz2, vonDatumSatz2, BisDatumSatz2, InklExkl, FirmaId) VALUES (3, 3, 7.7, '01.01.2018', '31.12.2023', 8.1, '01.01.2024', '31.12.2099', 'E', 1)")
+        Firma.Sql("UPDATE mLeistungen SET MWSTId = 3")
+        Firma.Rapport(1, 1, 1, 3, 150, 0, 3)
+        Dim frmFak As New FrmFakturenFakturierenProjekte With {.strRapporteId = "1", .strProjekteId = "1", .strMitarbeiterId = "1", .strLeistungenId = "1", .intFakNr = 1,
+            .strJahr = "", .strKommentar = "", .dtVonDatum = Date.Today.AddDays(-30), .dtBisDatum = Date.Today, .dtFakDatum = Date.Today}
+        Firma.Zeigen(frmFak)
+        Assert.True(CBool(Firma.Aufruf(frmFak, "FncFakturaErstellen", "1", "1", "1", "1", 1, 1)))
+        frmFak.Dispose()
+        Dim strWurzel As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(strWurzel, "007_SIEMI2023"))
+            strWurzel = Path.GetDirectoryName(strWurzel.TrimEnd(Path.DirectorySeparatorChar))
+        End While
+        Dim strOrdner As String = Path.Combine(Path.GetTempPath(), myDB)
+        Directory.CreateDirectory(Path.Combine(strOrdner, "Vorlagen"))
+        For Each strName As String In {"Rechnung.ini", "SIEMI.DOCX"}
+            File.Copy(Path.Combine(strWurzel, "005_branevoSIEMI2023Rapporte", "src", "Vorlagen", strName), Path.Combine(strOrdner, "Vorlagen", strName))
+        Next
+        Firma.Sql("UPDATE mFirma2012 SET PfadDokumente = '" & strOrdner & "/'")
+        gstrHauptPfad = strOrdner & "/"
+        Dim frm As FrmFakturenBearbeiten = Firma.Zeigen(New FrmFakturenBearbeiten())
+        Firma.Feld(frm, "UneVonFakNr").Text = "1"
+        Firma.Feld(frm, "UneVorlage").Text = "Rechnung.ini"
+        Firma.Feld(frm, "URbWord").Checked = True
+        Try
+            Firma.Aufruf(frm, "BtnOK_Click", frm, EventArgs.Empty)
+        Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is ComponentModel.Win32Exception
+            ' Mono cannot open the written document with its program.
+        End Try
+        frm.Dispose()
+        Dim lstTotale As New List(Of String)
+        Using doc As DocumentFormat.OpenXml.Packaging.WordprocessingDocument = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(Path.Combine(strOrdner, "ADMIN", "Fakturen", "RE1.DOCX"), False)
+            For Each objAbsatz In doc.MainDocumentPart.Document.Body.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.Paragraph)()
+                Dim lstTexte As List(Of String) = objAbsatz.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.Text)().Select(Function(t) t.Text).ToList()
+                If lstTexte.Contains("CHF") Then lstTotale.Add(String.Join("|", lstTexte))
+            Next
+        End Using
+        Directory.Delete(strOrdner, True)
+        Assert.Contains("MWST|445.45|CHF|36.10", lstTotale)
+        Assert.Equal("Total inkl. MWST|CHF|481.55", lstTotale.Last())
+        Assert.DoesNotContain(lstTotale, Function(strZeile) strZeile.StartsWith("|") OrElse strZeile.StartsWith("0|"))
     End Sub
 
 End Class
