@@ -345,16 +345,17 @@ Partial Public Class FrmRapporteUebersicht
 
     ''' <summary>
     ''' Asks whether unsaved input is to be saved. True keeps the form as it is (cancel, or the
-    ''' save failed).
+    ''' save failed); after a save or No the form leaves entry mode, so a later close asks no more.
     ''' </summary>
     Private Function FunkStop() As Boolean
         If BtnNeuSave.Enabled AndAlso BtnNeuSave.Text = "&Speichern" AndAlso strMode <> "" Then
             Select Case MsgBox("Wollen Sie die Änderung(en) speichern?", MsgBoxStyle.YesNoCancel, "SIEMI")
                 Case MsgBoxResult.Yes
-                    Return Not DatenSpeichern()
+                    If Not DatenSpeichern() Then Return True
                 Case MsgBoxResult.Cancel
                     Return True
             End Select
+            SeiteFrei()
         End If
         Return False
     End Function

@@ -279,6 +279,7 @@ TabProNrDefault:
     Private Sub MdiSIEMI_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         Dim rk As RegistryKey
+        If e.Cancel Then Exit Sub 'ein Fenster hat das Schliessen abgebrochen
 
         'Fenter Lage und Breite in der Registry speichern
         rk = Registry.CurrentUser.OpenSubKey(gPfadReg & "Hauptmenu", True)

@@ -455,7 +455,8 @@ namespace Infragistics.Win.UltraWinEditors
         private bool completing;
         /// <summary>
         /// After the user typed: applies CharacterCasing, and completes the typed start with the
-        /// first item that begins with it (AutoCompleteMode Append/SuggestAppend).
+        /// first item that begins with it (AutoCompleteMode Append/SuggestAppend); an item equal to
+        /// the typed text is chosen with nothing appended.
         /// </summary>
         protected override void OnTextUpdate(EventArgs e)
         {
@@ -479,9 +480,10 @@ namespace Infragistics.Win.UltraWinEditors
                     for (int k = 0; k < Items.Count; k++)
                     {
                         string t = Items[k].DisplayText;
-                        if (t.Length > text.Length && t.StartsWith(text, StringComparison.CurrentCultureIgnoreCase))
+                        if (t.StartsWith(text, StringComparison.CurrentCultureIgnoreCase))
                         {
                             base.SelectedIndex = k;
+                            if (t.Length == text.Length) t = text; // the typed text is an item: it stays as typed
                             if (Text != t) base.Text = t;
                             Select(text.Length, t.Length - text.Length);
                             break;

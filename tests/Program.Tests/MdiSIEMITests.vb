@@ -90,4 +90,47 @@ Public Class MdiSIEMITests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub BeendenMitUngespeichertemRapportFragtEinmal()
+        Anmelden()
+        gSIEMI_Linie = 0
+        Sql("DELETE FROM mLogin")
+        Dim frm As New MdiSIEMI
+        frm.Show()
+        Menu(frm, "MnuRapporteBearbeiten").PerformClick()
+        ' A report is being entered (as a typed field does) and not saved.
+        Dim rapport = frm.MdiChildren.Single(Function(f) f.Name = "FrmRapporteUebersicht")
+        rapport.GetType().GetMethod("SeiteGeaendert", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(rapport, Nothing)
+        Dim antwort = DialogResult.Cancel, intFragen = 0
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().DeclaringType Is GetType(MessageBox)).ToList()
+                                       intFragen += 1
+                                       f.DialogResult = antwort
+                                   Next
+                               End Sub
+        ' Once the main window is gone the program drops errors (My.MyApplication); so does the test.
+        Dim fehler As Threading.ThreadExceptionEventHandler = Sub(s, e)
+                                                               End Sub
+        AddHandler Application.ThreadException, fehler
+        timer.Start()
+        Try
+            ' Abbrechen keeps the program open.
+            Menu(frm, "MnuBeenden").PerformClick()
+            Assert.Equal(1, intFragen)
+            Assert.False(rapport.IsDisposed)
+            Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mLogin")))
+            ' No ends it after one question.
+            antwort = DialogResult.No
+            Menu(frm, "MnuBeenden").PerformClick()
+            Assert.Equal(2, intFragen)
+            Assert.True(frm.IsDisposed)
+            Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mLogin")))
+        Finally
+            timer.Dispose()
+            RemoveHandler Application.ThreadException, fehler
+            frm.Dispose()
+        End Try
+    End Sub
+
 End Class
