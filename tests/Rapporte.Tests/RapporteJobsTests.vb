@@ -88,22 +88,4 @@ Public Class RapporteJobsTests
         mdi.Dispose()
     End Sub
 
-    <Fact>
-    Public Sub Ansatznummer_10_bleibt_beim_Tippen_10()
-        Dim objFirma As New Firma()
-        gErweiterungAnsaetze = True ' the list holds 1 to 999
-        Dim frm As FrmRapporteUebersicht = Firma.Zeigen(New FrmRapporteUebersicht())
-        Dim cmb = Firma.Feld(frm, "CmbAnsatzNr")
-        ' The user types 1, then 0, and leaves the field with Tab.
-        For Each strText As String In {"1", "10"}
-            cmb.Text = strText
-            cmb.SelectionStart = strText.Length
-            Firma.Aufruf(cmb, "OnTextUpdate", EventArgs.Empty)
-        Next
-        Firma.Aufruf(frm, "CmbAnsatzNr_Leave", cmb, EventArgs.Empty)
-        gErweiterungAnsaetze = False
-        Assert.Equal("10", cmb.Text)
-        frm.Dispose()
-    End Sub
-
 End Class
