@@ -61,10 +61,7 @@ Public Class FakturenTests
 
     <Fact>
     Public Sub Report_Rechnung_hat_ihre_Vorlage()
-        Dim strWurzel As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(strWurzel, "007_SIEMI2023"))
-            strWurzel = Path.GetDirectoryName(strWurzel.TrimEnd(Path.DirectorySeparatorChar))
-        End While
+        Dim strWurzel As String = Firma.Wurzel()
         Dim strLst As String = INIFileInteropVB.INIWrapper.GetINIValue(Path.Combine(strWurzel, "005_branevoSIEMI2023Rapporte", "src", "Vorlagen", "Rechnung.ini"), "Texte", "tLLVorlage")
         Assert.True(File.Exists(Path.Combine(strWurzel, "007_SIEMI2023", "src", "Auswertungen", strLst)))
     End Sub

@@ -42,10 +42,7 @@ Public Class FakturierenTests
         Firma.Zeigen(frmFak)
         Assert.True(CBool(Firma.Aufruf(frmFak, "FncFakturaErstellen", "1", "1", "1", "1", 1, 1)))
         frmFak.Dispose()
-        Dim strWurzel As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(strWurzel, "007_SIEMI2023"))
-            strWurzel = Path.GetDirectoryName(strWurzel.TrimEnd(Path.DirectorySeparatorChar))
-        End While
+        Dim strWurzel As String = Firma.Wurzel()
         Dim strOrdner As String = Path.Combine(Path.GetTempPath(), myDB)
         Directory.CreateDirectory(Path.Combine(strOrdner, "Vorlagen"))
         For Each strName As String In {"Rechnung.ini", "SIEMI.DOCX"}
