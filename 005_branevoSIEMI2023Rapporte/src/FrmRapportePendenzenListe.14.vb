@@ -422,13 +422,15 @@ Partial Public Class FrmRapportePendenzenListe
 
     ''' <summary>
     ''' Asks whether unsaved input is to be saved. True keeps the form as it is (cancel, or the
-    ''' save failed).
+    ''' save failed); No leaves entry mode as Abbrechen does, so a later close asks no more.
     ''' </summary>
     Private Function FunkStop() As Boolean
         If BtnNeuSave.Enabled AndAlso BtnNeuSave.Text = "&Speichern" AndAlso strMode <> "" Then
             Select Case MsgBox("Wollen Sie die Änderung(en) speichern?", MsgBoxStyle.YesNoCancel, "SIEMI")
                 Case MsgBoxResult.Yes
                     Return Not DatenSpeichern()
+                Case MsgBoxResult.No
+                    BtnQuit_Click(BtnQuit, EventArgs.Empty)
                 Case MsgBoxResult.Cancel
                     Return True
             End Select

@@ -93,17 +93,25 @@ Public Class MdiSIEMITests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub BeendenMitUngespeichertemRapportFragtEinmal()
+    <Theory>
+    <InlineData("MnuRapporteBearbeiten", "FrmRapporteUebersicht", "SeiteGeaendert")>
+    <InlineData("MnuRapportePendenzenliste", "FrmRapportePendenzenListe", "Seite1Geaendert")>
+    Public Sub BeendenMitUngespeicherterEingabeFragtEinmal(strMenu As String, strFenster As String, strGeaendert As String)
         Anmelden()
-        gSIEMI_Linie = 0
+        ' The task list: product line 3, and one employee besides ADMIN (employed 0 % this year, so
+        ' the unregistered licence's staff count is not exceeded).
+        Sql("UPDATE mFirma2012 SET SIEMI_Linie = 3")
+        Sql("DELETE FROM mMitarbeiter WHERE MitarbeiterId = 31001")
+        Sql("DELETE FROM mMitarbeiterSollIst WHERE MitarbeiterId = 31001")
+        Sql("INSERT INTO mMitarbeiter (MitarbeiterId, FirmaId, AdressenId, Kurzzeichen, Status) VALUES (31001, 1, 1, 'BEE', '0')")
+        Sql("INSERT INTO mMitarbeiterSollIst (MitarbeiterId, FirmaId, GJahr, Anstellung) VALUES (31001, 1, @p0, 0)", CStr(Date.Today.Year))
         Sql("DELETE FROM mLogin")
         Dim frm As New MdiSIEMI
         frm.Show()
-        Menu(frm, "MnuRapporteBearbeiten").PerformClick()
-        ' A report is being entered (as a typed field does) and not saved.
-        Dim rapport = frm.MdiChildren.Single(Function(f) f.Name = "FrmRapporteUebersicht")
-        rapport.GetType().GetMethod("SeiteGeaendert", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(rapport, Nothing)
+        Menu(frm, strMenu).PerformClick()
+        ' An entry is being made (as a typed field does) and not saved.
+        Dim fenster = frm.MdiChildren.Single(Function(f) f.Name = strFenster)
+        fenster.GetType().GetMethod(strGeaendert, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fenster, Nothing)
         Dim antwort = DialogResult.Cancel, intFragen = 0
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick, Sub()
@@ -121,7 +129,7 @@ Public Class MdiSIEMITests
             ' Abbrechen keeps the program open.
             Menu(frm, "MnuBeenden").PerformClick()
             Assert.Equal(1, intFragen)
-            Assert.False(rapport.IsDisposed)
+            Assert.False(fenster.IsDisposed)
             Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mLogin")))
             ' No ends it after one question.
             antwort = DialogResult.No
@@ -133,6 +141,9 @@ Public Class MdiSIEMITests
             timer.Dispose()
             RemoveHandler Application.ThreadException, fehler
             frm.Dispose()
+            Sql("UPDATE mFirma2012 SET SIEMI_Linie = 0")
+            Sql("DELETE FROM mMitarbeiter WHERE MitarbeiterId = 31001")
+            Sql("DELETE FROM mMitarbeiterSollIst WHERE MitarbeiterId = 31001")
         End Try
     End Sub
 

@@ -66,6 +66,7 @@ Public Class FakturierenTests
                 Dim lstTexte As List(Of String) = objAbsatz.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.Text)().Select(Function(t) t.Text).ToList()
                 If lstTexte.Contains("CHF") Then lstTotale.Add(String.Join("|", lstTexte))
             Next
+            Assert.Contains("Zahlbar innert 30 Tagen.", doc.MainDocumentPart.Document.Body.InnerText)
         End Using
         Directory.Delete(strOrdner, True)
         Assert.Contains("MWST|445.45|CHF|36.10", lstTotale)
