@@ -49,6 +49,7 @@ Public Class FrmAdressenWahlSQLSuchen
             intHeight = CInt(regKey.GetValue("Height"))
             intSpalten(1) = CInt(regKey.GetValue("Spalte1w"))
             intSpalten(2) = CInt(regKey.GetValue("Spalte2w"))
+            regKey.Close()
             regKey = Nothing
             GoTo L1
         End If
@@ -87,8 +88,10 @@ L1:
 
     Private Sub FrmAdressenWahlSQLSuchen_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Columns 1 and 2 exist only after the grid has been filled at least once.
-        intSpalten(1) = DataGridSQLSuchen.Columns(1).Width
-        intSpalten(2) = DataGridSQLSuchen.Columns(2).Width
+        If DataGridSQLSuchen.ColumnCount > 2 Then
+            intSpalten(1) = DataGridSQLSuchen.Columns(1).Width
+            intSpalten(2) = DataGridSQLSuchen.Columns(2).Width
+        End If
 
         ' Always writes under gPfadReg, whichever path the layout was read from. OpenSubKey
         ' returns Nothing when the key does not exist.
@@ -99,6 +102,7 @@ L1:
         rk.SetValue("Height", Me.Height)
         rk.SetValue("Spalte1w", intSpalten(1))
         rk.SetValue("Spalte2w", intSpalten(2))
+        rk.Close()
 
     End Sub
 
@@ -385,7 +389,7 @@ L1:
                     SQLcmd1.Connection = cn
                     SQLcmd1.CommandText = rec1
                     SQLcmd1.Parameters.Add("@Bezeichnung2", SqlDbType.VarChar, 100, "Bezeichnung").Value = strFkBez
-                    SQLcmd1.Parameters.Add("@Fenster2", SqlDbType.VarChar, 50, "Fenster").Value = strFenster
+                    SQLcmd1.Parameters.Add("@Fenster2", SqlDbType.VarChar, 50, "Fenster").Value = If(strFenster = "FrmAusFakUe", "FrmFakturenFakturieren", strFenster)
                     SQLcmd1.Parameters.Add("@FirmaId2", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
                     SQLcmd1.ExecuteNonQuery()
