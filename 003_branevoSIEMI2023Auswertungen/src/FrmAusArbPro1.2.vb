@@ -358,7 +358,7 @@ Partial Public Class FrmAusArbPro1
                     ComboInstalledPrinters.SelectedIndex = intI
                 End If
             Next
-            If ComboInstalledPrinters.SelectedIndex < 0 Then
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0
             End If
         End If
@@ -509,7 +509,7 @@ Partial Public Class FrmAusArbPro1
         If CmbBisProNr.Text.Length > 0 Then
             If CmbBisProNr.SelectedIndex < 0 Then
                 MsgBox("Bis " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-                CmbBisProNr.SelectedIndex = CmbBisProNr.SelectedIndex
+                CmbBisProNr.SelectedIndex = CmbVonProNr.SelectedIndex
             Else
                 CmbBisProNr.Text = CmbBisProNr.Items(CmbBisProNr.SelectedIndex).DisplayText
                 CmbBisProNr.Refresh()
@@ -622,6 +622,7 @@ Partial Public Class FrmAusArbPro1
     Private Sub ComboInstalledPrinters_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboInstalledPrinters.Leave
         If ComboInstalledPrinters.Text.Trim.Length = 0 Then
             ' An empty printer field is filled again from the installed printers.
+            ComboInstalledPrinters.Items.Clear()
             PopulateInstalledPrintersCombo()
         Else
             If ComboInstalledPrinters.SelectedIndex < 0 Then
