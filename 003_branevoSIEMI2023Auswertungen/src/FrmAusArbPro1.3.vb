@@ -302,7 +302,7 @@ Partial Public Class FrmAusArbPro1
             parentAction = CType(ctrl, IFormAction)
         End If
         If ctrl.Parent IsNot Nothing Then
-            parentAction = GetMIDParent(ctrl.Parent)
+            parentAction = If(GetMIDParent(ctrl.Parent), parentAction)
         End If
         Return parentAction
     End Function
