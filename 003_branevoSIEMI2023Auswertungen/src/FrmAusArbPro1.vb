@@ -81,6 +81,7 @@ Partial Public Class FrmAusArbPro1
             End If
             exportstring = RegKey.GetValue("Export", "")
 
+            RegKey.Close()
             RegKey = Nothing
 
         Else
@@ -220,6 +221,7 @@ Modulfehler:
             key.SetValue("komprimiert", 0)
         End If
         key.SetValue("Export", CmbExport.Text)
+        key.Close()
 
     End Sub
     Private Sub PopulateVonProjekteCode()
@@ -275,6 +277,7 @@ Modulfehler:
                 End If
             End If
         Catch Ex As SqlException
+            SqlConnection1.Close()
             MsgBox("Fehler beim Einlesen der Projekte: " & Ex.Message,
                 MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
 
@@ -327,6 +330,8 @@ Modulfehler:
 
             End If
         Catch Ex As SqlException
+            MsgBox("Fehler beim Einlesen der Projekte: " & Ex.Message,
+                MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
 
         End Try
 
@@ -380,7 +385,7 @@ Modulfehler:
         End Try
         mySqlCmd.Dispose()
         mySqlCon.Close()
-        CmbVonLst.SelectedIndex = 0
+        If CmbVonLst.Items.Count > 0 Then CmbVonLst.SelectedIndex = 0
         ' iCount counts the added entries, so this selects the last one.
         CmbBisLst.SelectedIndex = iCount - 1
 
@@ -469,7 +474,7 @@ Modulfehler:
         End Try
         mySqlCmd.Dispose()
         mySqlCon.Close()
-        CmbVonMit.SelectedIndex = 0
+        If CmbVonMit.Items.Count > 0 Then CmbVonMit.SelectedIndex = 0
         ' Von takes the first Kurzzeichen and Bis the last, so the default spans all listed staff.
         CmbBisMit.SelectedIndex = CmbBisMit.Items.Count - 1
     End Sub
