@@ -17,10 +17,10 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
                 If Not (.Items.Item(i) = "") Then
                     AgNr = Strings.Left(.Items.Item(i), 2)
                     AgBuchst = Mid(.Items.Item(i), 3, 1)
+                    ' Overwrites only position AgNr and keeps a 60-character string. For example, item
+                    ' "07A" puts "A" at position 7.
+                    Agstrg60 = Strings.Left(Agstrg60, AgNr - 1) & AgBuchst & Strings.Right(Agstrg60, 60 - AgNr)
                 End If
-                ' Overwrites only position AgNr and keeps a 60-character string. For example, item
-                ' "07A" puts "A" at position 7.
-                Agstrg60 = Strings.Left(Agstrg60, AgNr - 1) & AgBuchst & Strings.Right(Agstrg60, 60 - AgNr)
             Next i
         End With
 
