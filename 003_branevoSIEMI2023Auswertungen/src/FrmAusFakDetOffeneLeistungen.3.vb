@@ -112,12 +112,15 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
                     GesamtStr = Strings.Left(GesamtStr, GesamtStr.Length - 1)
                 Else
                     MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", vbOKOnly + vbCritical, "SIEMI Fehlermeldung!")
+                    myProData.Close()
+                    myConnection.Close()
                     Exit Sub
                 End If
                 .Dispose()
                 myProData.Close()
             Catch myException As SqlException
                 MsgBox("Fehler beim Einlesen der Projekte: " & myException.Message, vbOKOnly + vbCritical, "SIEMI Fehlermeldung!")
+                myConnection.Close()
                 Exit Sub
             End Try
         End With
@@ -212,6 +215,7 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
                     GesamtStr = strProIdNeu
                 Else
                     MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", vbOKOnly + vbCritical, "SIEMI Hinweis!")
+                    myConnection.Close()
                     Exit Sub
                 End If
             End With
@@ -221,6 +225,7 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
         ' GesamtStr holds at least one id.
         If GesamtStr.Trim = "" Or IsNothing(GesamtStr) Then
             MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", vbOKOnly + vbCritical, "SIEMI Hinweis!")
+            myConnection.Close()
             Exit Sub
         End If
         ' Szenario and ArrSzenario are the bounds of the report loop: detail gives 1 to 1,
@@ -250,7 +255,7 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
         Dim ArrProNr(arrStrPohs.Count - 1) As String
         Dim Proname As String
         'sortiere einzulesende Projektnummern falls Pronummer in der Auswertung erscheint
-        If LblVonProNr.ForeColor = Color.FromArgb(myArrColorMarkierung3(0), myArrColorMarkierung3(1), myArrColorMarkierung3(2), myArrColorMarkierung3(3)) Then
+        If gProjektNrAktiv And LblVonProNr.ForeColor = Color.FromArgb(myArrColorMarkierung3(0), myArrColorMarkierung3(1), myArrColorMarkierung3(2), myArrColorMarkierung3(3)) And CmbVonProNr.Text.Trim.Length > 0 And CmbBisProNr.Text.Trim.Length > 0 Then
             For intAnz = 0 To arrStrPohs.Count - 1
                 Proname = ProjekteCodeLesenVonId(CInt(arrStrPohs(intAnz)))
                 ArrProNr(intAnz) = ProjekteNummerLesen(Proname, 0)
@@ -269,7 +274,7 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
         For intAnz = 0 To ArrProNr.Count - 1
             Cursor.Current = Cursors.AppStarting
             mydata.Clear()
-            If LblVonProNr.ForeColor = Color.FromArgb(myArrColorMarkierung3(0), myArrColorMarkierung3(1), myArrColorMarkierung3(2), myArrColorMarkierung3(3)) Then
+            If gProjektNrAktiv And LblVonProNr.ForeColor = Color.FromArgb(myArrColorMarkierung3(0), myArrColorMarkierung3(1), myArrColorMarkierung3(2), myArrColorMarkierung3(3)) And CmbVonProNr.Text.Trim.Length > 0 And CmbBisProNr.Text.Trim.Length > 0 Then
                 ' The sort broke the link to the ids, so each id is looked up again from the
                 ' sorted number or code. In number mode this goes through the code.
                 Proname = ProjekteCodeLesen(ArrProNr(intAnz))
@@ -284,10 +289,12 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
             'wenn Stern gewählt ist:
             If CbStern.Checked Then
                 strSQLpro = strSQLpro & " and mRapporte.SternFak = 1 "
-                If strAuswahl.Length > 0 Then
-                    strAuswahl = ", nur markierte Daten"
-                Else
-                    strAuswahl = "Auswahl: Nur markierte Daten"
+                If intAnz = 0 Then
+                    If strAuswahl.Length > 0 Then
+                        strAuswahl = strAuswahl & ", nur markierte Daten"
+                    Else
+                        strAuswahl = "Auswahl: Nur markierte Daten"
+                    End If
                 End If
             End If
 
@@ -296,10 +303,12 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
                 ' strSQLpro now holds the @Jahr placeholder. Every command built from strSQLpro
                 ' must bind @Jahr, or it fails.
                 strSQLpro = strSQLpro & " and mRapporte.Jahr=@Jahr"
-                If strAuswahl.Length > 0 Then
-                    strAuswahl = strAuswahl & ", " & LblRapZusatz.Text & " = " & TxtRapZusatz.Text
-                Else
-                    strAuswahl = strAuswahl & "Auswahl: " & LblRapZusatz.Text & " = " & TxtRapZusatz.Text
+                If intAnz = 0 Then
+                    If strAuswahl.Length > 0 Then
+                        strAuswahl = strAuswahl & ", " & LblRapZusatz.Text & " = " & TxtRapZusatz.Text
+                    Else
+                        strAuswahl = strAuswahl & "Auswahl: " & LblRapZusatz.Text & " = " & TxtRapZusatz.Text
+                    End If
                 End If
             End If
             'erster Detailbericht
@@ -508,6 +517,7 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
                         myAdapter.Fill(mydata, "Auswertung")
                     Catch SqlException As SqlException
                         MsgBox("Fehler beim Einlesen der Rapporte :" & SqlException.Message)
+                        myConnection.Close()
                         Exit Sub
                     End Try
                     myAdapter.Dispose()
@@ -519,6 +529,7 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
                 ' pro-forma. The run then goes on with the next project.
                 If mydata.Tables.Item(0).Rows.Count = 0 And arrStrPohs.Count = 1 Then
                     MsgBox("Keine Daten vorhanden!")
+                    myConnection.Close()
                     Exit Sub
                 ElseIf mydata.Tables.Item(0).Rows.Count = 0 And arrStrPohs.Count > 1 Then
                     Exit For
@@ -680,16 +691,18 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
 
                             'Ziel des Designaufrufes ist die Vorgabe einer Layoutdatei.
                             Dim myproject As New Dom.ProjectList(myLL)
-                            'die aktuelle Projektdatei wird mit den aktuellen Designinformationen und der aktuellen Datenquelle geöffnet.
-                            myproject.Open(strExport, Dom.LlDomFileMode.Open, Dom.LlDomAccessMode.ReadWrite, True)
-                            'Eigenschaften des Druckers herstellen 
-                            If myproject.Regions.Count > 0 Then
-                                ' The printer name is written into the layout in single quotes.
-                                myproject.Regions(0).Device.Name = "'" & gDruckerSIEMI & "'"
+                            If File.Exists(strExport) Then
+                                'die aktuelle Projektdatei wird mit den aktuellen Designinformationen und der aktuellen Datenquelle geöffnet.
+                                myproject.Open(strExport, Dom.LlDomFileMode.Open, Dom.LlDomAccessMode.ReadWrite, True)
+                                'Eigenschaften des Druckers herstellen 
+                                If myproject.Regions.Count > 0 Then
+                                    ' The printer name is written into the layout in single quotes.
+                                    myproject.Regions(0).Device.Name = "'" & gDruckerSIEMI & "'"
+                                End If
+                                'und nach dem Ändern wieder gespeichert.
+                                myproject.Save()
+                                myproject.Close()
                             End If
-                            'und nach dem Ändern wieder gespeichert.
-                            myproject.Save()
-                            myproject.Close()
                             'Designer aufrufen wenn, wenn eine Layoutdatei gewählt wurde.... 
                             If mydesign Then
                                 .ExportOptions.Add(LlExportOption.ExportTarget, "PRV")
@@ -789,7 +802,7 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
                 viewForm2 = New FrmViewControlLL2(DelName) With {.MdiParent = Me.MdiParent}
                 viewForm2.Show()
                 Try
-                    GetMIDParent(Me.Parent).MdiFensterDarstellen(xFile(0).ToString)
+                    GetMIDParent(Me.Parent).MdiFensterDarstellen(DelName)
                 Catch myAccessViolationException As System.NotImplementedException
                     Dim Message As String
                     Message = myAccessViolationException.Message
