@@ -336,6 +336,7 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
     End Sub
     Private Sub ComboInstalledPrinters_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboInstalledPrinters.Leave
         If ComboInstalledPrinters.Text.Trim.Length = 0 Then
+            ComboInstalledPrinters.Items.Clear()
             PopulateInstalledPrintersCombo()
         ElseIf ComboInstalledPrinters.SelectedIndex < 0 Then
             If ComboInstalledPrinters.Items.Count >= 0 Then
