@@ -136,6 +136,8 @@ Partial Public Class FrmAusFakUe
         Dim printer As String
         Dim intI As Integer
 
+        ComboInstalledPrinters.Items.Clear()
+
         ' The loop index doubles as the combo index because each printer is appended in the same
         ' order as InstalledPrinters.
         For intI = 0 To System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count() - 1
@@ -274,7 +276,7 @@ Partial Public Class FrmAusFakUe
         If CmbBisProNr.Text.Length > 0 Then
             If CmbBisProNr.SelectedIndex < 0 Then
                 MsgBox("Bis " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-                CmbBisProNr.SelectedIndex = CmbBisProNr.SelectedIndex
+                CmbBisProNr.SelectedIndex = CmbVonProNr.SelectedIndex
             Else
                 CmbBisProNr.Text = CmbBisProNr.Items(CmbBisProNr.SelectedIndex).DisplayText
                 CmbBisProNr.Refresh()
