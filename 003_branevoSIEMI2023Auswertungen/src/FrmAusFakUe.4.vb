@@ -432,10 +432,11 @@ Partial Public Class FrmAusFakUe
         ' There is one row per mRechnung entry, so an invoice with several entries is checked
         ' repeatedly. This does not change the minimum.
         sqlQuery += "From mRechnung as A "
+        sqlQuery += "Inner Join mProjekte on A.ProjekteId = mProjekte.ProjekteId Where FirmaId = @FirmaId "
 
         Dim myConnection As SqlClient.SqlConnection = New SqlClient.SqlConnection
         Dim myCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand
-        Dim myReader As SqlClient.SqlDataReader
+        Dim myReader As SqlClient.SqlDataReader = Nothing
 
         myConnection.ConnectionString = myConnectionString
         myConnection.Open()
@@ -443,6 +444,7 @@ Partial Public Class FrmAusFakUe
         Try
             myCommand.Connection = myConnection
             myCommand.CommandText = sqlQuery
+            myCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
             myReader = myCommand.ExecuteReader()
             Do While myReader.Read
 
@@ -471,10 +473,11 @@ Partial Public Class FrmAusFakUe
             myReader.Close()
         Catch ex As DataException
             MsgBox("Fehler beim Einlesen der ältesten Leistung! " + ex.Message)
+        Finally
+            If myReader IsNot Nothing Then myReader.Close()
+            myCommand.Dispose()
+            myConnection.Close()
         End Try
-
-        myCommand.Dispose()
-        myConnection.Close()
 
         Return dtStichDatum
 
@@ -542,10 +545,10 @@ Partial Public Class FrmAusFakUe
             myReader.Close()
         Catch ex As DataException
             MsgBox("Fehler beim Einlesen der Fakturen: " + ex.Message)
+        Finally
+            myCommand.Dispose()
+            myConnection.Close()
         End Try
-
-        myCommand.Dispose()
-        myConnection.Close()
 
         ' The defaults span the whole loaded range, from the first to the last number. LimitToList
         ' is switched on only when there are entries, so an empty list does not reject every typed
