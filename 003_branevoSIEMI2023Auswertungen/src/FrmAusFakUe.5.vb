@@ -48,12 +48,13 @@ Partial Public Class FrmAusFakUe
         '-------------------------------------------------------------------------------------
         Dim SqlStrg As SqlConnection = New SqlConnection  ' oLeDbConnection
         Dim CmdStrg As SqlCommand = New SqlCommand
-        Dim MyDataReader As SqlDataReader
+        Dim MyDataReader As SqlDataReader = Nothing
 
         SqlStrg.ConnectionString = myConnectionString   'Connection String erzeugen
 
         SqlStrg.Open()
 
+        Try
         ' Non-positive invoice numbers skip the query and return the fixed text below.
         If intRENr > 0 Then
 
@@ -351,8 +352,11 @@ Partial Public Class FrmAusFakUe
 
         End If
 
-        CmdStrg.Dispose()
-        SqlStrg.Close()
+        Finally
+            If MyDataReader IsNot Nothing Then MyDataReader.Close()
+            CmdStrg.Dispose()
+            SqlStrg.Close()
+        End Try
 
         Return strReturn
 
@@ -373,7 +377,7 @@ Partial Public Class FrmAusFakUe
 
             Dim SqlStrg As SqlConnection = New SqlConnection  ' oLeDbConnection
             Dim CmdStrg As SqlCommand = New SqlCommand
-            Dim MyDataReader As SqlDataReader
+            Dim MyDataReader As SqlDataReader = Nothing
 
             SqlStrg.ConnectionString = myConnectionString   'Connection String erzeugen
 
@@ -415,10 +419,11 @@ Partial Public Class FrmAusFakUe
             Catch datenException As DataException
                 MsgBox(datenException.Message())
 
+            Finally
+                If MyDataReader IsNot Nothing Then MyDataReader.Close()
+                CmdStrg.Dispose()
+                SqlStrg.Close()
             End Try
-
-            CmdStrg.Dispose()
-            SqlStrg.Close()
         End If
         LesenAlleKommentare = strKommentar
     End Function
