@@ -74,6 +74,7 @@ Partial Public Class FrmAusFakUeOffeneLeistungen
             strSortPro = RegKey.GetValue("SortPro", "pro")
             'Export
             strExport = RegKey.GetValue("Export", "")
+            RegKey.Close()
             RegKey = Nothing
             ' Skips the defaults so the values just read are kept.
             GoTo keineRegistry0
@@ -228,6 +229,7 @@ keineRegistry0:
 
         'Export
         RegKey.SetValue("Export", CmbExport.Text)
+        RegKey.Close()
 
     End Sub
 
@@ -288,6 +290,8 @@ keineRegistry0:
 
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+        Finally
+            SqlConnection1.Close()
         End Try
 
     End Sub
@@ -341,6 +345,7 @@ keineRegistry0:
             End If
 
         Catch ex As SqlException
+            MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
         End Try
 
     End Sub
