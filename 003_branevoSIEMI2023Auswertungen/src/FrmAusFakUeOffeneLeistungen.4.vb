@@ -131,7 +131,7 @@ Partial Public Class FrmAusFakUeOffeneLeistungen
                 myConnection8.Close()
                 Exit Sub
             End If
-        Catch ex As Data.DataException
+        Catch ex As Exception When TypeOf ex Is Data.DataException OrElse TypeOf ex Is SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI Fehlermeldung!")
             myConnection8.Close()
             Exit Sub
@@ -229,6 +229,7 @@ Partial Public Class FrmAusFakUeOffeneLeistungen
                 pListe = temp
             Else
                 MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Hinweis!")
+                myConnection8.Close()
                 Exit Sub
             End If
         End If
@@ -394,6 +395,7 @@ Partial Public Class FrmAusFakUeOffeneLeistungen
             myDataAdapter.Fill(myDataSet, "Auswertung")
         Catch ex As SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Rapporte :" & ex.Message)
+            myConnection8.Close()
             Exit Sub
         End Try
 
