@@ -66,6 +66,7 @@ Partial Public Class FrmAusFakUeOffeneLeistungen
         ' If the stored name matches no installed printer, the default printer name is tried next,
         ' and then the first entry.
         If ComboInstalledPrinters.SelectedIndex < 0 Then
+            ComboInstalledPrinters.Items.Clear()
             gDruckerSIEMI = list.PrinterSettings.PrinterName
             For i = 0 To PrinterSettings.InstalledPrinters.Count - 1
                 p = PrinterSettings.InstalledPrinters.Item(i)
@@ -340,7 +341,7 @@ Partial Public Class FrmAusFakUeOffeneLeistungen
                 CmbBisProNr.Refresh()
             End If
         End If
-        SetVonProjekteNummerItem()
+        SetbisProjekteCodeItem()
         intLastField = sender.tabindex
 
     End Sub
@@ -377,6 +378,7 @@ Partial Public Class FrmAusFakUeOffeneLeistungen
             ' --------------------------------------------------------------------
             ' ... und ist das Feld leer, ....
             ' --------------------------------------------------------------------
+            ComboInstalledPrinters.Items.Clear()
             PopulateInstalledPrintersCombo()
         ElseIf ComboInstalledPrinters.SelectedIndex < 0 Then
             ' --------------------------------------------------------------------
