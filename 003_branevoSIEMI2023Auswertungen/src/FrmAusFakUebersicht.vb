@@ -119,6 +119,7 @@ Partial Public Class FrmAusFakUe
       ' Positionsdefaultwerte einlesen
       StrExport = CStr(myReg.GetValue("Export", ""))
 
+      myReg.Close()
       myReg = Nothing
       ' Skips the defaults block. It is reached directly only when neither location has the key,
       ' or through the error handler.
@@ -144,6 +145,7 @@ ReadDefaultValues:
     StrExport = ""
 
 ReadContinue:
+    On Error GoTo 0
 
     ' inty holds Left and intx holds Top. A position below 0 or more than 100 beyond the parent's
     ' size falls back to 0. Example: parent height 800 and saved Top 750 gives 750 > 700, so Top
@@ -295,6 +297,7 @@ ReadContinue:
     myReg.SetValue("VonFakturaNrKreis", UneFakNrKreisVon.Value)
     myReg.SetValue("BisFakturaNrKreis", UneFakNrKreisBis.Value)
     myReg.SetValue("Export", CmbExport.Text)
+    myReg.Close()
   End Sub
 #End Region
 
@@ -357,6 +360,8 @@ ReadContinue:
 
     Catch ex As SqlException
       MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+    Finally
+      SqlConnection1.Close()
     End Try
   End Sub
 #End Region
@@ -411,6 +416,7 @@ ReadContinue:
       End If
 
     Catch ex As SqlException
+      MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
     End Try
   End Sub
 #End Region
@@ -442,6 +448,8 @@ ReadContinue:
 
       sqlReader.Close()
     Catch ex As DataException
+      MsgBox("Fehler beim Einlesen der Abteilungen :" & ex.Message)
+    Catch ex As SqlException
       MsgBox("Fehler beim Einlesen der Abteilungen :" & ex.Message)
     End Try
 
@@ -490,6 +498,8 @@ ReadContinue:
       CmbBanken.Items.Add("99 Rechnungen ohne EZ")
       sqlReader.Close()
     Catch ex As DataException
+      MsgBox(ex.Message)
+    Catch ex As SqlException
       MsgBox(ex.Message)
     End Try
 
@@ -630,6 +640,8 @@ ReadContinue:
       Loop
       sqlReader.Close()
     Catch ex As DataException
+      MsgBox(ex.Message)
+    Catch ex As SqlException
       MsgBox(ex.Message)
     End Try
 ExitPrj:
