@@ -143,6 +143,7 @@ Partial Public Class FrmAusPendListe
 
 			Export = Insobj.GetValue("Export", "")
 
+			Insobj.Close()
 			Insobj = Nothing
 		Else
 ' Only Liste, Leistungen, the position, SortPro and Export are reset here. Radio groups already
@@ -316,6 +317,7 @@ ErrorEx1:
 			Insobj.SetValue("mitBemerkungen", 0)
 		End If
 		Insobj.SetValue("Export", CmbExport.Text)
+		Insobj.Close()
 	End Sub
 
 	''' <summary>
@@ -324,9 +326,9 @@ ErrorEx1:
 	''' </summary>
 	Sub PopulateVonProjekteCode()
 
+		Dim myConnection As New System.Data.SqlClient.SqlConnection
 		Try
 			Dim sqlString As String
-			Dim myConnection As New System.Data.SqlClient.SqlConnection
 			Dim rdrPro As SqlDataReader
 			Dim xDs As Integer
 			sqlString = "SELECT ProjekteCode, ProjekteNummer, ProjekteId, FirmaId " & _
@@ -377,6 +379,7 @@ ErrorEx1:
 		Catch ex As SqlClient.SqlException
 			MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
 		End Try
+		myConnection.Close()
 
 	End Sub
 
@@ -479,7 +482,9 @@ ErrorEx1:
 			MsgBox(ex.Message, , Nothing)
 		End Try
 		myConnection.Close()
-		CmbVonMit.SelectedIndex = 0
+		If CmbVonMit.Items.Count > 0 Then
+			CmbVonMit.SelectedIndex = 0
+		End If
 		CmbBisMit.SelectedIndex = CmbBisMit.Items.Count - 1
 		CmbVerantwortlicher.SelectedIndex = 0
 	End Sub
