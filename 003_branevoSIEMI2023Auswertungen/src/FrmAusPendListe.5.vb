@@ -38,9 +38,10 @@ Partial Public Class FrmAusPendListe
             myDataReader.Close()
         Catch sqlEx
             MsgBox(sqlEx.Message, MsgBoxStyle.Critical, "SIEMI")
+        Finally
+            mySqlConnection.Close()
+            mySqlConnection.Dispose()
         End Try
-        mySqlConnection.Close()
-        mySqlConnection.Dispose()
     End Sub
 
     ''' <summary>
@@ -251,6 +252,8 @@ Partial Public Class FrmAusPendListe
                 myDataReader.Close()
             Catch sqlEx
                 MsgBox(sqlEx.Message)
+            Finally
+                mySqlConnection.Close()
             End Try
         Else
             LbProjektGruppen.Items.Clear()
