@@ -54,6 +54,7 @@ Public Class FrmAusRapArbU
                     RbMonat.Checked = True
             End Select
             strLeistungen = regKey.GetValue("Export", "")
+            regKey.Close()
             regKey = Nothing
             GoTo L1
         End If
@@ -62,6 +63,7 @@ L0:
         RbAlle.Checked = True
         strLeistungen = ""
 L1:
+        On Error GoTo 0
         ' Keeps the stored position at least 100 pixels inside the parent so the window stays
         ' reachable.
         If intTop < 0 Or intTop > Me.Parent.Height - 100 Then
@@ -270,11 +272,18 @@ L1:
             End While
             ' Drops the trailing comma of the joined list, e.g. "3,7,12," becomes "3,7,12". The
             ' IDs come from GetInt32, so the list holds only digits and commas.
+            If strMitId.Length = 0 Then
+                myReader.Close()
+                mySqlConnection.Close()
+                MsgBox("Keine Daten vorhanden!")
+                Exit Sub
+            End If
             strMitId = Strings.Left(strMitId, strMitId.Length - 1)
             mySqlCommand.Dispose()
             myReader.Close()
         Catch myException As SqlException
             MsgBox("Fehler beim Einlesen der Mitarbeiter: " & myException.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            mySqlConnection.Close()
             Exit Sub
         End Try
         Dim lngAbteilung As Integer
@@ -376,6 +385,9 @@ L1:
             End If
         Catch myException As SqlException
             MsgBox("Fehler beim Einlesen der Rapporte :" & myException.Message)
+            mySqlDadapter.Dispose()
+            mySqlCommand1.Dispose()
+            mySqlConnection.Close()
             Exit Sub
         End Try
         mySqlDadapter.Dispose()
@@ -483,6 +495,7 @@ L1:
         If ModuleVariablen.gDruckerSIEMI Is "" Then
             ModuleVariablen.gDruckerSIEMI = myPrinter.PrinterSettings.PrinterName
         End If
+        ComboInstalledPrinters.Items.Clear()
         For i = 0 To PrinterSettings.InstalledPrinters.Count - 1
             pkInstalledPrinters = PrinterSettings.InstalledPrinters.Item(i)
             ComboInstalledPrinters.Items.Add(pkInstalledPrinters)
@@ -494,6 +507,7 @@ L1:
         ' first entry.
         If ComboInstalledPrinters.SelectedIndex < 0 Then
             ModuleVariablen.gDruckerSIEMI = myPrinter.PrinterSettings.PrinterName
+            ComboInstalledPrinters.Items.Clear()
             For i = 0 To PrinterSettings.InstalledPrinters.Count - 1
                 pkInstalledPrinters = PrinterSettings.InstalledPrinters.Item(i)
                 ComboInstalledPrinters.Items.Add(pkInstalledPrinters)
