@@ -107,6 +107,7 @@ Public Class FrmAusRapLei
             strSortPro = keyInR.GetValue("SortPro", "pro")
             strExport = keyInR.GetValue("Export", "")
 
+            keyInR.Close()
             keyInR = Nothing
             ' On a successful read, this skips the defaults. A missing key (FuncRegistry False)
             ' falls through to them directly.
@@ -266,6 +267,7 @@ L1:
 
         keyOutR1.SetValue("SortPro", strSortPro)
         keyOutR1.SetValue("Export", CmbExport.Text)
+        keyOutR1.Close()
 
     End Sub
 
@@ -367,6 +369,8 @@ L1:
 
             End If
         Catch ex As SqlException
+            SqlConnection1.Close()
+            MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
         End Try
 
     End Sub
@@ -553,12 +557,14 @@ L1:
             strSQL = strSQL & " WHERE Kurzzeichen >= @bisMit AND Kurzzeichen <= @vonMit "
 
         End If
+        strSQL = strSQL & " AND FirmaId = @FirmaId "
         Try
             CmdM.CommandText = strSQL
             CmdM.Connection = Cnn
             CmdM.CommandType = CommandType.Text
             CmdM.Parameters.Add("@vonMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbVonMit.Text.Trim
             CmdM.Parameters.Add("@bisMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbBisMit.Text.Trim
+            CmdM.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
             Drm = CmdM.ExecuteReader
             strFeldM = ""
             Do While Drm.Read
@@ -574,6 +580,7 @@ L1:
 
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Mitarbeiter: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            Cnn.Close()
             Exit Sub
         End Try
         ' The criteria text starts with "Auswahl: " for the first restriction and adds ", " before
@@ -600,6 +607,7 @@ L1:
         Else
             strSQL = strSQL & " WHERE ProjekteCode >= @vonPro AND ProjekteCode <= @bisPro "
         End If
+        strSQL = strSQL & " AND FirmaId = @FirmaId "
 
         Try
             CmdP.CommandText = strSQL
@@ -613,6 +621,7 @@ L1:
                 CmdP.Parameters.Add("@bisPro", SqlDbType.VarChar, 50, "ProjekteCode").Value = CmbBisPro.Text.Trim
             End If
 
+            CmdP.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
             DrP = CmdP.ExecuteReader
             strFeldP = ""
             Do While DrP.Read
@@ -627,6 +636,7 @@ L1:
             DrP.Close()
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            Cnn.Close()
             Exit Sub
         End Try
 
@@ -645,14 +655,15 @@ L1:
         Dim strFeldL As String
         Dim intAKZ As Integer
 
-        ' The code is taken from the first six characters of the item text "code - Bezeichnung"
+        ' The code is taken from the part before " - " in the item text "code - Bezeichnung"
         ' built in PopulateLeistungen. For example, "100200 - Beratung" gives 100200. Any change
         ' to that item format must keep the code in front.
-        intVon = Microsoft.VisualBasic.Left(CmbVonLst.Text.Trim(), 6)
-        intBis = Microsoft.VisualBasic.Left(CmbBisLst.Text.Trim(), 6)
+        intVon = Microsoft.VisualBasic.Split(CmbVonLst.Text, " - ")(0).Trim()
+        intBis = Microsoft.VisualBasic.Split(CmbBisLst.Text, " - ")(0).Trim()
 
         strSQL = "SELECT LeistungenId FROM mLeistungen "
-        strSQL = strSQL & " WHERE LeistungenCode >= @vonLst AND LeistungenCode <= @bisLst "
+        ' CmdM still carries @FirmaId from the employee lookup.
+        strSQL = strSQL & " WHERE LeistungenCode >= @vonLst AND LeistungenCode <= @bisLst AND FirmaId = @FirmaId "
 
         Try
             CmdM.CommandText = strSQL
@@ -674,6 +685,7 @@ L1:
             DrL.Close()
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Leistungen: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            Cnn.Close()
             Exit Sub
         End Try
 
@@ -694,6 +706,7 @@ L1:
         ' nothing.
         If strFeldM.Length = 0 Or strFeldP.Length = 0 Or strFeldL.Length = 0 Then
             MsgBox("Keine Daten zu diesen Kriterien vorhanden!", vbExclamation, "SIEMI")
+            Cnn.Close()
             Exit Sub
         End If
 
@@ -794,6 +807,7 @@ L1:
 
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Rapporte :" & ex.Message)
+            Cnn.Close()
             Exit Sub
 
         End Try
@@ -932,6 +946,7 @@ L1:
         ' listed printer as a last resort.
         If ComboInstalledPrinters.SelectedIndex < 0 Then
             gDruckerSIEMI = dummyPrintDoc.PrinterSettings.PrinterName
+            ComboInstalledPrinters.Items.Clear()
             For i = 0 To System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count - 1
                 sSysPrinter = PrinterSettings.InstalledPrinters.Item(i)
                 ComboInstalledPrinters.Items.Add(sSysPrinter)
@@ -1088,7 +1103,7 @@ L1:
         If CmbBisProNr.Text.Length > 0 Then
             If CmbBisProNr.SelectedIndex < 0 Then
                 MsgBox("Bis " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI")
-                CmbBisProNr.SelectedIndex = CmbBisProNr.SelectedIndex
+                CmbBisProNr.SelectedIndex = CmbVonProNr.SelectedIndex
 
             Else
                 CmbBisProNr.Text = CmbBisProNr.Items(CmbBisProNr.SelectedIndex).DisplayText
@@ -1206,6 +1221,7 @@ L1:
         ' sender wäre hier auch möglich. Ich übergebe aber aus Sicherheitsgründen das Element.
         If ComboInstalledPrinters.Text.Trim.Length = 0 Then
             ' An empty printer field is refilled and a printer selected again.
+            ComboInstalledPrinters.Items.Clear()
             PopulateInstalledPrintersCombo()
         Else
             If ComboInstalledPrinters.SelectedIndex < 0 Then
