@@ -64,13 +64,20 @@ Partial Public Class FrmAusRapMit1
                 If rdr.IsDBNull(0) = False Then sblMitIdRap = sblMitIdRap & CStr(rdr.GetInt32(0)) & ","
             Loop
             ' This drops the trailing comma, so "3,7," becomes "3,7".
-            sblMitIdRap = Strings.Left(sblMitIdRap, sblMitIdRap.Length - 1)
+            If sblMitIdRap.Length > 0 Then sblMitIdRap = Strings.Left(sblMitIdRap, sblMitIdRap.Length - 1)
             cmd.Dispose()
             rdr.Close()
         Catch objExcept As DataException
             MsgBox("Fehler beim Einlesen der Mitarbeiter: " & objExcept.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            cn.Close()
             Exit Sub
         End Try
+
+        If sblMitIdRap.Length = 0 Then
+            MsgBox("Keine Leistungen zu den gewählten Kriterien vorhanden! ", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            cn.Close()
+            Exit Sub
+        End If
 
         '** Lesen der Projekte
         Dim sbl_Pro As String
@@ -114,12 +121,14 @@ Partial Public Class FrmAusRapMit1
             rdr.Close()
         Catch objExcept As DataException
             MsgBox("Fehler beim Einlesen der Projekte: " & objExcept.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            cn.Close()
             Exit Sub
         End Try
 
         ' This stops before an empty list would be placed into the IN clause of the main query.
         If sbl_Pro.Trim.Length = 0 Then
             MsgBox("Keine Leistungen zu den gewählten Kriterien vorhanden! ", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            cn.Close()
             Exit Sub
         End If
         If LblVonPro.ForeColor = Color.FromArgb(myArrColorMarkierung3(0), myArrColorMarkierung3(1), myArrColorMarkierung3(2), myArrColorMarkierung3(3)) Then
@@ -181,6 +190,11 @@ Partial Public Class FrmAusRapMit1
             Else
                 sbl_Pro = ""
             End If
+            If Trim(sbl_Pro).Length = 0 Then
+                MsgBox("Keine Leistungen zu den gewählten Kriterien vorhanden! ", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                cn.Close()
+                Exit Sub
+            End If
         End If
 
         '** Lesen der Leistungen
@@ -227,13 +241,20 @@ Partial Public Class FrmAusRapMit1
             Do While rdr.Read
                 If rdr.IsDBNull(0) = False Then sbl_Lst = sbl_Lst & CStr(rdr.GetInt32(0)) & ","
             Loop
-            sbl_Lst = Strings.Left(sbl_Lst, sbl_Lst.Length - 1)
+            If sbl_Lst.Length > 0 Then sbl_Lst = Strings.Left(sbl_Lst, sbl_Lst.Length - 1)
             cmd.Dispose()
             rdr.Close()
         Catch objExcept As DataException
             MsgBox("Fehler beim Einlesen der Leistungen: " & objExcept.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            cn.Close()
             Exit Sub
         End Try
+
+        If sbl_Lst.Length = 0 Then
+            MsgBox("Keine Leistungen zu den gewählten Kriterien vorhanden! ", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            cn.Close()
+            Exit Sub
+        End If
 
         If CmbVonLst.SelectedIndex <> 0 Or CmbBisLst.SelectedIndex <> CmbBisLst.Items.Count - 1 Then
             If strKriterien.Length > 0 Then
@@ -393,6 +414,7 @@ Partial Public Class FrmAusRapMit1
             da.Fill(ds, "Auswertung")
         Catch objExcept As DataException
             MsgBox("Fehler beim Einlesen der Rapporte :" & objExcept.Message)
+            cn.Close()
             Exit Sub
         End Try
 
