@@ -163,7 +163,7 @@ Partial Public Class FrmAusRapMit1
         If CmbBisProNr.Text.Length > 0 Then   'Wert von gesperrter Combo kann leider nicht im SelectedIndex-Array gesucht werden
             If CmbBisProNr.SelectedIndex() < 0 Then     'deshalb Ersatz durch Abfrage auf Länge > 0
                 MsgBox("Bis " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-                CmbBisProNr.SelectedIndex = CmbBisProNr.SelectedIndex
+                CmbBisProNr.SelectedIndex = CmbBisProNr.Items.Count - 1
             Else
                 CmbBisProNr.Text = CmbBisProNr.Items(CmbBisProNr.SelectedIndex).DisplayText
                 CmbBisProNr.Refresh()
