@@ -274,6 +274,7 @@ Partial Public Class FrmAusRapMit1
 			ProjektGruppenLesen(Me.strProGru)
 			Me.LbProjektGruppen.Refresh()
 		End If
+		ProGruFenster.Dispose()
 	End Sub
 
 	''' <summary>
@@ -339,8 +340,10 @@ Partial Public Class FrmAusRapMit1
 				Rd1.Close()
 			Catch excp As Data.DataException
 				MsgBox(excp.Message)
+			Finally
+				If Rd1 IsNot Nothing Then Rd1.Close()
+				con1.Close()
 			End Try
-			con1.Close()
 		Else
 			Me.LbProjektGruppen.Items.Clear()
 			'Nichts voll Eintraege loeschen
