@@ -103,6 +103,7 @@ Partial Public Class FrmAusRapMit1
                 End If
                 strSortPro = .GetValue("SortPro", "pro")
                 eintrag = .GetValue("Export", "")
+                .Close()
             End With
 
             ' Skips the defaults block below, which is reached only through an error or through
@@ -125,6 +126,7 @@ errRegistry:
         End If
 
 bearbeiten:
+        On Error GoTo 0
 
         ' A stored position beyond the parent size less 100 pixels is reset to 0. With a parent
         ' 800 high, a Top above 700 becomes 0.
@@ -327,6 +329,7 @@ bearbeiten:
             End If
             .SetValue("SortPro", strSortPro)
             .SetValue("Export", CmbExport.Text)
+            .Close()
         End With
 
     End Sub
@@ -375,6 +378,8 @@ bearbeiten:
             MySqlDataReader.Close()
         Catch MyDataException As DataException
             MsgBox(MyDataException.Message)
+        Catch MySqlException As SqlException
+            MsgBox(MySqlException.Message)
         End Try
 
         MySqlConnection.Close()
@@ -402,7 +407,7 @@ bearbeiten:
                 SelectString += " " & "FirmaId" & "= @FirmaId "
             Else
                 SelectString = "Select mProjekte.ProjekteCode, mProjekte.ProjekteNummer, mProjekte.ProjekteId, mProjekte.FirmaId from mProjekte left outer join mProjekteMitarbeiter On mProjekte.ProjekteId = mProjekteMitarbeiter.ProjekteID "
-                SelectString += "where mProjekteMitarbeiter.MitarbeiterId Is null Or mProjekteMitarbeiter.MitarbeiterId = @MitarbeiterId "
+                SelectString += "where (mProjekteMitarbeiter.MitarbeiterId Is null Or mProjekteMitarbeiter.MitarbeiterId = @MitarbeiterId) "
                 SelectString += " AND mProjekte.FirmaId= @FirmaId "
             End If
 
@@ -448,6 +453,7 @@ bearbeiten:
             End If
 
         Catch MySqlException As SqlException
+            SqlConnection1.Close()
             MsgBox("Fehler beim Einlesen der Projekte: " & MySqlException.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
         End Try
 
@@ -470,7 +476,7 @@ bearbeiten:
                 SelectString += " " & "FirmaId" & "= @FirmaId "
             Else
                 SelectString = "Select mProjekte.ProjekteCode, mProjekte.ProjekteNummer, mProjekte.ProjekteId, mProjekte.FirmaId from mProjekte left outer join mProjekteMitarbeiter On mProjekte.ProjekteId = mProjekteMitarbeiter.ProjekteID "
-                SelectString += "where mProjekteMitarbeiter.MitarbeiterId Is null Or mProjekteMitarbeiter.MitarbeiterId = @MitarbeiterId "
+                SelectString += "where (mProjekteMitarbeiter.MitarbeiterId Is null Or mProjekteMitarbeiter.MitarbeiterId = @MitarbeiterId) "
                 SelectString += " AND mProjekte.FirmaId= @FirmaId "
             End If
             SqlConnection1.ConnectionString = myConnectionString
@@ -509,6 +515,8 @@ bearbeiten:
             End If
 
         Catch MySqlException As SqlException
+            SqlConnection1.Close()
+            MsgBox("Fehler beim Einlesen der Projekte: " & MySqlException.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
         End Try
 
     End Sub
@@ -560,6 +568,8 @@ bearbeiten:
             MySqlDataReader.Close()
         Catch MyDataException As DataException
             MsgBox("Fehler beim Einlesen der Leistungen: " & MyDataException.Message)
+        Catch MySqlException As SqlException
+            MsgBox("Fehler beim Einlesen der Leistungen: " & MySqlException.Message)
         End Try
 
         MySqlConnection.Close()
