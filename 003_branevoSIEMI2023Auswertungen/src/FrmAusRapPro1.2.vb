@@ -169,6 +169,9 @@ Partial Public Class FrmAusRapPro1
             strSortPro = regKey.GetValue("SortPro", "pro")
             'Printer
             myDatei = regKey.GetValue("Export", "")
+            'Position
+            Top = regKey.GetValue("Top", 0)
+            Left = regKey.GetValue("Left", 0)
 
         Else
 
@@ -479,6 +482,7 @@ KeineNummer:
 
         Catch e As SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & e.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            SqlConnection1.Close()
         End Try
 
     End Sub
@@ -536,6 +540,7 @@ KeineNummer:
             End If
 
         Catch e As SqlException
+            MsgBox("Fehler beim Einlesen der Projekte: " & e.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
         End Try
     End Sub
 
@@ -590,7 +595,9 @@ KeineNummer:
         End Try
         sqlConn.Close()
         'Leistungen anfügen bis des ersten (ohne) Anfang der zweiten
-        CmbVonLst.SelectedIndex = 0
+        If CmbVonLst.Items.Count > 0 Then
+            CmbVonLst.SelectedIndex = 0
+        End If
         ' The lower bound starts at the first service and the upper at the last, covering the
         ' whole list; with 12 services the indices are 0 and 11.
         CmbBisLst.SelectedIndex = intItemList - 1
@@ -688,7 +695,9 @@ KeineNummer:
         sqlConn.Close()
 
         'CmbVonMit, CmbBisMit vorbelegen
-        CmbVonMit.SelectedIndex = 0
+        If CmbVonMit.Items.Count > 0 Then
+            CmbVonMit.SelectedIndex = 0
+        End If
         ' Preselects the full range from the first to the last short code; with a single entry
         ' both bounds are the same person.
         CmbBisMit.SelectedIndex = CmbBisMit.Items.Count - 1
