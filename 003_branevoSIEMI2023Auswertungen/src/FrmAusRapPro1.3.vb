@@ -208,7 +208,7 @@ Partial Public Class FrmAusRapPro1
         If CmbBisProNr.Text.Length > 0 Then
             If CmbBisProNr.SelectedIndex < 0 Then
                 MsgBox("Bis " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-                CmbBisProNr.SelectedIndex = CmbBisProNr.SelectedIndex
+                CmbBisProNr.SelectedIndex = CmbBisProNr.Items.Count - 1
             Else
                 CmbBisProNr.Text = CmbBisProNr.Items(CmbBisProNr.SelectedIndex).DisplayText
                 CmbBisProNr.Refresh()
@@ -225,7 +225,7 @@ Partial Public Class FrmAusRapPro1
                 CmbBisProNr.Refresh()
             End If
         End If
-        SetVonProjekteNummerItem()
+        SetbisProjekteCodeItem()
         intLastField = CInt(sender.tabindex)
     End Sub
 
@@ -322,6 +322,7 @@ Partial Public Class FrmAusRapPro1
         ' An emptied printer field is refilled and a printer is selected again, not reported as an
         ' error.
         If ComboInstalledPrinters.Text.Trim.Length = 0 Then
+            ComboInstalledPrinters.Items.Clear()
             PopulateInstalledPrintersCombo()
         Else
             If ComboInstalledPrinters.SelectedIndex < 0 Then
