@@ -58,6 +58,7 @@ Public Class FrmAusRapSpesen
             End If
             CmbGruppe.Text = regkey.GetValue("Gruppe")
             strExportFormat = regkey.GetValue("Export", "")
+            regkey.Close()
             regkey = Nothing
             GoTo L1
         End If
@@ -126,6 +127,7 @@ L1:
         regkey.SetValue("mitTotal", intTotal)
         regkey.SetValue("Gruppe", CmbGruppe.Text.Trim)
         regkey.SetValue("Export", CmbExport.Text)
+        regkey.Close()
     End Sub
 
     Private Sub PopulateMitarbeiter()
@@ -295,13 +297,20 @@ L1:
                 ' "3,7,12," before the last character is cut.
                 If Not myDataRdr.IsDBNull(0) Then strMitarbeiterId = strMitarbeiterId + myDataRdr.GetInt32(0).ToString + ","
             End While
-            strMitarbeiterId = Strings.Left(strMitarbeiterId, strMitarbeiterId.Length - 1)
+            If strMitarbeiterId.Length > 0 Then strMitarbeiterId = Strings.Left(strMitarbeiterId, strMitarbeiterId.Length - 1)
             mySqlCmd.Dispose()
             myDataRdr.Close()
         Catch myexecutionexception As SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Mitarbeiter: " & myexecutionexception.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            If myDataRdr IsNot Nothing Then myDataRdr.Close()
+            myConnection.Close()
             Exit Sub
         End Try
+        If strMitarbeiterId.Length = 0 Then
+            MsgBox("Keine Daten vorhanden!")
+            myConnection.Close()
+            Exit Sub
+        End If
 
         Dim strSQLId As Integer = 0
         ' "Alle" (index 0) means no service filter. The first six characters of the entry are
@@ -372,6 +381,7 @@ L1:
             MyDataAdapter.Fill(myDataSet, "Auswertung")
         Catch myexecutionexception As SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Rapporte :" & myexecutionexception.Message)
+            myConnection.Close()
             Exit Sub
         End Try
         MyDataAdapter.Dispose()
