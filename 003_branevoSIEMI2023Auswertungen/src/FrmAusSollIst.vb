@@ -78,6 +78,7 @@ Public Class FrmAusSollIst
       strSortPro = SubKey.GetValue("SortPro", "pro")
       strExport = SubKey.GetValue("Export", "")
 
+      SubKey.Close()
       SubKey = Nothing
 
     Else
@@ -198,6 +199,7 @@ constructor_error2:
     SubKey.SetValue("Liste", intWindowsState)
     SubKey.SetValue("SortPro", strSortPro)
     SubKey.SetValue("Export", CmbExport.Text)
+    SubKey.Close()
 
   End Sub
   Private Sub BtnQuit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnQuit.Click
@@ -337,6 +339,7 @@ constructor_error2:
 
       End If
     Catch myException As SqlException
+      MsgBox("Fehler beim Einlesen der Projekte: " & myException.Message, MsgBoxStyle.Critical, Text)
     End Try
 
   End Sub
@@ -406,12 +409,13 @@ constructor_error2:
     myCommand = New SqlCommand
     strSelectString = "SELECT MitarbeiterId FROM mMitarbeiter "
     strSelectString &= " WHERE Kurzzeichen >= @vonKurzz AND "
-    strSelectString &= " Kurzzeichen <= @bisKurzz "
+    strSelectString &= " Kurzzeichen <= @bisKurzz AND FirmaId = @FirmaId "
     Try
       myCommand.CommandText = strSelectString
       myCommand.Connection = myConnection
       myCommand.Parameters.Add("@vonKurzz", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbVonMit.Text.Trim
       myCommand.Parameters.Add("@bisKurzz", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbBisMit.Text.Trim
+      myCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
       myCommand.CommandType = CommandType.Text
       myDataReaderMit = myCommand.ExecuteReader()
       strMitId = ""
@@ -426,13 +430,15 @@ constructor_error2:
       End If
       myCommand.Dispose()
       myDataReaderMit.Close()
-    Catch myException As DataException
+    Catch myException As SqlException
       MsgBox("Fehler beim Einlesen der Mitarbeiter: " & myException.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+      myConnection.Close()
       Exit Sub
     End Try
 
     If strMitId.Length = 0 Then
       MsgBox("Keine Mitarbeiter zu diesen Suchkriterien vorhanden!", MsgBoxStyle.Critical, "SIEMI")
+      myConnection.Close()
       Exit Sub
     ElseIf CmbVonMit.SelectedIndex <> 0 Or CmbBisMit.SelectedIndex <> CmbBisMit.Items.Count - 1 Then
       If strKriterien.Length > 0 Then
@@ -455,10 +461,12 @@ constructor_error2:
       strSelectString &= " ProjekteCode <= @bisProjekt "
 
     End If
+    strSelectString &= " AND FirmaId = @FirmaId "
     Try
       myCommandProjekt.CommandText = strSelectString
       myCommandProjekt.Connection = myConnection
       myCommandProjekt.CommandType = CommandType.Text
+      myCommandProjekt.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
       If gProjektNrAktiv = True And LblVonProNr.ForeColor = Color.FromArgb(myArrColorMarkierung3(0), myArrColorMarkierung3(1), myArrColorMarkierung3(2), myArrColorMarkierung3(3)) And CmbVonProNr.Text.Trim.Length > 0 And CmbBisProNr.Text.Trim.Length > 0 Then
         myCommandProjekt.Parameters.Add("@vonProjektNummer", SqlDbType.VarChar, 14, "ProjekteNummer").Value = CmbVonProNr.Text.Trim
         myCommandProjekt.Parameters.Add("@bisProjektNummer", SqlDbType.VarChar, 14, "ProjekteNummer").Value = CmbBisProNr.Text.Trim
@@ -478,13 +486,15 @@ constructor_error2:
       End If
       myCommandProjekt.Dispose()
       myDataReaderPro.Close()
-    Catch myException As DataException
+    Catch myException As SqlException
       MsgBox("Fehler beim Einlesen der Projekte: " & myException.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+      myConnection.Close()
       Exit Sub
     End Try
 
     If strProjektId.Length = 0 Then
       MsgBox("Keine " & gProjektBezeichnungMZ & " zu diesen Suchkriterien vorhanden!", MsgBoxStyle.Critical, "SIEMI")
+      myConnection.Close()
       Exit Sub
     ElseIf CmbVonPro.SelectedIndex <> 0 Or CmbBisPro.SelectedIndex <> CmbBisPro.Items.Count - 1 Then
       If strKriterien.Length > 0 Then
@@ -573,6 +583,7 @@ constructor_error2:
       myDA.Fill(myDS, "Auswertung")
     Catch z As SqlException
       MsgBox("Fehler beim Einlesen der Rapporte :" & z.Message, MsgBoxStyle.OkOnly)
+      myConnection.Close()
       Exit Sub
     End Try
     myDA.Dispose()
@@ -623,7 +634,7 @@ constructor_error2:
       strParaWert(2) &= RbAufgaben.Text
       strTitel = "Aufgaben"
     End If
-    strParaWert(2) = "Zeitbereich: " & DtpVonDat.Value & " - " & DtpBisDat.Value
+    strParaWert(2) &= ", Zeitbereich: " & DtpVonDat.Value & " - " & DtpBisDat.Value
 
     strParaName(3) = "Kriterien"
     strParaWert(3) = strKriterien
@@ -700,6 +711,7 @@ constructor_error2:
     Dim PrinterName As String
     Dim PrintDoc As New PrintDocument
     Dim intX As Integer
+    ComboInstalledPrinters.Items.Clear()
     If gDruckerSIEMI Is "" Then
       gDruckerSIEMI = PrintDoc.PrinterSettings.PrinterName
     End If
@@ -712,6 +724,7 @@ constructor_error2:
     Next intX
 
     If ComboInstalledPrinters.SelectedIndex < 0 Then
+      ComboInstalledPrinters.Items.Clear()
       gDruckerSIEMI = PrintDoc.PrinterSettings.PrinterName
       For intX = 0 To PrinterSettings.InstalledPrinters.Count - 1
         PrinterName = PrinterSettings.InstalledPrinters.Item(intX)
@@ -862,7 +875,7 @@ constructor_error2:
     If CmbBisProNr.Text.Length > 0 Then
       If CmbBisProNr.SelectedIndex < 0 Then
         MsgBox("Bis " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-        CmbBisProNr.SelectedIndex = CmbBisProNr.SelectedIndex
+        CmbBisProNr.SelectedIndex = CmbVonProNr.SelectedIndex
       Else
         CmbBisProNr.Text = CmbBisProNr.Items(CmbBisProNr.SelectedIndex).DisplayText
         CmbBisProNr.Refresh()
