@@ -104,6 +104,7 @@ Public Class FrmAusStaAdr
             End If
             ' An empty value selects no export format.
             strCustomExportFormat = regkey.GetValue("Export", "")
+            regkey.Close()
             regkey = Nothing
         Else
 L0:
@@ -213,6 +214,7 @@ L0:
 
         If Not IsNothing(viewForm) Then viewForm.Dispose()
         regkey.SetValue("Export", CmbExport.Text)
+        regkey.Close()
         ' Closes other MDI children whose Text starts with this form's Name but whose Name does
         ' not.
         If Me.MdiParent.MdiChildren.Length > 0 Then
@@ -629,6 +631,7 @@ L0:
             myReader.Close()
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der AdressGruppen: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            mycon.Close()
             Exit Sub
         End Try
 
@@ -690,12 +693,15 @@ L0:
                 ' An empty key range or filter result ends here, before any group set is
                 ' evaluated.
                 MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                myReader.Close()
+                mycon.Close()
                 Exit Sub
             End If
             mycom.Dispose()
             myReader.Close()
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            mycon.Close()
             Exit Sub
         End Try
         If LbAdressgruppen.Items.Count > 0 Then
@@ -801,6 +807,7 @@ L0:
         ' filtering has emptied all three sets.
         If strAdrGru1der2.Trim = "" And strAdrGru2der2.Trim = "" And strAdrGru3der2.Trim = "" Then
             MsgBox("Keine Einträge gefunden!", MsgBoxStyle.Information, "SIEMI Information")
+            mycon.Close()
             Exit Sub
         End If
 
@@ -1005,6 +1012,7 @@ L0:
         Catch sqlex As SqlException
 
             MsgBox("Fehler beim Einlesen der Adressen :" & sqlex.Message)
+            mycon.Close()
             Exit Sub
         End Try
         daArtikel.Dispose()
@@ -1136,6 +1144,7 @@ L0:
             ' default is selected instead, and failing that the first entry.
             gDruckerSIEMI = PD.PrinterSettings.PrinterName
         End If
+        ComboInstalledPrinters.Items.Clear()
         For i As Integer = 0 To Printing.PrinterSettings.InstalledPrinters.Count - 1
             PrinterName = Printing.PrinterSettings.InstalledPrinters.Item(i)
             ComboInstalledPrinters.Items.Add(PrinterName)
@@ -1143,6 +1152,7 @@ L0:
         Next
         If ComboInstalledPrinters.SelectedIndex < 0 Then
             gDruckerSIEMI = PD.PrinterSettings.PrinterName
+            ComboInstalledPrinters.Items.Clear()
             For i As Integer = 0 To Printing.PrinterSettings.InstalledPrinters.Count - 1
                 PrinterName = Printing.PrinterSettings.InstalledPrinters.Item(i)
                 ComboInstalledPrinters.Items.Add(PrinterName)
@@ -1208,7 +1218,7 @@ L0:
         End If
         intLastField = sender.tabindex
     End Sub
-    Private Sub WahlListeChanged(sender As Object, e As EventArgs) Handles RbListeTelefon.CheckedChanged, RbListeAdressen.CheckedChanged, RbListeDetail.CheckedChanged, RbListeSteuerkunden.CheckedChanged, RbListeSteuerkunden2.CheckedChanged, RbListeEtiketten.CheckedChanged
+    Private Sub WahlListeChanged(sender As Object, e As EventArgs) Handles RbListeTelefon.CheckedChanged, RbListeAdressen.CheckedChanged, RbListeDetail.CheckedChanged, RbListeSteuerkunden.CheckedChanged, RbListeSteuerkunden2.CheckedChanged, RbListeEtiketten.CheckedChanged, RbListeAdrUA.CheckedChanged, RbListeGeburtstag.CheckedChanged
         ' Sorting applies to lists 1, 2, 4 and 5, and the contact-person option to lists 1, 2 and
         ' 4, matching the queries and report files.
         If RbListeTelefon.Checked Or RbListeAdressen.Checked Or RbListeDetail.Checked Or RbListeSteuerkunden.Checked Then
