@@ -97,6 +97,7 @@ Public Class FrmAusStaAdrEti
             intSpalten(12) = CInt(k.GetValue("Spalte12w"))
             intSpalten(12) = CInt(k.GetValue("Spalte12w"))
             intSpalten(13) = CInt(k.GetValue("Spalte13w"))
+            k.Close()
             k = Nothing
             ' Skips the defaults so the values just read are kept.
             GoTo L1
@@ -126,6 +127,7 @@ L0:
         intSpalten(12) = 110
         intSpalten(13) = 50
 L1:
+        On Error GoTo 0
         ' A stored width of 0 for Land would hide that column, so it is reset to 50.
         If intSpalten(13) = 0 Then intSpalten(13) = 50
 
@@ -753,6 +755,7 @@ L1:
         Next
 
         If ComboInstalledPrinters.SelectedIndex < 0 Then
+            ComboInstalledPrinters.Items.Clear()
             gDruckerSIEMI = PrintDoc.PrinterSettings.PrinterName
             For i = 0 To System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count - 1
                 strPrinter = System.Drawing.Printing.PrinterSettings.InstalledPrinters(i)
@@ -811,6 +814,7 @@ L1:
     Private Sub ComboInstalledPrinters_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles ComboInstalledPrinters.Leave
         If ComboInstalledPrinters.Text.Trim.Length = 0 Then
             ' An emptied printer box is refilled and the stored printer is reselected.
+            ComboInstalledPrinters.Items.Clear()
             PopulateInstalledPrintersCombo()
         Else
             If ComboInstalledPrinters.SelectedIndex < 0 Then
