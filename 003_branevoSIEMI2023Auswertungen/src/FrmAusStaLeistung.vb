@@ -72,6 +72,7 @@ Public Class FrmAusStaLeistung
 
             ExportFile = FrmKey.GetValue("Export", "")
 
+            FrmKey.Close()
             FrmKey = Nothing
         Else
 L0:
@@ -132,6 +133,7 @@ L0:
             FrmKey.SetValue("Gesperrt", 0)
         End If
         FrmKey.SetValue("Export", CmbExport.Text)
+        FrmKey.Close()
 
     End Sub
 
@@ -189,8 +191,10 @@ L0:
         myConnection.Close()
 
         ' The default range covers every code, which BtnOK_Click reports as unrestricted.
-        CmbVonLst.SelectedIndex = 0
-        CmbBisLst.SelectedIndex = intI - 1
+        If intI > 0 Then
+            CmbVonLst.SelectedIndex = 0
+            CmbBisLst.SelectedIndex = intI - 1
+        End If
 
     End Sub
 
@@ -279,6 +283,9 @@ L0:
             myAdapter.Fill(myData, "Auswertung")
         Catch oExcept As SqlException
             MsgBox("Fehler beim Einlesen der Leistungen :" & oExcept.Message)
+            myAdapter.Dispose()
+            myCommand.Dispose()
+            myConnection.Close()
             Exit Sub
         End Try
 
