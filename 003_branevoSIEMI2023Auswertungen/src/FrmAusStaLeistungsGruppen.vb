@@ -81,7 +81,7 @@ Public Class FrmAusStaLeistungsGruppen
 
         ' The query is ordered by name, so the first and last entries preselect the full range.
         ' BtnOK_Click checks these same indexes to tell whether the range was narrowed.
-        CmbVonLstGru.SelectedIndex = 0
+        If CmbVonLstGru.Items.Count > 0 Then CmbVonLstGru.SelectedIndex = 0
         CmbBisLstGru.SelectedIndex = CmbBisLstGru.Items.Count - 1
 
     End Sub
@@ -184,6 +184,9 @@ Public Class FrmAusStaLeistungsGruppen
             da.Fill(ds, "Auswertung")
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Leistungsgruppen :" & ex.Message, MsgBoxStyle.OkOnly)
+            da.Dispose()
+            myCommand.Dispose()
+            myConnection.Close()
             Exit Sub
         End Try
 
