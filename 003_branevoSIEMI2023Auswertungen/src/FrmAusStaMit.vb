@@ -63,6 +63,9 @@ Public Class FrmAusStaMit
             End If
 
             sExport = Key.GetValue("Export", "")
+            y = Key.GetValue("Top", 0)
+            x = Key.GetValue("Left", 0)
+            Key.Close()
             Key = Nothing
         Else
 L0:
@@ -132,6 +135,7 @@ L0:
             key.SetValue("Gesperrt", 0)
         End If
         key.SetValue("Export", CmbExport.Text)
+        key.Close()
         If MdiParent.MdiChildren.Length > 0 Then
             '        Beendet nach einem Klick auf das X für die activeMdiChild alle gefüllten Childs
             For Each MDIChild As Form In MdiParent.MdiChildren
@@ -413,6 +417,9 @@ L0:
             Adapter.Fill(Ds, "Auswertung")
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Mitarbeiter :" & ex.Message)
+            Adapter.Dispose()
+            Command1.Dispose()
+            Connection.Close()
             Exit Sub
         End Try
 
