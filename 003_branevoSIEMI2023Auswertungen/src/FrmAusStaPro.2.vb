@@ -78,6 +78,7 @@ Partial Public Class FrmAusStaPro
 
             Me.strSortPro = regedit.GetValue("SortPro", "pro")
             strProEx = regedit.GetValue("Export", "")
+            regedit.Close()
             regedit = Nothing
         Else
 ' Reached both when no settings exist and, through On Error, when reading any stored value fails.
@@ -216,6 +217,7 @@ Fehler:
         regedit.SetValue("Export", CmbExport.Text)
 
         regedit.SetValue("Sortierung", bSort)
+        regedit.Close()
 
     End Sub
 
@@ -260,6 +262,7 @@ Fehler:
             End If
 
         Catch ex As SqlClient.SqlException
+            SqlConnection1.Close()
             MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message(), MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
         End Try
 
@@ -303,6 +306,7 @@ Fehler:
             End If
 
         Catch ex As SqlClient.SqlException
+            MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message(), MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
         End Try
 
     End Sub
