@@ -84,6 +84,7 @@ Partial Public Class FrmAusStaPro
             drGruppen.Close()
         Catch ex1 As SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Projektgruppen: " + ex1.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            cn.Close()
             Exit Sub
         End Try
         Dim strPros As String
@@ -161,12 +162,16 @@ Partial Public Class FrmAusStaPro
                 strPros = Strings.Left(strPros, strPros.Length - 1)
             Else
                 MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                drProjekte.Close()
+                cmdBus.Dispose()
+                cn.Close()
                 Exit Sub
             End If
             cmdBus.Dispose()
             drProjekte.Close()
         Catch ex1 As SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " + ex1.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            cn.Close()
             Exit Sub
         End Try
 
@@ -209,6 +214,7 @@ Partial Public Class FrmAusStaPro
                 ' An empty result from GruppenText means no project belongs to the chosen groups.
                 If strProjektgruppenText Is "" Then
                     MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                    cn.Close()
                     Exit Sub
                 End If
             End If
@@ -299,6 +305,7 @@ Partial Public Class FrmAusStaPro
             Auswertung.Fill(DsAuswertung, "Auswertung")
         Catch ex12 As SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Projekte :" + ex12.Message)
+            cn.Close()
             Exit Sub
         End Try
         Auswertung.Dispose()
