@@ -124,6 +124,7 @@ ErrorHandler:
         Cbnverr.Checked = False
         strSortPro = "pro"
         strExport = ""
+        TxtProBudget.Value = 0
 
 EndRegLesen:
         On Error GoTo 0
@@ -144,8 +145,6 @@ EndRegLesen:
             LblRapZusatz.Visible = False
             TxtRapZusatz.Visible = False
         End If
-
-        TxtProBudget.Value = 0
 
         CmbExport.Items.Clear()
         CmbExport.Items.Add("")
@@ -310,6 +309,7 @@ EndRegLesen:
             regkey.SetValue("ProzentBudget", TxtProBudget.Value)
         End If
         regkey.SetValue("Export", CmbExport.Text)
+        regkey.Close()
     End Sub
 
     Sub PopulateVonProjekteCode()
@@ -358,6 +358,8 @@ EndRegLesen:
         Catch SqlEx As SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & SqlEx.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
 
+        Finally
+            SqlConnection1.Close()
         End Try
 
     End Sub
@@ -406,6 +408,7 @@ EndRegLesen:
             End If
 
         Catch SqlEx As SqlException
+            MsgBox("Fehler beim Einlesen der Projekte: " & SqlEx.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
         End Try
 
     End Sub
@@ -509,7 +512,7 @@ EndRegLesen:
 
         myCommand.Dispose()
         MyConnection.Close()
-        CmbVonLst.SelectedIndex = 0
+        If CmbVonLst.Items.Count > 0 Then CmbVonLst.SelectedIndex = 0
         CmbBisLst.SelectedIndex = shtP - 1
 
     End Sub
