@@ -175,6 +175,7 @@ Partial Public Class FrmAusUms
 
         Catch SqlFehler As System.Data.SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Mitarbeiter: " & SqlFehler.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            SQLConnection1.Close()
             Exit Sub
         End Try
 
@@ -262,6 +263,7 @@ Partial Public Class FrmAusUms
 
         Catch SqlFehler As System.Data.SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & SqlFehler.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            SQLConnection1.Close()
             Exit Sub
         End Try
 
@@ -337,6 +339,7 @@ Partial Public Class FrmAusUms
 
             Catch SqlFehler As System.Data.SqlClient.SqlException
                 MsgBox("Fehler beim Einlesen der Projekteauswahl: " & SqlFehler.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                SQLConnection1.Close()
                 Exit Sub
             End Try
 
@@ -457,6 +460,7 @@ Partial Public Class FrmAusUms
                         End With
                     Else
                         MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Hinweis!")
+                        SQLConnection1.Close()
                         Exit Sub
                     End If
                 End With
@@ -474,6 +478,7 @@ Partial Public Class FrmAusUms
             ' From here on tblProIdArray holds at least one id, so the project IN lists built
             ' below are never empty.
             MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Hinweis!")
+            SQLConnection1.Close()
             Exit Sub
         End If
 
@@ -889,6 +894,7 @@ Partial Public Class FrmAusUms
             datAdap.Fill(dtsData, "Auswertung")
         Catch SqlFehler As System.Data.SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Rapporte :" & SqlFehler.Message)
+            SQLConnection1.Close()
             Exit Sub
         End Try
 
