@@ -58,6 +58,7 @@ Partial Public Class FrmAusUms
         Dim strDrucker As String
         Dim pd As New PrintDocument()
 
+        ComboInstalledPrinters.Items.Clear()
         ' With no saved printer, a new PrintDocument supplies the system default printer name.
         If gDruckerSIEMI = "" Then
             gDruckerSIEMI = pd.PrinterSettings.PrinterName
@@ -75,6 +76,7 @@ Partial Public Class FrmAusUms
         ' If the saved printer is not installed, the global is reset to the default printer. If
         ' that is also missing, the first printer is selected.
         If ComboInstalledPrinters.SelectedIndex < 0 Then
+            ComboInstalledPrinters.Items.Clear()
             gDruckerSIEMI = pd.PrinterSettings.PrinterName
             For intAnzahlDrucker = 0 To PrinterSettings.InstalledPrinters.Count - 1
                 strDrucker = PrinterSettings.InstalledPrinters.Item(intAnzahlDrucker)
