@@ -38,7 +38,7 @@ Public Class FrmAusFakMahn
 
         If FuncRegistry("CurrentUser", "AuswertungenFakturenMahnliste", "Kommentar", mySoftware) = True Then
             Dim objRegistry As RegistryKey
-            objRegistry = Registry.CurrentUser.OpenSubKey(gPfadReg + "AuswertungenFakturenMahnliste", True)
+            objRegistry = Registry.CurrentUser.OpenSubKey(myPfadReg + "AuswertungenFakturenMahnliste", True)
             On Error GoTo L0
             iLeft = CType(objRegistry.GetValue("Left"), Int16)
             iTop = CType(objRegistry.GetValue("Top"), Int16)
@@ -55,6 +55,7 @@ Public Class FrmAusFakMahn
                 strZZiel = ""
             End If
             strExport = CType(objRegistry.GetValue("Export", ""), String)
+            objRegistry.Close()
         Else
 L0:
             iLeft = 0
@@ -115,6 +116,7 @@ L0:
         objRegistry.SetValue("Kommentar", intkommentar)
         objRegistry.SetValue("Zahlungsziel", strZahlungsZiel)
         objRegistry.SetValue("Export", Me.CmbExport.Text)
+        objRegistry.Close()
     End Sub
 
 #End Region 'Form - Events
@@ -265,11 +267,10 @@ L0:
         strSQL = strSQL & " (select sum(Fakturenbetrag) From mRechnung where FakturenNummer = A.FakturenNummer and FakturenArt = '5') as pay5, "
         strSQL = strSQL & " (select sum(Fakturenbetrag) From mRechnung where FakturenNummer = A.FakturenNummer and FakturenArt = '6') as pay6 "
         strSQL = strSQL & " FROM mRechnung A "
-        ' AND binds before OR, so only types 1 and 2 are limited by the cutoff date; rows of types
-        ' 3 to 6 enter the grouping whatever their date. The subselects above sum all rows of an
-        ' invoice number with no date limit at all.
-        strSQL = strSQL & " Where FakturenArt in ('1','2') and A.FakturenDatum <= @FakturenDatum "
-        strSQL = strSQL & " OR FakturenArt in ('3','4','5','6') "
+        ' The cutoff date limits every row of types 1 to 6 that enters the grouping. The
+        ' subselects above sum all rows of an invoice number with no date limit at all.
+        strSQL = strSQL & " Where A.FakturenDatum <= @FakturenDatum and (FakturenArt in ('1','2') "
+        strSQL = strSQL & " OR FakturenArt in ('3','4','5','6')) "
         strSQL = strSQL & " Group by A.FakturenNummer"
         strSQL = strSQL & " Order by A.FakturenNummer"
         Dim cmd As New SqlCommand With {
@@ -367,6 +368,11 @@ L0:
                 mydataadapter.Fill(myDataSet, "Auswertung")
             Catch myError As System.Data.DataException
                 MsgBox("Fehler beim Einlesen der Rechnungen :" & myError.Message)
+                myConnection.Close()
+                Exit Sub
+            Catch myError As SqlException
+                MsgBox("Fehler beim Einlesen der Rechnungen :" & myError.Message)
+                myConnection.Close()
                 Exit Sub
             End Try
             mydataadapter.Dispose()
@@ -466,6 +472,7 @@ L0:
                 End If
             End If
         Else
+            myConnection.Close()
             MsgBox("Keine Fakturen mit diesen Kriterien vorhanden!", MsgBoxStyle.Information, "SIEMI")
         End If
 
