@@ -104,6 +104,7 @@ Public Class FrmAusRapArbD
 
             strExportDefault = CStr(myrgkey.GetValue("Export", ""))
 
+            myrgkey.Close()
             myrgkey = Nothing
 
             ' Skips the defaults after a successful read.
@@ -229,6 +230,7 @@ Registryende:
         myrgkey.SetValue("Jahr", Jahr)
 
         myrgkey.SetValue("Export", CmbExport.Text)
+        myrgkey.Close()
 
     End Sub
 
@@ -280,8 +282,10 @@ Registryende:
         conSQL.Close()
 
         ' Starts at the first short code. The load code then overwrites it with gKurzz.
-        CmbVonMit.SelectedIndex = 0
-        CmbBisMit.SelectedIndex = 0
+        If CmbVonMit.Items.Count > 0 Then
+            CmbVonMit.SelectedIndex = 0
+            CmbBisMit.SelectedIndex = 0
+        End If
 
     End Sub
 
@@ -363,7 +367,7 @@ Registryende:
 
         ' Index 0 is the blank entry added above. Index 1 is the most recent business year because
         ' the query sorts in descending order.
-        If CmbGJahr.Items.Count >= 1 Then
+        If CmbGJahr.Items.Count > 1 Then
             '20160228 änderung von 0 auf 1
             CmbGJahr.SelectedIndex = 1
         Else
@@ -475,15 +479,23 @@ Registryende:
             End While
             ' Drops the trailing comma. The list holds only integers from GetInt32, and it is
             ' pasted into the IN (...) clauses of all three queries.
-            MitarbeiterString = Strings.Left(MitarbeiterString, MitarbeiterString.Length - 1)
+            If MitarbeiterString.Length > 0 Then
+                MitarbeiterString = Strings.Left(MitarbeiterString, MitarbeiterString.Length - 1)
+            End If
 
             cmdMitarbeiter.Dispose()
             drMitarbeiter.Close()
 
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Mitarbeiter: " & ex.Message, vbCritical, "SIEMI Fehlermeldung!")
+            conSQL.Close()
             Exit Sub
         End Try
+        If MitarbeiterString.Length = 0 Then
+            MsgBox("Keine Daten, keine SollZeit oder kein Geschäftsjahr zu den gewählten Kriterien vorhanden!", vbCritical, "SIEMI")
+            conSQL.Close()
+            Exit Sub
+        End If
 
         Dim abteilungID As Integer
 
@@ -587,6 +599,7 @@ Registryende:
                 drLeistungen.Fill(dsLeistungen, "Auswertung")
             Catch ex As SqlException
                 MsgBox("Fehler beim Einlesen der Rapporte :" & ex.Message)
+                conSQL.Close()
                 Exit Sub
             End Try
 
@@ -672,6 +685,7 @@ Registryende:
                 drLeistungen.Fill(dsLeistungen, "Auswertung")
             Catch ex As SqlException
                 MsgBox("Fehler beim Einlesen der Rapporte :" & ex.Message)
+                conSQL.Close()
                 Exit Sub
             End Try
 
@@ -762,6 +776,7 @@ Registryende:
                 drLeistungen.Fill(dsLeistungen, "Auswertung")
             Catch ex As SqlException
                 MsgBox("Fehler beim Einlesen der Rapporte :" & ex.Message)
+                conSQL.Close()
                 Exit Sub
             End Try
 
@@ -1142,6 +1157,7 @@ Registryende:
         'Fehler mit Selektion des Druckers
         If ComboInstalledPrinters.SelectedIndex < 0 Then
             gDruckerSIEMI = MyPrinterDocument.PrinterSettings.PrinterName
+            ComboInstalledPrinters.Items.Clear()
 
             For i = 0 To PrinterSettings.InstalledPrinters.Count - 1
                 pkInstalledPrinters = PrinterSettings.InstalledPrinters.Item(i)
