@@ -140,6 +140,9 @@ Partial Public Class FrmAusUms
                 ' A SqlException is only shown. The list then holds whatever rows were added
                 ' before the error.
                 MsgBox(objException.Message)
+            Finally
+                sqlCmd.Dispose()                          'SQL-Ojekt freigeben
+                sqlConnect.Close()
             End Try
         Else    'Keine Adressgruppen
             Me.LbAdressgruppen.Items.Clear()                    'Alle Einträge löschen
