@@ -38,6 +38,7 @@ Public Class FrmAdressgruppen
             Width = rkey.GetValue("Width")
             Height = rkey.GetValue("Height")
             WindowState = rkey.GetValue("WindowState")
+            rkey.Close()
         Else
 
 
@@ -88,6 +89,7 @@ L0:
         ElseIf Me.WindowState = System.Windows.Forms.FormWindowState.Normal Then
             rkey.SetValue("WindowState", 2)
         End If
+        rkey.Close()
     End Sub
 
     ''' <summary>
@@ -135,8 +137,9 @@ L0:
                 reader.Close()
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message)
+            Finally
+                myConnection.Close()
             End Try
-            myConnection.Close()
 
             'LbAll aufbauen
             SqlString = "Select AdressenGruppenId, Code, Beschreibung From mAdressenGruppen Where "
