@@ -158,7 +158,7 @@ Partial Class FrmProjektGruppen
     Me.AcceptButton = Me.BtnOK
     Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
     Me.BackColor = My.MySettings.Default.Hintergrundfarbe
-    Me.CancelButton = Me.BtnOK
+    Me.CancelButton = Me.BtnQuit
     Me.ClientSize = New System.Drawing.Size(692, 369)
     Me.Controls.Add(Me.BtnSelAll)
     Me.Controls.Add(Me.BtnSelOne)
