@@ -43,6 +43,7 @@ Public Class FrmViewControlLL
             gWidth = CInt(RegKey.GetValue("Width"))
             gHeight = CInt(RegKey.GetValue("Height"))
             gWindowState = CInt(RegKey.GetValue("WindowState"))
+            RegKey.Close()
 
         Else
 
@@ -112,6 +113,7 @@ Er:
             RegKey.SetValue("Width", Me.Width)
             RegKey.SetValue("Height", Me.Height)
         End If
+        RegKey.Close()
 
         ' Runs after the values are saved, so the state applied here is never the one written.
         Me.WindowState = gWindowsStateParent
@@ -192,16 +194,18 @@ Er:
                 ' ********************************
 
                 lstProjekt = New combit.Reporting.Dom.ProjectList(llReport)
-                ' The layout file is rewritten on every call, before any mode branch, so the
+                ' An existing layout file is rewritten on every call, before any mode branch, so the
                 ' printer setting below is stored in it.
-                lstProjekt.Open(strBericht, combit.Reporting.Dom.LlDomFileMode.Open, combit.Reporting.Dom.LlDomAccessMode.Write, True)
-                If lstProjekt.Regions.Count > 0 Then
-                    ' The name is wrapped in single quotes so it is a string literal. Only the
-                    ' first region is changed; with no regions the file is saved unchanged.
-                    lstProjekt.Regions.Item(0).Device.Name = "'" & gDruckerSIEMI & "'"
+                If System.IO.File.Exists(strBericht) = True Then
+                    lstProjekt.Open(strBericht, combit.Reporting.Dom.LlDomFileMode.Open, combit.Reporting.Dom.LlDomAccessMode.Write, True)
+                    If lstProjekt.Regions.Count > 0 Then
+                        ' The name is wrapped in single quotes so it is a string literal. Only the
+                        ' first region is changed; with no regions the file is saved unchanged.
+                        lstProjekt.Regions.Item(0).Device.Name = "'" & gDruckerSIEMI & "'"
+                    End If
+                    lstProjekt.Save()
+                    lstProjekt.Close()
                 End If
-                lstProjekt.Save()
-                lstProjekt.Close()
 
                 If bolDesign = True Then
 
