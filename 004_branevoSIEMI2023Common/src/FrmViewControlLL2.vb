@@ -10,6 +10,7 @@ Public Class FrmViewControlLL2
         Dim intWidth As Integer
         Dim intHeight As Integer
         Dim intWindowState As Integer
+        Dim objReg As RegistryKey = Nothing
 
         Dim mSoftware = gSoftware
         Dim mPfadReg = gPfadReg
@@ -25,16 +26,18 @@ Public Class FrmViewControlLL2
         End If
 
         If FuncRegistry("CurrentUser", "AuswertungenLL", "Top", mSoftware) Then
-            Dim objReg As RegistryKey = Registry.CurrentUser.OpenSubKey(mPfadReg & "AuswertungenLL", True)
+            objReg = Registry.CurrentUser.OpenSubKey(mPfadReg & "AuswertungenLL", True)
             On Error GoTo LetzterName
             intLeft = objReg.GetValue("Left")
             intTop = objReg.GetValue("Top")
             intWidth = objReg.GetValue("Width")
             intHeight = objReg.GetValue("Height")
             intWindowState = objReg.GetValue("WindowState")
+            objReg.Close()
         Else
 ' Defaults are a normal window of 1000 x 800 at 0,0.
 LetzterName:
+            If objReg IsNot Nothing Then objReg.Close()
             intLeft = 0
             intTop = 0
             intWidth = 1000
@@ -92,6 +95,7 @@ LetzterName:
             objReg.SetValue("Width", Me.Width)
             objReg.SetValue("Height", Me.Height)
         End If
+        objReg.Close()
 
         ' Set after saving, so this state is never written to the registry.
         Me.WindowState = gWindowsStateParent
