@@ -288,8 +288,8 @@ Partial Public Module ModuleTools
                 myCommand.Connection = myConnection
                 myCommand.CommandText = strCmd
                 myCommand.Parameters.Add("@Ort", SqlDbType.VarChar, 40, "Ort").Value = strOrt.Trim
-                objDR = myCommand.ExecuteReader()
                 Try
+                    objDR = myCommand.ExecuteReader()
                     If objDR.HasRows Then
                         While objDR.Read()
                             If Not objDR.IsDBNull(0) Then
@@ -323,8 +323,8 @@ Partial Public Module ModuleTools
                 myCommand.Connection = myConnection
                 myCommand.CommandText = strCmd
                 myCommand.Parameters.Add("@PLZ", SqlDbType.VarChar, 10, "PLZ").Value = strPLZ.Trim
-                objDR = myCommand.ExecuteReader()
                 Try
+                    objDR = myCommand.ExecuteReader()
                     If objDR.HasRows Then
                         While objDR.Read()
                             If Not objDR.IsDBNull(0) Then
