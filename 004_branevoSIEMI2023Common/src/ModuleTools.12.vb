@@ -324,24 +324,24 @@ Partial Public Module ModuleTools
                 While reader.Read
                     If reader.IsDBNull(0) = False Then
                         If reader.GetString(0).Trim.ToUpper = strFeld.ToUpper Then
-                            strTemp = reader.GetString(1)
+                            strTemp = If(reader.IsDBNull(1), "", reader.GetString(1))
                         End If
                     End If
                     If reader.IsDBNull(2) = False Then
                         If reader.GetString(2).Trim.ToUpper = strFeld.ToUpper Then
-                            strTemp = reader.GetString(3)
+                            strTemp = If(reader.IsDBNull(3), "", reader.GetString(3))
                         End If
                     End If
                     If reader.IsDBNull(4) = False Then
                         If reader.GetString(4).Trim.ToUpper = strFeld.ToUpper Then
-                            strTemp = reader.GetString(5)
+                            strTemp = If(reader.IsDBNull(5), "", reader.GetString(5))
                         End If
                     End If
                     ' Checks run in order Tel1 to Tel4, so if several labels match, the
                     ' highest-numbered pair wins.
                     If reader.IsDBNull(6) = False Then
                         If reader.GetString(6).Trim.ToUpper = strFeld.ToUpper Then
-                            strTemp = reader.GetString(7)
+                            strTemp = If(reader.IsDBNull(7), "", reader.GetString(7))
                         End If
                     End If
                 End While
