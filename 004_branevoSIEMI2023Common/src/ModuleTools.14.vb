@@ -6,8 +6,8 @@ Partial Public Module ModuleTools
 
     ''' <summary>
     ''' If fileName2 already exists, fileName1 is merged onto its end; otherwise fileName1 is copied
-    ''' to fileName2. Returns False only when the database statement fails; a failed merge or copy
-    ''' is shown in a message box and the database step still runs.
+    ''' to fileName2. Returns False when the database statement fails or a failed copy left no file
+    ''' at fileName2; a failed merge is shown in a message box and the database step still runs.
     ''' </summary>
     Public Function DateiKopieren(ByVal fileName1 As String, ByVal intNummer As Integer, ByVal fileName2 As String, strArtBeleg As String) As Boolean
 
@@ -50,7 +50,7 @@ Partial Public Module ModuleTools
                 Else
                     pdfMerge.SaveMergedPDFToFile(fileName2)
                 End If
-            Catch ex As System.Data.SqlClient.SqlException
+            Catch ex As Exception
                 MsgBox("Fehler beim Zusammenfügen der Dateien! " & ex.Message, MsgBoxStyle.Critical, "TAX SOFTware")
             End Try
             pdfMerge = Nothing
@@ -65,6 +65,7 @@ Partial Public Module ModuleTools
 
         Dim myDateiName() As String = Split(fileName2, "\")
         Dim strFileName As String = myDateiName(myDateiName.Length - 1)
+        If Not System.IO.File.Exists(fileName2) Then Return False
         dblLen = My.Computer.FileSystem.GetFileInfo(fileName2).Length
         ' The size is stored in kilobytes despite the column name; converting the Double to
         ' Integer rounds half to even, e.g. 1536 bytes gives 2 and 2560 bytes gives 2.
@@ -83,7 +84,7 @@ Partial Public Module ModuleTools
             Try
                 cmd.Connection = cn
                 cmd.CommandText = strSQL
-                cmd.Parameters.Add("@DateiName", SqlDbType.VarChar, 200, "DateiName").Value = fileName2
+                cmd.Parameters.Add("@DateiName", SqlDbType.VarChar, 200, "DateiName").Value = strFileName
                 cmd.Parameters.Add("@DateiNameUrsprung", SqlDbType.VarChar, 200, "DateiName").Value = "Diverse"
                 cmd.Parameters.Add("@ReferenzNummer", SqlDbType.VarChar, 20, "ReferenzNummer").Value = ""
                 cmd.Parameters.Add("@Beschreibung", SqlDbType.VarChar, 200, "Beschreibung").Value = ""
@@ -200,13 +201,15 @@ Partial Public Module ModuleTools
                         pdfMerge.SaveMergedPDFToFile(strPfadName)
                     Catch ex As System.IO.IOException
                         MsgBox(strPfadName & " ist offen oder schreibgeschützt und kann nicht überschrieben werden!", MsgBoxStyle.Critical, "TAX SOFTware")
+                        If Not System.IO.File.Exists(strPfadName) Then Return False
                     End Try
                 Else
                     pdfMerge.SaveMergedPDFToFile(strPfadName)
                 End If
                 strRawDataFileName = strPfadName
-            Catch ex As System.Data.SqlClient.SqlException
+            Catch ex As Exception
                 MsgBox("Fehler beim Zusammenfügen der Dateien! " & ex.Message, MsgBoxStyle.Critical, "TAX SOFTware")
+                Return False
             End Try
             pdfMerge = Nothing
             pdfOptions = Nothing
@@ -219,7 +222,7 @@ Partial Public Module ModuleTools
         dblLen = My.Computer.FileSystem.GetFileInfo(strRawDataFileName).Length
         intMByte = dblLen / 1024
 
-        If intMByte > 1073741824 Then
+        If dblLen > 2147483647 Then
             MsgBox("Die Grösse der Datei darf max. 2 GB betragen!", MsgBoxStyle.Information, "SIEMI")
             Return False
         End If
@@ -319,7 +322,10 @@ Partial Public Module ModuleTools
         Dim strFileName As String = fileName
 
         If System.IO.File.Exists(strFileName) = True Then
-            System.IO.File.Delete(strFileName)
+            Try
+                System.IO.File.Delete(strFileName)
+            Catch ex As System.IO.IOException
+            End Try
         End If
 
         ' The file is checked a second time because the delete above may not have removed it.
@@ -451,9 +457,9 @@ Partial Public Module ModuleTools
             Return False
         End If
 
+        Dim cn As New SqlConnection
+        Dim cmd As New SqlCommand
         Try
-            Dim cn As New SqlConnection
-            Dim cmd As New SqlCommand
             cn.ConnectionString = myConnectionString
             cn.Open()
             cmd.Connection = cn
@@ -465,6 +471,9 @@ Partial Public Module ModuleTools
             cn.Close()
         Catch ex As System.Data.SqlClient.SqlException
             MsgBox("Fehler beim Updaten des Anhangs der Leistung: " & intRapIdVon & " " & ex.Message)
+            cmd.Dispose()
+            cn.Close()
+            cn.Dispose()
             Return False
         End Try
 
@@ -491,7 +500,7 @@ Partial Public Module ModuleTools
                 ' jetzt "erneut" erstellen
                 System.IO.Directory.CreateDirectory(strUserTempPath)
 
-            Catch ex As System.IO.DirectoryNotFoundException
+            Catch ex As System.IO.IOException
                 MsgBox("Fehler beim Löschen des temporären Verzeichnisses " & strUserTempPath & "!", MsgBoxStyle.Critical, gSoftware)
             End Try
         End If
@@ -513,7 +522,7 @@ Partial Public Module ModuleTools
                         strDateiName = strUserTempPath & fi.Name
                         Try
                             System.IO.File.Delete(strDateiName)
-                        Catch ex As NotImplementedException
+                        Catch ex As System.IO.IOException
 
                         End Try
                     End If
