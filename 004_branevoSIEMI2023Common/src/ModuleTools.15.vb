@@ -48,7 +48,7 @@ Partial Public Module ModuleTools
                     strSQL = "Update mRapporte Set Visum1 = 1 " & _
                              "where RapporteId in (" + strReturn + ")"
                 Else
-                    strSQL = "Update mRapporte Set Visum1 = 1 " & _
+                    strSQL = "Update mRapporte Set Visum1 = 0 " & _
                              "where RapporteId in (" + strReturn + ")"
                 End If
 
@@ -86,6 +86,7 @@ Partial Public Module ModuleTools
             myConnection.ConnectionString = myConnectionString
             myConnection.Open()
 
+            Try
             For intCount = 0 To strarrMit.Length - 1
                 intMitarbeiterId = CInt(strarrMit(intCount))
                 'Kontrolle ob von Einem schon ein Visum vorhanden ist: Bei vorhandenem Visum keine Speicherung des aktuellen Datums!
@@ -112,6 +113,9 @@ Partial Public Module ModuleTools
                     MsgBox("Fehler beim Speichern des Visums im Mitarbeiter!" & SqlEx.Message, MsgBoxStyle.Critical, "SIEMI")
                 End Try
             Next
+            Finally
+                myConnection.Close()
+            End Try
 
         End If
 
