@@ -107,6 +107,7 @@ Partial Public Module ModuleTools
         End Try
 
         If ErtraegeBuchenSage Then
+            Try
             ' Verbindung zur Datenbank aufbauen
             ' --------------------------------------------------------------
             mySqlCnx.ConnectionString = myConnectionString
@@ -311,7 +312,7 @@ Partial Public Module ModuleTools
                                 dblHaeferlMehrwertsteuerSumme = dblHaeferlMehrwertsteuerSumme + dblHaeferlMehrwertsteuer
 
                                 '18.09.2018
-                                dblHaeferlSumme += dblHaeferlNetto + dblHaeferlMehrwertsteuer
+                                dblHaeferlSumme += If(blnDebit, 1, -1) * (dblHaeferlNetto + dblHaeferlMehrwertsteuer)
                             End If
 
                             ' Steuerschlüssel lesen
@@ -591,7 +592,7 @@ Partial Public Module ModuleTools
 
                         dblHaeferlBrutto = dblHaeferlBrutto + dblHaeferlNetto
                         dblHaeferlMehrwertsteuerSumme = dblHaeferlMehrwertsteuerSumme + dblHaeferlMehrwertsteuer
-                        dblHaeferlSumme += dblHaeferlNetto + dblHaeferlMehrwertsteuer
+                        dblHaeferlSumme += If(blnDebit, 1, -1) * (dblHaeferlNetto + dblHaeferlMehrwertsteuer)
                     End If
 
                     ' Ermitteln der Kontonummer mit der die Umsätze gebucht wurden
@@ -657,6 +658,7 @@ Partial Public Module ModuleTools
                     Else
                         blnDebit = True
                         _dblRechnungSumme = Math.Abs(_dblRechnungSumme)
+                        dblHaeferlSumme = Math.Abs(dblHaeferlSumme)
                     End If
                     strKontoNummer = _intFibuKontoDebi
                     If intKostenstelleNr > 0 Then
@@ -733,6 +735,9 @@ Partial Public Module ModuleTools
             Catch ex As SqlException
                 MsgBox("Fehler beim Exportieren der einzelnen Leistungen: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 ErtraegeBuchenSage = False
+            End Try
+            Finally
+                mySqlCnx.Close()
             End Try
         End If
 
@@ -931,10 +936,10 @@ Partial Public Module ModuleTools
 
         Catch ex As DataException
             MsgBox(ex.Message)
+        Finally
+            mySqlCmd.Dispose()
+            mySqlCnx.Close()
         End Try
-
-        mySqlCmd.Dispose()
-        mySqlCnx.Close()
 
         Return strReturn
 
