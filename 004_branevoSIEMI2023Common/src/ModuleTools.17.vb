@@ -420,6 +420,7 @@ weiter:
         myConnection.ConnectionString = myConnectionString
         myConnection.Open()
 
+        Try
         strSQL = "select Count(*) From mRechnung where FakturenNummer = @FakturenNummer and ( FakturenArt = '1' or FakturenArt = '2') "
         myCommand1.Connection = myConnection
         myCommand1.CommandText = strSQL
@@ -428,8 +429,10 @@ weiter:
         If myCommand1.ExecuteScalar > 0 Then
             RechnungsDetailVorhanden = True
         End If
+        Finally
         myCommand1.Dispose()
         myConnection.Close()
+        End Try
 
     End Function
 
@@ -447,6 +450,7 @@ weiter:
         ' Verbindung zur Datenbank herstellen
         myConnection.ConnectionString = myConnectionString
         myConnection.Open()
+        Try
         strSQL = "Select ProjekteId,FakturenBetrag, mwstb1, mwstb2, mwstb6, mwstb7, mwstb9 From mRechnung where FakturenNummer = @FakturenNummer and ( FakturenArt = '1' or FakturenArt = '2') "
         myCommand1.Connection = myConnection
         myCommand1.CommandText = strSQL
@@ -493,8 +497,10 @@ weiter:
             End If
         End While
         myReader.Close()
+        Finally
         myConnection.Close()
         myCommand1.Dispose()
+        End Try
         ' No matching row yields six semicolons, the same field count as a row of only NULLs.
         If RechnungsDetailLesen.Trim.Length = 0 Then
             RechnungsDetailLesen = ";;;;;;"
