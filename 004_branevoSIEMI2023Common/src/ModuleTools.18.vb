@@ -8,7 +8,7 @@ Partial Public Module ModuleTools
     ''' or above 42 fail before any arithmetic. Otherwise the first four characters move to the end,
     ''' letters become two-digit numbers, and the resulting number must leave remainder 1 modulo 97.
     ''' That digit string must fit in a Decimal (about 28 digits). A longer one makes CDec throw,
-    ''' and only SqlException is caught here.
+    ''' and the function then returns False.
     ''' </summary>
     Public Function PruefenIBAN(ByVal strIban As String) As Boolean
 
@@ -53,7 +53,7 @@ Partial Public Module ModuleTools
                         ' Letters map to 10..35 (A=10, Z=35). A character matched by neither
                         ' IsNumeric nor a case here adds nothing. For example, a trailing "AB12"
                         ' becomes "101112".
-                        Select Case strBuchstabe
+                        Select Case UCase(strBuchstabe)
                             Case "A" : strCode = strCode & "10"
                             Case "B" : strCode = strCode & "11"
                             Case "C" : strCode = strCode & "12"
@@ -97,6 +97,10 @@ Partial Public Module ModuleTools
 
         Catch sql_excp As SqlException
             MsgBox("Fehler in der IBAN-Nr.!", MsgBoxStyle.Critical, "TAX SOFTware")
+            PruefenIBAN = False
+        Catch cast_excp As InvalidCastException
+            PruefenIBAN = False
+        Catch ovf_excp As OverflowException
             PruefenIBAN = False
         End Try
 
@@ -426,6 +430,8 @@ Partial Public Module ModuleTools
 
         Catch ex As DataException
             MsgBox(ex.Message, MsgBoxStyle.Critical, "SIEMI")
+        Catch sql_excp As SqlException
+            MsgBox(sql_excp.Message, MsgBoxStyle.Critical, "SIEMI")
         End Try
         cmd.Dispose()
         cnn.Close()
@@ -434,8 +440,9 @@ Partial Public Module ModuleTools
 
     End Function
     ''' <summary>
-    ''' FAdressenId is read as text, and the first non-NULL id in descending order decides the
-    ''' result. A numeric id gives that number plus 1, while a non-numeric id or no rows gives 1.
+    ''' FAdressenId is read as text, and the first non-NULL id, ordered by length and then text
+    ''' descending, decides the result. A numeric id gives that number plus 1, while a non-numeric
+    ''' id or no rows gives 1.
     ''' The number is returned as a string, and a result of 0 or below comes back as "0".
     ''' </summary>
     Public Function LesenNaechsteAdressId() As String
@@ -448,7 +455,7 @@ Partial Public Module ModuleTools
         Dim cmd As New SqlCommand
 
         strCmd = "Select FAdressenId From mAdressen where "
-        strCmd &= "FirmaID = @FirmaId" & " Order By FAdressenId DESC"
+        strCmd &= "FirmaID = @FirmaId" & " Order By LEN(FAdressenId) DESC, FAdressenId DESC"
 
         cnn.ConnectionString = myConnectionString
         cnn.Open()
@@ -710,6 +717,8 @@ Partial Public Module ModuleTools
 
             Catch ex As DataException
                 MsgBox(ex.Message)
+            Catch sql_excp As SqlException
+                MsgBox(sql_excp.Message)
             End Try
 
             cmd.Dispose()
