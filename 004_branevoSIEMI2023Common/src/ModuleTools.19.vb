@@ -156,6 +156,7 @@ Partial Public Module ModuleTools
 
                     Dim lldPV As New DataProviderCollection
                     lldPV.Add(New AdoDataProvider(dsAuswertungRekap))
+                    lldPIST.Add(New AdoDataProvider(dsAuswertungRekap))
 
                     LL.DataSource = lldPIST
 
@@ -380,6 +381,7 @@ Partial Public Module ModuleTools
         If IO.File.Exists(myText) Then
 
             myTextFile = File.OpenText(myText)
+            Try
             myString = myTextFile.ReadLine()
 
             Do Until myString Is Nothing
@@ -416,7 +418,9 @@ Partial Public Module ModuleTools
 
             Loop
 
-            myTextFile.Close()
+            Finally
+                myTextFile.Close()
+            End Try
 
         End If
 
@@ -446,12 +450,12 @@ Partial Public Module ModuleTools
                     b = True
                 End If
 
-                rdr.Close()
-                cmd.Dispose()
-                cnn.Close()
-
             Catch ex As SqlException
                 MsgBox("Fehler beim Prüfen der Version (mFirma2012) Jahr 2023 " & ex.Message, vbCritical, "SIEMI")
+            Finally
+                If rdr IsNot Nothing Then rdr.Close()
+                If cmd IsNot Nothing Then cmd.Dispose()
+                If cnn IsNot Nothing Then cnn.Close()
             End Try
 
         Catch ex As SqlException
@@ -629,7 +633,7 @@ Partial Public Module ModuleTools
         If Not Year = 0 Then intYear = Year - 1 Else intYear = Date.UtcNow.Year - 1
         If Not Month = 0 Then intMonth = Month - 1 Else intMonth = Date.UtcNow.Month - 1
         If Not Day = 0 Then intDay = Day - 1 Else intDay = Date.UtcNow.Day - 1
-        If Not Hour = 0 Then intHour = (Hour - 1) * 60 * 60 Else intHour = Date.UtcNow.Hour * 60 * 60
+        If Not Hour = 0 Then intHour = Hour * 60 * 60 Else intHour = Date.UtcNow.Hour * 60 * 60
         If Not Minute = 0 Then x = Minute * 60 Else x = Date.UtcNow.Minute * 60
         If Not Second = 0 Then x = x + Second Else x = x + Date.UtcNow.Second
 
@@ -642,7 +646,7 @@ Partial Public Module ModuleTools
             Next
             If i = intYear Then
                 For i3 = 1 To intMonth
-                    i2 = i2 + DateTime.DaysInMonth(i, i3)
+                    i2 = i2 + DateTime.DaysInMonth(i + 1, i3)
                 Next
                 i2 = i2 + intDay
             End If
@@ -927,9 +931,11 @@ Partial Public Module ModuleTools
 
         Catch ex As SqlException
             MsgBox(ex.Message)
+        Finally
+            If rdr IsNot Nothing Then rdr.Close()
+            cmd.Dispose()
+            cnn.Close()
         End Try
-
-        cnn.Close()
 
         Return strFinal
     End Function
