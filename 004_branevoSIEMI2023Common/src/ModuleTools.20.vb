@@ -251,9 +251,9 @@ Partial Public Module ModuleTools
         Dim strSQL As String
 
         ' Only the first non-null row in this order decides the result. ProjekteNummer is read as
-        ' a string, so the order is textual: "999" sorts before "1000" and is taken as the
-        ' highest.
-        strSQL = "Select ProjekteNummer From mProjekte Order By ProjekteNummer DESC"
+        ' a string, so it is ordered by length first and then textually: "1000" sorts before
+        ' "999" and is taken as the highest.
+        strSQL = "Select ProjekteNummer From mProjekte Order By LEN(ProjekteNummer) DESC, ProjekteNummer DESC"
 
         Dim ProdConnection As New SqlConnection
         Dim ProdComm As New SqlCommand
@@ -792,6 +792,7 @@ Partial Public Module ModuleTools
         If File.Exists(strFile) = True Then
             With My.Computer.FileSystem.OpenTextFileReader(Path.Combine(strFilePathSign, strFileName), mEncode)
                 Txt = .ReadToEnd()
+                .Close()
                 ' Prefixes every src=" with the signatures folder so relative image references in
                 ' the .htm resolve, e.g. src="Sig_files/logo.png" becomes
                 ' src="<Signatures>\Sig_files/logo.png". %20 is then turned back into spaces so
