@@ -77,7 +77,7 @@ Partial Public Module ModuleTools
                         ' The last word is the number candidate and is cut off the end. Example:
                         ' "Bahnhofstrasse 12" gives strNr "12" and, after Trim, str
                         ' "Bahnhofstrasse".
-                        str = Mid(strStrasse, 1, strStrasse.Length - strNr.Length)
+                        str = Mid(strStrasse.Trim, 1, strStrasse.Trim.Length - strNr.Length)
                         str = Trim(str)
                         ' Any digit in the word counts, so "12a" is split off but "Nord" is not.
                         If ZahleninString(strNr) Then
@@ -188,7 +188,7 @@ Partial Public Module ModuleTools
                     If arrl.Length > 1 Then
                         'die letzte stelle prüfen ob die möglicherweise eine Zahl ist
                         strNr = arrl(arrl.Count - 1)
-                        str = Mid(strStrasse, 1, strStrasse.Length - strNr.Length)
+                        str = Mid(strStrasse.Trim, 1, strStrasse.Trim.Length - strNr.Length)
                         str = Trim(str)
                         If ZahleninString(strNr) Then
                             If strNr.Length > 5 Then
@@ -282,7 +282,7 @@ Partial Public Module ModuleTools
                     If arrl.Length > 1 Then
                         'die letzte stelle prüfen ob die möglicherweise eine Zahl ist
                         strNr = arrl(arrl.Count - 1)
-                        str = Mid(strStrasse, 1, strStrasse.Length - strNr.Length)
+                        str = Mid(strStrasse.Trim, 1, strStrasse.Trim.Length - strNr.Length)
                         str = Trim(str)
                         If ZahleninString(strNr) Then
                             If strNr.Length > 5 Then
