@@ -580,8 +580,8 @@ Partial Public Module ModuleTools
                 cmd.CommandText = sqlMWSTIdLesen
 
                 cmd.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
-                ' CInt throws for non-numeric text, and the SqlException handler does not catch
-                ' that InvalidCastException.
+                ' CInt throws for non-numeric text; that InvalidCastException is caught below and
+                ' the result stays 0.
                 cmd.Parameters.Add("@MWSTCode", SqlDbType.Int, 4, "MWSTCode").Value = CInt(strMWSTCode)
 
                 reader1 = cmd.ExecuteReader()
@@ -612,6 +612,8 @@ Partial Public Module ModuleTools
 
         Catch sqlex As SqlException
             MsgBox(sqlex.Message)
+        Catch castex As InvalidCastException
+            intId = 0
         End Try
 
         cmd.Dispose()
