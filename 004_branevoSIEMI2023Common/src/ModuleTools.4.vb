@@ -519,10 +519,15 @@ Partial Public Module ModuleTools
                         'Telefax
                         If Not myReader.IsDBNull(13) Then
                             If myReader.GetString(13).Trim.Length > 0 Then
-                                ' Tel2 goes on the same line as Tel1, behind " / ", and each
+                                ' Tel2 goes on the same line as Tel1, behind " / ", or on a line
+                                ' of its own when Tel1 is empty, and each
                                 ' number is preceded by its label. For example, labels "P" and "G"
                                 ' give "P 044 111 / G 044 222".
-                                strAdresse = strAdresse + " / " + strTel + myReader.GetString(13)
+                                If Not myReader.IsDBNull(11) AndAlso myReader.GetString(11).Trim.Length > 0 Then
+                                    strAdresse = strAdresse + " / " + strTel + myReader.GetString(13)
+                                Else
+                                    strAdresse = strAdresse + vbNewLine + strTel + myReader.GetString(13)
+                                End If
                             End If
                         End If
                         'E-Mail
@@ -611,7 +616,7 @@ Partial Public Module ModuleTools
                     myReader.Close()
                 End If
             End If
-        Catch mySqlException As DataException
+        Catch mySqlException As SqlException
             MsgBox(mySqlException.Message, MsgBoxStyle.Critical, Title:="SIEMI")
         End Try
         mySqlCommand.Dispose()
@@ -692,7 +697,7 @@ Partial Public Module ModuleTools
 
                 End If
             End If
-        Catch mySqlException As DataException
+        Catch mySqlException As SqlException
             MsgBox(mySqlException.Message, MsgBoxStyle.Critical, Title:="SIEMI")
         End Try
         mySqlCommand.Dispose()
