@@ -163,11 +163,13 @@ Partial Public Module ModuleTools
                     ' every sub-address is appended after it. For example, sub-addresses K200
                     ' (code R) and K300 (code L) under K100 give "K100;R >> K200;L >> K300". Rows
                     ' with a null key or a null code are left out.
-                    strSelect = "Select mAdressen.Suchschluessel, mAdressenUnterAdressen.UnterAdressenCode from mAdressen inner Join mAdressenUnterAdressen on mAdressen.AdressenId = mAdressenUnterAdressen.UnterId where mAdressenUnterAdressen.HauptID = (Select AdressenId from mAdressen Where Suchschluessel = @Suchschluessel )"
+                    strSelect = "Select mAdressen.Suchschluessel, mAdressenUnterAdressen.UnterAdressenCode from mAdressen inner Join mAdressenUnterAdressen on mAdressen.AdressenId = mAdressenUnterAdressen.UnterId where mAdressenUnterAdressen.HauptID = (Select AdressenId from mAdressen Where Suchschluessel = @Suchschluessel " _
+                                    & " and mAdressen.FirmaId = @FirmaId )"
 
                     With mySQLCmd
                         .Connection = mySqlConnection
                         .CommandText = strSelect
+                        .Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                         .Parameters.Add("@Suchschluessel", SqlDbType.VarChar, 50, "Suchschluessel").Value = strAdresse
                     End With
 
@@ -444,7 +446,7 @@ Partial Public Module ModuleTools
                         AdresseNameZuProjektLesen = objQuery.GetString(0)
                     End If
                     If Not objQuery.IsDBNull(1) Then
-                        If AdresseNameZuProjektLesen.Trim.Length > 2 Then AdresseNameZuProjektLesen += " "
+                        If AdresseNameZuProjektLesen.Trim.Length > 0 Then AdresseNameZuProjektLesen += " "
                         AdresseNameZuProjektLesen += objQuery.GetString(1)
                     End If
                 End While
@@ -702,8 +704,8 @@ Partial Public Module ModuleTools
         Dim strSelect As String
 
         ' Übergabe: Suchschluessel
+        Dim mySqlConnection As New System.Data.SqlClient.SqlConnection
         Try
-            Dim mySqlConnection As New System.Data.SqlClient.SqlConnection
             Dim mySQLCmd As New SqlCommand
             mySqlConnection.ConnectionString = myConnectionString
 
@@ -740,6 +742,8 @@ Partial Public Module ModuleTools
 
         Catch ex As SqlException
             MsgBox(ex.Message)
+        Finally
+            mySqlConnection.Close()
         End Try
         If strAdresse Is "" Then
             RechnungsAdresseLesen = strSuchschluessel
@@ -758,8 +762,8 @@ Partial Public Module ModuleTools
         ' The project ID is turned into its code and then into the main address's Suchschluessel,
         ' which the queries below match on.
         strProjAdr = AdresseZuProjektLesen(ProjekteCodeLesenVonId(intProjekteId))
+        Dim mySqlConnection As New System.Data.SqlClient.SqlConnection
         Try
-            Dim mySqlConnection As New System.Data.SqlClient.SqlConnection
             Dim mySQLCmd As New SqlCommand
             mySqlConnection.ConnectionString = myConnectionString
 
@@ -817,6 +821,8 @@ Partial Public Module ModuleTools
 
         Catch ex As SqlException
             MsgBox(ex.Message)
+        Finally
+            mySqlConnection.Close()
         End Try
         Return CStr(intAdrId)
 
@@ -884,6 +890,8 @@ Partial Public Module ModuleTools
             End If
             objQuery.Close()
 
+        Catch ex As SqlException
+            MsgBox(ex.Message)
         Catch ex As DataException
             MsgBox(ex.Message)
         End Try
