@@ -259,7 +259,7 @@ Partial Public Module ModuleTools
                 End While
                 SqlDataReader1.Close()
             End If
-        Catch ex As DataException
+        Catch ex As SqlException
             MsgBox(ex.Message)
         End Try
         SqlCommand1.Dispose()
