@@ -510,6 +510,7 @@ Partial Public Module ModuleTools
                 mySqlCommand.Dispose()
             Catch ex As SqlException
                 mySqlConnection.Close()
+                mySqlConnection.Open()
                 bolNeu = False
             End Try
 
@@ -599,7 +600,7 @@ Partial Public Module ModuleTools
         If bolAntwort Then
             BenutzerLoginListeEin = True
         Else
-            BenutzerLoginListeEin = bolErlaubt
+            BenutzerLoginListeEin = False
         End If
     End Function
 
