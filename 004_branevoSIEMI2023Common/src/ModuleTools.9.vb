@@ -600,8 +600,10 @@ Partial Public Module ModuleTools
             Else
                 intgroesse = 0
             End If
+            regMyReg.Close()
             regMyReg = Nothing
         Catch ex As Exception
+            If regMyReg IsNot Nothing Then regMyReg.Close()
             intgroesse = 0
         End Try
 
@@ -699,8 +701,8 @@ Partial Public Module ModuleTools
         Dim myCommand As New SqlCommand
         Dim myReader As SqlClient.SqlDataReader
 
-        ' Column names cannot be passed as SQL parameters, so a flag is read from its own column
-        ' only when its name is written into one of these branches. Keep these names in step with
+        ' Column names cannot be passed as SQL parameters, so the two known flags are written into
+        ' their own branches and any other name is inserted as a bracketed column name. Keep these names in step with
         ' the check that decides whether @Feld is added.
         If strFeld = "ProjekteSperrenMitOffenenLeistungen" Then
             strSQL = "SELECT ProjekteSperrenMitOffenenLeistungen from mFirma2012 where FirmaId = @FirmaId " _
@@ -709,7 +711,7 @@ Partial Public Module ModuleTools
             strSQL = "SELECT FreeNr from mFirma2012 where FirmaId = @FirmaId " _
                         & "AND Version = @Version "
         Else
-            strSQL = "SELECT @Feld from mFirma2012 where FirmaId = @FirmaId " _
+            strSQL = "SELECT [" & strFeld.Replace("]", "]]") & "] from mFirma2012 where FirmaId = @FirmaId " _
                      & "AND Version = @Version "
         End If
 
