@@ -247,9 +247,11 @@ Partial Public Module ModuleTools
                     End If
                 Next Count
                 'not found
+                objSubkey.Close()
                 objSubkey = Nothing
                 If blnFound = False Then
                     objSubkey = Registry.CurrentUser.CreateSubKey("Software\SIEMI2023")
+                    objSubkey.Close()
                     objSubkey = Nothing
                 End If
 
@@ -264,12 +266,14 @@ Partial Public Module ModuleTools
                     End If
                 Next Count
                 'not found
+                objSubkey.Close()
                 objSubkey = Nothing
                 If SubKeyFound = False Then
                     ' The key's existence is checked under SIEMI2023, but it is created under
                     ' gSoftware and read under strVersion. These are one key only when both equal
                     ' SIEMI2023.
                     objSubkey = Registry.CurrentUser.CreateSubKey("Software\" & gSoftware & "\" & strSchluessel)
+                    objSubkey.Close()
                     objSubkey = Nothing
                 End If
 
@@ -291,12 +295,14 @@ Partial Public Module ModuleTools
 
                 FuncRegistry = blnErg
 
+                If Not objSubkey Is Nothing Then objSubkey.Close()
                 objSubkey = Nothing
 
         End Select
 
         Exit Function
 L1:
+        If Not objSubkey Is Nothing Then objSubkey.Close()
         objSubkey = Nothing
         FuncRegistry = False
         Exit Function
@@ -332,8 +338,8 @@ L1:
 
         ' Int returns a Double; Right turns it into text and takes its last digit. Example: 12,347
         ' × 1000 = 12347 gives 7.
-        intEndZiffer3 = CInt(Right(Int(dblNumb * 1000), 1)) 'dritte Nachkommastelle
-        str2Ziffer = Int(dblNumb * 100)                     'zweite Nachkommastelle
+        intEndZiffer3 = CInt(Right(Int(Math.Round(dblNumb * 1000)), 1)) 'dritte Nachkommastelle
+        str2Ziffer = Int(Math.Round(dblNumb * 1000) / 10)               'zweite Nachkommastelle
         intEndZiffer = CInt(Right(str2Ziffer, 1))           'letzte Ziffer vor der zweiten Nachkomma
         lng2Ziffer = CLng(str2Ziffer)                       'zur Berechnung des Betrages,
         ' der addiert werden soll
@@ -543,7 +549,7 @@ L1:
     ''' <summary>
     ''' True for any non-numeric text. False for empty text, the 01.01.1900 value, or a number that
     ''' CInt turns into 0. CInt rounds half to even, so "0,5" → False and "1,5" → True. Numbers
-    ''' outside the Integer range raise OverflowException, which this catch does not handle.
+    ''' outside the Integer range return True.
     ''' </summary>
     Public Function IstDaten(ByVal strVal As String) As Boolean
 
@@ -568,6 +574,8 @@ L1:
             End If
         Catch ex As NotFiniteNumberException
             IstDaten = False
+        Catch ex As OverflowException
+            IstDaten = True
         End Try
 
 
@@ -600,6 +608,8 @@ L1:
             End If
         Catch ex As InvalidCastException
             FncInteger = 0
+        Catch ex As OverflowException
+            FncInteger = 0
         End Try
 
     End Function
@@ -617,7 +627,7 @@ L1:
         strText = Replace(strVal, strGR, "")
 
         Try
-            If CDbl(strText.Trim) = 0 Then
+            If CDbl(Trim(strText)) = 0 Then
                 FncLongInteger = 0
             ElseIf IsNumeric(strText) Then
                 FncLongInteger = CLng(Trim(strText))
@@ -678,7 +688,7 @@ L1:
         strText = Replace(strVal, strGR, "")
 
         Try
-            If CDbl(strText.Trim) = 0 Then
+            If CDbl(Trim(strText)) = 0 Then
                 FncDoubleTest = True
             ElseIf IsNumeric(strText) Then
                 doblErgebnis = CDbl(Trim(strText))
@@ -709,7 +719,7 @@ L1:
         strText = Replace(strVal, strGR, "")
 
         Try
-            If strText.Trim.Length = 0 Then
+            If Trim(strText).Length = 0 Then
                 FncIntegerFormat = "0"
             ElseIf IsNumeric(strText) Then
                 FncIntegerFormat = Trim(strText)
