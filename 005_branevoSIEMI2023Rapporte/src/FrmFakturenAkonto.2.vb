@@ -70,6 +70,7 @@ Partial Public Class FrmFakturenAkonto
                     Command.Dispose()
                 Catch myerror As SqlClient.SqlException
                     MsgBox("Fehler beim Testen der gewählten Faktura-Nr.: " & myerror.Message)
+                    Connection.Close()
                     Exit Sub
                 End Try
 
@@ -77,7 +78,7 @@ Partial Public Class FrmFakturenAkonto
                 ' one, e.g. 1045 becomes 1046. An empty table, where Max is NULL, starts at 1.
                 If intNewFakNr <= 0 Then
                     strSql = "Select Max(FakturenNummer) From mRechnung"
-                    Dim myreaderTemp As SqlClient.SqlDataReader
+                    Dim myreaderTemp As SqlClient.SqlDataReader = Nothing
                     Try
                         Command.Connection = Connection
                         Command.CommandText = strSql
@@ -91,6 +92,8 @@ Partial Public Class FrmFakturenAkonto
                         End While
                     Catch myerror As SqlClient.SqlException
                         MsgBox("Fehler beim Einlesen der höchsten Faktura-Nr.: " & myerror.Message)
+                        If myreaderTemp IsNot Nothing Then myreaderTemp.Close()
+                        Connection.Close()
                         Exit Sub
                     End Try
                     myreaderTemp.Close()
@@ -242,6 +245,7 @@ Partial Public Class FrmFakturenAkonto
 
                 Catch myerror As SqlClient.SqlException
                     MsgBox("Fehler beim Lesen des Leistungscode: " & myerror.Message, MsgBoxStyle.Critical, "Fehlermeldung!")
+                    Connection.Close()
                     Exit Sub
                 End Try
 
@@ -295,6 +299,7 @@ Partial Public Class FrmFakturenAkonto
 
                 ' Datensatz speichern
                 Dim Transaction As SqlClient.SqlTransaction
+                Dim blnGespeichert As Boolean = False
                 Try
                     ' The header, the report entry and the optional credit entry share one
                     ' transaction. Any failing insert rolls back all of them, closes the
@@ -477,6 +482,7 @@ Partial Public Class FrmFakturenAkonto
 
                     ' Commit happens only after every insert above succeeded.
                     Transaction.Commit()
+                    blnGespeichert = True
                     Connection.Close()
 
                     MsgBox("Faktur-Nr. " & intNewFakNr & " wurde erfolgreich erstellt!", MsgBoxStyle.Information, "SIEMI Hinweis!")
@@ -502,11 +508,10 @@ Partial Public Class FrmFakturenAkonto
                     Connection.Close()
                 End If
 
-                If CbWordBearbeiten.Checked = True Then
+                If CbWordBearbeiten.Checked = True AndAlso blnGespeichert Then
                     Cursor.Current = Cursors.AppStarting
-                    ' The invoice just created is taken to be one below the value now in the
-                    ' number field.
-                    gFakturenNummer = CInt(UneFakNr.Text) - 1
+                    ' The editor opens on the number of the invoice just created.
+                    gFakturenNummer = intNewFakNr
                     Dim ChildForm As New FrmFakturenBearbeiten
                     ChildForm.MdiParent = MdiParent
                     ChildForm.Show()
