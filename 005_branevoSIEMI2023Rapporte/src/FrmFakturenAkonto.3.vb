@@ -68,7 +68,7 @@ Partial Public Class FrmFakturenAkonto
     Private Sub CmbProjekteCode_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmbProjekteCode.SelectionChanged
         Dim intProjekteId As Integer
 
-        If CmbProjekteNummer.Focused = True Then
+        If CmbProjekteCode.Focused = True Then
             Call SetProjekteNummerItem()
         End If
 
