@@ -255,7 +255,14 @@ Partial Public Class FrmFakturenAkonto
                 cmdCheck.Parameters.Add("@FunkId", SqlDbType.Int, 4, "FunktionenId").Value = intFunkId
                 ' ExecuteScalar returns the first column of the first row, the FunktionenId. A
                 ' positive result therefore means another record already uses this name.
-                If cmdCheck.ExecuteScalar() > 0 Then
+                Dim objCheck As Object
+                Try
+                    objCheck = cmdCheck.ExecuteScalar()
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
+                If objCheck > 0 Then
                     Me.Refresh()
                     MsgBox("Bezeichnung für Fenstereinstellungen bereits vorhanden!", MsgBoxStyle.Critical)
                     conn.Close()
