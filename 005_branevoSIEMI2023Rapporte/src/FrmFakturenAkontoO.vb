@@ -33,6 +33,7 @@ Partial Public Class FrmFakturenAkonto
             intFakNrVon = CInt(mKeyHKCU.GetValue("VonFakturaNrKreis"))
             intFakNrBis = CInt(mKeyHKCU.GetValue("BisFakturaNrKreis"))
             intAnswer = CInt(mKeyHKCU.GetValue("WordDirekt"))
+            mKeyHKCU.Close()
             mKeyHKCU = Nothing
         Else
 funcEnd:
@@ -117,11 +118,14 @@ funcEnd:
         Dim mKeyHKCU As Microsoft.Win32.RegistryKey
 
         Try
-            ' An empty editor text throws FormatException, and the range is then saved as 0 to 0,
-            ' meaning no range.
+            ' CInt of an empty editor text throws InvalidCastException, and the range is then
+            ' saved as 0 to 0, meaning no range.
             intFakNrVon = CInt(UneFakNrKreisVon.Text)
             intFakNrBis = CInt(UneFakNrKreisBis.Text)
         Catch myExcept As System.FormatException
+            intFakNrVon = 0
+            intFakNrBis = 0
+        Catch myCastExcept As System.InvalidCastException
             intFakNrVon = 0
             intFakNrBis = 0
         End Try
@@ -137,6 +141,7 @@ funcEnd:
         Else
             mKeyHKCU.SetValue("WordDirekt", 0)
         End If
+        mKeyHKCU.Close()
 
         ' This closes the shared connection used by PopulateProjekte.
         SqlConnection1.Close()
