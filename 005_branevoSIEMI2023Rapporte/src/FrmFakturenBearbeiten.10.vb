@@ -257,6 +257,9 @@ Partial Public Class FrmFakturenBearbeiten
             Catch exSql As SqlException
                 MsgBox("Fehler beim Berechnen der MWST-Sätze: " & exSql.Message,
                 MsgBoxStyle.Critical, gSoftwareText)
+                cmdSIEMI.Dispose()
+                cnSIEMI.Close()
+                Throw
             End Try
             cmdSIEMI.Dispose()
             cnSIEMI.Close()
