@@ -111,7 +111,7 @@ Partial Public Class FrmFakturenBearbeiten
 
         Dim cmdAdd3 As New SqlCommand
         Dim myConnection1 As New SqlConnection
-        Dim DRAdd3 As SqlDataReader
+        Dim DRAdd3 As SqlDataReader = Nothing
         Dim strSQLAdd3 As String
         ' strFakNr is a comma-separated list. Each trimmed entry becomes its own parameter,
         ' @FakNr0, @FakNr1 and so on.
@@ -161,9 +161,11 @@ Partial Public Class FrmFakturenBearbeiten
         Catch exDA As DataException
             'Abgebrochen
             MsgBox(exDA.Message)
+        Finally
+            If DRAdd3 IsNot Nothing Then DRAdd3.Close()
+            cmdAdd3.Dispose()
+            myConnection1.Close()
         End Try
-        cmdAdd3.Dispose()
-        myConnection1.Close()
 
     End Sub
 
