@@ -137,7 +137,7 @@ Partial Public Class FrmFakturenBearbeiten
                     If Not IsDBNull(dv(i).Row.Item("Rabatt")) Then
                         Rabatt = dv(i).Row.Item("Rabatt")
                     Else
-                        Rabatt = 1
+                        Rabatt = 0
                     End If
                     ' WaehrungFaktor goes into SteuerSatz and is used as a currency factor. A null
                     ' value means no conversion.
