@@ -266,10 +266,10 @@ Partial Public Class FrmFakturenBearbeiten
             End While
             myReader.Close()
         Catch objX As System.NotFiniteNumberException
+        Finally
+            myCommand.Dispose()
+            myConn.Close()
         End Try
-
-        myCommand.Dispose()
-        myConn.Close()
 
         Return lsa
 
@@ -352,10 +352,10 @@ Partial Public Class FrmFakturenBearbeiten
             End While
             myReader.Close()
         Catch objX As System.NotFiniteNumberException
+        Finally
+            myCommand.Dispose()
+            myConn.Close()
         End Try
-
-        myCommand.Dispose()
-        myConn.Close()
 
         Return lsa
 
@@ -421,10 +421,10 @@ Partial Public Class FrmFakturenBearbeiten
             End While
             myReader.Close()
         Catch objX As DataException
+        Finally
+            myCommand.Dispose()
+            myConn.Close()
         End Try
-
-        myCommand.Dispose()
-        myConn.Close()
 
         SummeAnzahlCode = lsa
 
@@ -557,8 +557,8 @@ Partial Public Class FrmFakturenBearbeiten
         ' Only user selection is handled; changes made in code while the box has no focus are
         ' ignored.
         If UneVonFakNr.Focused Then
-            ' Index 0 is not kept while items exist; the selection moves to index 1.
-            If UneVonFakNr.SelectedIndex <= 0 And UneVonFakNr.Items.Count > 0 Then
+            ' Index 0 is not kept while more than one item exists; the selection moves to index 1.
+            If UneVonFakNr.SelectedIndex <= 0 And UneVonFakNr.Items.Count > 1 Then
                 UneVonFakNr.SelectedIndex = 1
             End If
             VonProjektAnzeigen()
@@ -668,9 +668,9 @@ Partial Public Class FrmFakturenBearbeiten
         Catch objErr As DataException
             MsgBox(objErr.Message)
 
+        Finally
+            myConn.Close()
         End Try
-
-        myConn.Close()
 
         ' An invoice number without a project is cleared; if the list has items, the text then
         ' falls back to gFakturenNummer.
@@ -775,9 +775,9 @@ Partial Public Class FrmFakturenBearbeiten
         Catch objErr As DataException
             MsgBox(objErr.Message)
 
+        Finally
+            myConn.Close()
         End Try
-
-        myConn.Close()
 
         If LblProjekt2.Text.Trim.Length = 0 Then
             UneBisFakNr.Text = ""
