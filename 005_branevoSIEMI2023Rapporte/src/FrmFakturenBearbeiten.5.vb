@@ -121,6 +121,7 @@ Partial Public Class FrmFakturenBearbeiten
                 If rkUserRegistry.GetValue("MitBemerkungIntern") = 1 Then
                     bolMitBemerkungIntern = True
                 End If
+                rkUserRegistry.Close()
                 rkUserRegistry = Nothing
             End If
 
@@ -443,6 +444,7 @@ Partial Public Class FrmFakturenBearbeiten
                 DaDetail.Fill(myDatasetDetail, "Auswertung")
             Catch mysqlex As SqlException
                 MsgBox("Fehler beim Einlesen des DataSets :" + mysqlex.Message, MsgBoxStyle.Critical, gSoftware)
+                myConnectiondetail.Close()
                 Return
             End Try
             DaDetail.Dispose()
@@ -451,6 +453,7 @@ Partial Public Class FrmFakturenBearbeiten
             ' An empty result ends the whole method. No viewer or designer is opened.
             If myDatasetDetail.Tables(0).Rows.Count = 0 Then
                 MsgBox("Keine Daten vorhanden!")
+                myConnectiondetail.Close()
                 Return
             End If
 
@@ -632,11 +635,12 @@ Partial Public Class FrmFakturenBearbeiten
             ' Outside design mode, a missing layout file produces no output and no message. Design
             ' mode may go on because the designer can create the file.
             If bolDesign Or File.Exists(strAuswertungsDatei) Then
+                Dim oLl As ListLabel = Nothing
 
                 Try
 
                     'Neue Instanz des ListLabel Objekts erzeugen
-                    Dim oLl As New ListLabel With {
+                    oLl = New ListLabel With {
                         .LicensingInfo = "<LISTLABEL_LICENSING_INFO>"
                     }
 
@@ -711,6 +715,11 @@ Partial Public Class FrmFakturenBearbeiten
                 Catch mylistlabelex As ListLabelException
                     ' A report error is shown and the loop continues with the next invoice number.
                     MsgBox("Fehler in Auswertung: " + mylistlabelex.Message, MsgBoxStyle.Information, "SIEMI")
+                Finally
+                    If Not oLl Is Nothing Then
+                        oLl.Dispose()
+                        oLl = Nothing
+                    End If
                 End Try
 
             End If
