@@ -170,6 +170,7 @@ Partial Public Class FrmFakturenBearbeiten
 
                 If intESRBank = 0 Then
                     MsgBox("Bank für Einzahlungsschein konnte nicht gelesen werden!", MsgBoxStyle.Exclamation, "SIEMI")
+                    SQLConn.Close()
                     Exit Sub
                 Else
                     ' An intBankDB of 0 means no bank is stored on the invoice, so there is no
@@ -736,6 +737,7 @@ Partial Public Class FrmFakturenBearbeiten
                             ' A CH or LI IBAN has 21 characters once spaces are removed. Any other
                             ' length ends the whole run before anything is printed.
                             MsgBox("Fehler in der IBAN Nummer!", vbCritical, gSoftwareText)
+                            SQLConn.Close()
                             Exit Sub
                         End If
 
@@ -816,6 +818,7 @@ Partial Public Class FrmFakturenBearbeiten
                             strQRCode += strZahlung & strB
                         Else
                             MsgBox("Währung darf nur CHF oder EUR sein!", vbCritical, gSoftwareText)
+                            SQLConn.Close()
                             Exit Sub
                         End If
 
