@@ -48,6 +48,7 @@ Partial Public Class FrmFakturenBearbeiten
         Dim PrinterName As String
         Dim PrintDoc_Local As New System.Drawing.Printing.PrintDocument()
 
+        ComboInstalledPrinters.Items.Clear()
         ' An empty global printer takes the system default, so the invoice print always has a
         ' printer name.
         If gDruckerSIEMI = "" Then
@@ -68,6 +69,7 @@ Partial Public Class FrmFakturenBearbeiten
         ' No installed printer matched the stored name, so the default printer name is tried
         ' instead.
         If ComboInstalledPrinters.SelectedIndex < 0 Then
+            ComboInstalledPrinters.Items.Clear()
             strDruckerEZ = PrintDoc_Local.PrinterSettings.PrinterName
             For i = 0 To System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count - 1
                 PrinterName = System.Drawing.Printing.PrinterSettings.InstalledPrinters(i)
@@ -233,8 +235,8 @@ Partial Public Class FrmFakturenBearbeiten
         Dim mycommand As New SqlClient.SqlCommand
 
         myconn.ConnectionString = myConnectionString
-        myconn.Open()
         Try
+            myconn.Open()
             If intFakNr > 0 Then
                 strSql = "select mRechnung.FakturenNummer, mRechnung.Kommentar from mRechnung"
                 strSql = strSql + " where mRechnung.FakturenNummer = @FakNr"
@@ -258,8 +260,9 @@ Partial Public Class FrmFakturenBearbeiten
             End If
         Catch ex As System.Data.DataException
             MsgBox(ex.Message)
+        Finally
+            myconn.Close()
         End Try
-        myconn.Close()
         Return strKommentar
     End Function
 
