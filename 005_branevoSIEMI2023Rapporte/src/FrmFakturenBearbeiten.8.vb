@@ -147,7 +147,7 @@ Partial Public Class FrmFakturenBearbeiten
         lineLa.Val = UnderlineValues.Single
         lineLd.Val = UnderlineValues.Double
 
-        ' The font is only added to the first column's run properties.
+        ' Each column has its own run, so each column's run properties get the font.
         If boOESup = True Then
             fontt.Ascii = oSchriftF
             fontt.HighAnsi = oSchriftF
@@ -157,6 +157,9 @@ Partial Public Class FrmFakturenBearbeiten
             fontt.HighAnsi = oSchrift
             runP1.Append(fontt)
         End If
+        For Each runP As RunProperties In {runP2, runP3, runP4, runP5, runP6, runP7, runP8}
+            runP.Append(fontt.CloneNode(True))
+        Next
 
         For i = 0 To intAnz - 1
             ' The same arrTab(i) > 0 test controls the TabChar written before the column's text.
@@ -178,7 +181,7 @@ Partial Public Class FrmFakturenBearbeiten
                             xlsTab1.Val = TabStopValues.Left
                         End If
                         xlsTabS1.Append(xlsTab1)
-                        paraP.Append(xlsTabS1)
+                        If xlsTabS1.Parent Is Nothing Then paraP.Append(xlsTabS1)
                     Case 1
                         xlsTab2.Position = Math.Ceiling(arrTab(i) * kFakTab)
                         If arrTabArt(i) = 3 Then
@@ -188,8 +191,8 @@ Partial Public Class FrmFakturenBearbeiten
                         Else
                             xlsTab2.Val = TabStopValues.Left
                         End If
-                        xlsTabS2.Append(xlsTab2)
-                        paraP.Append(xlsTabS2)
+                        xlsTabS1.Append(xlsTab2)
+                        If xlsTabS1.Parent Is Nothing Then paraP.Append(xlsTabS1)
 
                     Case 2
                         xlsTab3.Position = Math.Ceiling(arrTab(i) * kFakTab)
@@ -200,8 +203,8 @@ Partial Public Class FrmFakturenBearbeiten
                         Else
                             xlsTab3.Val = TabStopValues.Left
                         End If
-                        xlsTabS3.Append(xlsTab3)
-                        paraP.Append(xlsTabS3)
+                        xlsTabS1.Append(xlsTab3)
+                        If xlsTabS1.Parent Is Nothing Then paraP.Append(xlsTabS1)
 
 
                     Case 3
@@ -213,8 +216,8 @@ Partial Public Class FrmFakturenBearbeiten
                         Else
                             xlsTab4.Val = TabStopValues.Left
                         End If
-                        xlsTabS4.Append(xlsTab4)
-                        paraP.Append(xlsTabS4)
+                        xlsTabS1.Append(xlsTab4)
+                        If xlsTabS1.Parent Is Nothing Then paraP.Append(xlsTabS1)
 
                     Case 4
                         xlsTab5.Position = Math.Ceiling(arrTab(i) * kFakTab)
@@ -225,8 +228,8 @@ Partial Public Class FrmFakturenBearbeiten
                         Else
                             xlsTab5.Val = TabStopValues.Left
                         End If
-                        xlsTabS5.Append(xlsTab5)
-                        paraP.Append(xlsTabS5)
+                        xlsTabS1.Append(xlsTab5)
+                        If xlsTabS1.Parent Is Nothing Then paraP.Append(xlsTabS1)
 
                     Case 5
                         xlsTab6.Position = Math.Ceiling(arrTab(i) * kFakTab)
@@ -237,8 +240,8 @@ Partial Public Class FrmFakturenBearbeiten
                         Else
                             xlsTab6.Val = TabStopValues.Left
                         End If
-                        xlsTabS6.Append(xlsTab6)
-                        paraP.Append(xlsTabS6)
+                        xlsTabS1.Append(xlsTab6)
+                        If xlsTabS1.Parent Is Nothing Then paraP.Append(xlsTabS1)
 
 
                     Case 6
@@ -250,8 +253,8 @@ Partial Public Class FrmFakturenBearbeiten
                         Else
                             xlsTab7.Val = TabStopValues.Left
                         End If
-                        xlsTabS7.Append(xlsTab7)
-                        paraP.Append(xlsTabS7)
+                        xlsTabS1.Append(xlsTab7)
+                        If xlsTabS1.Parent Is Nothing Then paraP.Append(xlsTabS1)
 
                     Case 7
                         xlsTab8.Position = Math.Ceiling(arrTab(i) * kFakTab)
@@ -262,8 +265,8 @@ Partial Public Class FrmFakturenBearbeiten
                         Else
                             xlsTab8.Val = TabStopValues.Left
                         End If
-                        xlsTabS8.Append(xlsTab8)
-                        paraP.Append(xlsTabS8)
+                        xlsTabS1.Append(xlsTab8)
+                        If xlsTabS1.Parent Is Nothing Then paraP.Append(xlsTabS1)
 
                 End Select
 
@@ -291,19 +294,19 @@ Partial Public Class FrmFakturenBearbeiten
                                 Case 0
                                     runP1.Append(runB1)
                                 Case 1
-                                    runP2.Append(runB1)
+                                    runP2.Append(New Bold())
                                 Case 2
-                                    runP3.Append(runB1)
+                                    runP3.Append(New Bold())
                                 Case 3
-                                    runP4.Append(runB1)
+                                    runP4.Append(New Bold())
                                 Case 4
-                                    runP5.Append(runB1)
+                                    runP5.Append(New Bold())
                                 Case 5
-                                    runP6.Append(runB1)
+                                    runP6.Append(New Bold())
                                 Case 6
-                                    runP7.Append(runB1)
+                                    runP7.Append(New Bold())
                                 Case 7
-                                    runP8.Append(runB1)
+                                    runP8.Append(New Bold())
                             End Select
                         End If
                     End If
@@ -388,10 +391,13 @@ Partial Public Class FrmFakturenBearbeiten
                             runP6.Append(lineLd)
                         Case 6
                             runP7.Append(lineLd)
+                        Case 7
+                            runP8.Append(lineLd)
                     End Select
                 End If
             End If
 
+            If i > 0 Then _WordRun = _WordPara.AppendChild(New Run())
             ' The tab is written before the column's text so the text lands on its own stop.
             If arrTab(i) > 0 Then
                 _WordRun.AppendChild(Of TabChar)(New TabChar())
@@ -399,24 +405,24 @@ Partial Public Class FrmFakturenBearbeiten
 
             Select Case i
                 Case 0
-                    _WordRun.Append(runP1)
+                    _WordRun.PrependChild(runP1)
                 Case 1
-                    _WordRun.Append(runP2)
+                    _WordRun.PrependChild(runP2)
                 Case 2
-                    _WordRun.Append(runP3)
+                    _WordRun.PrependChild(runP3)
                 Case 3
-                    _WordRun.Append(runP4)
+                    _WordRun.PrependChild(runP4)
                 Case 4
-                    _WordRun.Append(runP5)
+                    _WordRun.PrependChild(runP5)
                 Case 5
-                    _WordRun.Append(runP6)
+                    _WordRun.PrependChild(runP6)
                 Case 6
-                    _WordRun.Append(runP7)
+                    _WordRun.PrependChild(runP7)
                 Case 7
-                    _WordRun.Append(runP8)
+                    _WordRun.PrependChild(runP8)
             End Select
 
-            ' All columns go into the one run created above, in column order.
+            ' Each column goes into its own run, in column order.
             Dim t As Text = New Text()
             t.Text = arrText(i)
             Dim t2 As Text = t
