@@ -46,7 +46,14 @@ Partial Public Class FrmFakturenBearbeiten
             Else
                 newTabStop.Val = TabStopValues.Left
             End If
-            _WordPara.Append(newTabStop)
+            Dim para As Paragraph = CType(_WordPara, Paragraph)
+            If para.ParagraphProperties Is Nothing Then
+                para.ParagraphProperties = New ParagraphProperties()
+            End If
+            If para.ParagraphProperties.Tabs Is Nothing Then
+                para.ParagraphProperties.Tabs = New Tabs()
+            End If
+            para.ParagraphProperties.Tabs.Append(newTabStop)
         End If
 
     End Sub
@@ -266,6 +273,8 @@ Partial Public Class FrmFakturenBearbeiten
                                 MsgBox("Einzahlungsschein " + strPdfEZ + " nicht vorhanden!", MsgBoxStyle.Information, "SIEMI")
                                 strPdfEZ = ""
                             End If
+                        ElseIf Not IO.File.Exists(strPdfEZ) Then
+                            strPdfEZ = ""
                         End If
                     End If
                     strPdfDetail1 = ""
@@ -365,8 +374,11 @@ Partial Public Class FrmFakturenBearbeiten
                         ' save output document into a PDF file
                         If IO.File.Exists(strPdflang) Then
                             Try
+                                If IO.File.Exists(strPdfDatei) Then
+                                    IO.File.Delete(strPdfDatei)
+                                End If
                                 IO.File.Delete(strPdflang)
-                                ' The merged file is written only if no e.PDF exists yet. The
+                                ' The merged file replaces any older e.PDF. The
                                 ' separate parts are then deleted and their paths cleared, so they
                                 ' are not attached again as single files.
                                 If Not IO.File.Exists(strPdfDatei) Then
