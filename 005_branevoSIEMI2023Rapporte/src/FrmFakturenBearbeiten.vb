@@ -12,6 +12,7 @@ Partial Public Class FrmFakturenBearbeiten
 
     Private Sub FrmFakturenBearbeiten_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strVorlage As String = ""
+        Dim reg As RegistryKey = Nothing
 
         'gleich zu Beginn alle festen Werte aus der Registry holen und in die Controls übertragen
         Dim mySoftware As String = gSoftware
@@ -28,7 +29,6 @@ Partial Public Class FrmFakturenBearbeiten
         End If
         '---------------------------------------------------------------------
         If FuncRegistry("CurrentUser", "FakturenBearbeiten", "mitKommentar", mySoftware) Then
-            Dim reg As RegistryKey
             reg = Registry.CurrentUser.OpenSubKey(myPfad & "FakturenBearbeiten", True)
 
             On Error GoTo lblZuruecksetzen
@@ -124,10 +124,15 @@ Partial Public Class FrmFakturenBearbeiten
             If Not IsNothing(reg.GetValue("DruckerEZ")) Then
                 strDruckerEZ = reg.GetValue("DruckerEZ")
             End If
+            reg.Close()
             reg = Nothing
         Else
 
 lblZuruecksetzen:
+            If reg IsNot Nothing Then
+                reg.Close()
+                reg = Nothing
+            End If
             Me.CbMitKommentar.Checked = False
             Me.CbHonorarSpesen.Checked = False
             Me.CbMitLstProTag.Checked = False
@@ -313,6 +318,7 @@ lblZuruecksetzen:
         ' template.
         reg.SetValue("Vorlage", Me.UneVorlage.Text.Trim)
         reg.SetValue("DruckerEZ", strDruckerEZ)
+        reg.Close()
     End Sub
     Private Sub PopulateProjekte()
         Dim strSQL As String
@@ -421,7 +427,7 @@ lblZuruecksetzen:
                 End If
             End While
             myDataReader.Close()
-        Catch mySqlExcp As DataException
+        Catch mySqlExcp As SqlException
             MsgBox(mySqlExcp.Message)
         End Try
 
@@ -429,10 +435,10 @@ lblZuruecksetzen:
 
         ' Index 0 is the blank entry, so index 1 is the first real number. Because of the DESC
         ' order this is the highest invoice number.
-        If Me.UneVonFakNr.Items.Count > 0 Then
+        If Me.UneVonFakNr.Items.Count > 1 Then
             Me.UneVonFakNr.SelectedIndex = 1
         End If
-        If Me.UneBisFakNr.Items.Count > 0 Then
+        If Me.UneBisFakNr.Items.Count > 1 Then
             Me.UneBisFakNr.SelectedIndex = 1
         End If
 
@@ -555,7 +561,7 @@ lblZuruecksetzen:
             End While
             myDataReader.Close()
 
-        Catch mySqlExcp As DataException
+        Catch mySqlExcp As SqlException
             MsgBox(mySqlExcp.Message)
         End Try
 
