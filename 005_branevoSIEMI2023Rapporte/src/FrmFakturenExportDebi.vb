@@ -133,7 +133,7 @@ eventhandler:
         End If
 
         If bolNullTransfer Then
-            CbNullTransfer.Checked = False
+            CbNullTransfer.Checked = True
         Else
             CbNullTransfer.Checked = False
         End If
@@ -432,11 +432,12 @@ eventhandler:
                             i = i + 1
                         End If
 
-                        ' The check fires when the 1000th invoice is added. A range of 999
-                        ' invoices passes, but a range of exactly 1000 is already refused. Only
-                        ' range mode is capped.
-                        If i > 999 Then
+                        ' The check fires when the 1001st invoice is added, so a range of up to
+                        ' 1000 invoices passes. Only range mode is capped.
+                        If i > 1000 Then
                             MsgBox("Es werden nur 1000 Fakturen pro Mal transferiert!", MsgBoxStyle.Information, "SIEMI")
+                            rkrdSuch.Close()
+                            sqlConnection1.Close()
                             Exit Sub
                         End If
                     Loop
@@ -580,11 +581,12 @@ eventhandler:
                         strSQL = "Select mRechnung.FakturenDatum, mRechnung.FakturenBetrag,  mRechnung.FakturenBetragFW, mRechnung.MWSTB1, mRechnung.MWSTB2, mRechnung.MWSTB3, mRechnung.WaehrungId, dBank.BankCode,mProjekte.ProjekteCode, mProjekte.ProjekteNummer, mProjekte.MWSTBerechnen, mProjekte.PersonenKonto, mRechnung.FakturenArt, mProjekte.FibuKonto, mProjekte.ProjekteId From mRechnung left outer join dBank on mRechnung.Bankid = dBank.BankId INNER JOIN mProjekte ON mRechnung.ProjekteId=mProjekte.ProjekteId where mRechnung.FakturenNummer = @FakNr" & i & " and (mRechnung.FakturenArt = '1' or mRechnung.FakturenArt = '2' )"
                         cmd.Connection = sqlConnection1
                         cmd.CommandText = strSQL
-                        ' The same cmd object runs every query of the whole run, and its
-                        ' Parameters collection is never cleared (Dispose does not clear it).
-                        ' Every parameter name therefore carries a per-query prefix plus the loop
+                        ' The same cmd object runs every query of the whole run. Dispose does not
+                        ' clear its Parameters collection, so it is cleared here once per invoice.
+                        ' Every parameter name still carries a per-query prefix plus the loop
                         ' index to stay unique. Reusing a name would send a duplicate variable
                         ' declaration to the server.
+                        cmd.Parameters.Clear()
                         cmd.Parameters.Add("@FakNr" & i, SqlDbType.Int, 4, "FakturenNummer").Value = intFakNr
                         rkrd = cmd.ExecuteReader
 
@@ -760,7 +762,7 @@ eventhandler:
                                 errCode = OPSetXP.Initialisieren(pk)
                                 If errCode <> 0 Then
                                     MsgBox("Fehler beim Anlegen des OPs im Infoniqa ONE 50 Mandant! " & errCode, MsgBoxStyle.Critical, "SIEMI")
-                                    Exit Sub
+                                    GoTo FehlerRollback
                                 End If
 
                                 ' FreieOpNr is asked for the invoice number, and an answer that
@@ -803,12 +805,12 @@ eventhandler:
                                     errCode = CObj(OPSetXP).Einfügen
                                     If errCode <> 0 Then
                                         MsgBox("OP-Nr. " & strOpNr & " konnte nicht eingefügt werden! " & errCode, MsgBoxStyle.Critical, "SIEMI")
-                                        Exit Sub
+                                        GoTo FehlerRollback
                                     End If
                                 End If
                             Catch ex As NotImplementedException
                                 MsgBox("Fehler beim Anlegen des OPs im Infoniqa ONE 50 Mandant! " & errCode, MsgBoxStyle.Critical, "SIEMI")
-                                Exit Sub
+                                GoTo FehlerRollback
                             End Try
 
                             'Einzelpositionen Tabelle mRapporte lesen
@@ -1566,7 +1568,7 @@ FehlerRollback:
                 Catch excX As DataException
                     MsgBox("Fehler beim Export in Infoniqa ONE 50!", MsgBoxStyle.Critical, "SIEMI")
 
-                    RichTextBox1.Text &= vbLf & vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf & RichTextBox1.Text
+                    RichTextBox1.Text &= vbLf & vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
                 End Try
             End If
         End If
@@ -1769,6 +1771,8 @@ FehlerRollback:
                                 ElseIf r = MsgBoxResult.Cancel Then
 
                                     RichTextBox1.Text &= ControlChars.Lf & ControlChars.Lf & " " & "Überprüfung abgebrochen!" & ControlChars.Lf
+                                    rkrd.Close()
+                                    sqlConnection1.Close()
                                     Exit Sub
 
                                 End If
@@ -1785,6 +1789,8 @@ FehlerRollback:
 
                             If errCode <> 0 Then
                                 RichTextBox1.Text &= "Fehler Projekt " & strM & " ......Fibukonto " & intFib1 & " !" & ControlChars.Lf
+                                rkrd.Close()
+                                sqlConnection1.Close()
                                 Exit Sub
                             End If
                         Catch ex As NotImplementedException
@@ -2234,11 +2240,15 @@ FehlerRollback:
                                             Else
                                                 RichTextBox1.Text &= " " & ".........Fehler beim Erstellen des PKs in Sage!" & ControlChars.Lf
                                                 PKTesten = False
+                                                rkrd16.Close()
+                                                sqlConnection16.Close()
                                                 Exit Function
                                             End If
                                         ElseIf r = MsgBoxResult.Cancel Then
                                             RichTextBox1.Text &= ControlChars.Lf & ControlChars.Lf & " " & "Überprüfung abgebrochen!" & ControlChars.Lf
                                             PKTesten = False
+                                            rkrd16.Close()
+                                            sqlConnection16.Close()
                                             Exit Function
                                         End If
                                     Else
@@ -2253,6 +2263,8 @@ FehlerRollback:
                                         Else
                                             RichTextBox1.Text &= " " & ".........Fehler beim Erstellen des PKs in Sage!" & ControlChars.Lf
                                             PKTesten = False
+                                            rkrd16.Close()
+                                            sqlConnection16.Close()
                                             Exit Function
                                         End If
                                     End If
@@ -2270,6 +2282,8 @@ FehlerRollback:
                                     Else
                                         RichTextBox1.Text &= " " & ".........Fehler beim Prüfen des PKs in Sage!" & ControlChars.Lf
                                         PKTesten = False
+                                        rkrd16.Close()
+                                        sqlConnection16.Close()
                                         Exit Function
                                     End If
 
@@ -2287,6 +2301,8 @@ FehlerRollback:
                                 If errCode <> 0 Then
                                     RichTextBox1.Text &= "Fehler Projekt " & strM & " ......Fibukonto " & intFib1 & " !" & ControlChars.Lf
                                     PKTesten = False
+                                    rkrd16.Close()
+                                    sqlConnection16.Close()
                                     Exit Function
                                 End If
                             Catch ex As NotImplementedException
