@@ -57,6 +57,7 @@ Public Class FrmFakturenExportFibu
             Else
                 CbTextmitProNr.Checked = False
             End If
+            RK.Close()
             RK = Nothing
         Else                                    ' Key nicht vorhanden
 ' This label is reached both when the key is absent and through On Error. The defaults are a
@@ -108,7 +109,7 @@ aaa:
         End If
 
         If bolNullTransfer Then
-            CbNullTransfer.Checked = False
+            CbNullTransfer.Checked = True
         Else
             CbNullTransfer.Checked = False
         End If
@@ -268,7 +269,7 @@ aaa:
 
         Try
             myKontoNr = TxtFibuKontoDebi.Text
-        Catch notfiniteException As FormatException
+        Catch notfiniteException As InvalidCastException
             myKontoNr = 0
         End Try
 
@@ -370,7 +371,7 @@ aaa:
         Else
             strSQL = "SELECT distinct(mRechnung.FakturenNummer), mProjekte.ProjekteNummer, mProjekte.ProjekteId "
             strSQL = strSQL & " FROM mProjekte INNER JOIN mRechnung ON mProjekte.ProjekteId = mRechnung.ProjekteId "
-            strSQL = strSQL & " where mProjekte.Gesperrt = '0'"
+            strSQL = strSQL & " where mProjekte.FirmaId=@FirmaId and mProjekte.Gesperrt = '0'"
             strSQL = strSQL & " and (mRechnung.FakturenArt = '1' or mRechnung.FakturenArt = '2') "
             strSQL = strSQL & " and mRechnung.BuchungFibu = '0' "
             ' Both bounds are inclusive: 1005 to 1010 takes every unbooked invoice from 1005
@@ -386,6 +387,7 @@ aaa:
                 cmdDB.CommandText = strSQL
                 cmdDB.Parameters.Add("@vonFaktura", SqlDbType.Int, 4, "FakturenNummer").Value = iVonFakNr
                 cmdDB.Parameters.Add("@bisFaktura", SqlDbType.Int, 4, "FakturenNummer").Value = iBisFakNr
+                cmdDB.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                 drDB = cmdDB.ExecuteReader()
 
                 iFakNr = 0
@@ -401,6 +403,8 @@ aaa:
                     ' range has to be narrowed.
                     If iFakNr > 999 Then
                         MsgBox("Es werden nur 1000 Fakturen pro Mal transferiert!", MsgBoxStyle.Information, "SIEMI")
+                        drDB.Close()
+                        cn.Close()
                         Exit Sub
                     End If
                 Loop
@@ -413,6 +417,10 @@ aaa:
                 End If
             Catch myException
                 MsgBox("Fehler beim Einlesen der gewählten Fakturen: " & myException.Message, MsgBoxStyle.Critical, "SIEMI")
+                Exit Sub
+            Catch sqlEx As SqlException
+                cn.Close()
+                MsgBox("Fehler beim Einlesen der gewählten Fakturen: " & sqlEx.Message, MsgBoxStyle.Critical, "SIEMI")
                 Exit Sub
             End Try
         End If
@@ -468,7 +476,7 @@ aaa:
 
             Try
                 FibuMand = CType(TxtFibuKontoDebi.Text, Integer)
-            Catch nfEx As NotFiniteNumberException
+            Catch nfEx As InvalidCastException
                 FibuMand = 0
             End Try
 
@@ -492,8 +500,8 @@ aaa:
                     cn.ConnectionString = myConnectionString
                     cn.Open()
                     ' The same command object serves every invoice and its Parameters collection
-                    ' is never cleared, so each parameter name carries the loop index (@FakNr0,
-                    ' @FakNr1, ...) to stay unique across iterations.
+                    ' is cleared for each one; each parameter name still carries the loop index
+                    ' (@FakNr0, @FakNr1, ...).
                     For i = 0 To iZahlRe - 1
                         iFakNr = CInt(myRe(i))
                         RichTextBox1.Text = RichTextBox1.Text & "Start Faktura-Nr. " & iFakNr & vbLf
@@ -512,6 +520,7 @@ aaa:
                         strSQL = strSQL & "where mRechnung.FakturenNummer = @FakNr" & i & " and (mRechnung.FakturenArt = 1 or mRechnung.FakturenArt = 2 )"
                         cmdDB.Connection = cn
                         cmdDB.CommandText = strSQL
+                        cmdDB.Parameters.Clear()
                         cmdDB.Parameters.Add("@FakNr" & i, SqlDbType.Int, 4, "FakturenNummer").Value = iFakNr
 
                         drDB = cmdDB.ExecuteReader
@@ -643,6 +652,7 @@ aaa:
                 End If
 
 Tschau:
+                cn.Close()
                 RichTextBox1.Text = RichTextBox1.Text & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
 
             Catch notImplEx As NotImplementedException
