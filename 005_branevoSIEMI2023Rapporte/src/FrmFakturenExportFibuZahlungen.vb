@@ -502,9 +502,9 @@ L0:     intLeft = 0
             RichTextBox1.Text = "Beginn Transfer" & vbLf & vbLf
 
             If gDebiOderFibu = 1 Then       'Abrechnung für vereinbarte Abrechnung
-                RichTextBox1.Text = "(nach vereinbarter MWST-Abrechnung)" & vbLf
+                RichTextBox1.Text &= "(nach vereinbarter MWST-Abrechnung)" & vbLf
             Else
-                RichTextBox1.Text = "noch nicht möglich" & vbLf
+                RichTextBox1.Text &= "noch nicht möglich" & vbLf
             End If
 
             'Einlesen der Konten
@@ -575,7 +575,8 @@ L0:     intLeft = 0
 
                 strSQLText = "SELECT distinct(mRechnung.FakturenNummer), mProjekte.ProjekteNummer, mProjekte.ProjekteId "
                 strSQLText &= " FROM mProjekte INNER JOIN mRechnung ON mProjekte.ProjekteId = mRechnung.ProjekteId "
-                strSQLText &= " where mProjekte.Gesperrt = '0' "
+                strSQLText &= " where mProjekte.FirmaId= @FirmaId and mProjekte.Gesperrt = '0' "
+                sqlCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                 strSQLText &= " and (mRechnung.FakturenArt = '3' or mRechnung.FakturenArt = '4' or mRechnung.FakturenArt = '5' or mRechnung.FakturenArt = '6') "
                 strSQLText &= " and mRechnung.ZahlungFibu = '0' "
                 ' With a selection from the dialog, the from/to range is ignored entirely.
@@ -607,11 +608,11 @@ L0:     intLeft = 0
                             intLoop = intLoop + 1
                             ReDim Preserve arrFaktNr(intLoop)
                         End If
-                        ' When 1000 invoice numbers have been collected, the run jumps to lblNext
-                        ' before the booking loop. No invoice of this run is booked.
+                        ' When 1000 invoice numbers have been collected, reading stops and only
+                        ' these 1000 invoices are booked in this run.
                         If intLoop > 999 Then
                             MsgBox("Es werden nur 1000 Zahlungen pro Mal transferiert!", MsgBoxStyle.Information, "SIEMI")
-                            GoTo lblNext
+                            Exit Do
                         End If
                     Loop
                     sqlReader2.Close()
@@ -664,6 +665,7 @@ L0:     intLeft = 0
                     intLoop = 0
                     Try
                         Do While sqlReader.Read
+                            sqlcmd2.Parameters.Clear()
                             'Daten in Var einlesen
                             If Not sqlReader.IsDBNull(0) Then
                                 ' A missing invoice date books on today's date.
@@ -913,8 +915,8 @@ L0:     intLeft = 0
                                                     ' 7.70; if dblMWST is 7.60, the difference 0.10
                                                     ' exceeds 0.04 and a warning is logged. The booking
                                                     ' still goes ahead.
-                                                    If Math.Abs(dblBuchungsbetrag / (100 + intMWSTSatz) * intMWSTSatz) - dblMWST > 0.04 Then
-                                                        RichTextBox1.Text &= "...MWST für Abzug " & CStr(intFak) & " nicht korrekt (" & CStr(dblBuchungsbetrag / (100 + intMWSTSatz) / 100 * intMWSTSatz - dblMWST) & "), bitte in Fibu korrigieren! (ev. mehrere MWST-Sätze auf der Rechnung)" & vbLf
+                                                    If Math.Abs(dblBuchungsbetrag / (100 + intMWSTSatz) * intMWSTSatz - dblMWST) > 0.04 Then
+                                                        RichTextBox1.Text &= "...MWST für Abzug " & CStr(intFak) & " nicht korrekt (" & CStr(dblBuchungsbetrag / (100 + intMWSTSatz) * intMWSTSatz - dblMWST) & "), bitte in Fibu korrigieren! (ev. mehrere MWST-Sätze auf der Rechnung)" & vbLf
                                                     End If
                                                     'Buchung von Abzug und MWST
                                                     BelegObj = CType(MandObj.NeuBeleg, OBeleg)
@@ -1032,8 +1034,8 @@ L0:     intLeft = 0
                                                 dblMWST = Math.Round(dblMWST, 2)
                                                 dblMWST = Math.Abs(dblMWST)
 
-                                                If Math.Abs(dblBuchungsbetrag / (100 + intMWSTSatz) * intMWSTSatz) - dblMWST > 0.04 Then
-                                                    RichTextBox1.Text &= "...MWST für Abzug " & CStr(intFak) & " nicht korrekt (" & CStr(dblBuchungsbetrag / (100 + intMWSTSatz) / 100 * intMWSTSatz - dblMWST) & "), bitte in Fibu korrigieren! (ev. mehrere MWST-Sätze auf der Rechnung)" & vbLf
+                                                If Math.Abs(dblBuchungsbetrag / (100 + intMWSTSatz) * intMWSTSatz - dblMWST) > 0.04 Then
+                                                    RichTextBox1.Text &= "...MWST für Abzug " & CStr(intFak) & " nicht korrekt (" & CStr(dblBuchungsbetrag / (100 + intMWSTSatz) * intMWSTSatz - dblMWST) & "), bitte in Fibu korrigieren! (ev. mehrere MWST-Sätze auf der Rechnung)" & vbLf
                                                 End If
                                                 'Buchung Zahlung und MWST
                                                 BelegObj = CType(MandObj.NeuBeleg, OBeleg)
@@ -1216,9 +1218,11 @@ L0:     intLeft = 0
 ' failure stay booked and marked as transferred.
 lblNext:
                 RichTextBox1.Text &= vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
+                If sqlConnection IsNot Nothing Then sqlConnection.Close()
+                If sqlConnection2 IsNot Nothing Then sqlConnection2.Close()
             Catch ex As NotImplementedException
                 MsgBox("Fehler beim Export in Infoniqa ONE 50!", MsgBoxStyle.Critical, "SIEMI")
-                RichTextBox1.Text &= vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf & RichTextBox1.Text
+                RichTextBox1.Text &= vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
             End Try
 
         End If
