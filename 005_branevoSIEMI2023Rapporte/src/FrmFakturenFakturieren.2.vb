@@ -99,6 +99,7 @@ Partial Public Class FrmFakturenFakturieren
             strProjekte = ProjektGruppenZuString()
             If ProjektInGruppe(CmbVonPro.Text, strProjekte) = False Then
                 MsgBox("Projekt nicht in gewählter Projektgruppe!", MsgBoxStyle.Critical, "SIEMI Hinweis")
+                cni.Close()
                 Exit Sub
             Else
                 ' The combo text must start with a six-digit service code; otherwise CInt raises
@@ -139,17 +140,21 @@ Partial Public Class FrmFakturenFakturieren
                         End If
                     End While
                     ' Drops the trailing comma, e.g. "4,7," becomes "4,7".
-                    strLeistungenId = Microsoft.VisualBasic.Left(strLeistungenId, strLeistungenId.Length - 1)
+                    If strLeistungenId.Length > 0 Then
+                        strLeistungenId = Microsoft.VisualBasic.Left(strLeistungenId, strLeistungenId.Length - 1)
+                    End If
                     cmd.Dispose()
                     dtrInf3.Close()
                 Catch ex As SqlException
                     MsgBox("Fehler beim Einlesen der Leistungen: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                    If dtrInf3 IsNot Nothing Then dtrInf3.Close()
+                    cni.Close()
                     Exit Sub
                 End Try
 
                 ' The surcharge ids are appended after the range ids. Reports on those services
                 ' are therefore found even when their codes lie outside the chosen range or group.
-                strLeistungenId = strLeistungenId + "," + strLongSpesen
+                strLeistungenId = If(strLeistungenId.Length > 0, strLeistungenId + ",", "") + strLongSpesen
 
                 strSql = "SELECT MitarbeiterId FROM mMitarbeiter "
                 strSql = strSql & " WHERE Kurzzeichen >= @vonKurzz AND Kurzzeichen <= @bisKurzz "
@@ -166,11 +171,15 @@ Partial Public Class FrmFakturenFakturieren
                             strMitarbeiterId = strMitarbeiterId & CStr(dtrInf3.GetInt32(0)) & ","
                         End If
                     End While
-                    strMitarbeiterId = Microsoft.VisualBasic.Left(strMitarbeiterId, strMitarbeiterId.Length - 1)
+                    If strMitarbeiterId.Length > 0 Then
+                        strMitarbeiterId = Microsoft.VisualBasic.Left(strMitarbeiterId, strMitarbeiterId.Length - 1)
+                    End If
                     cmd.Dispose()
                     dtrInf3.Close()
                 Catch ex As SqlException
                     MsgBox("Fehler beim Einlesen der Mitarbeiter: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                    If dtrInf3 IsNot Nothing Then dtrInf3.Close()
+                    cni.Close()
                     Exit Sub
                 End Try
 
@@ -212,11 +221,15 @@ Partial Public Class FrmFakturenFakturieren
                         MsgBox("Keine offenen Leistungen mit diesen Kriterien für " & CmbVonPro.Text.Trim & " vorhanden!", _
                                MsgBoxStyle.Critical, "SIEMI Hinweis")
                         anzahlRapporte = 0
+                        dtrInf3.Close()
+                        cni.Close()
                         Exit Sub
                     End If
                     dtrInf3.Close()
                 Catch ex As SqlException
                     MsgBox("Fehler beim Einlesen der RapporteIds: " & ex.Message)
+                    If dtrInf3 IsNot Nothing Then dtrInf3.Close()
+                    cni.Close()
                     Exit Sub
                 End Try
 
@@ -292,7 +305,7 @@ Partial Public Class FrmFakturenFakturieren
 
             ' The group filter applies only when groups are listed. strProjekteId is then replaced
             ' by the filtered result.
-            If LbProjektGruppen.Items.Count > 0 Then
+            If LbProjektGruppen.Items.Count > 0 AndAlso strProjekteId.Trim.Length > 0 Then
                 ' Create the command object to get ProjekteGruppen   
                 Dim sqlCmd1 As String = "Select distinct ProjekteId,ProjekteGruppen From mProjekte where ProjekteId in ( " + strProjekteId + ")"
 
