@@ -330,19 +330,19 @@ Partial Public Class FrmFakturenFakturieren
 
 #Region " ENTER und LEAVE"
 
-    Private Sub DtpFakDat_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles DtpVonDat.Enter
-        DtpVonDat.SelectionStart = 0
-        DtpVonDat.SelectionLength = 2
+    Private Sub DtpFakDat_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles DtpFakDat.Enter
+        DtpFakDat.SelectionStart = 0
+        DtpFakDat.SelectionLength = 2
     End Sub
 
 #End Region
 
 #Region " MDate-Editierung auf Kurztasten"
 
-    Private Sub DtpFakDat_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles DtpVonDat.Leave
-        If Not IsDate(DtpVonDat.Value) Then
-            DtpVonDat.Value = gBeginnGeschaeftsJahr
-            DtpVonDat.Focus()
+    Private Sub DtpFakDat_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles DtpFakDat.Leave
+        If Not IsDate(DtpFakDat.Value) Then
+            DtpFakDat.Value = gBeginnGeschaeftsJahr
+            DtpFakDat.Focus()
             Beep()
         End If
         intLastField = sender.tabindex
