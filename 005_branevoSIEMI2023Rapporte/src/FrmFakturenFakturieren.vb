@@ -34,6 +34,7 @@ Partial Public Class FrmFakturenFakturieren
                     intFakNrVon = CInt(.GetValue("VonFakturaNrKreis"))
                     intFakNrBis = CInt(.GetValue("BisFakturaNrKreis"))
                     intFakDirekt = CInt(.GetValue("WordDirekt"))
+                    .Close()
                 End With
             End With
             GoTo Weiter
@@ -46,6 +47,7 @@ Default1:
         intFakDirekt = 1
 
 Weiter:
+        On Error GoTo 0
         ' Any nonzero stored value counts as checked. This matches the 1 and 0 written in Closing.
         If intFakDirekt Then
             CbWordBearbeiten.Checked = True
@@ -168,7 +170,7 @@ Weiter:
             ' If either field is not a valid number, both bounds are saved as 0.
             intFakNrVon = CInt(UneFakNrKreisVon.Text)
             intFakNrBis = CInt(UneFakNrKreisBis.Text)
-        Catch ex As FormatException
+        Catch ex As Exception When TypeOf ex Is FormatException OrElse TypeOf ex Is InvalidCastException
             intFakNrVon = 0
             intFakNrBis = 0
         End Try
@@ -185,6 +187,7 @@ Weiter:
         Else
             objReg.SetValue("WordDirekt", 0) 'nicht bearbeiten
         End If
+        objReg.Close()
     End Sub
 
     Private Sub BtnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.Click
@@ -246,6 +249,7 @@ Weiter:
             End If
         Catch sqlError As SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & sqlError.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI Fehlermeldung!")
+            SqlConnection1.Close()
         End Try
     End Sub
 
@@ -337,8 +341,10 @@ Weiter:
 
         ' By default the range runs from the first to the last service, so every service is
         ' included.
-        CmbVonLst.SelectedIndex = 0
-        CmbBisLst.SelectedIndex = i - 1
+        If CmbVonLst.Items.Count > 0 Then
+            CmbVonLst.SelectedIndex = 0
+            CmbBisLst.SelectedIndex = i - 1
+        End If
     End Sub
 
     Private Sub PopulateMitarbeiter()
@@ -380,8 +386,10 @@ Weiter:
 
         ' By default the range runs from the first to the last employee, so every employee is
         ' included.
-        CmbVonMit.SelectedIndex = 0
-        CmbBisMit.SelectedIndex = CmbBisMit.Items.Count - 1
+        If CmbVonMit.Items.Count > 0 Then
+            CmbVonMit.SelectedIndex = 0
+            CmbBisMit.SelectedIndex = CmbBisMit.Items.Count - 1
+        End If
     End Sub
 
     ''' <summary>
