@@ -308,7 +308,7 @@ Partial Public Class FrmAusFakUeOffeneLeistungen
                 ' der Liste vorhanden.
                 ' --------------------------------------------------------------------
                 MsgBox("Bis " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-                CmbBisProNr.SelectedIndex = CmbBisProNr.SelectedIndex
+                CmbBisProNr.SelectedIndex = CmbBisProNr.Items.Count - 1
             Else
                 ' --------------------------------------------------------------------
                 ' Der Selected Index hat gegriffen und ist in der Liste als 
