@@ -122,7 +122,7 @@ Partial Public Class FrmAusFakDetOffeneLeistungen
 
             ' Last resort: the first installed printer when neither the stored nor the default
             ' printer is listed.
-            If ComboInstalledPrinters.SelectedIndex < 0 Then
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0
             End If
         End If
