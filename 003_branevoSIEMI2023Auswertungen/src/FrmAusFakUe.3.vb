@@ -155,7 +155,7 @@ Partial Public Class FrmAusFakUe
                 printer = System.Drawing.Printing.PrinterSettings.InstalledPrinters(intI)
                 If printer = gDruckerSIEMI Then ComboInstalledPrinters.SelectedIndex = intI
             Next
-            If ComboInstalledPrinters.SelectedIndex < 0 Then ComboInstalledPrinters.SelectedIndex = 0
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then ComboInstalledPrinters.SelectedIndex = 0
         End If
         pd.Dispose()
         'Drucker Combo
