@@ -506,7 +506,7 @@ L0:
                     Me.ComboInstalledPrinters.SelectedIndex = i
                 End If
             Next i
-            If Me.ComboInstalledPrinters.SelectedIndex < 0 Then
+            If Me.ComboInstalledPrinters.SelectedIndex < 0 AndAlso Me.ComboInstalledPrinters.Items.Count > 0 Then
                 Me.ComboInstalledPrinters.SelectedIndex = 0
             End If
         End If
