@@ -317,6 +317,33 @@ Partial Public Class AuswertungenTests
     End Sub
 
     <Fact>
+    Public Sub UebersichtFakturen_NummernkreisInDerWahlLoeschen()
+        Sql("DELETE FROM mFunktionen WHERE Fenster = 'FrmFakturenFakturieren'")
+        FakSql("INSERT INTO mFunktionen (Bezeichnung, Text, Fenster, FirmaId) VALUES (@p0, @p1, 'FrmFakturenFakturieren', 1)", "FAK Kreis", "22002-22003")
+        ' The chooser of the invoice overview lists the invoicing window's ranges; a delete there
+        ' answered with Yes removes the range.
+        Dim frmWahl As New FrmAdressenWahlSQLSuchen With {.strFenster = "FrmAusFakUe"}
+        frmWahl.Show()
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) IsNot Nothing Then
+                                           timer.Stop()
+                                           f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick()
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        frmWahl.BtnDel3.PerformClick()
+        timer.Dispose()
+        frmWahl.Close()
+        Using cn As New SqlConnection(myConnectionString)
+            cn.Open()
+            Assert.Equal(0, CInt(New SqlCommand("SELECT COUNT(*) FROM mFunktionen WHERE Fenster = 'FrmFakturenFakturieren'", cn).ExecuteScalar()))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DetailZuFakturen_AusDemFakturafensterDieRapporteDerFaktura()
         FakDaten()
         Using haupt As New Hauptfenster
@@ -357,6 +384,24 @@ Partial Public Class AuswertungenTests
 
             frm.CmbAbteilung.Text = "FAKLEER"
             Assert.Equal("Meldung: Keine Daten zu den gewählten Kriterien vorhanden!|", FakAuswerten(haupt, frm.BtnOK))
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Mahnliste_FakturaNachDemStichdatumAuchMitZahlungNicht()
+        FakDaten()
+        ' 22003 (05.05.) is partly paid after the cut-off date; it is not yet due at the 30.04.
+        FakSql("INSERT INTO mRechnung (FakturenNummer, FakturenArt, FakturenDatum, FakturenBetrag, ProjekteId, FakturenText) VALUES (22003, '3', @p0, 100, 22001, 'Zahlung')", #5/10/2026#)
+        Using haupt As New Hauptfenster
+            haupt.Show()
+            Dim frm As New FrmAusFakMahn With {.MdiParent = haupt}
+            Meldungen(Sub() frm.Show())
+            frm.DtpVonDat.Value = #4/30/2026#
+            frm.CmbAbteilung.Text = "FAKABT"
+            frm.CmbExport.Text = ""
+            frm.CbDirekt.Checked = False
+            Assert.Equal({"22001"}, FakZeilen(FakAuswerten(haupt, frm.BtnOK)).Select(Function(r) r("FakturenNummer")).Distinct().ToArray())
             frm.Close()
         End Using
     End Sub
