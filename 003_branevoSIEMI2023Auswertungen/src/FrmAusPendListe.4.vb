@@ -156,7 +156,7 @@ Partial Public Class FrmAusPendListe
                 CmbBisProNr.Refresh()
             End If
         End If
-        SetVonProjekteNummerItem()
+        SetbisProjekteCodeItem()
         intLastField = sender.tabindex
     End Sub
 
