@@ -319,6 +319,7 @@ L1:
 
             End If
         Catch ex As SqlException
+            SqlConnection1.Close()
             MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
         End Try
 
