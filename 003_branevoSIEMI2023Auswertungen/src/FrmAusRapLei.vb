@@ -426,8 +426,10 @@ L1:
 
         Cnnlei.Close()
         ' Both ends start on the first code, so the default range is a single code.
-        CmbVonLst.SelectedIndex = 0
-        CmbBisLst.SelectedIndex = 0
+        If CmbVonLst.Items.Count > 0 Then
+            CmbVonLst.SelectedIndex = 0
+            CmbBisLst.SelectedIndex = 0
+        End If
 
     End Sub
 
@@ -515,7 +517,9 @@ L1:
         Cnnam.Close()
         ' "von" starts at the first short code and "bis" at the last, so the default range covers
         ' all listed employees.
-        CmbVonMit.SelectedIndex = 0
+        If CmbVonMit.Items.Count > 0 Then
+            CmbVonMit.SelectedIndex = 0
+        End If
         CmbBisMit.SelectedIndex = CmbBisMit.Items.Count - 1
 
     End Sub
