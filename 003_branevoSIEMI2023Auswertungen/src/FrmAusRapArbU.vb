@@ -173,7 +173,9 @@ L1:
         End Try
         mySqlConnection.Close()
         ' First and last entries are preselected so the default range covers all listed employees.
-        CmbVonMit.SelectedIndex = 0
+        If CmbVonMit.Items.Count > 0 Then
+            CmbVonMit.SelectedIndex = 0
+        End If
         CmbBisMit.SelectedIndex = CmbBisMit.Items.Count - 1
     End Sub
     Private Sub PopulateAbteilungen()
