@@ -164,8 +164,10 @@ L1:
         End Try
         mySqlCommand.Dispose()
         myConnection.Close()
-        CmbVonMit.SelectedIndex = 0
-        CmbBisMit.SelectedIndex = 0
+        If CmbVonMit.Items.Count > 0 Then
+            CmbVonMit.SelectedIndex = 0
+            CmbBisMit.SelectedIndex = 0
+        End If
     End Sub
     Private Sub PopulateLeistungen()
         Dim intLastRec As Integer = 0
