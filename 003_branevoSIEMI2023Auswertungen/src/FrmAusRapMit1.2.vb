@@ -203,14 +203,14 @@ Partial Public Class FrmAusRapMit1
         Dim intLstIdBis As Integer
 
         If CmbVonLst.SelectedIndex >= 0 Then
-            ' The first 6 characters of the entry are taken as the service code, so entries must
+            ' The part before " - " of the entry is taken as the service code, so entries must
             ' start with it. With no selection the bound is 0.
-            intLstIdVon = CInt(Strings.Left(CmbVonLst.Text, 6))
+            intLstIdVon = CInt(Split(CmbVonLst.Text, " - ")(0))
         Else
             intLstIdVon = 0
         End If
         If CmbBisLst.SelectedIndex >= 0 Then
-            intLstIdBis = CInt(Strings.Left(CmbBisLst.Text, 6))
+            intLstIdBis = CInt(Split(CmbBisLst.Text, " - ")(0))
         Else
             intLstIdBis = 0
         End If
