@@ -315,11 +315,11 @@ L1:
         End If
 
         Dim strSQLId As Integer = 0
-        ' "Alle" (index 0) means no service filter. The first six characters of the entry are
-        ' passed on, e.g. "1050 - Reise" gives "1050 -". The group is cleared so the group filter
+        ' "Alle" (index 0) means no service filter. The part before " - " of the entry is
+        ' passed on, e.g. "1050 - Reise" gives "1050". The group is cleared so the group filter
         ' and the saved group setting no longer apply.
         If Me.CmbVonLst.Text.Trim <> "Alle" And Not Me.CmbVonLst.Text.Trim Is "" Then
-            strSQLId = LeistungenIdLesen(Strings.Left(Me.CmbVonLst.Text.Trim, 6))
+            strSQLId = LeistungenIdLesen(Split(Me.CmbVonLst.Text.Trim, " - ")(0))
             Me.CmbGruppe.Text = ""
         End If
         strRap = ""
