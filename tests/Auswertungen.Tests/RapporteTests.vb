@@ -134,6 +134,16 @@ Partial Public Class AuswertungenTests
         datBis = #10/1/2026#
         Assert.Null(Auswerten(New FrmAusRapMit1(), setzen, meldung))
         Assert.Equal("Keine Daten vorhanden!", meldung)
+
+        ' A staff range with nobody in it says so as well.
+        datBis = #11/30/2026#
+        Dim setzenOhneMit As Action(Of Func(Of String, Object)) = Sub(c)
+                                                                      setzen(c)
+                                                                      c("CmbVonMit").Text = "RPA"
+                                                                      c("CmbBisMit").Text = "RPB"
+                                                                  End Sub
+        Assert.Null(Auswerten(New FrmAusRapMit1(), setzenOhneMit, meldung))
+        Assert.Equal("Keine Leistungen zu den gewählten Kriterien vorhanden! ", meldung)
     End Sub
 
     <Fact>
@@ -230,6 +240,15 @@ Partial Public Class AuswertungenTests
         Assert.Contains("  T1 = SO" & vbLf, strVorschau.Replace(vbCr, ""))
         Assert.Contains("  T7 = SA" & vbLf, strVorschau.Replace(vbCr, ""))
         Assert.Contains("  T31 = " & vbLf, strVorschau.Replace(vbCr, ""))
+
+        ' A staff range with nobody in it finds nothing and says so.
+        Dim setzenOhneMit As Action(Of Func(Of String, Object)) = Sub(c)
+                                                                      setzen(c)
+                                                                      c("CmbVonMit").Text = "RPA"
+                                                                      c("CmbBisMit").Text = "RPB"
+                                                                  End Sub
+        Assert.Null(Auswerten(New FrmAusRapArbU(), setzenOhneMit, meldung))
+        Assert.Equal("Keine Daten vorhanden!", meldung)
     End Sub
 
     <Fact>
