@@ -293,6 +293,7 @@ constructor_error2:
       End If
 
     Catch myException As SqlException
+      SqlConnection1.Close()
       MsgBox("Fehler beim Einlesen der Projekte: " & myException.Message, MsgBoxStyle.Critical, Text)
     End Try
 
