@@ -654,6 +654,9 @@ EndRegLesen:
 
             Catch SqlEx As SqlException
                 MsgBox(SqlEx.Message)
+            Finally
+                objComm.Dispose()
+                objConn.Close()
             End Try
         Else
             LbProjektGruppen.Items.Clear()
