@@ -139,6 +139,7 @@ Partial Public Class FrmAusUms
         Else
             strsql = strsql & " WHERE Kurzzeichen >= @bisMit AND Kurzzeichen <= @vonMit "
         End If
+        strsql = strsql & " AND FirmaId = @FirmaId "
 
         Try
             With sqlCommand1
@@ -149,6 +150,7 @@ Partial Public Class FrmAusUms
                 ' Short codes are passed as varchar parameters of size 6.
                 .Parameters.Add("@vonMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbVonMit.Text.Trim
                 .Parameters.Add("@bisMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbBisMit.Text.Trim
+                .Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
                 .CommandTimeout = 300
                 sqlDataReader1 = .ExecuteReader()
@@ -197,6 +199,7 @@ Partial Public Class FrmAusUms
             strsql = strsql & " WHERE ProjekteCode >= @vonPro AND "
             strsql = strsql & " ProjekteCode <= @bisPro"
         End If
+        strsql = strsql & " AND FirmaId = @FirmaId "
 
         'bei Bedarf Abteilung mitnehmen
         Dim lAbteilungId As Integer
@@ -231,6 +234,7 @@ Partial Public Class FrmAusUms
                     .Parameters.Add("@vonPro", SqlDbType.VarChar, 50, "ProjekteCode").Value = CmbVonPro.Text.Trim
                     .Parameters.Add("@bisPro", SqlDbType.VarChar, 50, "ProjekteCode").Value = CmbBisPro.Text.Trim
                 End If
+                .Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
 
                 If CmbAbteilung.Text.Trim.Length > 0 Then
