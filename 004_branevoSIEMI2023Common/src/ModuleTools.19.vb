@@ -179,7 +179,9 @@ Partial Public Module ModuleTools
                     LL.Variables.Add(arrParam1(i), arrParam2(i), LlFieldType.Text)
                 Next
 
-                If strArt = "Label" Then
+                If Not IO.File.Exists(strBericht) Then
+                    ' A new layout file (design mode) has nothing to update yet; the designer makes it.
+                ElseIf strArt = "Label" Then
 
                     Dim prjLabel As ProjectLabel = New ProjectLabel(LL)
 
