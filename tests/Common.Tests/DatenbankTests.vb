@@ -9,4 +9,15 @@ Public Class DatenbankTests
         Assert.Contains("mGibtEsNicht", ex.Message)
     End Sub
 
+    ''' <summary>A new project gets the number after the highest one, not after the highest text.</summary>
+    <Fact>
+    Public Sub NeueProjektNummerBestimmen_FolgtAufDieHoechsteNummer()
+        Verbinden()
+        Ausfuehren("DELETE FROM mProjekte")
+        For Each strNr As String In {"999", "1000", "85"}
+            Ausfuehren("INSERT INTO mProjekte (FirmaId, ProjekteNummer, ProjekteCode) VALUES (@p0, @p1, @p1)", TestFirma, strNr)
+        Next
+        Assert.Equal(1001, ModuleTools.NeueProjektNummerBestimmen())
+    End Sub
+
 End Class

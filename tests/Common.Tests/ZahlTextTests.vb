@@ -14,6 +14,7 @@ Public Class ZahlTextTests
     <InlineData(12.326, 12.35)>
     <InlineData(12.378, 12.4)>
     <InlineData(-7.33, -7.35)>
+    <InlineData(1.13, 1.15)>
     Public Sub FncConvertToDec05_RoundsTo5Rappen(betrag As Double, erwartet As Double)
         Assert.Equal(erwartet, ModuleTools.FncConvertToDec05(betrag), 6)
     End Sub
