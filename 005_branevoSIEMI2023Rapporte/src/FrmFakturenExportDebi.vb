@@ -80,6 +80,7 @@ Public Class FrmFakturenExportDebi
             TxtZahlBed.Text = regKey.GetValue("ZahlungsBedingung")
 
 
+            regKey.Close()
             regKey = Nothing
         Else
 eventhandler:
@@ -192,6 +193,7 @@ eventhandler:
         Else
             regKey.SetValue("NullTransfer", False)
         End If
+        regKey.Close()
 
 
     End Sub
@@ -1765,6 +1767,8 @@ FehlerRollback:
                                         End Try
                                     Else
                                         RichTextBox1.Text &= " " & ".........Fehler beim Erstellen des PKs in Infoniqa ONE 50!" & ControlChars.Lf
+                                        rkrd.Close()
+                                        sqlConnection1.Close()
                                         Exit Sub
                                     End If
 
