@@ -76,6 +76,7 @@ Public Class FrmFakturenExportFibuZahlungen
             Else
                 CbTextmitProNr.Checked = False
             End If
+            hWind.Close()
             hWind = Nothing
         Else
 L0:     intLeft = 0
@@ -187,6 +188,7 @@ L0:     intLeft = 0
         Else
             hWind.SetValue("mitProNr", 0)
         End If
+        hWind.Close()
     End Sub
 
     Private Sub BtnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.Click
