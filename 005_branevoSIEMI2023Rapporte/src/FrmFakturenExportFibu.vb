@@ -171,6 +171,7 @@ aaa:
         Else
             RK.SetValue("NullTransfer", False)
         End If
+        RK.Close()
     End Sub
 
     Private Sub BtnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.Click
@@ -399,9 +400,9 @@ aaa:
                         strRe = strRe & CStr(drDB.GetValue(0)) & ","
                         iFakNr += 1
                     End If
-                    ' Reaching 1000 numbers ends the method before anything is transferred, so the
+                    ' More than 1000 numbers end the method before anything is transferred, so the
                     ' range has to be narrowed.
-                    If iFakNr > 999 Then
+                    If iFakNr > 1000 Then
                         MsgBox("Es werden nur 1000 Fakturen pro Mal transferiert!", MsgBoxStyle.Information, "SIEMI")
                         drDB.Close()
                         cn.Close()
