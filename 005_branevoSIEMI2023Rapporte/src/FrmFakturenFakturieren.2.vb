@@ -300,6 +300,7 @@ Partial Public Class FrmFakturenFakturieren
                 dtrInf1.Close()
             Catch ex As SqlException
                 MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                cni.Close()
                 Exit Sub
             End Try
 
@@ -346,6 +347,7 @@ Partial Public Class FrmFakturenFakturieren
 
             If strProjekteId.Trim.Length < 1 Then
                 MsgBox("Keine Projekte mit diesen Kriterien vorhanden!", MsgBoxStyle.Critical, "SIEMI Hinweis")
+                cni.Close()
                 Exit Sub
             End If
 
@@ -375,6 +377,7 @@ Partial Public Class FrmFakturenFakturieren
                 dtrInf2.Close()
             Catch ex As SqlException
                 MsgBox("Fehler beim Einlesen der Leistungen: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                cni.Close()
                 Exit Sub
             End Try
 
@@ -401,6 +404,7 @@ Partial Public Class FrmFakturenFakturieren
                 dtrInf3a.Close()
             Catch ex As SqlException
                 MsgBox("Fehler beim Einlesen der Mitarbeiter: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                cni.Close()
                 Exit Sub
             End Try
 
@@ -434,11 +438,13 @@ Partial Public Class FrmFakturenFakturieren
                 Else
                     MsgBox("Keine offenen Leistungen mit diesen Kriterien vorhanden!", MsgBoxStyle.Critical, "SIEMI Hinweis")
                     anzahlRapporte = 0
+                    cni.Close()
                     Exit Sub
                 End If
                 dtrInf3.Close()
             Catch ex As SqlException
                 MsgBox("Fehler beim Einlesen der RapporteIds: " & ex.Message)
+                cni.Close()
                 Exit Sub
             End Try
 
