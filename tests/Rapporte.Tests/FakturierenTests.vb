@@ -1,5 +1,6 @@
 Imports branevo.SIEMI2023.Rapporte
 Imports System.IO
+Imports Microsoft.Win32
 Imports branevo.SIEMI2023.Common.ModuleVariablen
 
 Public Class FakturierenTests
@@ -23,6 +24,23 @@ Public Class FakturierenTests
         Assert.Equal(445.45, CDbl(Firma.Wert("SELECT MWSTB3 FROM mRechnung WHERE FakturenNummer = 1")), 2)
         Assert.Equal(4, CInt(Firma.Wert("SELECT COUNT(*) FROM mRapporte WHERE FakturenNummer = 1 AND FakturenArt = '1'")))
         frm.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Invoicing open work closed with the start of its number range cleared: it closes, and the
+    ''' range is kept as 0 to 0.
+    ''' </summary>
+    <Fact>
+    Public Sub Schliessen_mit_geleertem_Nummernkreis()
+        Dim objFirma As New Firma()
+        Firma.Rapport(1, 1, 1, 3, 150, 0)
+        Dim frm As FrmFakturenFakturieren = Firma.Zeigen(New FrmFakturenFakturieren())
+        Firma.Feld(frm, "UneFakNrKreisBis").Text = "5999"
+        Firma.Feld(frm, "UneFakNrKreisVon").Text = ""
+        frm.Close()
+        Using objReg As RegistryKey = Registry.CurrentUser.OpenSubKey(gPfadReg & "FakturenFakturieren")
+            Assert.Equal({0, 0}, {CInt(objReg.GetValue("VonFakturaNrKreis")), CInt(objReg.GetValue("BisFakturaNrKreis"))})
+        End Using
     End Sub
 
     ''' <summary>
