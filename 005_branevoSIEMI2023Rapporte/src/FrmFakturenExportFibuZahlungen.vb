@@ -281,7 +281,7 @@ L0:     intLeft = 0
         MandObj = CType(New OMandant, OMandant)
         Try
             z = CInt(TxtFibuKontoDebi.Text)
-        Catch ex As FormatException
+        Catch ex As InvalidCastException
             z = 0
         End Try
         Try
@@ -315,7 +315,7 @@ L0:     intLeft = 0
         MandObj = CType(New OMandant, OMandant)
         Try
             z = CInt(TxtFibuKontoZahlungen.Text)
-        Catch ex As FormatException
+        Catch ex As InvalidCastException
             z = 0
         End Try
         Try
@@ -347,7 +347,7 @@ L0:     intLeft = 0
         MandObj = CType(New OMandant, OMandant)
         Try
             z = CInt(TxtFibuKontoMWST.Text)
-        Catch ex As FormatException
+        Catch ex As InvalidCastException
             z = 0
         End Try
         Try
@@ -512,24 +512,24 @@ L0:     intLeft = 0
             'Einlesen der Konten
             Try
                 intKDebiNr = CInt(Me.TxtFibuKontoDebi.Text)
-            Catch ex As FormatException
+            Catch ex As InvalidCastException
                 intKDebiNr = 0
             End Try
             Try
                 intKZahlung = CInt(Me.TxtFibuKontoZahlungen.Text)
-            Catch ex As FormatException
+            Catch ex As InvalidCastException
                 intKZahlung = 0
             End Try
             Try
                 intMWSTNr = CInt(Me.TxtFibuKontoMWST.Text)
-            Catch ex As FormatException
+            Catch ex As InvalidCastException
                 intMWSTNr = 0
             End Try
 
             ' 1 is used as the start voucher number when the field is not a number.
             Try
                 deciBelegNr = CInt(Me.TxtStartBelegNr.Text)
-            Catch ex As FormatException
+            Catch ex As InvalidCastException
                 deciBelegNr = 1
             End Try
 
