@@ -303,7 +303,14 @@ Partial Public Class FrmFakturenAkonto
                 cmdCheck.Connection = conn
                 cmdCheck.CommandText = strSQLCheck
                 cmdCheck.Parameters.Add("@Bez", SqlDbType.VarChar, 100, "Bezeichnung").Value = strBez
-                If cmdCheck.ExecuteScalar() > 0 Then
+                Dim objCheck As Object
+                Try
+                    objCheck = cmdCheck.ExecuteScalar()
+                Catch
+                    conn.Close()
+                    Throw
+                End Try
+                If objCheck > 0 Then
                     Me.Refresh()
                     MsgBox("Bezeichnung für Fenstereinstellungen bereits vorhanden!", MsgBoxStyle.Critical, "SIEMI")
                     conn.Close()
