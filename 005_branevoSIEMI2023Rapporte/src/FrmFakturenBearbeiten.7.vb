@@ -102,7 +102,7 @@ Partial Public Class FrmFakturenBearbeiten
         End If
 
         If UneVonFakNr.Text = "" Then
-            If UneVonFakNr.Items.Count > 0 Then
+            If UneVonFakNr.Items.Count > 1 Then
                 UneVonFakNr.SelectedIndex = 1
             Else
                 Exit Sub
