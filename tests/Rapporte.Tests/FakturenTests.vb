@@ -44,6 +44,48 @@ Public Class FakturenTests
     End Sub
 
     <Fact>
+    Public Sub Rechnungszeile_ohne_Rabatt_zaehlt_voll()
+        Dim objFirma As New Firma()
+        FakturaMitZahlung()
+        Firma.Rapport(1, 1, 1, 2, 150, 0)
+        Firma.Sql("UPDATE mRapporte SET FakturenArt = '1', FakturenNummer = 7, Rabatt = NULL")
+        Dim frm As New FrmFakturenBearbeiten()
+        Dim ds As New DataSet()
+        Using da As New SqlDataAdapter(CStr(Firma.Aufruf(frm, "SQLFakturaDetail", "", "7", Date.Today, 1, "")), myConnectionString)
+            da.Fill(ds)
+        End Using
+        Firma.Setzen(frm, "_WordBody", New DocumentFormat.OpenXml.Wordprocessing.Body())
+        ' The invoice lines of the document: 2 hours at 150 without discount.
+        Dim args() As Object = {ds, "", 0.0, 0.0, False, Nothing, False}
+        Firma.Aufruf(frm, "BillingCalculations", args)
+        Assert.Equal(300.0, CDbl(args(2)), 2)
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Rechnungszeile_mit_zwei_fetten_Spalten()
+        Dim frm As New FrmFakturenBearbeiten()
+        Dim objBody As New DocumentFormat.OpenXml.Wordprocessing.Body()
+        Firma.Setzen(frm, "_WordBody", objBody)
+        frm.ZeileSchreibenXML(2, {"%Total", "%100.00"}, 10, {0, 100}, {0, 2})
+        Assert.Equal("Total|100.00", String.Join("|", objBody.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.Text)().Select(Function(t) t.Text)))
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Akonto_schliesst_mit_leerem_Nummernkreis()
+        Dim objFirma As New Firma()
+        Firma.Sql("INSERT INTO mLeistungen (LeistungenId, LeistungenCode, Bezeichnung, FirmaId, gesperrt, Einheit, Faktor, MWSTId, Status) VALUES (20, 800100, 'Akonto', 1, '0', 'Fr.', 1, 1, '0')")
+        Dim frm As FrmFakturenAkonto = Firma.Zeigen(New FrmFakturenAkonto())
+        Firma.Feld(frm, "UneFakNrKreisVon").Text = ""
+        Try
+            Firma.Aufruf(frm, "FrmFakturenAkonto_Closing", frm, New ComponentModel.CancelEventArgs())
+        Finally
+            frm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Rechnungsdokumente_werden_geloescht()
         Dim objFirma As New Firma()
         FakturaMitZahlung()
