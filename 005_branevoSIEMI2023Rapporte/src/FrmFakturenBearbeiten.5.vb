@@ -665,17 +665,19 @@ Partial Public Class FrmFakturenBearbeiten
 
                     'Quelle aktualisieren
                     Dim oDomptls As New ProjectList(oLl)
-                    ' Opened read-write because the printer name set next is saved back into the
-                    ' layout file.
-                    oDomptls.Open(strAuswertungsDatei, LlDomFileMode.Open, LlDomAccessMode.ReadWrite, True)
+                    ' An existing layout is opened read-write because the printer name set next is
+                    ' saved back into it; a new one is left to the designer.
+                    If File.Exists(strAuswertungsDatei) Then
+                        oDomptls.Open(strAuswertungsDatei, LlDomFileMode.Open, LlDomAccessMode.ReadWrite, True)
 
-                    ' The device name is a report formula, so the printer name is wrapped in
-                    ' single quotes as a string literal. Only the first region is changed.
-                    If oDomptls.Regions.Count > 0 Then oDomptls.Regions(0).Device.Name = "'" & gDruckerSIEMI & "'"
-                    'Geänderte Druckereinstellungen werden beim Speichern in der lst-Datei dauerhaft gesetzt
-                    'Dies sind die einzigen Einstellungen, die dauerhaft gespeichert werden.
-                    oDomptls.Save()
-                    oDomptls.Close()
+                        ' The device name is a report formula, so the printer name is wrapped in
+                        ' single quotes as a string literal. Only the first region is changed.
+                        If oDomptls.Regions.Count > 0 Then oDomptls.Regions(0).Device.Name = "'" & gDruckerSIEMI & "'"
+                        'Geänderte Druckereinstellungen werden beim Speichern in der lst-Datei dauerhaft gesetzt
+                        'Dies sind die einzigen Einstellungen, die dauerhaft gespeichert werden.
+                        oDomptls.Save()
+                        oDomptls.Close()
+                    End If
 
                     If bolDesign Then
                         'Exportbutton anzeigen
