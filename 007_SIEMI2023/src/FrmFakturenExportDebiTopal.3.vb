@@ -168,10 +168,12 @@ Partial Public Class FrmFakturenExportDebiTopal
                         strFaktura = strFaktura & CStr(myReader.GetValue(0)) & ","
                         iAnz = iAnz + 1
                     End If
-                    ' A range yielding 1000 invoices or more stops before anything is transferred;
+                    ' A range yielding more than 1000 invoices stops before anything is transferred;
                     ' the range must be narrowed.
-                    If iAnz > 999 Then
+                    If iAnz > 1000 Then
                         MsgBox("Es werden nur 1000 Fakturen pro Mal transferiert!", MsgBoxStyle.Information, "SIEMI")
+                        myReader.Close()
+                        mySqlConnection.Close()
                         Exit Sub
                     End If
                 Loop
