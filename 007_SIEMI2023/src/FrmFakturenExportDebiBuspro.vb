@@ -355,10 +355,12 @@ error_handler:
                         strAbsatz = strAbsatz & CStr(sqlrdr.GetValue(0)) & ","
                         intAnzahlFakturen = intAnzahlFakturen + 1
                     End If
-                    ' Reaching 1000 invoices leaves the whole export without writing anything. A
-                    ' range must therefore yield fewer than 1000 open invoices.
-                    If intAnzahlFakturen > 999 Then
+                    ' More than 1000 invoices leave the whole export without writing anything. A
+                    ' range must therefore yield at most 1000 open invoices.
+                    If intAnzahlFakturen > 1000 Then
                         MsgBox("Es werden nur 1000 Fakturen pro Mal transferiert!", MsgBoxStyle.Information, "SIEMI")
+                        sqlrdr.Close()
+                        sqlconn.Close()
                         Exit Sub
                     End If
                 End While
