@@ -414,11 +414,11 @@ Minimum:
                             ReDim Preserve MyFakArray(intAnzahl)
                         End If
 
-                        ' After 1000 read invoices intAnzahl is 1000 and the run stops before any
-                        ' record is written. The already opened file is only closed.
+                        ' After 1000 read invoices intAnzahl is 1000, reading stops and only these
+                        ' 1000 invoices are transferred in this run.
                         If intAnzahl > 999 Then
                             MsgBox("Es werden nur 1000 Zahlungen pro Mal transferiert!", MsgBoxStyle.Information, "SIEMI")
-                            GoTo Fehler
+                            Exit While
                         End If
                     End While
                     MyCommandData.Close()
