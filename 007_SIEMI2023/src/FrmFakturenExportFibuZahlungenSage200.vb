@@ -474,13 +474,11 @@ Fortsetzen:
                             ReDim Preserve hilfsArr(x)
                         End If
 
-                        ' x counts the collected numbers. The 1000th row makes x 1000 and ends the
-                        ' whole run before any booking is written, so a range or selection may
-                        ' yield at most 999 invoices. The export file is already open here, and an
-                        ' overwrite choice has already emptied it.
+                        ' x counts the collected numbers. The 1000th row makes x 1000, reading
+                        ' stops and only these 1000 invoices are transferred in this run.
                         If x > 999 Then
                             MsgBox("Es werden nur 1000 Zahlungen pro Mal transferiert!", MsgBoxStyle.Information, "SIEMI")
-                            GoTo ErrHandle
+                            Exit Do
                         End If
 
                     Loop
