@@ -425,10 +425,12 @@ err_Renamed:
                             intLinie = intLinie + 1
                             ReDim Preserve lngLeistungenArray(intLinie)
                         End If
-                        ' The run aborts as soon as 1000 numbers are collected. It jumps to
-                        ' err_Ende before any invoice is exported or flagged.
-                        If intLinie > 999 Then
+                        ' The run aborts as soon as more than 1000 numbers are collected. It jumps
+                        ' to err_Ende before any invoice is exported or flagged.
+                        If intLinie > 1000 Then
                             MsgBox("Es werden nur 1000 Fakturen pro Mal transferiert!", MsgBoxStyle.Information, "SIEMI")
+                            dr.Close()
+                            cn.Close()
                             GoTo err_Ende
                         End If
                     End While
