@@ -379,9 +379,11 @@ step_3:
                         strFibu &= CStr(obReader2.GetInt32(2)) & ","
                     End If
                     ' The whole run stops before any file is opened as soon as the counter passes
-                    ' 999 invoice numbers.
-                    If intStep > 999 Then
+                    ' 1000 invoice numbers.
+                    If intStep > 1000 Then
                         MsgBox("Es werden nur 1000 Fakturen pro Mal transferiert!", MsgBoxStyle.Information, "SIEMI")
+                        obReader2.Close()
+                        myConnectionR.Close()
                         Exit Sub
                     End If
                 Loop
