@@ -375,8 +375,10 @@ L1:
                     If myReader.IsDBNull(2) = False Then
                         strProjektId += myReader.GetInt32(2) & ","
                     End If
-                    If n > 999 Then
+                    If n > 1000 Then
                         MsgBox("Es werden nur 1000 Fakturen pro Mal transferiert!", MsgBoxStyle.Information, "SIEMI")
+                        myReader.Close()
+                        myConnection.Close()
                         Exit Sub
                     End If
                 Loop
