@@ -420,8 +420,10 @@ errorhandler1:
                     End If
                     ' A run is limited to 1000 invoices. Going over stops before anything is
                     ' written.
-                    If iNonZero > 999 Then
+                    If iNonZero > 1000 Then
                         MsgBox("Es werden nur 1000 Fakturen pro Mal transferiert!", MsgBoxStyle.Information, "SIEMI")
+                        dr4.Close()
+                        connection4.Close()
                         Exit Sub
                     End If
                 Loop
