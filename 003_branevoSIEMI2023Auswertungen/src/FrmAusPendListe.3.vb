@@ -628,7 +628,7 @@ Partial Public Class FrmAusPendListe
 
 
             'Wenn letzter Drucker nicht vorhanden ist, suchen wir eine Alternative (ersten vorhanden Drucker nehmen
-            If ComboInstalledPrinters.SelectedIndex < 0 Then
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0 ' erste in der Liste der installierten Drucker
 
             End If

@@ -517,7 +517,7 @@ L1:
                     ComboInstalledPrinters.SelectedIndex = i
                 End If
             Next i
-            If ComboInstalledPrinters.SelectedIndex < 0 Then
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0
             End If
         End If

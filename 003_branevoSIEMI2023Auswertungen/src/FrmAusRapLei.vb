@@ -960,7 +960,7 @@ L1:
                 End If
             Next i
 
-            If ComboInstalledPrinters.SelectedIndex < 0 Then
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0
             End If
 

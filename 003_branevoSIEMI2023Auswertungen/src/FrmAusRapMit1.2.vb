@@ -572,7 +572,7 @@ Partial Public Class FrmAusRapMit1
                     ComboInstalledPrinters.SelectedIndex = i
                 End If
             Next i
-            If ComboInstalledPrinters.SelectedIndex < 0 Then
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0
             End If
         End If

@@ -59,7 +59,7 @@ Partial Public Class FrmAusRapPro1
                     ComboInstalledPrinters.SelectedIndex = i
                 End If
             Next
-            If ComboInstalledPrinters.SelectedIndex < 0 Then
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0
             End If
         End If

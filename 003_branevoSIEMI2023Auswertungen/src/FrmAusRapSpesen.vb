@@ -540,7 +540,7 @@ L1:
                     ComboInstalledPrinters.SelectedIndex = intIndex
                 End If
             Next
-            If ComboInstalledPrinters.SelectedIndex < 0 Then
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0
             End If
         End If

@@ -734,7 +734,7 @@ constructor_error2:
           ComboInstalledPrinters.SelectedIndex = intX
         End If
       Next intX
-      If ComboInstalledPrinters.SelectedIndex < 0 Then
+      If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
         ComboInstalledPrinters.SelectedIndex = 0
       End If
     End If

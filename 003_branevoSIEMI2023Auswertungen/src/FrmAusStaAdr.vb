@@ -1158,7 +1158,7 @@ L0:
                 ComboInstalledPrinters.Items.Add(PrinterName)
                 If PrinterName = gDruckerSIEMI Then ComboInstalledPrinters.SelectedIndex = i
             Next
-            If ComboInstalledPrinters.SelectedIndex < 0 Then
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0
             End If
         End If

@@ -376,7 +376,7 @@ L0:
                 'perform initial selection
                 If PrinterName = gDruckerSIEMI Then ComboInstalledPrinters.SelectedIndex = i
             Next
-            If ComboInstalledPrinters.SelectedIndex < 0 Then ComboInstalledPrinters.SelectedIndex = 0
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then ComboInstalledPrinters.SelectedIndex = 0
         End If
 
     End Sub

@@ -114,7 +114,7 @@ Public Class FrmAusStaLeistungsGruppen
                 End If
             Next counter
 
-            If ComboInstalledPrinters.SelectedIndex < 0 Then
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0
             End If
 

@@ -548,7 +548,7 @@ L0:
                     ComboInstalledPrinters.SelectedIndex = i
                 End If
             Next
-            If (ComboInstalledPrinters.SelectedIndex < 0) Then
+            If (ComboInstalledPrinters.SelectedIndex < 0) AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0
             End If
         End If

@@ -1198,7 +1198,7 @@ HoleVoreinstellung:
             ComboInstalledPrinters.Items.Add(strPrinters)
             If strPrinters = gDruckerSIEMI Then ComboInstalledPrinters.SelectedIndex = index
          Next
-         If ComboInstalledPrinters.SelectedIndex < 0 Then
+         If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
             ComboInstalledPrinters.SelectedIndex = 0
          End If
 

@@ -85,7 +85,7 @@ Partial Public Class FrmAusUms
                     ComboInstalledPrinters.SelectedIndex = intAnzahlDrucker
                 End If
             Next
-            If ComboInstalledPrinters.SelectedIndex < 0 Then
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0
             End If
         End If

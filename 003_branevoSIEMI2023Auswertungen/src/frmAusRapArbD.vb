@@ -1169,7 +1169,7 @@ Registryende:
 
             ' If even the default printer is not in the list, the first installed printer is
             ' selected.
-            If ComboInstalledPrinters.SelectedIndex < 0 Then
+            If ComboInstalledPrinters.SelectedIndex < 0 AndAlso ComboInstalledPrinters.Items.Count > 0 Then
                 ComboInstalledPrinters.SelectedIndex = 0
             End If
         End If
