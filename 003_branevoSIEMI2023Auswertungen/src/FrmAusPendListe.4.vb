@@ -197,6 +197,7 @@ Partial Public Class FrmAusPendListe
         ' Blank or whitespace-only text gives no message and only calls
         ' PopulateInstalledPrintersCombo.
         If ComboInstalledPrinters.Text.Trim.Length = 0 Then
+            ComboInstalledPrinters.Items.Clear()
             PopulateInstalledPrintersCombo()
         ElseIf ComboInstalledPrinters.SelectedIndex < 0 Then
             If ComboInstalledPrinters.Items.Count >= 0 Then

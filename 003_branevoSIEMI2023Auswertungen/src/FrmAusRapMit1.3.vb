@@ -276,6 +276,7 @@ Partial Public Class FrmAusRapMit1
     Private Sub ComboInstalledPrinters_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboInstalledPrinters.Leave
         ' An empty printer entry is not treated as an error; the list is filled again instead.
         If ComboInstalledPrinters.Text.Trim.Length() = 0 Then
+            ComboInstalledPrinters.Items.Clear()
             PopulateInstalledPrintersCombo()
         Else
             If ComboInstalledPrinters.SelectedIndex() < 0 Then

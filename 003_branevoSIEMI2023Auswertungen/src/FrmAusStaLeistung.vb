@@ -433,6 +433,7 @@ L0:
     Private Sub ComboInstalledPrinters_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles ComboInstalledPrinters.Leave
 
         If ComboInstalledPrinters.Text.Trim.Length = 0 Then
+            ComboInstalledPrinters.Items.Clear()
             PopulateInstalledPrintersCombo()
         ElseIf ComboInstalledPrinters.SelectedIndex < 0 Then
             If ComboInstalledPrinters.Items.Count >= 0 Then

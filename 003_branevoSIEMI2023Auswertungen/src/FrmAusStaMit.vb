@@ -712,6 +712,7 @@ L0:
 
         'Add handling for custom text values
         If ComboInstalledPrinters.Text.Trim.Length = 0 Then
+            ComboInstalledPrinters.Items.Clear()
             PopulateInstalledPrintersCombo()
         Else
             'Only accept values from the internal DropDownList

@@ -193,6 +193,7 @@ Partial Public Class FrmAusStaPro
                 cmb.Text = cmb.Items(cmb.SelectedIndex).DisplayText
             End If
         ElseIf cmb Is ComboInstalledPrinters Then
+            ComboInstalledPrinters.Items.Clear()
             PopulateInstalledPrintersCombo()
         End If
         intLastField = cmb.TabIndex

@@ -1474,6 +1474,7 @@ Registryende:
                                             Handles ComboInstalledPrinters.Leave
 
         If ComboInstalledPrinters.Text.Trim.Length = 0 Then
+            ComboInstalledPrinters.Items.Clear()
             PopulateInstalledPrintersCombo()
         ElseIf ComboInstalledPrinters.SelectedIndex < 0 Then
             If ComboInstalledPrinters.Items.Count >= 0 Then
