@@ -1373,7 +1373,7 @@ HoleVoreinstellung:
       If CmbBisProNr.Text.Length > 0 Then
             If CmbBisProNr.SelectedIndex < 0 Then
                 MsgBox("Bis " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-            CmbBisProNr.SelectedIndex = CmbBisProNr.SelectedIndex
+            CmbBisProNr.SelectedIndex = CmbVonProNr.SelectedIndex
                 CmbBisProNr.Focus()
             Else
                 CmbBisProNr.Text = CmbBisProNr.Items(CmbBisProNr.SelectedIndex).DisplayText

@@ -249,7 +249,7 @@ Partial Public Class FrmAusUms
         If CmbBisProNr.Text.Length > 0 Then
             If CmbBisProNr.SelectedIndex < 0 Then
                 MsgBox("Bis " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-                CmbBisProNr.SelectedIndex = CmbBisProNr.SelectedIndex
+                CmbBisProNr.SelectedIndex = CmbVonProNr.SelectedIndex
                 CmbBisProNr.Focus()
             Else
                 CmbBisProNr.Text = CmbBisProNr.Items.Item(CmbBisProNr.SelectedIndex).DisplayText

@@ -583,7 +583,7 @@ Public Class FrmRapLstCodeAnp
         If Me.CmbBisProNr.Text.Length > 0 Then
             If CmbBisProNr.SelectedIndex < 0 Then
                 MsgBox("Bis " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-                Me.CmbBisProNr.SelectedIndex = CmbBisProNr.SelectedIndex
+                Me.CmbBisProNr.SelectedIndex = CmbVonProNr.SelectedIndex
             Else
                 Me.CmbBisProNr.Text = Me.CmbBisProNr.Items(Me.CmbBisProNr.SelectedIndex).DisplayText
                 Me.CmbBisProNr.Refresh()
