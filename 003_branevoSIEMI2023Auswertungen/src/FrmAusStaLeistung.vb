@@ -273,10 +273,10 @@ L0:
         myCommand.CommandType = CommandType.Text
 
         myCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
-        ' The range bounds are the first six characters of the entry text built in
-        ' PopulateLeistungen. For example, "100200 - Reinigung" yields 100200.
-        myCommand.Parameters.Add("@vonLst", SqlDbType.Int, 4, "LeistungenCode").Value = Strings.Left(CmbVonLst.Text, 6)
-        myCommand.Parameters.Add("@bisLst", SqlDbType.Int, 4, "LeistungenCode").Value = Strings.Left(CmbBisLst.Text, 6)
+        ' The range bounds are the part before " - " of the entry text built in
+        ' PopulateLeistungen. For example, "1050 - Reinigung" yields 1050.
+        myCommand.Parameters.Add("@vonLst", SqlDbType.Int, 4, "LeistungenCode").Value = Split(CmbVonLst.Text, " - ")(0)
+        myCommand.Parameters.Add("@bisLst", SqlDbType.Int, 4, "LeistungenCode").Value = Split(CmbBisLst.Text, " - ")(0)
 
         Try
             myAdapter.SelectCommand = myCommand

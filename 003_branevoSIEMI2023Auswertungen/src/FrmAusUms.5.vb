@@ -99,15 +99,15 @@ Partial Public Class FrmAusUms
         Dim iIndex As Integer
 
 
-        ' The first six characters of each service entry are taken as the numeric service code.
+        ' The part before " - " of each service entry is taken as the numeric service code.
         ' The text must start with digits, because the implicit conversion to Integer throws
         ' otherwise. Both values are later written into the SQL as plain numbers.
         Dim lgLst As Integer
         Dim lbLst As Integer
 
         'Leistungen Abrechnungscodes (von bis) lesen und Startwert ermitteln
-        lgLst = Strings.Left(CmbVonLst.Text.Trim, 6)
-        lbLst = Strings.Left(CmbBisLst.Text.Trim, 6)
+        lgLst = Split(CmbVonLst.Text, " - ")(0)
+        lbLst = Split(CmbBisLst.Text, " - ")(0)
 
         If CmbVonLst.SelectedIndex <> 0 Or CmbBisLst.SelectedIndex <> CmbBisLst.Items.Count - 1 Then
             If lzustaendig.Length > 0 Then
