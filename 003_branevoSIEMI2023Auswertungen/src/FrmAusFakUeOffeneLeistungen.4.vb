@@ -60,6 +60,7 @@ Partial Public Class FrmAusFakUeOffeneLeistungen
         Else
             selectCMD += " WHERE ProjekteCode >= @vonPro AND ProjekteCode <= @bisPro "
         End If
+        selectCMD += " AND FirmaId = @FirmaId "
         ' The note appears when the code range does not run from the first list entry to the last.
         ' It checks the code combos even when the number range is in use.
         If CmbVonPro.SelectedIndex <> 0 Or CmbBisPro.SelectedIndex <> CmbBisPro.Items.Count - 1 Then
@@ -103,6 +104,7 @@ Partial Public Class FrmAusFakUeOffeneLeistungen
                 myCommand9.Parameters.Add("@vonPro", SqlDbType.VarChar, 50, "ProjekteCode").Value = CmbVonPro.Text.Trim
                 myCommand9.Parameters.Add("@bisPro", SqlDbType.VarChar, 50, "ProjekteCode").Value = CmbBisPro.Text.Trim
             End If
+            myCommand9.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
             If CmbAbteilung.Text.Trim.Length > 0 Then
                 myCommand9.Parameters.Add("@AbteilungId", SqlDbType.Int, 4, "AbteilungId").Value = AbteilungId
             End If

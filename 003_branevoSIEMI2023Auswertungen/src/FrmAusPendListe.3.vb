@@ -73,6 +73,7 @@ Partial Public Class FrmAusPendListe
         Else
             strSql = strSql & " WHERE Kurzzeichen >= @bisMit AND Kurzzeichen <= @vonMit "
         End If
+        strSql = strSql & " AND FirmaId = @FirmaId "
         ' The note is added only when the range is narrower than the full list, i.e. the first
         ' combo is not on its first item or the second combo is not on its last.
         If CmbVonMit.SelectedIndex > 0 Or CmbBisMit.SelectedIndex < CmbBisMit.Items.Count - 1 Then
@@ -91,6 +92,7 @@ Partial Public Class FrmAusPendListe
             ' compared.
             Command.Parameters.Add("@vonMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbVonMit.Text.Trim
             Command.Parameters.Add("@bisMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbBisMit.Text.Trim
+            Command.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
             sqlReader = Command.ExecuteReader
 
@@ -137,6 +139,7 @@ Partial Public Class FrmAusPendListe
             strSql = strSql & " WHERE ProjekteCode >= @vonPro AND ProjekteCode <= @bisPro "
 
         End If
+        strSql = strSql & " AND FirmaId = @FirmaId "
 
         If CmbVonPro.SelectedIndex > 0 Or CmbBisPro.SelectedIndex < CmbBisPro.Items.Count - 1 Then
             Kriterien = Kriterien & "Projekte eingeschränkt, "
@@ -162,6 +165,7 @@ Partial Public Class FrmAusPendListe
                 Command.Parameters.Add("@bisPro", SqlDbType.VarChar, 50, "ProjekteCode").Value = CmbBisPro.Text.Trim
 
             End If
+            Command.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
 
             sqlReader = Command.ExecuteReader

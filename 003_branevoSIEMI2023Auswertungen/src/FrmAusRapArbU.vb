@@ -257,6 +257,7 @@ L1:
         Else
             sqlStr = sqlStr & " WHERE Kurzzeichen >= @bisMit AND Kurzzeichen <= @vonMit "
         End If
+        sqlStr = sqlStr & " AND FirmaId = @FirmaId "
         Dim strMitId As String
         Try
             mySqlCommand.CommandText = sqlStr
@@ -265,6 +266,7 @@ L1:
             ' Size 6 matches the MaxLength of 6 on both employee combos.
             mySqlCommand.Parameters.Add("@vonMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbVonMit.Text.Trim
             mySqlCommand.Parameters.Add("@bisMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbBisMit.Text.Trim
+            mySqlCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = ModuleVariablen.gFirma
             myReader = mySqlCommand.ExecuteReader()
             strMitId = ""
             While myReader.Read()

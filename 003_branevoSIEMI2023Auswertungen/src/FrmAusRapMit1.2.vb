@@ -50,6 +50,7 @@ Partial Public Class FrmAusRapMit1
         Else
             strSQL = strSQL & " WHERE Kurzzeichen >= @bisMit AND Kurzzeichen <= @vonMit "
         End If
+        strSQL = strSQL & " AND FirmaId = @FirmaId "
 
         Try
             cmd.CommandText = strSQL
@@ -57,6 +58,7 @@ Partial Public Class FrmAusRapMit1
             cmd.CommandType = CommandType.Text
             cmd.Parameters.Add("@vonMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbVonMit.Text.Trim
             cmd.Parameters.Add("@bisMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbBisMit.Text.Trim
+            cmd.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
             rdr = cmd.ExecuteReader()
             sblMitIdRap = ""
@@ -92,6 +94,7 @@ Partial Public Class FrmAusRapMit1
         Else
             strSQL = strSQL & " WHERE ProjekteCode >= @vonPro AND ProjekteCode <= @bisPro "
         End If
+        strSQL = strSQL & " AND FirmaId = @FirmaId "
 
         Try
             ' Nothing clears cmd.Parameters between the employee, project and service queries. The

@@ -486,6 +486,7 @@ HoleVoreinstellung:
       Else
          sqlstrFilter = sqlstrFilter & " WHERE ProjekteCode >= @vonPro AND ProjekteCode <= @bisPro "
       End If
+      sqlstrFilter = sqlstrFilter & " AND FirmaId = @FirmaId "
 
       ' The note "Projektauswahl eingeschränkt" appears when von is not the first entry or bis is
       ' not the last entry of the code lists. It looks only at the code combos, even when the
@@ -521,6 +522,7 @@ HoleVoreinstellung:
             objCommand.Parameters.Add("@vonPro", SqlDbType.VarChar, 50, "ProjekteCode").Value = CmbVonPro.Text.Trim
             objCommand.Parameters.Add("@bisPro", SqlDbType.VarChar, 50, "ProjekteCode").Value = CmbBisPro.Text.Trim
          End If
+         objCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
          If CmbAbteilung.Text.Trim.Length > 0 Then
             objCommand.Parameters.Add("@AbteilungId", SqlDbType.Int, 4, "AbteilungId").Value = lngAbteilungId

@@ -459,6 +459,7 @@ Registryende:
             " WHERE Kurzzeichen >= @bisMit AND Kurzzeichen <= @vonMit "
 
         End If
+        Selektion &= " AND FirmaId = @FirmaId "
 
         Try
             cmdMitarbeiter.CommandText = Selektion
@@ -467,6 +468,7 @@ Registryende:
             ' Both parameters have size 6, matching the MaxLength of the employee combos.
             cmdMitarbeiter.Parameters.Add("@vonMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbVonMit.Text.Trim
             cmdMitarbeiter.Parameters.Add("@bisMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbBisMit.Text.Trim
+            cmdMitarbeiter.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
             drMitarbeiter = cmdMitarbeiter.ExecuteReader
             MitarbeiterString = ""
