@@ -165,6 +165,26 @@ Partial Public Class AuswertungenTests
     End Sub
 
     <Fact>
+    Public Sub Stundenkontrolle_OhneRapporteEinerAnderenFirma()
+        ArbeitDaten()
+        ' Firm 2 shares the database; its employee and project codes fall within firm 1's ranges.
+        Sql("INSERT INTO mMitarbeiter (MitarbeiterId, FirmaId, AdressenId, Kurzzeichen, StundenAnsatz1) VALUES (23901, 2, 23003, 'W23AX', 100)",
+            "INSERT INTO mProjekte (ProjekteId, FirmaId, ProjekteCode, ProjekteNummer, AdressenId, Budget, BudgetStd, ProjekteGruppen) VALUES (23901, 2, 'W23P2X', '23901', 23001, 0, 0, '')",
+            "INSERT INTO mLeistungen (LeistungenId, FirmaId, LeistungenCode, Bezeichnung, Einheit, Gruppe) VALUES (23901, 2, 123001, 'Beratung', 'Std', 'A')",
+            "INSERT INTO mRapporte (RapporteId, ProjekteId, MitarbeiterId, LeistungenId, Anzahl, AnsatzBetrag, Rabatt, RapporteDatum, FakturenArt, Jahr, LeistungenFaktor, ProAnzahl, AnsatzNummer, RapporteNummer) " &
+            "VALUES (23901, 23901, 23901, 23901, 3, 100, 0, '2023-03-10', '0', '2023', 1, 1, 1, 'R23901')")
+        Dim strMeldung As String = ""
+        Dim pro = Zeilen(Auswerten(New FrmAusStuPro, Sub(frm)
+                                                         Bereich(frm, "W23P1", "W23P3", "W23A", "W23B", #1/1/2023#, #12/31/2023#)
+                                                         frm.RbAlle.Checked = True
+                                                         frm.CmbAbteilung.Text = ""
+                                                         frm.TxtRapZusatz.Text = ""
+                                                     End Sub, strMeldung))
+        Assert.Contains("23001", pro.Select(Function(r) r("RapporteId")))
+        Assert.DoesNotContain("23901", pro.Select(Function(r) r("RapporteId")))
+    End Sub
+
+    <Fact>
     Public Sub Stundenkontrolle_UmgekehrterBereichMeldetKeineProjekte()
         ArbeitDaten()
         Dim strMeldung As String = ""
