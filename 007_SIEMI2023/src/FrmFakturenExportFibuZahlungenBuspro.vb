@@ -484,6 +484,7 @@ Minimum:
 
                         MyCommandAdress.Connection = MyConnAdress
                         MyCommandAdress.CommandText = MyCommandText
+                        MyCommandAdress.Parameters.Clear()
                         MyCommandAdress.Parameters.Add("@Suchschluessel" & intFakNr, SqlDbType.VarChar, 50, "Suchschluessel").Value =
                             strRechnungsnummer
 
@@ -923,9 +924,9 @@ Minimum:
                                                     ' stops with that record written and ZahlungFibu
                                                     ' still '0', so the invoice is offered again next
                                                     ' time. MyCommandAdress is reused for every invoice
-                                                    ' and its Parameters collection is never cleared
-                                                    ' here, so each added name carries c and intZeilen
-                                                    ' to differ from every name added before.
+                                                    ' and its Parameters collection is cleared once per
+                                                    ' invoice, so each added name carries intZeilen to
+                                                    ' differ from the names of the invoice's earlier rows.
                                                     strSQL = "UPDATE mRechnung Set ZahlungFibu = '1', UpdatedBy = @UpdatedbyZZ" & c & intZeilen &
                                                              ", UpdatedDate = @UpdatedDateZZ" & c & intZeilen & " Where FakturenNummer = @FakNrZZ" & c & intZeilen
                                                     Try
