@@ -744,13 +744,11 @@ error_handler:
 
                                 sqlcmd.Connection = sqlconn
                                 sqlcmd.CommandText = strSqlCommand
-                                ' Parameter names carry the invoice number because sqlcmd is
-                                ' reused for every invoice and its Parameters collection is never
-                                ' cleared in this method. Each name must stay unique across the
-                                ' whole loop. The header name has no underscore after
-                                ' "@FakturenNummer" and the service query name has one, so both
-                                ' can sit in the same collection. An invoice number listed twice
-                                ' in the selection would repeat these names.
+                                ' sqlcmd is reused for every invoice, so its Parameters collection
+                                ' is cleared here once per invoice. The header name has no
+                                ' underscore after "@FakturenNummer" and the service query name has
+                                ' one, so both can sit in the same collection.
+                                sqlcmd.Parameters.Clear()
                                 sqlcmd.Parameters.Add("@FakturenNummer" & intFakNr & "_" & intMitarbeiterId, SqlDbType.Int, 4, "FakturenNummer").Value = intFakNr
                                 sqlrdr = sqlcmd.ExecuteReader()
                                 Try
