@@ -973,11 +973,9 @@ errorhandler1:
                             mycommand4.Connection = connection4
                             mycommand4.CommandText = strDaten1
 
-                            ' mycommand4 is reused for every statement in the run, and its
-                            ' Parameters collection is never cleared. Each parameter name
-                            ' therefore carries the invoice number and loop index to stay unique.
-                            ' A fixed name would collide with the one added for an earlier
-                            ' invoice.
+                            ' mycommand4 is reused for every statement in the run, so its
+                            ' Parameters collection is cleared here once per invoice.
+                            mycommand4.Parameters.Clear()
                             mycommand4.Parameters.Add("@FakturenNummer" & intFakNr & "_" & ixe, System.Data.SqlDbType.Int, 4, "FakturenNummer").Value = intFakNr
 
                             dr = mycommand4.ExecuteReader()
