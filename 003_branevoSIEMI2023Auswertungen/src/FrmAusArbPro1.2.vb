@@ -138,6 +138,9 @@ Partial Public Class FrmAusArbPro1
             Catch Ex As SqlException
                 MsgBox(Ex.Message)
 
+            Finally
+                cmd.Dispose()
+                cn.Close()
             End Try
         Else
             LbProjektGruppen.Items.Clear()
@@ -252,6 +255,9 @@ Partial Public Class FrmAusArbPro1
             Catch Ex As SqlException
                 MsgBox(Ex.Message)
 
+            Finally
+                cmd.Dispose()
+                cn.Close()
             End Try
         Else
             LbAdressgruppen.Items.Clear()

@@ -524,8 +524,9 @@ keineRegistry0:
                 SqlDataReader1.Close()
             Catch ex As SqlException
                 MsgBox(ex.Message)
+            Finally
+                SqlConnection1.Close()
             End Try
-            SqlConnection1.Close()
         Else
             LbAdressgruppen.Items.Clear()
         End If
@@ -563,8 +564,9 @@ keineRegistry0:
                 SqlDataReader1.Close()
             Catch ex As SqlException
                 MsgBox(ex.Message)
+            Finally
+                SqlConnection1.Close()
             End Try
-            SqlConnection1.Close()
         Else
             LbProjektGruppen.Items.Clear()
         End If

@@ -643,6 +643,9 @@ ReadContinue:
       MsgBox(ex.Message)
     Catch ex As SqlException
       MsgBox(ex.Message)
+    Finally
+      sqlCommand.Dispose()
+      sqlConnect.Close()
     End Try
 ExitPrj:
     sqlCommand.Dispose()
@@ -751,6 +754,9 @@ ExitPrj:
       sqlReader.Close()
     Catch ex As DataException
       MsgBox(ex.Message)
+    Finally
+      sqlCommand.Dispose()
+      sqlConnect.Close()
     End Try
 ExitAdr:
     sqlCommand.Dispose()

@@ -253,6 +253,7 @@ Partial Public Class FrmAusPendListe
             Catch sqlEx
                 MsgBox(sqlEx.Message)
             Finally
+                mySqlCmd.Dispose()
                 mySqlConnection.Close()
             End Try
         Else

@@ -177,8 +177,9 @@ Partial Public Class FrmAusRapPro1
                 myReader.Close()
             Catch myException As SqlException
                 MsgBox(myException.Message)
+            Finally
+                myConnection.Close()
             End Try
-            myConnection.Close()
         Else
             LbProjektGruppen.Items.Clear()
         End If

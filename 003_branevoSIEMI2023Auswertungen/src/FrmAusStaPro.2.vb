@@ -441,6 +441,9 @@ Fehler:
 
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message())
+            Finally
+                mySqlSelectCommand.Dispose()
+                mySqlConnection.Close()
             End Try
 
         Else

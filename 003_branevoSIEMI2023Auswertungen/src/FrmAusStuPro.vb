@@ -958,6 +958,9 @@ HoleVoreinstellung:
 
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message)
+            Finally
+                objCommand.Dispose()
+                objConn.Close()
             End Try
         Else
             LbProjektGruppen.Items.Clear()
@@ -1050,6 +1053,9 @@ HoleVoreinstellung:
 
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message)
+            Finally
+                objCommand.Dispose()
+                objConn.Close()
             End Try
         Else
             LbAdressgruppen.Items.Clear()

@@ -817,6 +817,9 @@ L0:
                 myDBReader.Close()
             Catch myerror As SqlException
                 MsgBox(myerror.Message)
+            Finally
+                myCommand.Dispose()
+                myConnection.Close()
             End Try
         Else
             Me.LbProjektGruppen.Items.Clear()
@@ -907,6 +910,9 @@ L0:
                 myDBReader.Close()
             Catch myerror As SqlException
                 MsgBox(myerror.Message)
+            Finally
+                myCommand.Dispose()
+                myConnection.Close()
             End Try
         Else
             Me.LLbAdressgruppen.Items.Clear()

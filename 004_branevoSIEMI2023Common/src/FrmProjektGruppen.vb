@@ -53,8 +53,9 @@ Public Class FrmProjektGruppen
         myDataReader.Close()
       Catch SqlEx As SqlException                                 ' Fehlerbehandlung bei SQL-Fehler
         MsgBox(SqlEx.Message, MsgBoxStyle.Critical)
+      Finally
+        mySQLConnection.Close()
       End Try
-      mySQLConnection.Close()
 
       ' Projektgruppen lesen, die im aktuellen Projekt nicht enthalten sind:
       SqlString = "Select ProjekteGruppenId, Code, Beschreibung From mProjekteGruppen Where "
@@ -80,8 +81,9 @@ Public Class FrmProjektGruppen
         myDataReader.Close()
       Catch SqlEx As SqlException                                 ' Fehlerbehandlung bei SQL-Fehler
         MsgBox(SqlEx.Message, MsgBoxStyle.Critical)
+      Finally
+        mySQLConnection.Close()
       End Try
-      mySQLConnection.Close()
 
     Else                                                '  Wenn strPProGru = leerer String
       'Liste leeren:
@@ -108,8 +110,9 @@ Public Class FrmProjektGruppen
         myDataReader.Close()
       Catch SqlEx As SqlException                                 ' Fehlerbehandlung bei SQL-Fehler
         MsgBox(SqlEx.Message, MsgBoxStyle.Critical)
+      Finally
+        mySQLConnection.Close()
       End Try
-      mySQLConnection.Close()
 
     End If                                              ' Ende, Wenn strPProGru nicht leerer String
   End Sub

@@ -53,6 +53,9 @@ Partial Public Class FrmFakturenFakturieren
                 Reader.Close()
             Catch ex As SqlException
                 MsgBox(ex.Message)
+            Finally
+                Com.Dispose()
+                Con.Close()
             End Try
         Else
             LbProjektGruppen.Items.Clear()

@@ -483,6 +483,9 @@ Partial Public Class FrmRapporteBearbeiten
                 mySqlReader.Close()
             Catch mySqlException As SqlException
                 MsgBox(mySqlException.Message, MsgBoxStyle.Critical, "SIEMI")
+            Finally
+                mySqlcmd.Dispose()
+                mySqlVerbindung.Close()
             End Try
         End If
 

@@ -601,9 +601,10 @@ Partial Public Class FrmRapporteUebersicht
 
             Catch ex As SqlException
                 MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "SIEMI")
+            Finally
+                SQLconn.Close()
+                SQLconn.Dispose()
             End Try
-            SQLconn.Close()
-            SQLconn.Dispose()
         End If
     End Sub
 

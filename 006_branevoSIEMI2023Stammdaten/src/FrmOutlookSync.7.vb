@@ -502,8 +502,9 @@ Partial Public Class FrmOutlookSync
                 drLesen.Close()
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message)
+            Finally
+                cnLesen.Close()
             End Try
-            cnLesen.Close()
 
         Else
 

@@ -198,10 +198,10 @@ Partial Public Class FrmProjekte
 
             Catch ex As SqlException
                 MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI")
+            Finally
+                'Connection wieder schliessen
+                Connect.Close()
             End Try
-
-            'Connection wieder schliessen
-            Connect.Close()
 
         Else
             ' Without any group ids the list is emptied and no query runs.
