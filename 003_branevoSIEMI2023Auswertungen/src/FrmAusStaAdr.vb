@@ -386,8 +386,9 @@ L0:
             Catch SQLex As SqlException
                 MsgBox(SQLex.Message)
 
+            Finally
+                myConn.Close()
             End Try
-            myConn.Close()
         Else
             LbAdressgruppen.Items.Clear()
         End If
@@ -475,8 +476,9 @@ L0:
             Catch SQLex As SqlException
                 MsgBox(SQLex.Message)
 
+            Finally
+                myConn.Close()
             End Try
-            myConn.Close()
         Else
             LbAdressgruppen2.Items.Clear()
         End If
@@ -555,8 +557,9 @@ L0:
             Catch SQLex As SqlException
                 MsgBox(SQLex.Message)
 
+            Finally
+                myConn.Close()
             End Try
-            myConn.Close()
         Else
             LbAdressgruppen3.Items.Clear()
         End If

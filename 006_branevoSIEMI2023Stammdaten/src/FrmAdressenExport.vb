@@ -306,8 +306,9 @@ Fenster:
                 dtrAdrGru.Close()
             Catch sqlexError As SqlClient.SqlException
                 MsgBox(sqlexError.Message)
+            Finally
+                cnnAdrGru.Close()
             End Try
-            cnnAdrGru.Close()
         Else
             LbAdressgruppen.Items.Clear()
         End If
@@ -417,8 +418,9 @@ Fenster:
                 dtrAdrGru.Close()
             Catch sqlexError As SqlClient.SqlException
                 MsgBox(sqlexError.Message)
+            Finally
+                cnnAdrGru.Close()
             End Try
-            cnnAdrGru.Close()
         Else
             LbAdressgruppen2.Items.Clear()
         End If
@@ -526,8 +528,9 @@ Fenster:
                 dtrAdrGru.Close()
             Catch sqlexError As SqlClient.SqlException
                 MsgBox(sqlexError.Message)
+            Finally
+                cnnAdrGru.Close()
             End Try
-            cnnAdrGru.Close()
         Else
             LbAdressgruppen3.Items.Clear()
         End If
