@@ -164,8 +164,9 @@ L0:
                 reader.Close()
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message)
+            Finally
+                myConnection.Close()
             End Try
-            myConnection.Close()
 
         Else
             LbSelected.Items.Clear()
@@ -190,8 +191,9 @@ L0:
                 reader.Close()
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message)
+            Finally
+                myConnection.Close()
             End Try
-            myConnection.Close()
         End If
 
     End Sub

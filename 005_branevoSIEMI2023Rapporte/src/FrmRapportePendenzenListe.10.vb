@@ -151,9 +151,10 @@ Partial Public Class FrmRapportePendenzenListe
               myReaderGrp.Close()
            Catch ex As SqlException
               MsgBox(ex.Message, MsgBoxStyle.Critical, "SIEMI")
+           Finally
+              myConnection.Close()
+              myConnection.Dispose()
            End Try
-           myConnection.Close()
-           myConnection.Dispose()
         Else
            strZeile = "- keine"
            LblProInfo.Items.Add(strZeile)
@@ -197,9 +198,10 @@ Partial Public Class FrmRapportePendenzenListe
               myReaderGrp.Close()
            Catch ex As SqlException
               MsgBox(ex.Message, MsgBoxStyle.Critical, "SIEMI")
+           Finally
+              myConnection.Close()
+              myConnection.Dispose()
            End Try
-           myConnection.Close()
-           myConnection.Dispose()
         Else
            strZeile = "- keine"
            LblProInfo.Items.Add(strZeile)

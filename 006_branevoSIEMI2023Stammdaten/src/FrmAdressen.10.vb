@@ -456,6 +456,9 @@ Partial Public Class FrmAdressen
                 CmReader.Close()
             Catch ex As DataException
                 MsgBox(ex.Message, vbCritical, gSoftwareText)
+            Finally
+                CmsqlCommandData.Dispose()
+                CmsqlConnectionData.Close()
             End Try
         End If
 

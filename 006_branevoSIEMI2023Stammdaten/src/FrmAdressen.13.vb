@@ -45,8 +45,9 @@ Partial Public Class FrmAdressen
 
             Catch ex As DataException
                 MsgBox(ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), gSoftwareText)
+            Finally
+                SqlConn.Close()
             End Try
-            SqlConn.Close()
 
             'Anzahl Zeilen ermitteln:
             i = DataGridAdressenGruppen.Rows.Count

@@ -270,8 +270,9 @@ Partial Public Class FrmProjekte
 				dr.Close()
 			Catch myex As System.Data.SqlClient.SqlException
 				MsgBox(myex.Message, vbCritical, "SIEMI")
+			Finally
+				cn.Close()
 			End Try
-			cn.Close()
 
 			I = CInt(DataGridProjektGruppen.BindingContext(DataGridProjektGruppen.DataSource, DataGridProjektGruppen.DataMember).Count())
 			' If the code is not found, aZeile equals the row count, so nothing is selected.
