@@ -164,8 +164,8 @@ Partial Public Class AuswertungenTests
         Assert.Equal(1, strKriterien.Split({"Auswahl:"}, StringSplitOptions.None).Length - 1)
     End Sub
 
-    <Fact>
-    Public Sub Stundenkontrolle_OhneRapporteEinerAnderenFirma()
+    ''' <summary>The work data of firm 1 and a report of firm 2, employee W23AX on project W23P2X.</summary>
+    Private Shared Sub AndereFirmaDaten()
         ArbeitDaten()
         ' Firm 2 shares the database; its employee and project codes fall within firm 1's ranges.
         Sql("INSERT INTO mMitarbeiter (MitarbeiterId, FirmaId, AdressenId, Kurzzeichen, StundenAnsatz1) VALUES (23901, 2, 23003, 'W23AX', 100)",
@@ -173,6 +173,11 @@ Partial Public Class AuswertungenTests
             "INSERT INTO mLeistungen (LeistungenId, FirmaId, LeistungenCode, Bezeichnung, Einheit, Gruppe) VALUES (23901, 2, 123001, 'Beratung', 'Std', 'A')",
             "INSERT INTO mRapporte (RapporteId, ProjekteId, MitarbeiterId, LeistungenId, Anzahl, AnsatzBetrag, Rabatt, RapporteDatum, FakturenArt, Jahr, LeistungenFaktor, ProAnzahl, AnsatzNummer, RapporteNummer) " &
             "VALUES (23901, 23901, 23901, 23901, 3, 100, 0, '2023-03-10', '0', '2023', 1, 1, 1, 'R23901')")
+    End Sub
+
+    <Fact>
+    Public Sub Stundenkontrolle_OhneRapporteEinerAnderenFirma()
+        AndereFirmaDaten()
         Dim strMeldung As String = ""
         Dim pro = Zeilen(Auswerten(New FrmAusStuPro, Sub(frm)
                                                          Bereich(frm, "W23P1", "W23P3", "W23A", "W23B", #1/1/2023#, #12/31/2023#)
@@ -275,13 +280,7 @@ Partial Public Class AuswertungenTests
 
     <Fact>
     Public Sub Budgetvergleich_UndUmsatzliste_OhneRapporteEinerAnderenFirma()
-        ArbeitDaten()
-        ' Firm 2 shares the database; its employee and project codes fall within firm 1's ranges.
-        Sql("INSERT INTO mMitarbeiter (MitarbeiterId, FirmaId, AdressenId, Kurzzeichen, StundenAnsatz1) VALUES (23901, 2, 23003, 'W23AX', 100)",
-            "INSERT INTO mProjekte (ProjekteId, FirmaId, ProjekteCode, ProjekteNummer, AdressenId, Budget, BudgetStd, ProjekteGruppen) VALUES (23901, 2, 'W23P2X', '23901', 23001, 0, 0, '')",
-            "INSERT INTO mLeistungen (LeistungenId, FirmaId, LeistungenCode, Bezeichnung, Einheit, Gruppe) VALUES (23901, 2, 123001, 'Beratung', 'Std', 'A')",
-            "INSERT INTO mRapporte (RapporteId, ProjekteId, MitarbeiterId, LeistungenId, Anzahl, AnsatzBetrag, Rabatt, RapporteDatum, FakturenArt, Jahr, LeistungenFaktor, ProAnzahl, AnsatzNummer, RapporteNummer) " &
-            "VALUES (23901, 23901, 23901, 23901, 3, 100, 0, '2023-03-10', '0', '2023', 1, 1, 1, 'R23901')")
+        AndereFirmaDaten()
         Dim strMeldung As String = ""
         Dim budget = Zeilen(Auswerten(New FrmAusSollIst, Sub(frm)
                                                             Bereich(frm, "W23P1", "W23P3", "W23A", "W23B", #1/1/2023#, #12/31/2023#)

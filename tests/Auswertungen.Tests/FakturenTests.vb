@@ -366,31 +366,6 @@ Partial Public Class AuswertungenTests
     <Fact>
     Public Sub Mahnliste_OffeneFakturenBisZumStichdatumMitSaldoUndTagen()
         FakDaten()
-        Using haupt As New Hauptfenster
-            haupt.Show()
-            Dim frm As New FrmAusFakMahn With {.MdiParent = haupt}
-            Meldungen(Sub() frm.Show())
-            frm.DtpVonDat.Value = #4/30/2026#
-            frm.CmbAbteilung.Text = "FAKABT"
-            frm.CmbExport.Text = ""
-            frm.CbDirekt.Checked = False
-            ' Every posting of 22001 with the invoice's balance and its age at the cut-off date;
-            ' 22002 is settled, 22003 dated after the cut-off.
-            Dim zeilen = FakZeilen(FakAuswerten(haupt, frm.BtnOK))
-            Assert.Equal({"22001"}, zeilen.Select(Function(r) r("FakturenNummer")).Distinct().ToArray())
-            Assert.Equal(3, zeilen.Count)
-            Assert.All(zeilen, Sub(r) Assert.Equal(500, CDbl(r("Saldo"))))
-            Assert.All(zeilen, Sub(r) Assert.Equal(20, CInt(r("DaysLeft"))))
-
-            frm.CmbAbteilung.Text = "FAKLEER"
-            Assert.Equal("Meldung: Keine Daten zu den gewählten Kriterien vorhanden!|", FakAuswerten(haupt, frm.BtnOK))
-            frm.Close()
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub Mahnliste_FakturaNachDemStichdatumAuchMitZahlungNicht()
-        FakDaten()
         ' 22003 (05.05.) is partly paid after the cut-off date; it is not yet due at the 30.04.
         FakSql("INSERT INTO mRechnung (FakturenNummer, FakturenArt, FakturenDatum, FakturenBetrag, ProjekteId, FakturenText) VALUES (22003, '3', @p0, 100, 22001, 'Zahlung')", #5/10/2026#)
         Using haupt As New Hauptfenster
@@ -401,7 +376,16 @@ Partial Public Class AuswertungenTests
             frm.CmbAbteilung.Text = "FAKABT"
             frm.CmbExport.Text = ""
             frm.CbDirekt.Checked = False
-            Assert.Equal({"22001"}, FakZeilen(FakAuswerten(haupt, frm.BtnOK)).Select(Function(r) r("FakturenNummer")).Distinct().ToArray())
+            ' Every posting of 22001 with the invoice's balance and its age at the cut-off date;
+            ' 22002 is settled, 22003 dated after the cut-off and paid after it.
+            Dim zeilen = FakZeilen(FakAuswerten(haupt, frm.BtnOK))
+            Assert.Equal({"22001"}, zeilen.Select(Function(r) r("FakturenNummer")).Distinct().ToArray())
+            Assert.Equal(3, zeilen.Count)
+            Assert.All(zeilen, Sub(r) Assert.Equal(500, CDbl(r("Saldo"))))
+            Assert.All(zeilen, Sub(r) Assert.Equal(20, CInt(r("DaysLeft"))))
+
+            frm.CmbAbteilung.Text = "FAKLEER"
+            Assert.Equal("Meldung: Keine Daten zu den gewählten Kriterien vorhanden!|", FakAuswerten(haupt, frm.BtnOK))
             frm.Close()
         End Using
     End Sub

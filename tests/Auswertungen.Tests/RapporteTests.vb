@@ -39,6 +39,15 @@ Partial Public Class AuswertungenTests
         Next
     End Sub
 
+    ''' <summary>The filters of setzen with a staff range (RPA to RPB) that holds nobody.</summary>
+    Private Shared Function OhneMitarbeiter(setzen As Action(Of Func(Of String, Object))) As Action(Of Func(Of String, Object))
+        Return Sub(c)
+                   setzen(c)
+                   c("CmbVonMit").Text = "RPA"
+                   c("CmbBisMit").Text = "RPB"
+               End Sub
+    End Function
+
     ''' <summary>
     ''' Runs the evaluation form frm in the main window with the filters that setzen sets (it gets
     ''' the form's controls by name) and clicks OK. Hands back the preview of the report window, or
@@ -137,12 +146,7 @@ Partial Public Class AuswertungenTests
 
         ' A staff range with nobody in it says so as well.
         datBis = #11/30/2026#
-        Dim setzenOhneMit As Action(Of Func(Of String, Object)) = Sub(c)
-                                                                      setzen(c)
-                                                                      c("CmbVonMit").Text = "RPA"
-                                                                      c("CmbBisMit").Text = "RPB"
-                                                                  End Sub
-        Assert.Null(Auswerten(New FrmAusRapMit1(), setzenOhneMit, meldung))
+        Assert.Null(Auswerten(New FrmAusRapMit1(), OhneMitarbeiter(setzen), meldung))
         Assert.Equal("Keine Leistungen zu den gewählten Kriterien vorhanden! ", meldung)
     End Sub
 
@@ -242,12 +246,7 @@ Partial Public Class AuswertungenTests
         Assert.Contains("  T31 = " & vbLf, strVorschau.Replace(vbCr, ""))
 
         ' A staff range with nobody in it finds nothing and says so.
-        Dim setzenOhneMit As Action(Of Func(Of String, Object)) = Sub(c)
-                                                                      setzen(c)
-                                                                      c("CmbVonMit").Text = "RPA"
-                                                                      c("CmbBisMit").Text = "RPB"
-                                                                  End Sub
-        Assert.Null(Auswerten(New FrmAusRapArbU(), setzenOhneMit, meldung))
+        Assert.Null(Auswerten(New FrmAusRapArbU(), OhneMitarbeiter(setzen), meldung))
         Assert.Equal("Keine Daten vorhanden!", meldung)
     End Sub
 
