@@ -385,6 +385,11 @@ Public Class FrmFakturenLoeschen
             End If
         Next
 
+        If Anzahl = 0 Then
+            MsgBox("Keine Faktura im gewählten Bereich!", MsgBoxStyle.Critical, "SIEMI")
+            Exit Sub
+        End If
+
         ' Drops the trailing comma, so "1004,1002," becomes "1004,1002". FaktNrListe is placed
         ' directly into the IN (...) clauses below.
         FaktNrListe = Strings.Left(FaktNrListe, FaktNrListe.Length - 1)
@@ -524,15 +529,18 @@ Public Class FrmFakturenLoeschen
                                 sqlCommand.Dispose()
                             Catch ex As SqlException
                                 MsgBox("Fehler beim Löschen der Anhänge der Fakturen: " & ex.Message)
+                                FehlerF = True
                             End Try
                         End If
                         ' This removes every mRechnung row with these numbers, with no FakturenArt
                         ' condition.
-                        strSQL = "Delete From mRechnung Where FakturenNummer in (" & FaktNrListe & ")"
-                        sqlCommand.Connection = sqlConnect
-                        sqlCommand.CommandText = strSQL
-                        sqlCommand.ExecuteNonQuery()
-                        sqlCommand.Dispose()
+                        If Not FehlerF Then
+                            strSQL = "Delete From mRechnung Where FakturenNummer in (" & FaktNrListe & ")"
+                            sqlCommand.Connection = sqlConnect
+                            sqlCommand.CommandText = strSQL
+                            sqlCommand.ExecuteNonQuery()
+                            sqlCommand.Dispose()
+                        End If
                     Catch ex As SqlException
                         MsgBox("Fehler beim Löschen der Fakturen: " & ex.Message, MsgBoxStyle.Critical)
 
@@ -609,7 +617,7 @@ Public Class FrmFakturenLoeschen
                     End If
                 End While
                 myReader.Close()
-            Catch ex As DataException
+            Catch ex As SqlException
                 MsgBox(ex.Message, MsgBoxStyle.Critical)
             End Try
 
@@ -663,7 +671,7 @@ Public Class FrmFakturenLoeschen
                     End If
                 End While
                 myReader.Close()
-            Catch ex As DataException
+            Catch ex As SqlException
                 MsgBox(ex.Message, MsgBoxStyle.Critical)
             End Try
 
