@@ -65,6 +65,7 @@ Public Class FrmFakturenUeFakturen
 			intSortExpression = CType(myKey.GetValue("SortExpression", 0), Short)
 			strSortDirection = CStr(myKey.GetValue("SortDirection", "2"))
 
+			myKey.Close()
 			myKey = Nothing
 		Else
 LoadDimensionsFehler:
@@ -108,7 +109,7 @@ LoadDimensionsFehler:
 
 	Private Sub FrmFakturenUeFakturen_Closing(ByVal sender As System.Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
 
-		Dim myKey As RegistryKey
+		Dim myKey As RegistryKey = Nothing
 		Dim i As Integer
 
 		Try
@@ -157,6 +158,8 @@ LoadDimensionsFehler:
 			myKey.SetValue("SortExpression", intSortExpression)
 			myKey.SetValue("SortDirection", strSortDirection)
 		Catch ex As NotImplementedException
+		Finally
+			If myKey IsNot Nothing Then myKey.Close()
 		End Try
 	End Sub
 
@@ -206,6 +209,7 @@ LoadDimensionsFehler:
 		}
 		' open the connection
 		myConnection.Open()
+		Try
 
 		Dim da As SqlDataAdapter
 
@@ -244,8 +248,10 @@ LoadDimensionsFehler:
 			ToolStripStatusLabel2.Text = introws & " Eintrag gefunden"
 		End If
 
-		' close the connection
-		myConnection.Close()
+		Finally
+			' close the connection
+			myConnection.Close()
+		End Try
 		' Ausgabe aufbereiten
 		FormatDataGridFakturen()
 	End Sub
