@@ -205,6 +205,9 @@ Public Class FrmFakturenZahlungenBearbeiten
                     myCommand.Dispose()
                 Catch ex As SqlException
                     MsgBox("Fehler beim Updaten der Leistung: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
+                    myConnection.Close()
+                    myConnection.Dispose()
+                    Exit Sub
                 End Try
                 myConnection.Close()
                 myConnection.Dispose()
@@ -432,6 +435,7 @@ Public Class FrmFakturenZahlungenBearbeiten
         Catch ex As NotFiniteNumberException
             MsgBox(ex.Message)
         End Try
+        myConnection.Close()
     End Sub
 
     ''' <summary>
@@ -537,6 +541,7 @@ Public Class FrmFakturenZahlungenBearbeiten
         Catch myerror As DataException
             MsgBox(myerror.Message)
         End Try
+        myConnection.Close()
     End Sub
 
     ''' <summary>
