@@ -367,11 +367,13 @@ L0:
 
         If TxtFileName.Text.Trim.Length = 0 Then
             MsgBox("Datei für die gewählte Bank nicht gefunden : " + CmbBanken.Text, MsgBoxStyle.Exclamation, "SIEMI")
+            sqlcnRechnung.Close()
             Exit Sub
         End If
 
         If Not File.Exists(TxtFileName.Text) Then
             MsgBox("Zahlungsdatei nicht vorhanden! Bitte eine gültige Zahlungsdatei wählen.", MsgBoxStyle.Exclamation, "SIEMI")
+            sqlcnRechnung.Close()
             Exit Sub
         End If
 
@@ -514,6 +516,7 @@ L0:
 
                     For Each elmTxDtls In Niveau20
                         intCornerZaehler += 1
+                        strCdtrRef = ""
 
                         ' The grandparent of TxDtls is taken as its entry. That entry's value
                         ' date, read from the first child of ValDt, applies to every transaction
@@ -538,6 +541,7 @@ L0:
 
                         ' Walks RmtInf/Strd/CdtrRefInf/Ref. If several Strd blocks carry a
                         ' reference, the last one read is used.
+                        If elmTxDtls.Item("RmtInf") IsNot Nothing Then
                         For i As Short = 0 To elmTxDtls.Item("RmtInf").ChildNodes.Count - 1
                             If elmTxDtls.Item("RmtInf").ChildNodes(i).Name = "Strd" Then
                                 node = elmTxDtls.Item("RmtInf").ChildNodes(i)
@@ -559,6 +563,7 @@ L0:
 
                             End If
                         Next
+                        End If
 
                         'Lesen BkTxCd
                         If Not IsDBNull(elmTxDtls.Item("BkTxCd")) Then
@@ -615,9 +620,14 @@ L0:
                         ' the project id for the check below, and characters 13 to 20 give the
                         ' invoice number; later characters are not read. Example:
                         ' 000000000000000123450004217 gives invoice 12345 and project 421. Either
-                        ' conversion throws if its positions are empty or not numeric.
-                        intFakturaNummerText = Mid(strCdtrRef, 21, 6)
-                        intTransferNummer = Mid(strCdtrRef, 13, 8)
+                        ' conversion throws if its positions are empty or not numeric. An empty
+                        ' reference leaves both at 0.
+                        intFakturaNummerText = 0
+                        intTransferNummer = 0
+                        If strCdtrRef <> "" Then
+                            intFakturaNummerText = Mid(strCdtrRef, 21, 6)
+                            intTransferNummer = Mid(strCdtrRef, 13, 8)
+                        End If
                         ' Adding 100000000 gives a nine-digit string whose last eight characters
                         ' are the zero-padded invoice number. Example: 12345 becomes 100012345,
                         ' and Mid(…, 2, 8) later yields 00012345.
@@ -1039,7 +1049,7 @@ L0:
                                             sqlcdRechnung9.ExecuteNonQuery()
                                             sqlcdRechnung9.Dispose()
                                     End Select
-                                Catch excpt As DataException
+                                Catch excpt As Exception When TypeOf excpt Is DataException OrElse TypeOf excpt Is SqlException
                                     MsgBox("Fehler beim Schreiben in Rechnung: " + excpt.Message, MsgBoxStyle.Critical, "SIEMI")
                                     sqlcnRechnung.Close()
 
@@ -1090,7 +1100,7 @@ L0:
                                 strArrayText(intCountFaktura - 1) = strArrayText(intCountFaktura - 1) + Mid(strTransferNummer, 2, 8) + " " + strProjektAnzeige + " " + Mid(strCornerDatum + " ", 1, 10) + " CHF " + strTransferBetragESR + "  " + strTextZahlung
                             End If
 
-                            ' Each of the ten commands keeps every parameter added to it, twenty
+                            ' Until cleared, each command keeps every parameter added to it, twenty
                             ' per insert, because the names carry the transaction counter.
                             ' intCommand moves on once the counter passes intCommand * 100, which
                             ' caps a command at about 101 inserts. Command 1 serves counters 1 to
@@ -1100,6 +1110,11 @@ L0:
                             ' intCommand.
                             If intCornerZaehler > intCommand * 100 Then
                                 intCommand = intCommand + 1
+                            End If
+                            ' Past the tenth command, the last one is cleared and reused.
+                            If intCommand > 10 Then
+                                intCommand = 10
+                                sqlcdRechnung9.Parameters.Clear()
                             End If
                             intTransferNummer = 0
                         Else
@@ -1215,7 +1230,7 @@ L0:
                         End Try
                     End If
 
-                Catch excpt As FileLoadException
+                Catch excpt As Exception When TypeOf excpt Is IOException OrElse TypeOf excpt Is XmlException
                     sqlcdRechnung.Dispose()
                     sqlcdRechnung1.Dispose()
                     sqlcdRechnung2.Dispose()
@@ -1227,7 +1242,7 @@ L0:
                     sqlcdRechnung8.Dispose()
                     sqlcdRechnung9.Dispose()
                     MsgBox("Fehler beim Einlesen der Zahlungen" + excpt.Message, MsgBoxStyle.Critical, "SIEMI")
-                    Process.Start(gstrHauptPfad + "Temp\logBESR.txt")
+                    Process.Start(gstrHauptPfad + "Temp\logESR.txt")
                 Finally
                     swHochladen.Close()
                     swHochladen.Dispose()
@@ -1241,6 +1256,7 @@ L0:
         Else
             MsgBox("Datei " + TxtFileName.Text + " kann nicht gelesen werden!")
         End If
+        sqlcnRechnung.Close()
 
     End Sub
 
@@ -1414,8 +1430,8 @@ L0:
         ' returned path.
         strFileDat = strVerz + "\" + strArrayDateien(0)
 
-        Archive1.BeginQuickUnzip(strDatei, strVerz, Nothing)
-        Archive1.Dispose()
+        Archive1.QuickUnzip(strDatei, strVerz)
+        Archive1.Clear()
         MsgBox("Die ZIP Datei wurde entpackt nach " + strVerz, MsgBoxStyle.Information, gSoftware)
 
         Return strFileDat

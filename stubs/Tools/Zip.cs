@@ -72,8 +72,8 @@ namespace Dart.PowerTCP.Zip
         /// <summary>Extracts a ZIP file into DestinationDirectory.</summary>
         public void Unzip(string archiveFile) { Extract(archiveFile, DestinationDirectory); }
 
-        /// <summary>Extracts a ZIP file into a folder; EndUnzip reports the end (here at once).</summary>
-        public void BeginQuickUnzip(string archiveFile, string destination, object state)
+        /// <summary>Extracts a ZIP file into a folder and returns when it is done; EndUnzip reports the end.</summary>
+        public void QuickUnzip(string archiveFile, string destination)
         {
             Exception error = null;
             try { Extract(archiveFile, destination); }
