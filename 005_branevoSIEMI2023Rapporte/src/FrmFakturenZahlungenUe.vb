@@ -27,6 +27,8 @@ Public Class FrmFakturenZahlungenUe
 	''' False until the one-time grid setup in PopulateDataGridZa has run. Load resets it.
 	''' </summary>
 	Dim bolFormatDataGridZa As Boolean
+	' True while FormatDataGridZa sets the column widths.
+	Dim bolSpaltenSetzen As Boolean
     Dim bolStart As Boolean = True ' Indikator, dass der Start noch nicht stattgefunden hat (gut bei initialisierungen)
 	Private Sub FrmFakturenZahlungenBearbeiten_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim intLeft As Integer
@@ -68,6 +70,7 @@ Public Class FrmFakturenZahlungenUe
             intSpalten(13) = pRegKey.GetValue("Spalte13w")
             intSpalten(14) = pRegKey.GetValue("Spalte14w")
             intSpalten(15) = pRegKey.GetValue("Spalte15w")
+            pRegKey.Close()
             pRegKey = Nothing
         Else
 L0:
@@ -183,6 +186,7 @@ L0:
         pRegKey.SetValue("Spalte13w", intSpalten(13))
         pRegKey.SetValue("Spalte14w", intSpalten(14))
         pRegKey.SetValue("Spalte15w", intSpalten(15))
+        pRegKey.Close()
     End Sub
 
     ''' <summary>
@@ -217,6 +221,7 @@ L0:
 
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            SqlConnection1.Close()
         End Try
 
     End Sub
@@ -447,8 +452,8 @@ L0:
                 While myfakReader.Read()
                     ' Assigning a string to a Char keeps only its first character.
                     If Not myfakReader.IsDBNull(1) Then strSiemist = myfakReader.GetString(1)
-                    If Not myfakReader.IsDBNull(1) Then strBuFi = myfakReader.GetString(2)
-                    If Not myfakReader.IsDBNull(1) Then
+                    If Not myfakReader.IsDBNull(2) Then strBuFi = myfakReader.GetString(2)
+                    If Not myfakReader.IsDBNull(3) Then
                         strStatusBuFi = myfakReader.GetString(3)
                     End If
                 End While
@@ -476,6 +481,7 @@ L0:
 
                 Exit Sub
             End If
+            ConnectionFak.Close()
             Dim FrmNeu As FrmFakturenZahlungenBearbeiten = New FrmFakturenZahlungenBearbeiten
 
             FrmNeu.UneFakNr.Value = CInt(CmbFakNr.Text)
@@ -746,6 +752,7 @@ L0:
 		Catch ex As SqlException
 			MsgBox("Fehler beim Einlesen der Rechnungsdetails: " & ex.Message, _
 				MsgBoxStyle.Critical, "SIEMI Fehlermeldung")
+			Connection1.Close()
 			Exit Sub
 		End Try
 		' Es wurde keine Zahlung zur Faktura-Nr geefunden
@@ -768,6 +775,7 @@ L0:
 	''' PopulateDataGridZa.
 	''' </summary>
 	Sub FormatDataGridZa()
+		bolSpaltenSetzen = True
 		With DataGridZa
 			If DataGridZa.ColumnCount > 0 Then
 				.Columns(0).HeaderText = "Fakturen-ID"
@@ -785,7 +793,7 @@ L0:
 				.Columns(4).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
 				.Columns(4).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 				.Columns(5).HeaderText = "Zahlung"
-				.Columns(5).Width = intSpalten(4)
+				.Columns(5).Width = intSpalten(5)
 				.Columns(5).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
 				.Columns(5).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 				.Columns(5).DefaultCellStyle.Format = "0.00"
@@ -812,35 +820,37 @@ L0:
 				.Columns(10).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                 .Columns(10).DefaultCellStyle.Format = "0.00"
                 .Columns(11).HeaderText = "MWST 8"
-                .Columns(11).Width = intSpalten(10)
+                .Columns(11).Width = intSpalten(11)
                 .Columns(11).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
                 .Columns(11).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                 .Columns(11).DefaultCellStyle.Format = "0.00"
                 .Columns(12).HeaderText = "MWST 6"
-                .Columns(12).Width = intSpalten(10)
+                .Columns(12).Width = intSpalten(12)
                 .Columns(12).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
                 .Columns(12).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                 .Columns(12).DefaultCellStyle.Format = "0.00"
                 .Columns(13).HeaderText = "MWST 7"
-                .Columns(13).Width = intSpalten(10)
+                .Columns(13).Width = intSpalten(13)
                 .Columns(13).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
                 .Columns(13).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                 .Columns(13).DefaultCellStyle.Format = "0.00"
                 .Columns(14).HeaderText = "MWST 9"
-                .Columns(14).Width = intSpalten(10)
+                .Columns(14).Width = intSpalten(14)
                 .Columns(14).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
                 .Columns(14).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                 .Columns(14).DefaultCellStyle.Format = "0.00"
 			End If
 		End With
+		bolSpaltenSetzen = False
 	End Sub
 
 	''' <summary>
-	''' Skipped during startup. FormatDataGridZa sets the widths one column at a time, and each
-	''' change would copy the not yet restored widths of the other columns into intSpalten.
+	''' Skipped during startup and while FormatDataGridZa runs. It sets the widths one column at a
+	''' time, and each change would copy the not yet restored widths of the other columns into
+	''' intSpalten.
 	''' </summary>
 	Private Sub DataGridZa_ColumnWidthChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        If Not bolStart Then
+        If Not bolStart AndAlso Not bolSpaltenSetzen Then
             ' alle Spaltenbreite erfassen
             Dim intSpalte As Int16
             ' Only columns 1 to 14 are recorded. Column 0 is hidden and index 15 has no grid
@@ -901,8 +911,8 @@ L0:
                 Dim myfakReader As SqlDataReader = CmdFak.ExecuteReader()
                 While myfakReader.Read()
                     If Not myfakReader.IsDBNull(1) Then strSiemist = myfakReader.GetString(1)
-                    If Not myfakReader.IsDBNull(1) Then strBuFi = myfakReader.GetString(2)
-                    If Not myfakReader.IsDBNull(1) Then strStatusBuFi = myfakReader.GetString(3)
+                    If Not myfakReader.IsDBNull(2) Then strBuFi = myfakReader.GetString(2)
+                    If Not myfakReader.IsDBNull(3) Then strStatusBuFi = myfakReader.GetString(3)
                 End While
                 myfakReader.Close()
                 CmdFak.Dispose()
