@@ -121,6 +121,8 @@ Public Class FrmFakturenZurueckstellen
 
         Catch ex As DataException
             MsgBox(ex.Message)
+        Catch ex As SqlClient.SqlException
+            MsgBox(ex.Message)
         End Try
 
         ' The second query lists the numbers filtered by the id found above, newest first because
@@ -253,6 +255,8 @@ Public Class FrmFakturenZurueckstellen
                         End While
                     Else
                         MsgBox("Faktura nicht gefunden!", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI Fehlermeldung!")
+                        drArt.Close()
+                        myConnection.Close()
                         Exit Sub
                     End If
                     .Dispose()
@@ -264,6 +268,7 @@ Public Class FrmFakturenZurueckstellen
 
             If intRechFehler > 0 Then
                 MsgBox("Bitte zuerst alle Zahlungen dieser Faktura löschen!", MsgBoxStyle.Information, "SIEMI")
+                myConnection.Close()
                 Exit Sub
             End If
 
@@ -271,6 +276,7 @@ Public Class FrmFakturenZurueckstellen
             If intFehlerBuchFibu > 0 Then
                 If MsgBox("Die Daten zu dieser Faktura wurden an eine Finanz- oder Debitorenbuchhaltung übergeben!" & ControlChars.Cr & _
                         "Soll sie trotzdem zurückstellt werden?", MsgBoxStyle.YesNo, "SIEMI Sicherheitsabfrage") = MsgBoxResult.No Then
+                    myConnection.Close()
                     Exit Sub
                 End If
             End If
@@ -306,6 +312,7 @@ Public Class FrmFakturenZurueckstellen
                 End With
             Catch ex As DataException
                 MsgBox("Fehler beim Lesen der RapporteId: " & ex.Message)
+                myConnection.Close()
                 Exit Sub
             End Try
 
@@ -316,6 +323,9 @@ Public Class FrmFakturenZurueckstellen
 
             ' Rows must be read before this loop, because the reset clears FakturenNummer and the
             ' rows could no longer be found by invoice number.
+            Dim myTransaction As SqlClient.SqlTransaction = myConnection.BeginTransaction()
+            myCommand.Transaction = myTransaction
+            Try
             For i = 0 To UBound(intRapporteId) - 1
                 boolDeleteLeistung = True
                 intDeleteRapporteId = intRapporteId(i)
@@ -353,6 +363,7 @@ Public Class FrmFakturenZurueckstellen
                         End With
                     Catch ex As DataException
                         MsgBox("Fehler beim Löschen der Leistung: " & ex.Message)
+                        myConnection.Close()
                         Exit Sub
                     End Try
                 Else
@@ -376,10 +387,17 @@ Public Class FrmFakturenZurueckstellen
                         End With
                     Catch ex As DataException
                         MsgBox("Fehler beim Zurücksetzen der Leistung: " & ex.Message)
+                        myConnection.Close()
                         Exit Sub
                     End Try
                 End If
             Next
+            myTransaction.Commit()
+            Catch
+                myConnection.Close()
+                Throw
+            End Try
+            myCommand.Transaction = Nothing
 
             ' Löschen der Fakturen-Anhang
             Dim strAnhangDatenId As String
@@ -417,6 +435,7 @@ Public Class FrmFakturenZurueckstellen
                     End With
                 Catch ex As DataException
                     MsgBox("Fehler beim Löschen des Anhngs der Rechnung: " & ex.Message)
+                    myConnection.Close()
                     Exit Sub
                 End Try
 
@@ -439,16 +458,15 @@ Public Class FrmFakturenZurueckstellen
                 End With
             Catch ex As DataException
                 MsgBox("Fehler beim Löschen der Rechnung: " & ex.Message)
+                myConnection.Close()
                 Exit Sub
             End Try
 
+            myConnection.Close()
+
             If boolRueckstellen = False And boolRueckstellenFalsch = False Then
-                ' UBound(intRapporteId) equals the number of service rows processed.
-                If UBound(intRapporteId) > 1 Then
-                    MsgBox("Faktura wurde erfolgreich zurückgestellt!", MsgBoxStyle.Information, "SIEMI")
-                Else
-                    MsgBox("Fakturen wurden erfolgreich zurückgestellt!", MsgBoxStyle.Information, "SIEMI")
-                End If
+                ' One invoice is reversed per run, whatever the number of its service rows.
+                MsgBox("Faktura wurde erfolgreich zurückgestellt!", MsgBoxStyle.Information, "SIEMI")
             End If
 
             ' The list is reloaded so the reversed number disappears from it.
@@ -533,9 +551,9 @@ Public Class FrmFakturenZurueckstellen
 
         Catch ex As DataException
             MsgBox(ex.Message)
+        Finally
+            myConnection.Close()
         End Try
-
-        myConnection.Close()
 
         ' When the number has no project in the current firm, the selection is cleared.
         If LblProjekt.Text.Trim.Length = 0 Then
@@ -594,9 +612,9 @@ Public Class FrmFakturenZurueckstellen
 
         Catch ex As DataException
             MsgBox(ex.Message, MsgBoxStyle.Critical)
+        Finally
+            myConnection.Close()
         End Try
-
-        myConnection.Close()
 
         ' This check uses LblProjekt as set by ProjektAnzeigen, so ProjektAnzeigen must run before
         ' this method.
@@ -762,7 +780,8 @@ Public Class FrmFakturenZurueckstellen
         End If
 
         If Not IsNothing(ctrl.Parent) Then
-            _iForm = Me.GetMIDParent(ctrl.Parent)
+            Dim _iParent As branevo.SIEMI2023.Common.IFormAction = Me.GetMIDParent(ctrl.Parent)
+            If Not IsNothing(_iParent) Then _iForm = _iParent
         End If
 
         Return _iForm
