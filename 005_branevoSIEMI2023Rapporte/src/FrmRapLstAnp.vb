@@ -111,6 +111,7 @@ Public Class FrmRapLstAnp
             End If
         Catch myException As SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & myException.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            SqlConnection1.Close()
         End Try
     End Sub
 
@@ -149,6 +150,8 @@ Public Class FrmRapLstAnp
             CmbBisPro.SelectedIndex = CmbBisPro.Items.Count - 1
             CmbBisProNr.SelectedIndex = CmbBisProNr.Items.Count - 1
         Catch myException As SqlException
+            MsgBox("Fehler beim Einlesen der Projekte: " & myException.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            SqlConnection1.Close()
         End Try
     End Sub
 
@@ -223,7 +226,7 @@ Public Class FrmRapLstAnp
                     ' shows as "000000 - ", whose first six characters give 0.
                     myValue = "000000 - "
                 Else
-                    myValue = myDataReader.GetInt32(0) & " - "
+                    myValue = myDataReader.GetInt32(0).ToString("000000") & " - "
                 End If
                 If Not myDataReader.IsDBNull(1) Then
                     myValue = myValue & myDataReader.GetString(1)
@@ -281,7 +284,7 @@ Public Class FrmRapLstAnp
                 Cursor.Current = Cursors.AppStarting
 
                 ' Database-Connection erstellen
-                Dim myConnection As New SqlConnection With {.ConnectionString = myConnectionString}
+                Using myConnection As New SqlConnection With {.ConnectionString = myConnectionString}
                 ' Connection öffnen
                 myConnection.Open()
                 ' Command-Objekt erstellen
@@ -290,7 +293,7 @@ Public Class FrmRapLstAnp
                 mySQLstring = "SELECT MitarbeiterId FROM mMitarbeiter "
                 ' Kurzzeichen bounds are compared as strings in the database's sort order, the
                 ' same order the employee combos were filled in.
-                mySQLstring &= " WHERE Kurzzeichen >= @vonMit AND Kurzzeichen <= @bisMit "
+                mySQLstring &= " WHERE Kurzzeichen >= @vonMit AND Kurzzeichen <= @bisMit AND FirmaId = @FirmaId "
                 Dim myDataReader As SqlDataReader
                 Dim myMitarbeiter, myProjekte, myleistungen As String
                 Try
@@ -298,6 +301,7 @@ Public Class FrmRapLstAnp
                     myCommand.Connection = myConnection
                     myCommand.Parameters.Add("@vonMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbVonMit.Text.Trim
                     myCommand.Parameters.Add("@bisMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbBisMit.Text.Trim
+                    myCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                     myCommand.CommandType = CommandType.Text
                     myDataReader = myCommand.ExecuteReader()
                     myMitarbeiter = ""
@@ -323,9 +327,9 @@ Public Class FrmRapLstAnp
                 ' Same condition as in the confirmation text; it decides which column the project
                 ' range compares.
                 If LblVonProNr.ForeColor = Color.FromArgb(myArrColorMarkierung3(0), myArrColorMarkierung3(1), myArrColorMarkierung3(2), myArrColorMarkierung3(3)) And CmbVonProNr.Text.Trim.Length > 0 And CmbBisProNr.Text.Trim.Length > 0 Then
-                    mySQLstring &= " WHERE ProjekteNummer >= @vonProNr AND ProjekteNummer <= @bisProNr "
+                    mySQLstring &= " WHERE ProjekteNummer >= @vonProNr AND ProjekteNummer <= @bisProNr AND FirmaId = @FirmaId "
                 Else
-                    mySQLstring &= " WHERE ProjekteCode >= @vonPro AND ProjekteCode <= @bisPro "
+                    mySQLstring &= " WHERE ProjekteCode >= @vonPro AND ProjekteCode <= @bisPro AND FirmaId = @FirmaId "
                 End If
                 Try
                     myCommand.CommandText = mySQLstring
@@ -375,9 +379,9 @@ Public Class FrmRapLstAnp
                 ' Accepts the service code bounds in either order: von 500 and bis 100 gives a
                 ' range from 100 to 500. With equal bounds the else branch matches just that code.
                 If myVonLst < myBisIst Then
-                    mySQLstring &= " WHERE LeistungenCode >= @vonLst  AND LeistungenCode <= @bisLst "
+                    mySQLstring &= " WHERE LeistungenCode >= @vonLst  AND LeistungenCode <= @bisLst AND FirmaId = @FirmaId "
                 Else
-                    mySQLstring &= " WHERE LeistungenCode >= @bisLst AND LeistungenCode <= @vonLst "
+                    mySQLstring &= " WHERE LeistungenCode >= @bisLst AND LeistungenCode <= @vonLst AND FirmaId = @FirmaId "
                 End If
                 Try
                     myCommand.CommandText = mySQLstring
@@ -483,10 +487,9 @@ Public Class FrmRapLstAnp
                                 myCommand.CommandText = myStr
                                 myCommand.Connection = myConnection
                                 myCommand.CommandType = CommandType.Text
-                                ' The parameter names carry the loop index because this command's
-                                ' parameter collection is never cleared. The parameters of every
-                                ' earlier query and the three added on each pass all stay on it,
-                                ' and a repeated name would be declared twice.
+                                ' The parameter collection is cleared on each pass, so only the
+                                ' three parameters of this statement are sent with it.
+                                myCommand.Parameters.Clear()
                                 myCommand.Parameters.Add("@UpdatedBy" & I, SqlDbType.Int, 4, "UpdatedBy").Value = gUserId
                                 myCommand.Parameters.Add("@UpdatedDate" & I, SqlDbType.SmallDateTime, 4, "UpdatedDate").Value = myIntDatum
                                 myCommand.Parameters.Add("@LeistungenFaktor" & I, SqlDbType.Float, 8, "LeistungenFaktor").Value = FncRemoveFormatControl(TxtFaktorNeu.Text)
@@ -509,6 +512,7 @@ Public Class FrmRapLstAnp
                     MsgBox("Keine Daten zu den gewählten Kriterien vorhanden!", MsgBoxStyle.Information, "SIEMI Fehlermeldung!")
                     Exit Sub
                 End If
+                End Using
             End If
         End If
     End Sub
