@@ -116,6 +116,8 @@ Public Class FrmRapLstCodeAnp
 
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " + ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+        Finally
+            SqlConnection1.Close()
         End Try
     End Sub
 
@@ -144,7 +146,9 @@ Public Class FrmRapLstCodeAnp
             Me.CmbBisProNr.SelectedIndex = CmbBisProNr.Items.Count - 1
 
         Catch ex As SqlException
-
+            MsgBox("Fehler beim Einlesen der Projekte: " + ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+        Finally
+            SqlConnection1.Close()
         End Try
     End Sub
 
@@ -295,12 +299,13 @@ Public Class FrmRapLstCodeAnp
             SqlConnection1 = New SqlConnection
             SqlConnection1.ConnectionString = myConnectionString
             SqlConnection1.Open()
+            Try
             SqlCommand1 = New SqlCommand
             '-----------------------------------------------------
             liste = "SELECT MitarbeiterId FROM mMitarbeiter "
             ' Kurzzeichen is compared as text, so the range is lexical and inclusive: "AB" to "B"
             ' includes "AZ".
-            liste += " WHERE Kurzzeichen >= @vonMit AND Kurzzeichen <= @bisMit "
+            liste += " WHERE FirmaId = @FirmaId AND Kurzzeichen >= @vonMit AND Kurzzeichen <= @bisMit "
             Try
                 SqlCommand1.CommandText = liste
                 SqlCommand1.Connection = SqlConnection1
@@ -308,6 +313,7 @@ Public Class FrmRapLstCodeAnp
                 ' The size of 6 matches the MaxLength of the employee combos.
                 SqlCommand1.Parameters.Add("@vonMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbVonMit.Text.Trim
                 SqlCommand1.Parameters.Add("@bisMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbBisMit.Text.Trim
+                SqlCommand1.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                 sqlReader = SqlCommand1.ExecuteReader()
                 MitLst = ""
                 While sqlReader.Read()
@@ -326,9 +332,9 @@ Public Class FrmRapLstCodeAnp
             liste = "SELECT ProjekteId FROM mProjekte "
             If LblVonProNr.ForeColor = System.Drawing.Color.FromArgb(myArrColorMarkierung3(0), myArrColorMarkierung3(1), myArrColorMarkierung3(2), myArrColorMarkierung3(3)) And CmbVonProNr.Text.Trim.Length > 0 And CmbBisProNr.Text.Trim.Length > 0 Then
                 ' ProjekteNummer is compared as text, so "100" sorts between "10" and "20".
-                liste += " WHERE ProjekteNummer >= @vonProNr AND ProjekteNummer <= @bisProNr "
+                liste += " WHERE FirmaId = @FirmaId AND ProjekteNummer >= @vonProNr AND ProjekteNummer <= @bisProNr "
             Else
-                liste += " WHERE ProjekteCode >= @vonPro AND ProjekteCode <= @bisPro "
+                liste += " WHERE FirmaId = @FirmaId AND ProjekteCode >= @vonPro AND ProjekteCode <= @bisPro "
             End If
             Try
                 SqlCommand1.CommandText = liste
@@ -355,8 +361,8 @@ Public Class FrmRapLstCodeAnp
             End Try
             '----------------------------------------------------------------------
             ' von Code Id sowie nach Code Id herauslesen
-            VonLst = CInt(Strings.Left(CmbVonLst.Text, 6))
-            BisLst = CInt(Strings.Left(CmbNachLst.Text, 6))
+            VonLst = CInt(Strings.Split(CmbVonLst.Text, " - ")(0).Trim)
+            BisLst = CInt(Strings.Split(CmbNachLst.Text, " - ")(0).Trim)
 
             VonLstId = branevo.SIEMI2023.Common.ModuleTools.LeistungenIdLesen(VonLst)
             BisLstId = branevo.SIEMI2023.Common.ModuleTools.LeistungenIdLesen(BisLst)
@@ -445,6 +451,9 @@ Public Class FrmRapLstCodeAnp
                 ' resolved to an id.
                 MsgBox("Keine Daten zu den gewählten Kriterien vorhanden!", MsgBoxStyle.Information, "SIEMI Fehlermeldung!")
             End If
+            Finally
+                SqlConnection1.Close()
+            End Try
         End If
 
     End Sub
@@ -841,6 +850,7 @@ Public Class FrmRapLstCodeAnp
         Dim pro As Integer
         Dim index As Integer
         ' Neue Projekte Id suchen
+        If CmbVonProNr.SelectedItem Is Nothing Then Exit Sub
         pro = CmbVonProNr.SelectedItem.DataValue
         index = 0
         ' The loop ends only on a match. Both combos are bound to DsVonProjekt1, so the id chosen
@@ -856,6 +866,7 @@ Public Class FrmRapLstCodeAnp
         Dim pro As Integer
         Dim index As Integer
         ' Neue Projekte Id suchen
+        If CmbVonPro.SelectedItem Is Nothing Then Exit Sub
         pro = CmbVonPro.SelectedItem.DataValue
         index = 0
         Do While CmbVonProNr.Items(index).DataValue <> pro
@@ -869,6 +880,7 @@ Public Class FrmRapLstCodeAnp
         Dim pro As Integer
         Dim index As Integer
         ' Neue Projekte Id suchen
+        If CmbBisProNr.SelectedItem Is Nothing Then Exit Sub
         pro = CmbBisProNr.SelectedItem.DataValue
         index = 0
         ' Both "bis" combos are bound to DsBisProjekt1, so the id searched for is present here.
@@ -883,6 +895,7 @@ Public Class FrmRapLstCodeAnp
         Dim pro As Integer
         Dim index As Integer
         ' Neue Projekte Id suchen
+        If CmbBisPro.SelectedItem Is Nothing Then Exit Sub
         pro = CmbBisPro.SelectedItem.DataValue
         index = 0
         Do While CmbBisProNr.Items(index).DataValue <> pro
