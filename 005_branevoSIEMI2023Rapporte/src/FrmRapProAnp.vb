@@ -83,6 +83,8 @@ Public Class FrmRapProAnp
             End If
         Catch ex As SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+        Finally
+            SqlConnection1.Close()
         End Try
     End Sub
 
@@ -108,6 +110,7 @@ Public Class FrmRapProAnp
                 CmbNachProNr.SelectedIndex = 0
             End If
         Catch ex As SqlClient.SqlException
+            MsgBox("Fehler beim Einlesen der Projekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
         End Try
     End Sub
 
@@ -234,7 +237,7 @@ Public Class FrmRapProAnp
                 '______________________________________________________________________________
 
                 'Connection zur Datenbank öffnen.
-                Dim mySqlConn As New SqlClient.SqlConnection
+                Using mySqlConn As New SqlClient.SqlConnection
                 mySqlConn.ConnectionString = myConnectionString
                 mySqlConn.Open()
                 Dim vonProId As Integer = ProjekteIdLesen(CmbVonPro.Text, False)
@@ -288,12 +291,12 @@ Public Class FrmRapProAnp
                 ' in PopulateLeistungen. A list with nothing selected yields code 0.
                 Dim vonLstCd, bisLstCd As Integer
                 If CmbVonLst.SelectedIndex >= 0 Then
-                    vonLstCd = CInt(Strings.Left(CmbVonLst.Text, 6))
+                    vonLstCd = CInt(Strings.Left(CmbVonLst.Text, 6).Split("-"c)(0))
                 Else
                     vonLstCd = 0
                 End If
                 If CmbBisLst.SelectedIndex >= 0 Then
-                    bisLstCd = CInt(Strings.Left(CmbBisLst.Text, 6))
+                    bisLstCd = CInt(Strings.Left(CmbBisLst.Text, 6).Split("-"c)(0))
                 Else
                     bisLstCd = 0
                 End If
@@ -421,6 +424,7 @@ Public Class FrmRapProAnp
                         MsgBox("Keine Rapporte mit diesen Kriterien vorhanden!", MsgBoxStyle.Information, "SIEMI")
                     End If
                 End If
+                End Using
             Else
                 ' Shown when the first question is answered No.
                 MsgBox("Keine Daten zu den gewählten Kriterien vorhanden!", MsgBoxStyle.Information, "SIEMI Fehlermeldung!")
@@ -552,7 +556,7 @@ Public Class FrmRapProAnp
         If CmbNachProNr.Text.Length > 0 Then
             If CmbNachProNr.SelectedIndex < 0 Then
                 MsgBox("Bis " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-                CmbNachProNr.SelectedIndex = CmbNachProNr.SelectedIndex
+                CmbNachProNr.SelectedIndex = CmbVonProNr.SelectedIndex
             Else
                 CmbNachProNr.Text = CmbNachProNr.Items(CmbNachProNr.SelectedIndex).DisplayText
                 CmbNachProNr.Refresh()
@@ -827,6 +831,7 @@ Public Class FrmRapProAnp
     ''' </summary>
     Private Sub SetVonProjekteCodeItem()
         'Sub kann ohne Err.Handl. bleiben, da nur Focusänderung zum gleichen Item 
+        If CmbVonProNr.SelectedItem Is Nothing Then Exit Sub
         Dim intValue As Integer = CmbVonProNr.SelectedItem.DataValue
         Dim intIndex As Integer = 0
         While CmbVonPro.Items(intIndex).DataValue <> intValue
@@ -837,6 +842,7 @@ Public Class FrmRapProAnp
 
     Private Sub SetVonProjekteNummerItem()
         'Sub kann ohne Err.Handl. bleiben, da nur Focusänderung zum gleichen Item 
+        If CmbVonPro.SelectedItem Is Nothing Then Exit Sub
         Dim intValue As Integer = CmbVonPro.SelectedItem.DataValue
         Dim intIndex As Integer = 0
         While CmbVonProNr.Items(intIndex).DataValue <> intValue
@@ -847,6 +853,7 @@ Public Class FrmRapProAnp
 
     Private Sub SetbisProjekteCodeItem()
         'Sub kann ohne Err.Handl. bleiben, da nur Focusänderung zum gleichen Item 
+        If CmbNachProNr.SelectedItem Is Nothing Then Exit Sub
         Dim intValue As Integer = CmbNachProNr.SelectedItem.DataValue
         Dim intIndex As Integer = 0
         While CmbNachPro.Items(intIndex).DataValue <> intValue
@@ -857,6 +864,7 @@ Public Class FrmRapProAnp
 
     Private Sub SetBisProjekteNummerItem()
         'Sub kann ohne Err.Handl. bleiben, da nur Focusänderung zum gleichen Item 
+        If CmbNachPro.SelectedItem Is Nothing Then Exit Sub
         Dim intValue As Integer = CmbNachPro.SelectedItem.DataValue
         Dim intIndex As Integer = 0
         While CmbNachProNr.Items(intIndex).DataValue <> intValue
