@@ -135,6 +135,7 @@ Public Class FrmRapporteAuswahlKopieren
 
                     myconnection.ConnectionString = myConnectionString
                     myconnection.Open()
+                    Try
                     myCommand.Connection = myconnection
                     myCommand.CommandText = strSql
                     myCommand.Parameters.Add("@RapporteId1", SqlDbType.Int, 4, "RapporteId").Value = gRapporteIdF
@@ -265,6 +266,8 @@ Public Class FrmRapporteAuswahlKopieren
                             dtmRapporteDatum = CDate(strField)
                         Catch Exc As FormatException
                             MsgBox("Fehler beim Bestimmen des neuen Rapportdatums, Jahr nicht angepasst! " & Exc.Message, MsgBoxStyle.Critical, "SIEMI")
+                        Catch Exc As InvalidCastException
+                            MsgBox("Fehler beim Bestimmen des neuen Rapportdatums, Jahr nicht angepasst! " & Exc.Message, MsgBoxStyle.Critical, "SIEMI")
                         End Try
                     End If
                     ' Days are added after the year shift, and negative values go backwards. For
@@ -388,8 +391,10 @@ Public Class FrmRapporteAuswahlKopieren
                             blnNotDeleted = True
                         End If
                     End If
+                    Finally
                     myconnection.Close()
                     myconnection.Dispose()
+                    End Try
                 Next
             End If
 
