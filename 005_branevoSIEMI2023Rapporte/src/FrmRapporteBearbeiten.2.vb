@@ -24,9 +24,8 @@ Partial Public Class FrmRapporteBearbeiten
         Dim strSoftware As String = gSoftware
         Dim strPfadReg As String = gPfadReg
 
-        ' This handler stays in force for the rest of Load, so a runtime error anywhere later in
-        ' this procedure also jumps to FehlerLabel, resets the preferences to False and continues
-        ' from that point.
+        ' This handler covers only the reading of the preferences below. A runtime error there
+        ' jumps to FehlerLabel, resets the preferences to False and continues from that point.
         On Error GoTo FehlerLabel
 
         ' When the RapportUebersicht key is not found for SIEMI2023, the preferences are read
@@ -46,6 +45,7 @@ Partial Public Class FrmRapporteBearbeiten
             gTabAnsNr = rkRegistry.GetValue("TabulatorAnsNr")
             gTabAnsBet = rkRegistry.GetValue("TabulatorAnsBet")
             gTabLstBez = rkRegistry.GetValue("TabulatorLstBez")
+            rkRegistry.Close()
         Else
 FehlerLabel:
             gZeitAusEin = False
@@ -57,6 +57,7 @@ FehlerLabel:
             gTabAnsBet = False
             gTabLstBez = False
         End If
+        On Error GoTo 0
 
         bolChange = False
         bolStop = False
@@ -232,7 +233,7 @@ FehlerLabel:
                 If CmbLeistungsCode.Text.Trim.Length > 0 Then
                     ' The service text is built in DatenLesen as code & " - " & name, so its first
                     ' six characters are the code, e.g. "400100 - ..." gives 400100. A non-numeric
-                    ' prefix raises a cast error, which goes to the On Error handler.
+                    ' prefix raises a cast error.
                     Dim intCode As Integer = Strings.Left(CmbLeistungsCode.Text, 6)
                     If Not bolFakturiert Then
                         ' Codes 400000 to 699999 allow a foreign-currency amount and currency.
@@ -300,6 +301,7 @@ FehlerLabel:
         rkRegistry.SetValue("TabulatorAnsNr", gTabAnsNr)
         rkRegistry.SetValue("TabulatorAnsBet", gTabAnsBet)
         rkRegistry.SetValue("TabulatorLstBez", gTabLstBez)
+        rkRegistry.Close()
     End Sub
 
     ''' <summary>
@@ -418,7 +420,7 @@ FehlerLabel:
                     ' Hours and minutes are split only for time-type codes (below 400000 or 900000
                     ' and up) and only when the hours/minutes menu is checked. Example: 7.75 gives
                     ' 7 h and Round(0.75 * 60) = 45 min.
-                    If (dtrRappDaten.GetInt32(8) < 400000 Or dtrRappDaten.GetInt32(8) >= 900000) AndAlso MnuZeitStdMin.Checked Then
+                    If (dtrRappDaten.IsDBNull(8) OrElse dtrRappDaten.GetInt32(8) < 400000 OrElse dtrRappDaten.GetInt32(8) >= 900000) AndAlso MnuZeitStdMin.Checked Then
                         UneStunden.Text = Math.Floor(dtrRappDaten.GetDouble(3))
                         UneMinuten.Text = Math.Round((dtrRappDaten.GetDouble(3) - CInt(UneStunden.Text)) * 60, 0)
                     End If
