@@ -189,6 +189,7 @@ Partial Public Class FrmRapporteBearbeiten
         Dim sngAnzahl As Double
         Dim sngProAnzahl As Double
         Dim sngRabatt As Double
+        Dim bolGespeichert As Boolean = True
 
         ' Taken as text in the current culture and handed to the DateTime parameters as that
         ' string.
@@ -305,6 +306,7 @@ Partial Public Class FrmRapporteBearbeiten
                 Catch excep As SqlException
 
                     MsgBox("Fehler beim Updaten der Leistung: " & excep.Message, MsgBoxStyle.Critical, "SIEMI")
+                    bolGespeichert = False
                 End Try
 
                 sqlCmdT.Dispose()
@@ -357,15 +359,22 @@ Partial Public Class FrmRapporteBearbeiten
                 Catch excep As SqlException
 
                     MsgBox("Fehler beim Speichern der neuen Leistung: " & excep.Message, MsgBoxStyle.Critical, "SIEMI")
+                    bolGespeichert = False
                 End Try
                 sqlCmdT.Dispose()
                 sqlConnectionSIEMI.Close()
             End If
 
-            ' Also reached after a caught SqlException, so an OK result does not prove the row was
-            ' written.
-            BtnSpeichern.Enabled = False
-            DialogResult = Windows.Forms.DialogResult.OK
+            ' After a caught SqlException the result is None, so the form stays open and OK is
+            ' returned only when the row was written.
+            If bolGespeichert Then
+
+                BtnSpeichern.Enabled = False
+                DialogResult = Windows.Forms.DialogResult.OK
+            Else
+
+                DialogResult = Windows.Forms.DialogResult.None
+            End If
 
         Else
             bolStop = True
@@ -491,11 +500,11 @@ Partial Public Class FrmRapporteBearbeiten
 
         If CmbProjekteNummer.Text.Trim.Length > 0 Then
 
-            PopulateLeistungen()
-
             ' The code combo is filled from the chosen number. The remaining steps read the
             ' project from this code.
             CmbProjekteCode.Text = branevo.SIEMI2023.Common.ModuleTools.ProjekteCodeLesen(CmbProjekteNummer.Text.Trim)
+
+            PopulateLeistungen()
 
             ProjekteStdAns_Nr_Lesen(CmbProjekteCode.Text.Trim)
             If MnuProInfoAusEin.Checked Then
