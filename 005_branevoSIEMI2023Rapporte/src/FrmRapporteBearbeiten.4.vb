@@ -67,11 +67,11 @@ Partial Public Class FrmRapporteBearbeiten
         'UPGRADE_WARNING: Die Eigenschaft CmbAnsatzNr.Text hat eine neue Verhaltensweise. Klicken Sie hier, um weitere Informationen zu erhalten: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
         Dim iAnsNr As Short
 
-        ' When the conversion raises a FormatException, the number falls back to 1 and the field
+        ' When the conversion raises an InvalidCastException, the number falls back to 1 and the field
         ' is reset to match.
         Try
             iAnsNr = CInt(Me.CmbAnsatzNr.Text)
-        Catch ex As FormatException
+        Catch ex As InvalidCastException
             ' Eingabe ist eine Character-Variable --> Ansatznummer auf 1 setzen
             'UPGRADE_WARNING: Das Standardattribut der Steuerelemente wurde aktualisiert. Klicken Sie hier, um weitere Informationen zu erhalten: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="265E36E7-77DC-44A9-8625-5499CB186316"'
             Me.CmbAnsatzNr.Text = "1"
