@@ -649,7 +649,7 @@ Partial Public Class FrmRapporteBearbeiten
                     UneMinuten.Value = Math.Round(((dblStunden - UneStunden.Value) * 60), 0)
                 End If
 
-            Catch mySendException As FormatException
+            Catch mySendException As Exception When TypeOf mySendException Is FormatException OrElse TypeOf mySendException Is InvalidCastException
                 MsgBox("Bitte gültige Zeit erfassen!", MsgBoxStyle.Exclamation, "SIEMI")
                 Exit Sub
             End Try
