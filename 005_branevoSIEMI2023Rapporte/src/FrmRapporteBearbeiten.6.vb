@@ -84,7 +84,7 @@ Partial Public Class FrmRapporteBearbeiten
 		System.Windows.Forms.Cursor.Current = Cursors.Default
 		If FrmKon.ShowDialog(Me)= Windows.Forms.DialogResult.OK Then
 			strInLeistg = TextKonserveLesen(FrmKon.strTextKonserve)
-			If strInLeistg > "<Jahr>" Then 
+			If InStr(strInLeistg,"<Jahr>") > 0 Then 
 				' Every occurrence of <Jahr> is replaced by the current year.
 				strInLeistg = Replace(strInLeistg,"<Jahr>",Year(Today),1,-1)
 			End If
@@ -442,6 +442,8 @@ Partial Public Class FrmRapporteBearbeiten
 						dblNummer = Math.Round((dblNummer * 100),0)/100
 						UneAnzahl.Value=dblNummer
 					Catch ex As System.FormatException
+						MsgBox("Fehler beim Berechnen von Anzahl in Leitwährung: "& ex.Message,MsgBoxStyle.ApplicationModal+MsgBoxStyle.Critical, "SIEMI")
+					Catch ex As System.InvalidCastException
 						MsgBox("Fehler beim Berechnen von Anzahl in Leitwährung: "& ex.Message,MsgBoxStyle.ApplicationModal+MsgBoxStyle.Critical, "SIEMI")
 					End Try
 				End If
