@@ -38,7 +38,8 @@ Partial Public Class FrmRapporteBearbeiten
             frmMID = CType(ctrl, IFormAction)
         End If
         If ctrl.Parent IsNot Nothing Then
-            frmMID = GetMIDParent(ctrl.Parent)
+            Dim frmParent As IFormAction = GetMIDParent(ctrl.Parent)
+            If frmParent IsNot Nothing Then frmMID = frmParent
         End If
         Return frmMID
 
@@ -125,7 +126,7 @@ Partial Public Class FrmRapporteBearbeiten
                 CmbProjekteNummer.SelectedItem = CmbProjekteNummer.Items(intI)
             End If
         Else
-            CmbProjekteCode.SelectedItem = CmbProjekteCode.Items(0)
+            CmbProjekteNummer.SelectedItem = CmbProjekteNummer.Items(0)
         End If
 
     End Sub
