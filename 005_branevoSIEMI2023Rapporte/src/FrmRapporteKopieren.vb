@@ -198,7 +198,7 @@ Public Class FrmRapporteKopieren
           If Not myDataReader.IsDBNull(0) Then
             ReDim Preserve intRapporteIds(intLeistCount + 1)
             intRapporteIds(intLeistCount) = myDataReader.GetValue(0)
-            ' This builds the id list for the later DELETE, for example "12,15,20". The trailing
+            ' This builds the id list of the source entries, for example "12,15,20". The trailing
             ' comma is cut off below, and only when at least one id was read.
             strRapportIds = strRapportIds & CType(myDataReader.GetValue(0), String) & ","
             intLeistCount += 1
@@ -207,6 +207,10 @@ Public Class FrmRapporteKopieren
         If strRapportIds.Trim.Length > 0 Then strRapportIds = Strings.Left(strRapportIds, strRapportIds.Length - 1)
       Catch myException As SqlException
         MsgBox("Fehler beim Lesen der Leistungen (RapporteId): " & myException.Message, MsgBoxStyle.Critical, "SIEMI")
+        myDataReader.Close()
+        myConnection1.Close()
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+        Exit Sub
       End Try
       myDataReader.Close()
       myCommand1.Dispose()
@@ -216,6 +220,7 @@ Public Class FrmRapporteKopieren
         ' The same command object is reused on every pass, and its Parameters collection is never
         ' cleared. Each parameter name therefore carries the loop index, for example @RapporteId0,
         ' @RapporteId1, so that no name is added twice.
+        strRapportIds = ""
         For intRapornCount = 0 To intLeistCount - 1
           strSql = "SELECT RapporteDatum, ProjekteId, AnsatzNummer, AnsatzBetrag, LeistungenId, LeistungenFlag, LeistungenFaktor, Jahr, Anzahl, AnzahlFW, WaehrungId, WaehrungFaktor, Kommentar, ZeitIn, ZeitOut, MWSTId, FakturenArt, MitarbeiterId, ProAnzahl, Rabatt, Bemerkung "
           strSql &= " FROM mRapporte "
@@ -372,6 +377,8 @@ Public Class FrmRapporteKopieren
             Loop
           Catch myException As SqlException
             MsgBox("Fehler beim Lesen der Leistung: " & myException.Message, MsgBoxStyle.Critical, "SIEMI")
+            myDataReader.Close()
+            Continue For
           End Try
           myDataReader.Close()
 
@@ -387,6 +394,8 @@ Public Class FrmRapporteKopieren
             ' A date that does not exist in the new year stops the whole run, for example 29.2
             ' with year 2025. Copies already inserted stay, and no deletion happens.
             MsgBox("Fehler beim Bestimmen des neuen Rapportdatums: " & myException.Message, MsgBoxStyle.Critical, "SIEMI")
+            myConnection1.Close()
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             Exit Sub
           End Try
 
@@ -457,6 +466,7 @@ Public Class FrmRapporteKopieren
             Else
               AnhangKopieren(intRapporteIds(intRapornCount), b, "R")
             End If
+            strRapportIds = strRapportIds & CType(intRapporteIds(intRapornCount), String) & ","
           Catch myException As SqlException
             MsgBox("Fehler beim Speichern der neuen Leistung: " & myException.Message, MsgBoxStyle.Critical, "SIEMI")
           End Try
@@ -468,14 +478,16 @@ Public Class FrmRapporteKopieren
 
 
         Next intRapornCount
+        If strRapportIds.Length > 0 Then strRapportIds = Strings.Left(strRapportIds, strRapportIds.Length - 1)
 
         ' This message is shown after the loop even when single entries failed and were only
         ' reported.
         MsgBox("Die Rapporte wurden erfolgreich kopiert!", MsgBoxStyle.Information, "SIEMI")
 
-        ' The deletion runs once, after all copies. It matches only chrFaktArt1, so with Rapporte
-        ' as source, entries of type "1" are copied but not deleted.
-        If CbRapVonDel.Checked Then
+        ' The deletion runs once, after all copies, over the entries that were copied. It matches
+        ' only chrFaktArt1, so with Rapporte as source, invoiced entries of type "1" are copied but
+        ' not deleted.
+        If CbRapVonDel.Checked AndAlso strRapportIds.Length > 0 Then
           strSql = "DELETE FROM mRapporte "
           ' The list holds only integers read from RapporteId.
           strSql &= " WHERE RapporteId in (" & strRapportIds & ") "
