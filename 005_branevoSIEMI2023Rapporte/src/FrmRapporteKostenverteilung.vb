@@ -52,6 +52,7 @@ Public Class FrmRapporteKostenverteilung
             intHeight = myReg.GetValue("Height")
             intWindowState = myReg.GetValue("WindowState")
             TxtVerzDateiImport.Text = myReg.GetValue("Datei")
+            myReg.Close()
             myReg = Nothing
             GoTo L1
         End If
@@ -130,6 +131,7 @@ L1:
         End If
         ' The path is saved so the next opening prefills it.
         regPos.SetValue("Datei", TxtVerzDateiImport.Text)
+        regPos.Close()
 
     End Sub
     Private Sub BtnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnQuit.Click
@@ -209,6 +211,7 @@ L1:
         'Get the default encoding.
         enc = System.Text.Encoding.Default
         sr = New StreamReader(strDatei, enc)
+        Try
         strDateiText = sr.ReadLine()
 
 
@@ -241,9 +244,9 @@ L1:
                 ' Each target group takes intSpalten fields. The +1 lets a line whose last group
                 ' lacks its trailing separator still count in full. Example: 11 fields give (11 +
                 ' 1) / 4 = 3 groups, with group 0 as the source and groups 1 and 2 as the targets.
-                ' The division yields a Double, which is rounded when assigned to the Integer, so
-                ' 12 fields give 3.25 and thus 3.
-                Anzahl = (intAZ + 1) / intSpalten
+                ' The integer division drops the remainder, so 12 fields give 13 \ 4 = 3, and an
+                ' incomplete last group does not count.
+                Anzahl = (intAZ + 1) \ intSpalten
 
                 Erase intProjekteId
                 Erase intLeistungenId
@@ -391,6 +394,8 @@ L1:
                                             dblSum = dblSum + dblAnzahl
                                             If RapportSchreiben(intProId, intLstId, intMitId, dblAnzahl, dblLohnStd, intAnsatzNr, dblProAnzahl, dblRabatt, strDateiTextZeile1, strTextZeile2) = True Then
                                                 intZaehlSpesen = intZaehlSpesen + 1
+                                            Else
+                                                bolVerteilungOK = False
                                             End If
                                         End If
 
@@ -400,7 +405,9 @@ L1:
                             Next i
                             ' Marking sets FakturenArt 1, so a second run over the same file and
                             ' period finds a source sum of 0 and posts nothing for this line.
-                            dblBetrag = Verteilung_Summe_Del_Back(intProjekteId(0), intLstCode, True, False)
+                            If bolVerteilungOK = True Then
+                                dblBetrag = Verteilung_Summe_Del_Back(intProjekteId(0), intLstCode, True, False)
+                            End If
                         Else
                             RichTextBox1.Text &= ">> Summen für Kostenverteilung = 0, keine Verteilung vorgenommen!" & vbLf
                         End If
@@ -414,7 +421,9 @@ L1:
             End If
 
         Loop Until strDateiText Is Nothing
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
         RichTextBox1.Text &= vbLf & ">> Total " & intZaehlZeile & " Kostenträger verteilt." & vbLf
 
@@ -517,8 +526,9 @@ L1:
             End If
         Catch objDbEx As DataException
             MsgBox(objDbEx.Message, MsgBoxStyle.Critical, "SIEMI")
+        Finally
+            myConn.Close()
         End Try
-        myConn.Close()
         Return dblSumLeistung
     End Function
     ''' <summary>
