@@ -290,7 +290,7 @@ Partial Public Class FrmRapportePendenzenListe
         If Me.DataGridPendenzenMit.BindingContext(DataGridPendenzenMit.DataSource, DataGridPendenzenMit.DataMember).Count > 0 Then
             If DataGridPendenzenMit.Selected.Rows.Count > 0 Then
                 If Not IsNothing(DataGridPendenzenMit.ActiveRow) Then
-                    intSelectedRow = DataGridPendenzenMit.ActiveRow.Index
+                    intActiveRow = DataGridPendenzenMit.ActiveRow.Index
                 End If
             End If
         Else
@@ -403,11 +403,11 @@ Partial Public Class FrmRapportePendenzenListe
                PopulateDataGridPendenzenAbt()
                Try
                   ' Selects the row above the deleted one. Example: deleting row 3 selects row 2.
-                  ' Deleting row 0 of 5 gives -1, which wraps to 4, computed from the row count
-                  ' taken before the delete.
+                  ' Deleting row 0 of 5 gives -1, which wraps to 3, computed from the row count
+                  ' of the rebuilt grid.
                   intActiveRow -= 1
                   If intActiveRow < 0 And intAnzahl > 1 Then
-                     intActiveRow = intAnzahl - 1
+                     intActiveRow = DataGridPendenzenAbt.Rows.Count - 1
                   End If
                   If intActiveRow >= 0 Then
                      DataGridPendenzenAbt.Rows(intActiveRow).Selected = True
