@@ -210,12 +210,12 @@ Partial Public Class FrmRapportePendenzenListe
                             ' The extension is the part after the last dot, e.g. "offerte.v2.pdf"
                             ' gives "pdf" and the copy is named Pendenz_42.pdf for task 42.
                             strTempOrig = Split(strAusFileName, ".")
-                            If strTempOrig.Length > 0 Then
+                            If strTempOrig.Length > 1 Then
                                 strAusFileExtension = strTempOrig(strTempOrig.Length - 1)
                             Else
                                 strAusFileExtension = ""
                             End If
-                            strDateiPfad = strBelegPfad & "Pendenz_" & intPendenzenListeId & "." & strAusFileExtension
+                            strDateiPfad = strBelegPfad & "Pendenz_" & intPendenzenListeId & If(strAusFileExtension.Length > 0, "." & strAusFileExtension, "")
                             If DateiKopieren(strAusFilePfad, intPendenzenListeId, strDateiPfad, "P") Then
                                 Process.Start(strDateiPfad)
                             End If
@@ -258,6 +258,9 @@ Partial Public Class FrmRapportePendenzenListe
                         End If
                     End If
                 End If
+            ElseIf Not blnFragen AndAlso gBelegeFileStream AndAlso File.Exists(strAusFilePfadNeu) Then
+                ' The records were deleted before the dialog, so the extracted file is written back.
+                SqlBlobWrite(strAusFilePfadNeu, intPendenzenListeId, "", "P")
             End If
         End If
 
