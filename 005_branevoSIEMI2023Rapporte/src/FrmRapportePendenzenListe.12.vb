@@ -344,9 +344,9 @@ Partial Public Class FrmRapportePendenzenListe
             If Me.TabControl1.SelectedIndex = 0 Then
                 Me.PopulateDataGridPendenzenMit()
                 ' REF: http://www.vbforums.com/showthread.php?163024-Determine-what-page-is-the-active-page-using-the-OnChange-event-of-the-Tabcontrol
-            ElseIf Me.TabControl1.SelectedIndex = 0 Then
+            ElseIf Me.TabControl1.SelectedIndex = 1 Then
                 Me.PopulateDataGridPendenzenPro()
-            ElseIf Me.TabControl1.SelectedIndex = 0 Then
+            ElseIf Me.TabControl1.SelectedIndex = 2 Then
                 Me.PopulateDataGridPendenzenAbt()
             Else
                 Me.PopulateDataGridPendenzenMit()
