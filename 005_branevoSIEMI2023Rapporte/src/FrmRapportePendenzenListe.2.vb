@@ -184,6 +184,7 @@ Partial Public Class FrmRapportePendenzenListe
 
             strSortPro = CStr(objRegistry.GetValue("SortPro", "pro"))
 
+            objRegistry.Close()
             objRegistry = Nothing
             ' Skips the defaults so the values just read are kept.
             GoTo Ende
@@ -245,6 +246,7 @@ RegAbbrechen:
         arrSortDirection(2) = 0
         strSortPro = "pro"
 Ende:
+        If objRegistry IsNot Nothing Then objRegistry.Close()
         ' The size is applied before the state is forced to Normal, so a maximised state is never
         ' restored.
         Left = l
@@ -272,21 +274,21 @@ Ende:
         CmbWelchePendenzen3.SelectedIndex = nWelchePendenzenindex
 
 
-        ' With project numbers active, any stored "pronr" is replaced by "pro". A stored "pronr"
-        ' only takes effect when project numbers are switched off.
+        ' With project numbers inactive, any stored "pronr" is replaced by "pro". A stored "pronr"
+        ' only takes effect when project numbers are switched on.
         If gProjektNrAktiv = True Then
             CmbProjekteNummer.TabIndex = 5
             LblProjektNr.Visible = True
             CmbProjekteNummer.Visible = True
             LbProNrSuche.Visible = True
             CmbProjektNummerSuche.Visible = True
-            strSortPro = "pro"
         Else
             CmbProjekteNummer.TabIndex = 105
             LblProjektNr.Visible = False
             CmbProjekteNummer.Visible = False
             LbProNrSuche.Visible = False
             CmbProjektNummerSuche.Visible = False
+            strSortPro = "pro"
         End If
         ' The highlight colour marks the label of whichever project field is the current sort key.
         If strSortPro = "pronr" Then
@@ -322,6 +324,7 @@ Ende:
             If CmbKurzzeichen.Items.Count > 0 Then
                 CmbKurzzeichen.SelectedIndex = 0
                 gKurzz = CmbKurzzeichen.Text
+                intMitarbeiterId = MitarbeiterIdLesen(gKurzz)
             Else
                 ' With no staff entries, gKurzz is cleared and the rest of the load is skipped.
                 ' bolGestartet stays False and nothing else is populated.
@@ -335,7 +338,7 @@ Ende:
         CmbSachbearbeiter.SelectedIndex = CmbKurzzeichen.SelectedIndex
 
         ' The staff member's department is looked up by the Id found above. When the code came
-        ' from the list, the Id is still the one read for the previous gKurzz.
+        ' from the list, the Id is read again for that entry.
         intAbteilungId = AbteilungIdLesenMitarbeiter(intMitarbeiterId)
         strAbteilungMitarbeiter = AbteilungLesen(intAbteilungId)
 
@@ -579,9 +582,12 @@ Ende:
             ' under the rules applied at load.
             objRegistry.SetValue("SortPro", strSortPro)
 
+            objRegistry.Close()
             objRegistry = Nothing
 
         Catch ex As NotImplementedException
+        Finally
+            If objRegistry IsNot Nothing Then objRegistry.Close()
         End Try
     End Sub
 
