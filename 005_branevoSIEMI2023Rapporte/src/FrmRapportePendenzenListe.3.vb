@@ -31,11 +31,11 @@ Partial Public Class FrmRapportePendenzenListe
 
             If CmbWelchePendenzen3.SelectedIndex = 1 Then
                 SqlString += " AND (L.DatumErledigt Is Null "
-                SqlString += " OR (L.DatumErledigt Is Null AND  '" & Date.Today & "' <= (DATEADD(Day, CONVERT(INT, L.AusblendenNachTage) , L.DatumErledigt))))"
+                SqlString += " OR (L.DatumErledigt Is Not Null AND  '" & Date.Today & "' <= (DATEADD(Day, CONVERT(INT, L.AusblendenNachTage) , L.DatumErledigt))))"
 
             ElseIf CmbWelchePendenzen3.SelectedIndex = 2 Then
                 SqlString += " AND (L.DatumErledigt Is Null "
-                SqlString += " OR (L.DatumErledigt Is Null AND  '" & Date.Today & "' <= (DATEADD(Day, CONVERT(INT, L.AusblendenNachTage) , L.DatumErledigt))))"
+                SqlString += " OR (L.DatumErledigt Is Not Null AND  '" & Date.Today & "' <= (DATEADD(Day, CONVERT(INT, L.AusblendenNachTage) , L.DatumErledigt))))"
                 SqlString += " And ((DATEADD (Day, CONVERT(INT, L.AnzeigeTageVorher), '" & Date.Today & "') >= L.DatumFrist) or L.DatumFrist is Null) "
             End If
 
@@ -43,7 +43,7 @@ Partial Public Class FrmRapportePendenzenListe
 
         ElseIf CmbWelchePendenzen3.SelectedIndex = 1 Then
             SqlString += " Where (L.DatumErledigt Is Null "
-            SqlString += " OR (L.DatumErledigt Is Null AND  '" & Date.Today & "' <= (DATEADD(Day, CONVERT(INT, L.AusblendenNachTage) , L.DatumErledigt))))"
+            SqlString += " OR (L.DatumErledigt Is Not Null AND  '" & Date.Today & "' <= (DATEADD(Day, CONVERT(INT, L.AusblendenNachTage) , L.DatumErledigt))))"
             SqlString += " AND L.Status = '0'"
 
         ElseIf CmbWelchePendenzen3.SelectedIndex = 2 Then
