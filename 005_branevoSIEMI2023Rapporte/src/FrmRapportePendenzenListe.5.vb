@@ -181,6 +181,9 @@ Partial Public Class FrmRapportePendenzenListe
                     ' On a database error the method returns before the fields are cleared, so the
                     ' entries and strMode "Edit" remain for another try.
                     MsgBox("Fehler beim Speichern der Pendenzenliste: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
+                    cmdUpdate.Dispose()
+                    cnnConnection.Close()
+                    cnnConnection.Dispose()
                     Return False
                 End Try
                 cnnConnection.Close()
@@ -299,14 +302,15 @@ Partial Public Class FrmRapportePendenzenListe
                     Me.DialogResult = DialogResult.OK
                 Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Speichern in mPendenzenListe: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
-                    ' The failure reaches the caller through bolGespeichert. The steps below still
-                    ' run.
+                    ' The failure reaches the caller through bolGespeichert. The steps below run
+                    ' only after a successful insert.
                     bolGespeichert = False
                 End Try
                 cmdInsert.Dispose()
                 cnnConnection.Close()
                 cnnConnection.Dispose()
 
+                If bolGespeichert Then
                 ' The insert does not return the new id. It is read back using the staff and
                 ' project ids just saved.
                 intPendenzenListeId = PendenzenListeLetzteNr(iMitarbeiterId, iProjekteId)
@@ -322,6 +326,7 @@ Partial Public Class FrmRapportePendenzenListe
                 End If
 
                 strMode = ""
+                End If
             End If
             ' The caption is set after both save paths, and also when neither ran.
             Text = "Pendenzenliste bearbeiten"
