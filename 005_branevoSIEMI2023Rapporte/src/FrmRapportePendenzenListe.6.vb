@@ -93,7 +93,7 @@ Partial Public Class FrmRapportePendenzenListe 'Datengrid
             BtnNeuSave.Enabled = True
             BtnQuit.Enabled = True
 
-            Me.CancelButton = BtnQuit3
+            Me.CancelButton = BtnQuit
             Me.AcceptButton = BtnNeuSave
 
             CmbAbteilung3.Enabled = False
@@ -229,6 +229,8 @@ Partial Public Class FrmRapportePendenzenListe 'Datengrid
                         Else
                             DatenAnzeigeLoeschen()
                         End If
+                    Else
+                        DatenAnzeigeLoeschen()
                     End If
                     Seite1Sperren()
                 End If
@@ -263,6 +265,8 @@ Partial Public Class FrmRapportePendenzenListe 'Datengrid
                     Else
                         DatenAnzeigeLoeschen()
                     End If
+                Else
+                    DatenAnzeigeLoeschen()
                 End If
                 Seite2Sperren()
 
@@ -346,6 +350,7 @@ Partial Public Class FrmRapportePendenzenListe 'Datengrid
         Dim myDataAdapter As New SqlDataAdapter
 
         myConnection.ConnectionString = myConnectionString
+        Try
         myConnection.Open()
 
         myCommand = New SqlCommand()
@@ -358,7 +363,6 @@ Partial Public Class FrmRapportePendenzenListe 'Datengrid
 
         myDataReader = myCommand.ExecuteReader
 
-        Try
             ' If no row matches, the fields stay as cleared above and intVerantwortlicherId stays
             ' 0. If several rows came back, the last one would win.
             While (myDataReader.Read())
@@ -465,13 +469,13 @@ Partial Public Class FrmRapportePendenzenListe 'Datengrid
             AnzeigeAnhang(intPendListeId)
         Catch eSql As SqlException
             MsgBox(eSql.Message, MsgBoxStyle.Critical, "SIEMI")
+        Finally
+            myConnection.Close()
+            myConnection.Dispose()
+            ' bolChange is set back to True at the end whatever it was on entry, including after
+            ' an exception.
+            bolChange = True
         End Try
-
-        myConnection.Close()
-        myConnection.Dispose()
-        ' bolChange is set back to True at the end whatever it was on entry, including after a
-        ' caught SqlException.
-        bolChange = True
 
     End Sub
     Private Sub DatenAnzeigen(ByVal intPendId As Integer)
