@@ -241,15 +241,18 @@ Handles CmbKurzzeichen.SelectionChanged
             readerPenListe = sqlCommand1.ExecuteReader()
             With readerPenListe
                 While .Read
-                    intNr = .GetInt32(0)
+                    If Not .IsDBNull(0) Then
+                        intNr = .GetInt32(0)
+                    End If
                 End While
                 .Close()
             End With
         Catch ex As SqlException
             MsgBox(ex.Message)
+        Finally
+            sqlCommand1.Dispose()
+            sqlConnection1.Close()
         End Try
-        sqlCommand1.Dispose()
-        sqlConnection1.Close()
         ' The result is the highest PendenzenListeId for this employee and project pair, not a
         ' count. The ids come from the whole table, so they need not be consecutive per pair.
         PendenzenListeLetzteNr = intNr
