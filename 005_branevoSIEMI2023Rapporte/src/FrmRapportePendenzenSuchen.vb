@@ -143,6 +143,7 @@ Public Class FrmRapportePendenzenSuchen
             bolAnzeigeTageVorher = regKey.GetValue("_AnzeigeTageVorher")
             bolAusblendenNachTage = regKey.GetValue("_AusblendenNachTage")
             bolGeaendert = regKey.GetValue("_Geaendert")
+            regKey.Close()
             regKey = Nothing
         Else  'Fenster in die Mitte vom Desktop, unabhängig von der gespeicherten Grösse
 L0:
@@ -185,6 +186,7 @@ L0:
             intSpalten(25) = 65
             intSpalten(26) = 75
             strSortPro = "Pro"
+            strSortDirection = "2"
             strKurzzeichen = ""
             bolVerantwortlich = True
             bolAbteilung = True
@@ -350,10 +352,10 @@ L0:
             regKey.SetValue("Kurzzeichen", "")
         End If
 
-        ' Widths, sort and column on/off flags are written only if the grid held rows and no
-        ' exception occurred. Otherwise the earlier registry values stay, so column toggles made
-        ' while the result was empty are not kept.
-        If DataGridPendenzen.Rows.Count > 0 And bolAllesOK Then
+        ' Widths, sort and column on/off flags are written only if no exception occurred and
+        ' either the grid held rows or no widths are stored yet. Otherwise the earlier registry
+        ' values stay, so column toggles made while the result was empty are not kept.
+        If bolAllesOK And (DataGridPendenzen.Rows.Count > 0 Or regKey.GetValue("Spalte0w") Is Nothing) Then
             regKey.SetValue("Spalte0w", intSpalten(0))
             regKey.SetValue("Spalte1w", intSpalten(1))
             regKey.SetValue("Spalte2w", intSpalten(2))
@@ -404,6 +406,7 @@ L0:
             regKey.SetValue("_AusblendenNachTage", bolAusblendenNachTage)
             regKey.SetValue("_Geaendert", bolGeaendert)
         End If
+        regKey.Close()
         ' The grid is created in code and joins PanelSuche only on the first search. It is
         ' disposed here so it is released even if no search ever ran.
         DataGridPendenzen.Dispose()
@@ -487,7 +490,7 @@ L0:
             SqlString += " AND Gesperrt = '0'"
         Else  'mit Überprüfung auf Mitarbeiter in der Beteiligungstabelle
             SqlString = "Select mProjekte.ProjekteCode, mProjekte.ProjekteNummer, mProjekte.ProjekteId, mProjekte.FirmaId from mProjekte left outer join mProjekteMitarbeiter On mProjekte.ProjekteId = mProjekteMitarbeiter.ProjekteID "
-            SqlString += "where mProjekteMitarbeiter.MitarbeiterId Is null Or mProjekteMitarbeiter.MitarbeiterId = @MitarbeiterId "
+            SqlString += "where (mProjekteMitarbeiter.MitarbeiterId Is null Or mProjekteMitarbeiter.MitarbeiterId = @MitarbeiterId) "
             SqlString += " AND mProjekte.FirmaId= @FirmaId "
             SqlString += " AND mProjekte.Gesperrt = '0'"
         End If
@@ -536,7 +539,7 @@ L0:
             SetProjekteNummerItem()
         Else
             CmbProjekteCode.Refresh()
-            If CmbProjekteCode.SelectedIndex < 0 And CmbProjekteCode.Text.Trim.Length = 0 Then
+            If CmbProjekteCode.SelectedIndex < 0 And CmbProjekteCode.Text.Trim.Length > 0 Then
                 MsgBox(gProjektBezeichnungEZ & " nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
                 CmbProjekteCode.Focus()
             Else
@@ -599,23 +602,30 @@ L0:
     Private Sub SetProjekteCodeItem()
         Dim intI As Integer
         Dim intProjekteNr As Integer
-        ' Selects the code item with the same ProjekteId as the selected number, or item 0 if
-        ' there is no usable number.
+        ' Selects the code item with the same ProjekteId as the selected number, or clears the
+        ' code selection if there is no usable number or the project has no code item.
         If Not IsNothing(CmbProjekteNummer.SelectedItem) Then
             If IsNumeric(CmbProjekteNummer.SelectedItem.DataValue) Then
                 intProjekteNr = CType(CmbProjekteNummer.SelectedItem.DataValue, Integer)
                 intI = 0
-                ' The loop has no upper bound. It requires the ProjekteId to be present in
-                ' CmbProjekteCode, and item 0 to exist for the fallback.
-                While CmbProjekteCode.Items.Item(intI).DataValue <> intProjekteNr
+                ' The loop stops at the end of CmbProjekteCode when the ProjekteId has no code
+                ' item there.
+                While intI < CmbProjekteCode.Items.Count AndAlso CmbProjekteCode.Items.Item(intI).DataValue <> intProjekteNr
                     intI += 1
                 End While
-                CmbProjekteCode.SelectedItem = CmbProjekteCode.Items(intI)
+                If intI < CmbProjekteCode.Items.Count Then
+                    CmbProjekteCode.SelectedItem = CmbProjekteCode.Items(intI)
+                Else
+                    CmbProjekteCode.Text = ""
+                    CmbProjekteCode.SelectedIndex = -1
+                End If
             Else
-                CmbProjekteCode.SelectedItem = CmbProjekteCode.Items(0)
+                CmbProjekteCode.Text = ""
+                CmbProjekteCode.SelectedIndex = -1
             End If
         Else
-            CmbProjekteCode.SelectedItem = CmbProjekteCode.Items(0)
+            CmbProjekteCode.Text = ""
+            CmbProjekteCode.SelectedIndex = -1
         End If
     End Sub
 
@@ -668,9 +678,11 @@ L0:
             DataGridPendenzen.Height = Me.Height - 4
             DataGridPendenzen.Location = New Point(2, 2)
             UltraGridFormatieren(DataGridPendenzen, True)
+            RemoveHandler DataGridPendenzen.DoubleClick, AddressOf DataGridPendenzen_DoubleClick
             AddHandler DataGridPendenzen.DoubleClick, AddressOf DataGridPendenzen_DoubleClick
             ' AfterColPosChanged is raised when a column is moved or resized. The handler then
             ' copies all widths into intSpalten.
+            RemoveHandler DataGridPendenzen.AfterColPosChanged, AddressOf DataGridPendenzen_AfterSizeColumnsChange
             AddHandler DataGridPendenzen.AfterColPosChanged, AddressOf DataGridPendenzen_AfterSizeColumnsChange
             DataGridPendenzen.Show()
             bolFormatDataGrid = True
@@ -818,8 +830,8 @@ L0:
         'Selektionskriterium gEigeneDaten = True Sachbearbeiter sieht nur seine eigenen Pendenzen
         'bei CmbKurzzeichen wird nur MitarbeiterId (Herkunft) verglichen, nicht VerantwortlicherId
         If gEigeneDaten Then
-            SqlString += " AND M.Kurzzeichen = @Kurzzeichen"
-            SqlParameterHinzufuegen("@Kurzzeichen", CmbKurzzeichen.Text.Trim)
+            SqlString += " AND M.Kurzzeichen = @EigenesKurzzeichen"
+            SqlParameterHinzufuegen("@EigenesKurzzeichen", gKurzz)
         End If
         ' An empty date editor holds Nothing, for which IsDate is false, so it adds no bound. Both
         ' bounds are inclusive.
@@ -960,7 +972,7 @@ L0:
             ' Cell 0 is PendenzenListeId and cell 3 the Mitarbeiter Kurzzeichen, following the
             ' SELECT order.
             intPendId = DataGridPendenzen.DisplayLayout.Rows(i).Cells(0).Value
-            strKurzzeichen = DataGridPendenzen.DisplayLayout.Rows(i).Cells(3).Value
+            strKurzzeichen = Convert.ToString(DataGridPendenzen.DisplayLayout.Rows(i).Cells(3).Value)
             Me.DialogResult = DialogResult.OK
         Else
             MsgBox("Bitte zuerst eine Pendenz wählen!", MsgBoxStyle.Information, "SIEMI")
@@ -1193,14 +1205,14 @@ L0:
         End If
 
         objGrid = Nothing
-        ' Row colours go by SELECT position. Cell 10 (L.FallNr) is used as a date if it parses as
-        ' one, otherwise today. Cell 12 (L.DatumNeu) counts as active when it holds a date. A
+        ' Row colours go by SELECT position. Cell 14 (L.DatumFrist) is used as a date if it parses
+        ' as one, otherwise today. Cell 12 (L.DatumNeu) counts as active when it holds a date. A
         ' Monat2 cell (21) that is missing, empty or "False" gets the Markierung2 colour.
-        ' Otherwise a row whose cell-10 date lies before today and has no cell-12 date gets
+        ' Otherwise a row whose cell-14 date lies before today and has no cell-12 date gets
         ' Markierung1, and all other rows keep the default colour.
         For i As Integer = 0 To DataGridPendenzen.Rows.Count - 1
-            If IsDate(DataGridPendenzen.DisplayLayout.Rows(i).Cells(10).Value) Then
-                dtmDatumDB = DataGridPendenzen.DisplayLayout.Rows(i).Cells(10).Value
+            If IsDate(DataGridPendenzen.DisplayLayout.Rows(i).Cells(14).Value) Then
+                dtmDatumDB = DataGridPendenzen.DisplayLayout.Rows(i).Cells(14).Value
             Else
                 dtmDatumDB = Date.Today
             End If
@@ -1493,7 +1505,7 @@ L0:
         ' otherwise the dialog stays open.
         If i >= 0 And i < myMax Then
             intPendId = DataGridPendenzen.DisplayLayout.Rows(i).Cells(0).Value
-            strKurzzeichen = DataGridPendenzen.DisplayLayout.Rows(i).Cells(3).Value
+            strKurzzeichen = Convert.ToString(DataGridPendenzen.DisplayLayout.Rows(i).Cells(3).Value)
             Me.DialogResult = DialogResult.OK
         Else
             MsgBox("Bitte zuerst eine Pendenz wählen!", MsgBoxStyle.Information, "SIEMI")
