@@ -299,6 +299,8 @@ L1:
 
         End If
 
+        myReg.Close()
+
         ' The grid is created apart from the designer controls and is added to PanelSuche in
         ' PopulateDataGrid.
         DataGridRapport.Dispose()
