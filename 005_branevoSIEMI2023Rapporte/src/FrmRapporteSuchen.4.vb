@@ -260,8 +260,10 @@ Partial Public Class FrmRapporteSuchen
         myCommand.Dispose()
         mySqlConnection.Close()
         ' By default the lists span the whole range: the first code in Von and the last in Bis.
-        CmbVonLst.SelectedIndex = 0
-        CmbBisLst.SelectedIndex = ic - 1
+        If ic > 0 Then
+            CmbVonLst.SelectedIndex = 0
+            CmbBisLst.SelectedIndex = ic - 1
+        End If
 
     End Sub
 
