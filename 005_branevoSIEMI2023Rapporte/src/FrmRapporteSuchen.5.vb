@@ -20,6 +20,10 @@ Partial Public Class FrmRapporteSuchen
 
         strFilename = GetDownloadsPath() & "\RapporteSuchen.CSV"
 
+        ' An empty grid gives nothing to write, so no file is opened.
+        If (Me.DataGridRapport.Rows.Count = 0) Then
+            Return
+        End If
         'Prüfen, ob File bereits existiert, gfs. überschreiben
         If (System.IO.File.Exists(strFilename)) Then
             If (MsgBox("Wollen Sie die Datei '" & strFilename & "' überschreiben?",
@@ -54,7 +58,7 @@ Partial Public Class FrmRapporteSuchen
                         strTempString = strTempString & ";"
                     End If
                     ' A cell value of Nothing is added as an empty string.
-                    strTempString = strTempString & Me.DataGridRapport.Rows(intRow).Cells(intj).Value
+                    strTempString = strTempString & CsvFeld(Me.DataGridRapport.Rows(intRow).Cells(intj).Value)
                 Next
                 StreamW.WriteLine(strTempString)
             Next
@@ -69,6 +73,14 @@ Partial Public Class FrmRapporteSuchen
 
     End Sub
 
+
+    Private Function CsvFeld(ByVal wert As Object) As String
+        Dim s As String = CStr("" & wert)
+        If (s.Contains(";") OrElse s.Contains("""") OrElse s.Contains(vbCr) OrElse s.Contains(vbLf)) Then
+            Return """" & s.Replace("""", """""") & """"
+        End If
+        Return s
+    End Function
 
     Public Function GetDownloadsPath() As String
 
