@@ -41,6 +41,7 @@ Partial Public Class FrmRapporteUebersicht
                 If gRapporteId > 0 Then strSQLString &= " and RapporteId <> @RapporteId "
                 Dim myConnection As New SqlConnection
                 Dim myCommand As New SqlCommand
+                Dim RapporteReader As SqlDataReader = Nothing
                 myConnection.ConnectionString = myConnectionString
                 myConnection.Open()
                 Try
@@ -57,7 +58,6 @@ Partial Public Class FrmRapporteUebersicht
                     If gRapporteId > 0 Then
                         myCommand.Parameters.Add("@RapporteId", SqlDbType.Int, 4, "RapporteId").Value = gRapporteId
                     End If
-                    Dim RapporteReader As SqlDataReader
                     RapporteReader = myCommand.ExecuteReader()
                     While RapporteReader.Read
                         If Not RapporteReader.IsDBNull(0) Then dblAnsatzBetrag = CDbl(RapporteReader.GetDouble(0))
@@ -75,7 +75,7 @@ Partial Public Class FrmRapporteUebersicht
                                    CDate(strZeitBis) <= CDate(TxtZeitBis.Text)) Then
                                     lngTimeDiffSec = DateDiff(DateInterval.Second, CDate(strZeitVon), CDate(strZeitBis))
                                 End If
-                            Catch DataExc As DataException
+                            Catch DataExc As Exception When TypeOf DataExc Is DataException OrElse TypeOf DataExc Is InvalidCastException
                                 lngTimeDiffSec = 0
                             End Try
                             dblZeit += lngTimeDiffSec
@@ -84,20 +84,22 @@ Partial Public Class FrmRapporteUebersicht
                     RapporteReader.Close()
                 Catch DataExc As DataException
                     MsgBox("Fehler bei der Berechnung des Tagestotales: " & DataExc.Message, MsgBoxStyle.Critical, "SIEMI")
+                Finally
+                    If RapporteReader IsNot Nothing Then RapporteReader.Close()
+                    myConnection.Close()
+                    myConnection.Dispose()
                 End Try
-                myConnection.Close()
-                myConnection.Dispose()
             End If
             ' If the end is not after the start, the span wraps past midnight. For example, 22:00
-            ' to 02:00 gives 7199 + 7141 = 14340 seconds. Equal times take this branch too.
+            ' to 02:00 gives 7199 + 7201 = 14400 seconds. Equal times take this branch too.
             Try
                 If CDate(TxtZeitVon.Text) < CDate(TxtZeitBis.Text) Then
                     lngTimeDiffSec = DateDiff(DateInterval.Second, CDate(TxtZeitVon.Text), CDate(TxtZeitBis.Text))
                 Else
                     lngTimeDiffSec = DateDiff(DateInterval.Second, CDate(TxtZeitVon.Text), CDate("23:59:59"))
-                    lngTimeDiffSec += DateDiff(DateInterval.Second, CDate("00:00:59"), CDate(TxtZeitBis.Text))
+                    lngTimeDiffSec += DateDiff(DateInterval.Second, CDate("00:00:00"), CDate(TxtZeitBis.Text)) + 1
                 End If
-            Catch DataExc As DataException
+            Catch DataExc As Exception When TypeOf DataExc Is DataException OrElse TypeOf DataExc Is InvalidCastException
                 MsgBox("Bitte gültige Zeit erfassen!", MsgBoxStyle.Exclamation, "SIEMI")
                 TxtZeitBis.SelectAll()
                 TxtZeitBis.Focus()
