@@ -297,6 +297,7 @@ Partial Public Class FrmRapporteUebersicht
             Me.BtnProSuchen.Enabled = False
         Else
             Me.LblFakturiert.Visible = False
+            Me.LblVisum1abgegeben.Visible = False
             Me.LblSpesenAbgerechnet.Visible = False
             Me.BtnDelete.Enabled = True
             Me.DtpRapDat.Enabled = True
