@@ -229,7 +229,7 @@ Partial Public Class FrmRapporteUebersicht
                     Else
                         intRapJahr = 0
                     End If
-                Catch edta As DataException
+                Catch edta As InvalidCastException
                     ' Falls back to the last two digits of the current year.
                     intRapJahr = CType(Mid(Year(Today()), 3, 2), Integer)
                 End Try
@@ -542,7 +542,7 @@ Partial Public Class FrmRapporteUebersicht
 
     Private Sub UneMinuten_onclick(ByVal sender As Object, ByVal e As System.EventArgs) Handles UneMinuten.MouseClick
 
-        UneStunden.TabIndex = 13
+        UneMinuten.TabIndex = 13
         If sender.tabindex <> intLastField Then
             TextMarkieren(sender)
             intLastField = sender.tabindex
@@ -561,7 +561,7 @@ Partial Public Class FrmRapporteUebersicht
 
     Private Sub UneAnzahlFW_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles UneAnzahlFW.MouseClick
 
-        UneMinuten.TabIndex = 18
+        UneAnzahlFW.TabIndex = 18
         If sender.tabindex <> intLastField Then
             TextMarkieren(sender)
             intLastField = sender.tabindex
