@@ -57,8 +57,8 @@ Partial Public Class FrmRapporteUebersicht
 
             If rdr.HasRows Then
                 While rdr.Read()
-                    ' If several rows match, the last one read wins. If the read throws, i stays 0
-                    ' and the save below takes the insert path.
+                    ' If several rows match, the last one read wins. If the read throws, nothing
+                    ' is saved.
                     i = CInt(rdr.GetValue(0))
                 End While
             End If
@@ -67,6 +67,9 @@ Partial Public Class FrmRapporteUebersicht
             rdr.Close()
         Catch ex As SqlClient.SqlException
             MsgBox("Fehler beim Lesen der Tageseziten: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
+            cnn.Close()
+            cnn.Dispose()
+            Exit Sub
         End Try
 
         ' An empty masked box reads as ":", which has length 1 after trimming. Only a box with
