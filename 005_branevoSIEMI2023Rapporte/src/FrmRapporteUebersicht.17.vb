@@ -216,13 +216,13 @@ Partial Public Class FrmRapporteUebersicht
                             End If
                             '' Neuen Namen ermitteln
                             strCutExt = Split(strExtension, ".")
-                            If strCutExt.Length > 0 Then
-                                strTmp = strCutExt(strCutExt.Length - 1)
+                            If strCutExt.Length > 1 Then
+                                strTmp = "." & strCutExt(strCutExt.Length - 1)
                             Else
                                 strTmp = ""
                             End If
                             '
-                            strPathBeleg = strPathBelege & "Beleg_" & gRapporteId & "." & strTmp
+                            strPathBeleg = strPathBelege & "Beleg_" & gRapporteId & strTmp
                             '' jetzt wird kopiert
                             If ModuleTools.DateiKopieren(strDateiname, ModuleVariablen.gRapporteId, strPathBeleg, "R") Then
                                 Process.Start(strPathBeleg)
@@ -270,6 +270,8 @@ Partial Public Class FrmRapporteUebersicht
                         End If
                     End If
                 End If
+            ElseIf bolAnhang = False AndAlso gBelegeFileStream AndAlso File.Exists(strDateipfadTempOldBeleg) Then
+                ModuleTools.SqlBlobWrite(strDateipfadTempOldBeleg, ModuleVariablen.gRapporteId, "", "R")
             End If
         End If
 
