@@ -60,6 +60,7 @@ Partial Public Class FrmRapporteUebersicht
         Dim intSpaltenZeitEin As Short
         Dim intSpaltenZeitAus As Short
         Dim strPfadReg As String
+        Dim key As Microsoft.Win32.RegistryKey = Nothing
 
         aSoftware = gSoftware
         strPfadReg = gPfadReg
@@ -77,7 +78,6 @@ Partial Public Class FrmRapporteUebersicht
         End If
 
         If FuncRegistry("CurrentUser", "RapportUebersicht", "WindowState", aSoftware) = True Then
-            Dim key As Microsoft.Win32.RegistryKey
             key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strPfadReg & "RapportUebersicht", True)
             intLeft = key.GetValue("Left")
             intTop = key.GetValue("Top")
@@ -142,11 +142,13 @@ Partial Public Class FrmRapporteUebersicht
             Else
                 CbRapportFensterProgrammStartAus.Checked = False
             End If
+            key.Close()
             key = Nothing
         Else
 
 
 L0:
+            If key IsNot Nothing Then key.Close()
             intLeft = 0
             intTop = 0
             intWidth = 1200
@@ -203,6 +205,7 @@ L0:
         End If
 
 L1:
+        On Error GoTo 0
         ' Position and size are set before WindowState, so when the window is maximized they
         ' become its restored bounds.
         Me.Left = intLeft
