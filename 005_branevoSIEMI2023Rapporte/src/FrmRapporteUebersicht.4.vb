@@ -78,10 +78,12 @@ Partial Public Class FrmRapporteUebersicht
                     End If
                 Next i
             End If
-            ' Unlike the block above, this reads the widths without checking the column count.
-            For i = 0 To 20
-                intSpaltenRap(i) = DataGridRapport.DisplayLayout.Bands(0).Columns(i).Width
-            Next i
+            ' Like the block above, the widths are read only when band 0 has columns.
+            If DataGridRapport.DisplayLayout.Bands(0).Columns.Count > 0 Then
+                For i = 0 To 20
+                    intSpaltenRap(i) = DataGridRapport.DisplayLayout.Bands(0).Columns(i).Width
+                Next i
+            End If
 
             '--- Übersichtspositionen in Registry schreiben (Rapporte.Uebersicht)
             Dim RapportUebersichtKey As Microsoft.Win32.RegistryKey
@@ -194,6 +196,7 @@ Partial Public Class FrmRapporteUebersicht
             Else
                 RapportUebersichtKey.SetValue("RapportFensterProgrammStartAus", 0)
             End If
+            RapportUebersichtKey.Close()
 
         End If
 
@@ -237,9 +240,11 @@ Partial Public Class FrmRapporteUebersicht
             bolFormatRapport = True
         Else
             ' On later calls the current column widths are kept before the grid is rebound.
-            For i = 0 To 20
-                intSpaltenRap(i) = DataGridRapport.DisplayLayout.Bands(0).Columns(i).Width
-            Next i
+            If DataGridRapport.DisplayLayout.Bands(0).Columns.Count > 0 Then
+                For i = 0 To 20
+                    intSpaltenRap(i) = DataGridRapport.DisplayLayout.Bands(0).Columns(i).Width
+                Next i
+            End If
         End If
 
         ' The query runs only with a non-empty Kurzzeichen and a report number above 0. Otherwise
