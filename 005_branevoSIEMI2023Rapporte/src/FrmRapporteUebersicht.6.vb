@@ -236,7 +236,7 @@ Partial Public Class FrmRapporteUebersicht
                     ' After a successful insert the edit id is reset so the next save starts as a
                     ' new entry.
                     intRapporteIdEdit = 0
-                Catch SQLexception As DataException
+                Catch SQLexception As SqlClient.SqlException
                     MsgBox("Fehler beim Speichern der neuen Leistung: " & SQLexception.Message, MsgBoxStyle.Critical, "SIEMI")
                     result = False
                 End Try
