@@ -516,7 +516,10 @@ Partial Public Class FrmRapporteUebersicht
                     If (gErweiterungAnsaetze And intStdAnsProNr > 0) = False AndAlso (intStdAnsProNr < 1 Or intStdAnsProNr > 9) Then
                         intStdAnsProNr = 1
                     End If
-                    If intStdAnsProNr > 9 Then
+                    If intStdAnsProNr = 9 Then
+                        CmbAnsatzNr.Text = CStr(intStdAnsProNr)
+                        UneAnsatzBetrag.Value = dblstdAnsPro
+                    ElseIf intStdAnsProNr > 9 Then
                         CmbAnsatzNr.Text = CStr(intStdAnsProNr)
                         UneAnsatzBetrag.Value = AnsatzMitLesen(CmbKurzzeichen.Text.Trim,
                                                                intStdAnsProNr)
@@ -528,8 +531,8 @@ Partial Public Class FrmRapporteUebersicht
                 End If
             Else
                 ' Numbers above 9 never use the service's own rates. They take the service's
-                ' default rate number if one is set, otherwise the project's.
-                If intStdAnsLstNr > 0 Then
+                ' default rate number if one other than 9 is set, otherwise the project's.
+                If intStdAnsLstNr > 0 AndAlso intStdAnsLstNr <> 9 Then
                     CmbAnsatzNr.Text = CStr(intStdAnsLstNr)
                     If intStdAnsLstNr > 9 Then
                         UneAnsatzBetrag.Value = AnsatzMitLesen(CmbKurzzeichen.Text.Trim,
@@ -544,7 +547,9 @@ Partial Public Class FrmRapporteUebersicht
                         intStdAnsProNr = 1
                     End If
                     CmbAnsatzNr.Text = CStr(intStdAnsProNr)
-                    If intStdAnsProNr > 9 Then
+                    If intStdAnsProNr = 9 Then
+                        UneAnsatzBetrag.Value = dblstdAnsPro
+                    ElseIf intStdAnsProNr > 9 Then
                         UneAnsatzBetrag.Value = AnsatzMitLesen(CmbKurzzeichen.Text.Trim,
                                                                intStdAnsProNr)
                     Else
