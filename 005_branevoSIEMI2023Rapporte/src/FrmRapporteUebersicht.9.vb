@@ -29,7 +29,7 @@ Partial Public Class FrmRapporteUebersicht
             Dim dblBudgetOffeneProzent As Double
             Dim sqlConnection1 As New SqlClient.SqlConnection()
             Dim sqlCommand1 As New SqlClient.SqlCommand
-            Dim myReader As SqlClient.SqlDataReader
+            Dim myReader As SqlClient.SqlDataReader = Nothing
             Dim stringTimeRange As String
             Dim datToday As Date
 
@@ -163,6 +163,12 @@ Partial Public Class FrmRapporteUebersicht
                 ' On a database error the message is shown and the values read so far, or zero,
                 ' are used.
                 MsgBox(ex.Message, MsgBoxStyle.Critical, "SIEMI")
+            Catch
+                If myReader IsNot Nothing Then myReader.Close()
+                sqlConnection1.Dispose()
+                Throw
+            Finally
+                If myReader IsNot Nothing Then myReader.Close()
             End Try
 
             ' Reset before the second query so that a NULL sum there shows as zero and does not
@@ -284,10 +290,11 @@ Partial Public Class FrmRapporteUebersicht
                 dblStdFranken = dblStdFranken - dblAkontoFakturen
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message, MsgBoxStyle.Critical, "SIEMI")
+            Finally
+                If myReader IsNot Nothing Then myReader.Close()
+                sqlConnection1.Close()
+                sqlConnection1.Dispose()
             End Try
-
-            sqlConnection1.Close()
-            sqlConnection1.Dispose()
 
             ' The label text is appended to, not replaced, so each call adds three more lines.
             LblProInfo.Text &= vbNewLine
@@ -359,9 +366,9 @@ Partial Public Class FrmRapporteUebersicht
 
             If dblLimiteInfo > 0 Then
 
-                ' The credit-limit bar uses the same sum as the open amount, with AkontoFakturen
-                ' subtracted in this expression as well.
-                dblBudgetOffeneProzent = System.Math.Round((100 / dblLimiteInfo) * (dblStdFranken + dblPauschFranken + dblSpesen + dblSpesenpauschale + dblZuschlaegeFranken - dblAbzuegeFranken - dblAkontoFakturen))
+                ' The credit-limit bar uses the same sum as the open amount, in which
+                ' AkontoFakturen are already deducted.
+                dblBudgetOffeneProzent = System.Math.Round((100 / dblLimiteInfo) * (dblStdFranken + dblPauschFranken + dblSpesen + dblSpesenpauschale + dblZuschlaegeFranken - dblAbzuegeFranken))
                 LbLimProzent.Text = FncSetFormatControl(CDbl(dblBudgetOffeneProzent)) & "%"
                 PbLimite.Visible = True
                 LblLim.Visible = True
