@@ -43,18 +43,19 @@ Public Class FrmRapporteUebersichtProjekt
             On Error GoTo Abfangen
             intLeft = CInt(rkey.GetValue("Left"))
             intTop = CInt(rkey.GetValue("Top"))
-            intWidth = CInt(rkey.GetValue("Width"))
-            intHeight = CInt(rkey.GetValue("Height"))
-            intSpaltenRap(0) = CInt(rkey.GetValue("Spalte0w"))
-            intSpaltenRap(1) = CInt(rkey.GetValue("Spalte1w"))
-            intSpaltenRap(2) = CInt(rkey.GetValue("Spalte2w"))
-            intSpaltenRap(3) = CInt(rkey.GetValue("Spalte3w"))
-            intSpaltenRap(4) = CInt(rkey.GetValue("Spalte4w"))
-            intSpaltenRap(5) = CInt(rkey.GetValue("Spalte5w"))
-            intSpaltenRap(6) = CInt(rkey.GetValue("Spalte6w"))
-            intSpaltenRap(7) = CInt(rkey.GetValue("Spalte7w"))
-            intSpaltenRap(8) = CInt(rkey.GetValue("Spalte8w"))
-            intSpaltenRap(9) = CInt(rkey.GetValue("Spalte9w"))
+            intWidth = CInt(rkey.GetValue("Width", 1200))
+            intHeight = CInt(rkey.GetValue("Height", 300))
+            intSpaltenRap(0) = CInt(rkey.GetValue("Spalte0w", 10))
+            intSpaltenRap(1) = CInt(rkey.GetValue("Spalte1w", 100))
+            intSpaltenRap(2) = CInt(rkey.GetValue("Spalte2w", 100))
+            intSpaltenRap(3) = CInt(rkey.GetValue("Spalte3w", 100))
+            intSpaltenRap(4) = CInt(rkey.GetValue("Spalte4w", 100))
+            intSpaltenRap(5) = CInt(rkey.GetValue("Spalte5w", 100))
+            intSpaltenRap(6) = CInt(rkey.GetValue("Spalte6w", 100))
+            intSpaltenRap(7) = CInt(rkey.GetValue("Spalte7w", 100))
+            intSpaltenRap(8) = CInt(rkey.GetValue("Spalte8w", 200))
+            intSpaltenRap(9) = CInt(rkey.GetValue("Spalte9w", 200))
+            rkey.Close()
             rkey = Nothing
         Else
 ' Any runtime error after On Error GoTo lands here, for example a missing key (rkey is Nothing) or
@@ -73,6 +74,7 @@ Abfangen:
             intSpaltenRap(8) = 200
             intSpaltenRap(9) = 200
         End If
+        On Error GoTo 0
         Me.Left = intLeft
         Me.Top = intTop
         Me.Width = intWidth
@@ -93,7 +95,7 @@ Abfangen:
     End Sub
 
     Private Sub FrmRapporteUebersichtProjekt_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        ' This assumes the key already exists. OpenSubKey returns Nothing when it does not.
+        ' The key exists: the FuncRegistry call in Load creates it when it is missing.
         Dim rkey As RegistryKey = Registry.CurrentUser.OpenSubKey(ModuleVariablen.gPfadReg & "RapportUebersichtProjekt", True)
 
         rkey.SetValue("Top", Me.Top)
@@ -120,6 +122,7 @@ Abfangen:
             rkey.SetValue("Spalte8w", intSpaltenRap(8))
             rkey.SetValue("Spalte9w", intSpaltenRap(9))
         End If
+        rkey.Close()
     End Sub
 #Region "Laufzeit 20210816 - 20210720 "
     Public Sub PopulateRapporteGrid()
@@ -149,11 +152,13 @@ Abfangen:
                 myConnection.ConnectionString = ModuleVariablen.myConnectionString
                 myConnection.Open()
             End If
+            Dim DataAdapterTable As SqlDataAdapter = Nothing
+            Try
 
             Dim sqlstring As String
 
             sqlstring = SqlStringDataGrid()
-            Dim DataAdapterTable As SqlDataAdapter = CreateSqlDataAdapter(myConnection)
+            DataAdapterTable = CreateSqlDataAdapter(myConnection)
             DataAdapterTable.SelectCommand.CommandText = sqlstring
             ' A Nothing field is sent as an empty string, so the parameter always has a value.
             DataAdapterTable.SelectCommand.Parameters.AddWithValue("@RapportArt1", If(strRapportArt1, ""))
@@ -176,6 +181,16 @@ Abfangen:
                 ToolStripStatusLabel2.Text = CStr(RecordCount) & " Eintrag gefunden"
             End If
             myConnection.Close()
+            Finally
+                If DataAdapterTable IsNot Nothing Then
+                    DataAdapterTable.SelectCommand.Dispose()
+                    DataAdapterTable.InsertCommand.Dispose()
+                    DataAdapterTable.UpdateCommand.Dispose()
+                    DataAdapterTable.DeleteCommand.Dispose()
+                    DataAdapterTable.Dispose()
+                End If
+                myConnection.Dispose()
+            End Try
             Me.Text = "Letzte Rapporteinträge für " & ModuleTools.ProjekteCodeLesenVonId(intProjekteId)
 
             ' Formatting needs the 13 columns that Fill has just created.
