@@ -876,7 +876,7 @@ Partial Public Class FrmFakturenBearbeiten
 
                             Process.Start(start)
 
-                        Catch ex As NotImplementedException
+                        Catch ex As System.ComponentModel.Win32Exception
                             MsgBox("Fehler beim Drucken des Dokumentes (1): " & strSaveVerzDateiDocx & " : " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
                         End Try
 
@@ -936,6 +936,7 @@ Partial Public Class FrmFakturenBearbeiten
 
                         'Ausführung des SQL-Statements und Abfüllung in das DataSet
                         daFaktura.Fill(dsFaktura, "Fak_BB")
+                        myConnection.Close()
 
                         SetWaehrungFaktor(dsFaktura, strFakNr)
 
@@ -1461,7 +1462,7 @@ Partial Public Class FrmFakturenBearbeiten
                                 ' must therefore rise in the order they are written (address,
                                 ' date, intro, title), or the gap becomes zero or negative.
                                 ZeileSchreibenXMLleer(DatumFeldNr - intZNr - 1)
-                                intZNr = zDatum
+                                intZNr = DatumFeldNr
                                 ClearArrayXML()
 
                                 'Abgabedatum ausgeben
@@ -3640,6 +3641,10 @@ Partial Public Class FrmFakturenBearbeiten
                             CbMitKommentar.Checked = True
                             CbMitLstProTag.Checked = True
 
+                            Dim tInklStdVorlage = tInklStd
+
+                            Try
+
                             ' A per-day detail sheet is added when the template sets
                             ' tmitDetailproTag to 1 or CbDetailWord is checked.
                             If tmitDetailproTag = 1 Or CbDetailWord.Checked = True Then
@@ -3651,8 +3656,7 @@ Partial Public Class FrmFakturenBearbeiten
                                 dsFaktura.Tables.Clear()
 
                                 ' tInklStd is read from the template only once, before the loop,
-                                ' so this value stays in place for the following invoices of the
-                                ' range.
+                                ' so the template value is put back after the detail sheet.
                                 tInklStd = 1
 
                                 ' Only the fee-side filter is loaded again, always in its form
@@ -3683,8 +3687,8 @@ Partial Public Class FrmFakturenBearbeiten
                                 'Ausführung des SQL-Statements und Abfüllung in das DataSet
                                 daFaktura.Fill(dsFaktura, "Fak_BB")
 
-                                ' In the per-day path the connection was closed earlier. Fill
-                                ' opens a closed connection itself and closes it again afterwards.
+                                ' The connection was closed after the first load. Fill opens a
+                                ' closed connection itself and closes it again afterwards.
                                 myConnection.Close()
 
                                 SetWaehrungFaktor(dsFaktura, strFakNr)
@@ -3849,11 +3853,14 @@ Partial Public Class FrmFakturenBearbeiten
                                 End If
                             End If
 
+                            Finally
                             ' The saved states are restored here for every invoice, whether or not
                             ' a detail sheet was made.
                             CbMitKommentar.Checked = bolMerker1
                             CbMitLstProTag.Checked = bolMerker2
                             CbOhneLst.Checked = bolMerker3
+                            tInklStd = tInklStdVorlage
+                            End Try
 
                             'Dokument schließen
                             _WordDokument.Close()
@@ -3873,7 +3880,7 @@ Partial Public Class FrmFakturenBearbeiten
                                         .FileName = strSaveVerzDateiDocx}
 
                                     Process.Start(start)
-                                Catch ex As IOException
+                                Catch ex As System.ComponentModel.Win32Exception
                                     MsgBox("Fehler beim Drucken des Dokumentes (1): " & strSaveVerzDateiDocx & " : " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
                                 End Try
 
@@ -3881,7 +3888,7 @@ Partial Public Class FrmFakturenBearbeiten
                                 Try
                                     Process.Start(strSaveVerzDateiDocx)
 
-                                Catch ex As IOException
+                                Catch ex As System.ComponentModel.Win32Exception
                                     MsgBox("Fehler beim Öffnen des Dokumentes (1): " & strSaveVerzDateiDocx & " : " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
                                 End Try
                             End If
@@ -3896,6 +3903,8 @@ Partial Public Class FrmFakturenBearbeiten
                     Catch ex As IOException
                         MsgBox("Fehler beim Erstellen des Dokumentes: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
 
+                    Finally
+                        If _WordDokument IsNot Nothing Then _WordDokument.Dispose()
                     End Try
 
                     ' Same rule as for existing documents: the slip follows the document unless a
