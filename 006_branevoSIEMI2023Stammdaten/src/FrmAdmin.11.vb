@@ -193,8 +193,8 @@ Partial Public Class FrmAdmin
 
                         strSQL = "Update mRechnung Set "
                         ' The row index suffix keeps the parameter names distinct. MyCommand1 is
-                        ' reused for every payment row, and the parameters added for earlier rows
-                        ' stay in its collection.
+                        ' reused for every payment row, and its parameters are cleared before the
+                        ' row's own are added.
                         strSQL &= " MWSTB1=@MWSTB1" & i & ", "
                         strSQL &= " MWSTB2=@MWSTB2" & i & ", "
                         strSQL &= " MWSTB6=@MWSTB6" & i & ", "
@@ -213,6 +213,7 @@ Partial Public Class FrmAdmin
 
                             MyCommand1.Connection = MyConnection1
                             MyCommand1.CommandText = strSQL
+                            MyCommand1.Parameters.Clear()
 
                             MyCommand1.Parameters.Add("@MWSTB1" & i, SqlDbType.Float, 8, "MWSTB1").Value = dblMWST1t
                             MyCommand1.Parameters.Add("@MWSTB2" & i, SqlDbType.Float, 8, "MWSTB2").Value = dblMWST2t
@@ -224,14 +225,13 @@ Partial Public Class FrmAdmin
                             'Ausführen
                             MyCommand1.ExecuteNonQuery()
 
+                            Me.TxtInfo.Text += "- MWST zur Zahlung " & intRE & " korrigiert! " & vbCrLf
                         Catch myerror As SqlException
                             MsgBox("Fehler beim Ändern der MWST: " & myerror.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung")
                         End Try
 
                         MyCommand1.Dispose()
                         MyConnection1.Close()
-
-                        Me.TxtInfo.Text += "- MWST zur Zahlung " & intRE & " korrigiert! " & vbCrLf
                     End If
 
 
@@ -240,13 +240,14 @@ Partial Public Class FrmAdmin
                 MyReader.Close()
             End If
             Me.TxtInfo.Text += "- MWST Zahlungseingänge überprüft/angepasst " & vbCrLf
-        Catch myexception As DataException
+        Catch myexception As Exception
 
             Me.TxtInfo.Text += "> Fehler beim Prüfen der MWST der Zahlungseingänge: " & myexception.Message & vbCrLf
             Me.TxtInfo.Text += vbCrLf
             Me.TxtInfo.Text += "Überprüfung der Datenintegrität MWST mit Fehler abgebrochen!" & vbCrLf
 
             MsgBox("Fehler beim Prüfen der MWST für die Zahlungseingänge: " & myexception.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            MyConnection.Close()
             Exit Sub
         End Try
 
@@ -406,8 +407,8 @@ Partial Public Class FrmAdmin
                     dblBetrag = CDbl(MyReader.GetValue(0))
                 End If
                 If MyReader.IsDBNull(1) Then
-                    ' A missing foreign currency amount becomes 1, and that value, not a share of
-                    ' the payment, is written to the payment row.
+                    ' A missing foreign currency amount becomes 1 before it is prorated to the
+                    ' payment.
                     dblBetragFW = 1
                 Else
                     dblBetragFW = CDbl(MyReader.GetValue(1))
@@ -479,6 +480,7 @@ Partial Public Class FrmAdmin
                     dblMWSTt6t = CDbl(dblBetragZA * dblMWST6 / dblBetrag)
                     dblMWST7t = CDbl(dblBetragZA * dblMWST7 / dblBetrag)
                     dblMWST9t = CDbl(dblBetragZA * dblMWST9 / dblBetrag)
+                    dblBetragFW = CDbl(dblBetragZA * dblBetragFW / dblBetrag)
 
                     dblMWST1t = Math.Round(dblMWST1t * 20, 0) / 20
                     dblMWST2t = Math.Round(dblMWST2t * 20, 0) / 20
@@ -548,6 +550,7 @@ Partial Public Class FrmAdmin
                         RetVal = True
                     Catch myerror As SqlException
                         MsgBox("Fehler beim Schreiben in Rechnung: " & myerror.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung")
+                        MyConn.Close()
                         Exit Do
                     End Try
                 End If
@@ -603,9 +606,10 @@ Partial Public Class FrmAdmin
             MyCommand.ExecuteNonQuery()
             MyCommand.Dispose()
             MyConnection.Close()
-        Catch myexception As DataException
+        Catch myexception As Exception
 
             MsgBox("Fehler beim Anpassen der FibuKonti in mProjekte: " & myexception.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            MyConnection.Close()
 
         End Try
 
