@@ -199,6 +199,9 @@ Partial Public Class FrmAdmin
 
         Catch ex As System.Data.DataException
             MsgBox("Fehler beim Anpassen der Infoniqa ONE 50 AdressId in mAdressen: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+        Finally
+            SQLcmd.Dispose()
+            SQLcn.Close()
         End Try
     End Sub
 
@@ -227,6 +230,9 @@ Partial Public Class FrmAdmin
 
         Catch ex As System.Data.DataException
             MsgBox("Fehler beim Anpassen des Personenkontos in mProjekte: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+        Finally
+            SQLcmd.Dispose()
+            SQLcn.Close()
         End Try
     End Sub
 
@@ -380,6 +386,10 @@ Partial Public Class FrmAdmin
             ' Every exception, including one from File.Delete, ends here. Files deleted before the
             ' failure stay deleted.
             MsgBox("Fehler beim Löschen der Belege!", MsgBoxStyle.Exclamation, gSoftware)
+        Finally
+            If SQLValReader IsNot Nothing Then SQLValReader.Close()
+            If SqlCmd IsNot Nothing Then SqlCmd.Dispose()
+            If SqlCn IsNot Nothing Then SqlCn.Close()
         End Try
 
     End Sub
