@@ -35,6 +35,7 @@ Partial Public Class FrmAdmin
             TxtVerzExport.Text = objKeyVerz.GetValue("PfadExport")
             TxtDateiExport.Text = objKeyVerz.GetValue("DateiExport")
             TxtVerzDateiImport.Text = objKeyVerz.GetValue("PfadDateiImport")
+            objKeyVerz.Close()
             objKeyVerz = Nothing
         Else
 l0:
@@ -46,6 +47,7 @@ l0:
             TxtVerzDateiImport.Text = "C:\"
         End If
         If FuncRegistry("CurrentUser", "Hauptmenu", "Left", "SIEMI2023") = True Then
+            On Error GoTo -1
             On Error GoTo l1
             objKeyVerz = Registry.CurrentUser.OpenSubKey(gPfadReg & "Hauptmenu", True)
             ' The presence of "Left" decides whether the stored Hauptmenu settings are used at
@@ -64,6 +66,7 @@ l0:
                 gWoerterbuchAus = 0
                 lint14 = 0
             End If
+            objKeyVerz.Close()
             objKeyVerz = Nothing
         Else
 l1:
@@ -73,6 +76,7 @@ l1:
             lint14 = 0
         End If
         If FuncRegistry("CurrentUser", "Server", "Name", "SIEMI2023") = True Then
+            On Error GoTo -1
             On Error GoTo l2
             objKeyVerz = Registry.CurrentUser.OpenSubKey(gPfadReg & "Server", False)
 
@@ -83,6 +87,7 @@ l1:
             ' The fallback differs by case. It is "C:\Temp\" when the Server key exists but the
             ' name is missing, and the MyDocuments folder when the key itself is absent.
             gVerzeichnisExportAuswertungen = objKeyVerz.GetValue("VerzeichnisExportAuswertungen", "C:\Temp\")
+            objKeyVerz.Close()
             objKeyVerz = Nothing
         Else
 l2:
@@ -237,6 +242,7 @@ l2:
         objKeyVerz.SetValue("DateiExport", TxtDateiExport.Text)
         objKeyVerz.SetValue("PfadDateiImport", TxtVerzDateiImport.Text)
 
+        objKeyVerz.Close()
         objKeyVerz = Nothing
 
         objKeyVerz = Registry.CurrentUser.OpenSubKey(gPfadReg & "Hauptmenu", True)
@@ -253,8 +259,8 @@ l2:
         Else
             gDPI_Faktor = 96
         End If
-        ' On save, 50 itself is also replaced by 96, whereas load keeps 50.
-        If gDPI_Faktor <= 50 Then
+        ' On save, as on load, DPI values from 50 to 150 inclusive are kept.
+        If gDPI_Faktor < 50 Then
             gDPI_Faktor = 96
         ElseIf gDPI_Faktor > 150 Then
             gDPI_Faktor = 96
@@ -280,6 +286,7 @@ l2:
         objKeyVerz.SetValue("Schrift_Groesse", CB_Schrift_Groesse.SelectedIndex)
 
 
+        objKeyVerz.Close()
         objKeyVerz = Nothing
 
         objKeyVerz = Registry.CurrentUser.OpenSubKey(gPfadReg & "Server", True)
@@ -328,6 +335,7 @@ l2:
 
         objKeyVerz.SetValue("VerzeichnisExportAuswertungen", TxtExportVerzAuswertungen.Text.Trim)
 
+        objKeyVerz.Close()
         objKeyVerz = Nothing
 
         ' The correction is added to the computed week. For example, week 10 with gKWKorr = -1
