@@ -97,10 +97,13 @@ Partial Public Class FrmAdmin
                         myCommand2.ExecuteNonQuery()
                         myCommand2.Dispose()
                         myConnection2.Close()
-                    Catch ex As DataException
+                    Catch ex As Exception
                         MsgBox("Fehler beim Anpassen der Adresse: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
-                        ' Leaving here skips closing myConnection1 and the reader. Rows already
+                        ' Leaving here closes the reader and both connections first. Rows already
                         ' updated stay updated.
+                        myReader.Close()
+                        myConnection2.Close()
+                        myConnection1.Close()
                         Exit Sub
                     End Try
                 End If
@@ -165,8 +168,11 @@ Partial Public Class FrmAdmin
                         myCommand2.ExecuteNonQuery()
                         myCommand2.Dispose()
                         myConnection2.Close()
-                    Catch ex As DataException
+                    Catch ex As Exception
                         MsgBox("Fehler beim Anpassen der Adresse: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                        myReader.Close()
+                        myConnection2.Close()
+                        myConnection1.Close()
                         Exit Sub
                     End Try
                 End If
@@ -233,7 +239,7 @@ Partial Public Class FrmAdmin
             If MsgBox("Wollen Sie die Datei '" & strExportFile & "' überschreiben?", vbYesNo, "SIEMI") = vbYes Then
                 Try
                     File.Delete(strExportFile)
-                Catch ex As System.FieldAccessException
+                Catch ex As Exception
                     MsgBox("Die Datei " & strExportFile & " konnte nicht gelöscht werden! Der Export wird nicht ausgeführt!", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "SIEMI Information")
                     Exit Sub
 
@@ -414,9 +420,11 @@ Partial Public Class FrmAdmin
             End If
             objWriter.Close()
 
-        Catch ex As DataException
+        Catch ex As Exception
             MsgBox("Fehler beim Exportieren der Rapporte! Es wurden keine Daten exportiert!", MsgBoxStyle.Information, "SIEMI Information")
             objWriter.Close()
+            If myReader IsNot Nothing Then myReader.Close()
+            myConnection1.Close()
             Exit Sub
         End Try
         ' Only reached after a successful export. The file opens in the program registered for its
