@@ -80,6 +80,7 @@ Partial Public Class FrmAdmin
         ' rejected as the wrong format.
         If Mid(line, 12, 14) <> "RapporteNummer" Then
             MsgBox("Die Datei " + dateiname + " hat das falsche Format und kann nicht gelesen werden!", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            MyFile.Close()
             Exit Sub
         End If
 
@@ -146,6 +147,8 @@ Partial Public Class FrmAdmin
                                             ' against the locked period below.
                                             RapporteDatum = CDate(Zeilen(i))
                                         Catch FormatException As System.FormatException
+                                            RapporteDatum = gdtpLeer
+                                        Catch InvalidCast As System.InvalidCastException
                                             RapporteDatum = gdtpLeer
                                         End Try
 
@@ -463,8 +466,10 @@ Partial Public Class FrmAdmin
                                     neuerDatensatz += 1
                                     MyConnection.Close()
 
-                                Catch ex As DataException
+                                Catch ex As Exception When TypeOf ex Is DataException OrElse TypeOf ex Is SqlException
                                     ' Leistung konnte nicht gespeichert werden
+                                    SaveCmd.Dispose()
+                                    MyConnection.Close()
                                     MsgBox("Fehler beim Speichern der neuen Leistung: " + ex.Message + Chr(13) + line, MsgBoxStyle.Critical, "SIEMI")
                                     ' The first save error ends the import. Rows committed before
                                     ' it remain.
