@@ -41,6 +41,9 @@ Partial Public Class FrmAdmin
                 MsgBox("Datenbankupdate bereits durchgeführt (Release-Nr. " & gReleaseDB & ")", MsgBoxStyle.Information, "SIEMI")
                 TxtInfo.Text &= "** Datenbankupdate bereits durchgeführt (Release-Nr. " & gReleaseDB & ")!" & strCtrlReturn
                 TxtInfo.Text &= "> " & strCtrlReturn
+                myCon.Close()
+                myCon.Dispose()
+                Cursor.Current = Cursors.Default
                 Exit Sub
             ElseIf versionAktuell = 0 Then
                 MsgBox("Bitte erfassen Sie Ihre Lizenz für SIEMI 2023 und wiederholen das Datenupdate.", MsgBoxStyle.Information, "SIEMI")
@@ -70,7 +73,7 @@ Partial Public Class FrmAdmin
                 ' Without MARS, SqlClient allows only one open reader per connection.
                 myReader.Close()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler beim Prüfen der Hausnummer in mFirma2012: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler beim Prüfen der Hausnummer in mFirma2012!" & vbCrLf
                 myCon.Close()
@@ -95,7 +98,7 @@ Partial Public Class FrmAdmin
                     ' its returned text is appended to the log. On a later run with the column
                     ' present it is not called again.
                     TxtInfo.Text &= UpdateHausnummernFirmen()
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Einfügen der Hausnummer in mFirma2012: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Einfügen der Hausnummer in mFirma2012!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -116,7 +119,7 @@ Partial Public Class FrmAdmin
                 End If
                 myReader.Close()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler beim Prüfen der Hausnummer in mAdressen: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler beim Prüfen der Hausnummer in mAdressen!" & vbCrLf
                 myCon.Close()
@@ -134,7 +137,7 @@ Partial Public Class FrmAdmin
                     TxtInfo.Text &= ">> Hausnummer in mAdressen eingefügt!" & vbCrLf
                     ' As above, UpdateHausnummern runs only in the run that created the column.
                     TxtInfo.Text &= UpdateHausnummern()
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Einfügen der Hausnummer in mAdressen: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Einfügen der Hausnummer in mAdressen!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -155,7 +158,7 @@ Partial Public Class FrmAdmin
                 End If
                 myReader.Close()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler beim Prüfen der Hausnummern in dBank: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler beim Prüfen der Hausnummern in dBank!" & vbCrLf
                 myCon.Close()
@@ -178,7 +181,7 @@ Partial Public Class FrmAdmin
                     TxtInfo.Text &= ">> Kunden-/Bank-Hausnummer in dBank eingefügt!" & vbCrLf
                     ' UpdateHausnummernBanken runs only in the run that added the three columns.
                     TxtInfo.Text &= UpdateHausnummernBanken()
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Einfügen der Hausnummern in dBank: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Einfügen der Hausnummern in dBank!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -200,7 +203,7 @@ Partial Public Class FrmAdmin
                 End If
                 myReader.Close()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler beim Prüfen ob Schnittstelle in mFirma2012: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler beim Prüfen ob Schnittstelle in mFirma2012!" & vbCrLf
                 myCon.Close()
@@ -216,7 +219,7 @@ Partial Public Class FrmAdmin
                     comCommand.ExecuteNonQuery()
                     comCommand.Dispose()
                     TxtInfo.Text &= ">> Schnittstelle in mFirma2012 eingefügt!" & vbCrLf
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Einfügen der Schnittstelle in mFirma2012: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Einfügen der Schnittstelle in mFirma2012!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -237,7 +240,7 @@ Partial Public Class FrmAdmin
                 End If
                 myReader.Close()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler beim Prüfen ob FileStream in mFirma2012: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler beim Prüfen ob FileStream in mFirma2012!" & vbCrLf
                 myCon.Close()
@@ -253,7 +256,7 @@ Partial Public Class FrmAdmin
                     comCommand.ExecuteNonQuery()
                     comCommand.Dispose()
                     TxtInfo.Text &= ">> FileStream in mFirma2012 eingefügt!" & vbCrLf
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Einfügen von FileStream in mFirma2012: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Einfügen von FileStream in mFirma2012!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -274,7 +277,7 @@ Partial Public Class FrmAdmin
                 End If
                 myReader.Close()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler beim Prüfen ob FeeNr in mFirma2012: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler beim Prüfen ob FreeNr in mFirma2012!" & vbCrLf
                 myCon.Close()
@@ -290,7 +293,7 @@ Partial Public Class FrmAdmin
                     comCommand.ExecuteNonQuery()
                     comCommand.Dispose()
                     TxtInfo.Text &= ">> FreeNr in mFirma2012 eingefügt!" & vbCrLf
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Einfügen von FreeNr in mFirma2012: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Einfügen von FreeNr in mFirma2012!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -311,7 +314,7 @@ Partial Public Class FrmAdmin
                 End If
                 myReader.Close()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler beim Prüfen des Datums für den Adressabgleich in mFirma2012: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler beim Prüfen des Datums für den Adressabgleich in mFirma2012!" & vbCrLf
                 myCon.Close()
@@ -329,7 +332,7 @@ Partial Public Class FrmAdmin
                     comCommand.ExecuteNonQuery()
                     comCommand.Dispose()
                     TxtInfo.Text &= ">> Datum für Adressabgelich in mFirma2012 eingefügt!" & vbCrLf
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Einfügen des Datums für den Adressabgleich in mFirma2012: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Einfügen des Datums für den Adressabgleich in mFirma2012!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -350,7 +353,7 @@ Partial Public Class FrmAdmin
                 End If
                 myReader.Close()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler beim Prüfen der Telefonart in mFirma2012: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler beim Prüfen der Telefonart in mFirma2012!" & vbCrLf
                 myCon.Close()
@@ -366,7 +369,7 @@ Partial Public Class FrmAdmin
                     comCommand.ExecuteNonQuery()
                     comCommand.Dispose()
                     TxtInfo.Text &= ">> Telefonart in mFirma2012 eingefügt!" & vbCrLf
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Einfügen von Telefonart in mFirma2012: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Einfügen von Telefonart in mFirma2012!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -389,7 +392,7 @@ Partial Public Class FrmAdmin
                 End If
                 myReader.Close()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler 1 beim Prüfen ob Tabelle mBelege vorhanden ist: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler 1 beim Prüfen ob Tabelle mBelege vorhanden ist!" & vbCrLf
                 myCon.Close()
@@ -420,7 +423,7 @@ Partial Public Class FrmAdmin
                     comCommand.ExecuteNonQuery()
                     comCommand.Dispose()
                     TxtInfo.Text &= ">> Tabellen mBelege eingefügt!" & vbCrLf
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Einfügen derTabelle mBelege!", MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Einfügen der Tabelle mBelege!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -442,7 +445,7 @@ Partial Public Class FrmAdmin
                 End If
                 myReader.Close()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler beim Einfügen der Tabelle für Code: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler beim Einfügen der Tabelle für Code!" & vbCrLf
                 myCon.Close()
@@ -464,7 +467,7 @@ Partial Public Class FrmAdmin
                     comCommand.ExecuteNonQuery()
                     comCommand.Dispose()
                     TxtInfo.Text &= ">> Tabelle für Code eingefügt!" & vbCrLf
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Einfügen der Tabelle für Code!", MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Einfügen der Tabelle für Code!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -485,7 +488,7 @@ Partial Public Class FrmAdmin
                 End If
                 myReader.Close()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler 1 beim Prüfen ob Tabelle mMitarbeiterAnsaetze vorhanden ist: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler 1 beim Prüfen ob Tabelle mMitarbeiterAnsaetze vorhanden ist!" & vbCrLf
                 myCon.Close()
@@ -516,7 +519,7 @@ Partial Public Class FrmAdmin
                     comCommand.ExecuteNonQuery()
                     comCommand.Dispose()
                     TxtInfo.Text &= ">> Tabellen mMitarbeiterAnsaetze eingefügt!" & vbCrLf
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Einfügen derTabelle mMitarbeiterAnsaetze!", MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Einfügen der Tabelle mMitarbeiterAnsaetze!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -539,7 +542,7 @@ Partial Public Class FrmAdmin
                     comCommand.ExecuteNonQuery()
                     comCommand.Dispose()
                     TxtInfo.Text &= ">> Name für Adressen auf 50 Zeichen erweitert!" & vbCrLf
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Anpassen der Länge der Namen in den Adressen!", MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Anpassen der Länge der Namen in den Adressen!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -558,7 +561,7 @@ Partial Public Class FrmAdmin
                     comCommand.ExecuteNonQuery()
                     comCommand.Dispose()
                     TxtInfo.Text &= ">> Zusatz 1 und Zusatz 2 für Adressen auf 50 Zeichen erweitert!" & vbCrLf
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Anpassen der Länge der Zusätze 1 und 2 in den Adressen!", MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Anpassen der Länge der Zusätze 1 und 2 in den Adressen!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -576,7 +579,7 @@ Partial Public Class FrmAdmin
                 comCommand.CommandText = mystring
                 comCommand.ExecuteNonQuery()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler beim Anpassen der Ansprechpersonen (UX)!", MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler beim Anpassen der Ansprechpersonen (UX)!" & vbCrLf
                 updatedByID = updatedByID + 1
@@ -596,7 +599,7 @@ Partial Public Class FrmAdmin
                 comCommand.CommandText = mystring
                 comCommand.ExecuteNonQuery()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler beim Anpassen der Länge des Namens und der Briefanrede für Ansprechpersonen!", MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler beim Anpassen der Länge des Namens und der Briefanrede für Ansprechpersonen!" & vbCrLf
                 updatedByID = updatedByID + 1
@@ -616,7 +619,7 @@ Partial Public Class FrmAdmin
                 End If
                 myReader.Close()
                 comCommand.Dispose()
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 MsgBox("Fehler beim Prüfen der Bemerkungen in mAdressenAnsprechpersonen: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                 TxtInfo.Text &= "** Fehler beim Prüfen der Bemerkungen in mAdressenAnsprechpersonen!" & vbCrLf
                 myCon.Close()
@@ -632,7 +635,7 @@ Partial Public Class FrmAdmin
                     comCommand.ExecuteNonQuery()
                     comCommand.Dispose()
                     TxtInfo.Text &= ">> Bemerkungen in mFirma2012 eingefügt!" & vbCrLf
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Einfügen der Bemerkungen in mAdressenAnsprechpersonen: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text &= "** Fehler beim Einfügen der Bemerkungen in mAdressenAnsprechpersonen!" & vbCrLf
                     updatedByID = updatedByID + 1
@@ -667,16 +670,17 @@ Partial Public Class FrmAdmin
                         comCommand.CommandText = mystring
                         comCommand.ExecuteNonQuery()
                         TxtInfo.Text &= ">> Neuer Menupunkt für Code eingefügt!" & strCtrlReturn
-                    Catch ex As DataException
+                    Catch ex As SqlClient.SqlException
                         MsgBox(ex.Message, MsgBoxStyle.Critical, "SIEMI")
                     End Try
                     comCommand.Dispose()
                 End If
-            Catch ex As DataException
+            Catch ex As SqlClient.SqlException
                 ' A failed lookup ends the update here, before the summary is written and without
                 ' recording the release.
                 MsgBox("Fehler beim Ergänzen der Menupunkte (Code): " & ex.Message, MsgBoxStyle.Exclamation)
                 TxtInfo.Text &= "** Fehler beim Ergänzen der Menupunkte (Code)!" & strCtrlReturn
+                myCon.Close()
                 Exit Sub
             End Try
 
@@ -705,8 +709,10 @@ Partial Public Class FrmAdmin
                     comUpdateSQL.Parameters.AddWithValue("@FirmaId", gFirma)
                     comUpdateSQL.ExecuteNonQuery()
                     comUpdateSQL.Dispose()
-                Catch ex As DataException
+                Catch ex As SqlClient.SqlException
                     MsgBox("Fehler beim Anpassen der Adresse: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                    myCon.Close()
+                    myCon.Dispose()
                     Exit Sub
                 End Try
             End If
