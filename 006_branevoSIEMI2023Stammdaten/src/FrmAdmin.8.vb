@@ -132,6 +132,9 @@ Partial Public Class FrmAdmin
 
             booOK = False
 
+        Finally
+            connw.Close()
+            conn.Close()
         End Try 'try
 
         Return booOK
@@ -169,6 +172,7 @@ Partial Public Class FrmAdmin
             ' The file must be in the system ANSI code page; other encodings garble umlauts.
             myencoding = System.Text.Encoding.Default
             fileReader = New IO.StreamReader(strFile, myencoding)
+            Try
 
 
             strZeile = fileReader.ReadLine
@@ -214,7 +218,9 @@ Partial Public Class FrmAdmin
 
             End If
 
-            fileReader.Close()
+            Finally
+                fileReader.Close()
+            End Try
 
         End If
 
