@@ -84,7 +84,7 @@ Partial Public Class FrmAdmin
             If intMWSTId = 0 Then intMWSTId = 1
             ' The code must lie between 1 and 999999. A blank short name gives the same message as
             ' a bad code.
-            If intLstCodeNr = 0 Or intLstCodeNr > 999999 Then
+            If intLstCodeNr < 1 Or intLstCodeNr > 999999 Then
                 MsgBox("LeistungenCode " & intLstCodeNr & " ungültig!", MsgBoxStyle.Critical, "SIEMI")
                 boolOK = False
             ElseIf strKurzbez.Trim.Length = 0 Then
@@ -94,7 +94,7 @@ Partial Public Class FrmAdmin
                 MsgBox("MWSTId " & intMWSTId & " ungültig!", MsgBoxStyle.Critical, "SIEMI")
                 boolOK = False
             End If
-        Catch ex As DataException
+        Catch ex As Exception
             MsgBox("Fehler beim Einlesen der Leistungen! ", MsgBoxStyle.Critical, "SIEMI")
             boolOK = False
         End Try
@@ -150,17 +150,17 @@ Partial Public Class FrmAdmin
                 strSQL = strSQL & " Einheit = @Einheit,"
                 strSQL = strSQL & " Gruppe = @Gruppe,"
                 strSQL = strSQL & " FibuKonto = " & intFibuKtoNr & ","
-                strSQL = strSQL & " Faktor = " & dblFaktor & ","
-                strSQL = strSQL & " Intern = " & dblIntern & ","
+                strSQL = strSQL & " Faktor = " & dblFaktor.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
+                strSQL = strSQL & " Intern = " & dblIntern.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
                 strSQL = strSQL & " Deutsch = @Deutsch,"
-                strSQL = strSQL & " StundenAnsatz1 = " & dblStundenAnsatz1 & ","
-                strSQL = strSQL & " StundenAnsatz2 = " & dblStundenAnsatz2 & ","
-                strSQL = strSQL & " StundenAnsatz3 = " & dblStundenAnsatz3 & ","
-                strSQL = strSQL & " StundenAnsatz4 = " & dblStundenAnsatz4 & ","
-                strSQL = strSQL & " StundenAnsatz5 = " & dblStundenAnsatz5 & ","
-                strSQL = strSQL & " StundenAnsatz6 = " & dblStundenAnsatz6 & ","
-                strSQL = strSQL & " StundenAnsatz7 = " & dblStundenAnsatz7 & ","
-                strSQL = strSQL & " StundenAnsatz8 = " & dblStundenAnsatz8 & ","
+                strSQL = strSQL & " StundenAnsatz1 = " & dblStundenAnsatz1.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
+                strSQL = strSQL & " StundenAnsatz2 = " & dblStundenAnsatz2.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
+                strSQL = strSQL & " StundenAnsatz3 = " & dblStundenAnsatz3.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
+                strSQL = strSQL & " StundenAnsatz4 = " & dblStundenAnsatz4.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
+                strSQL = strSQL & " StundenAnsatz5 = " & dblStundenAnsatz5.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
+                strSQL = strSQL & " StundenAnsatz6 = " & dblStundenAnsatz6.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
+                strSQL = strSQL & " StundenAnsatz7 = " & dblStundenAnsatz7.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
+                strSQL = strSQL & " StundenAnsatz8 = " & dblStundenAnsatz8.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
                 strSQL = strSQL & " UpdatedBy = " & gUserId & ","
                 ' The date is a quoted literal in the culture-dependent text form of strAktuell.
                 strSQL = strSQL & " UpdatedDate = '" & strAktuell & "',"
@@ -186,7 +186,8 @@ Partial Public Class FrmAdmin
                     myConnection.Close()
                     TxtInfo.Text = TxtInfo.Text & "- Leistungscode " & intLstCodeNr & " mutiert" & vbNewLine
 
-                Catch ex As DataException
+                Catch ex As Exception
+                    myConnection.Close()
                     MsgBox("Fehler beim Updaten der Leistungen! " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                     TxtInfo.Text = TxtInfo.Text & ">> Fehler beim Updaten der LeistungenId " & intLeistungenId & " LeistungsCode " & intLstCodeNr & " Bezeichnung " & strKurzbez & "!" & vbNewLine
                     boolOK = False
@@ -237,7 +238,8 @@ Partial Public Class FrmAdmin
                     myConnection.Close()
                     TxtInfo.Text = TxtInfo.Text & "- Leistung " & intLstCodeNr & " " & strKurzbez & " erstellt" & vbNewLine
 
-                Catch ex As DataException
+                Catch ex As Exception
+                    myConnection.Close()
                     MsgBox(ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung 1!")
                     TxtInfo.Text = TxtInfo.Text & ">> Fehler beim Erstellen der Leistung " & intLstCodeNr & vbNewLine
                     boolOK = False
@@ -308,6 +310,7 @@ Partial Public Class FrmAdmin
             ' The total counts only employees that were actually inserted.
             TxtInfo.Text = TxtInfo.Text & "Total " & intZaehler & " Mitarbetier übernommen!" & vbNewLine
         Catch ex As SqlException
+            myConnection.Close()
             MsgBox("Fehler beim Einlesen der Mitarbeiter: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
         End Try
     End Sub
@@ -332,9 +335,8 @@ Partial Public Class FrmAdmin
             oCommand.Connection = oConnection
             oCommand.CommandText = strSQL
             ' The duplicate check only holds if lookup and insert normalise the sign the same way.
-            ' Here the lookup upper-cases and trims, while the insert upper-cases and keeps the
-            ' first 6 characters.
-            oCommand.Parameters.AddWithValue("@Kurzzeichen", strKurzz.ToUpper.Trim)
+            ' Here both upper-case, trim and keep the first 6 characters.
+            oCommand.Parameters.AddWithValue("@Kurzzeichen", Mid(strKurzz.ToUpper.Trim, 1, 6))
             ' ExecuteScalar gives the MitarbeiterId of the first match. With no row it gives
             ' Nothing, which compares as 0, so the insert branch runs.
             If oCommand.ExecuteScalar > 0 Then
@@ -356,7 +358,7 @@ Partial Public Class FrmAdmin
                         .Connection = aConnection
                         .CommandText = strSQLAbt
                         .Parameters.Add("@AdressenId" & intI, SqlDbType.Int, 4, "AdressenId").Value = intAdressenId
-                        .Parameters.Add("@Kurzzeichen" & intI, SqlDbType.VarChar, 6, "Kurzzeichen").Value = Mid(strKurzz.ToUpper, 1, 6)
+                        .Parameters.Add("@Kurzzeichen" & intI, SqlDbType.VarChar, 6, "Kurzzeichen").Value = Mid(strKurzz.ToUpper.Trim, 1, 6)
                         .Parameters.Add("@FirmaId" & intI, SqlDbType.Int, 4, "FirmaId").Value = gFirma
                         .Parameters.Add("@AbteilungId" & intI, SqlDbType.Int, 4, "AbteilungId").Value = intAbtId
                         ' New employees start with all eight hourly rates set to 1.
