@@ -192,6 +192,8 @@ Partial Public Class FrmAdressen
                     myDeleteCommand.ExecuteNonQuery()
                 Catch eDelete As DataException
                     MsgBox(eDelete.Message, vbOKOnly + MsgBoxStyle.Critical, gSoftwareText)
+                Catch eSql As SqlException
+                    MsgBox(eSql.Message, vbOKOnly + MsgBoxStyle.Critical, gSoftwareText)
                 End Try
                 myDeleteCommand.Dispose()
                 FelderNeu()
@@ -206,7 +208,7 @@ Partial Public Class FrmAdressen
                     If CbMitGesp.Checked = False Then
                         deleteString = deleteString & " AND Gesperrt <> '1' "
                     End If
-                    deleteString = deleteString & " AND FirmaId = @FirmaId10 order by Suchschluessel asc"
+                    deleteString = deleteString & " AND FirmaId = @FirmaId10 order by Suchschluessel desc"
                     myDeleteCommand.Connection = myConnection
                     myDeleteCommand.CommandText = deleteString
                     myDeleteCommand.Parameters.Add("@FirmaId10", SqlDbType.Int, 4, "FirmaId").Value = gFirma
@@ -276,10 +278,11 @@ Partial Public Class FrmAdressen
             ' The subquery must yield at most one id, or SQL Server raises an error. When the key
             ' matches no address, the comparison with NULL matches nothing and nothing is deleted.
             deleteString = deleteString & " Where mAdressenDetail.AdressenId = ("
-            deleteString = deleteString & " Select AdressenId From mAdressen where Suchschluessel = @Suchschluessel)"
+            deleteString = deleteString & " Select AdressenId From mAdressen where Suchschluessel = @Suchschluessel AND FirmaId = @FirmaId)"
             Dim myConnection As New SqlConnection
             Dim myDeleteAdapter As New SqlDataAdapter
             Dim myDeleteCommand As New SqlCommand
+            myDeleteCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
             myConnection.ConnectionString = myConnectionString
             myConnection.Open()
             Try
@@ -310,10 +313,11 @@ Partial Public Class FrmAdressen
 
             deleteString = "Delete From mAdressenBemerkung"
             deleteString = deleteString & " Where mAdressenBemerkung.AdressenId = ("
-            deleteString = deleteString & " Select AdressenId From mAdressen where Suchschluessel = @Suchschluessel) "
+            deleteString = deleteString & " Select AdressenId From mAdressen where Suchschluessel = @Suchschluessel AND FirmaId = @FirmaId) "
             Dim myConnection As New SqlConnection
             Dim myDeleteAdapter As New SqlDataAdapter
             Dim myDeleteCommand As New SqlCommand
+            myDeleteCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
             myConnection.ConnectionString = myConnectionString
             myConnection.Open()
             Try
@@ -511,6 +515,8 @@ Partial Public Class FrmAdressen
                         If String.Compare(strResult.Trim, strCode.Trim) = 0 Then
                             intFlag = False
                             MsgBox("Code wird noch verwendet und kann nicht gelöscht werden!", MsgBoxStyle.Exclamation, gSoftwareText)
+                            tempReader.Close()
+                            tempConnection.Close()
                             Exit Sub
                         End If
                     Next
