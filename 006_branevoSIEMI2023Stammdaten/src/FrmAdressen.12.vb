@@ -138,7 +138,7 @@ Partial Public Class FrmAdressen
                                     Else
                                         .SubItems.Add("")
                                     End If
-                                Catch ex As FileFormatException
+                                Catch ex As Exception
                                     .SubItems.Add(ex.Message)
                                 End Try
 
@@ -190,7 +190,7 @@ Partial Public Class FrmAdressen
                     If Me.Cb1.Text = "alle" Then
                         Lv1.Items.Add(lvi)
                     Else
-                        If Strings.Right(lvi.Text, Me.Cb1.Text.Length) = Me.Cb1.Text Then
+                        If String.Equals(Strings.Right(lvi.Text, Me.Cb1.Text.Length), Me.Cb1.Text, StringComparison.OrdinalIgnoreCase) Then
                             Lv1.Items.Add(lvi)
                         End If
                     End If
@@ -236,9 +236,9 @@ Partial Public Class FrmAdressen
                 Dim strPfadDatei, strPfadVorher As String
                 Dim CSI As CShItem = CType(Lv1.SelectedItems(0).Tag, CShItem)
                 strPfadDatei = CSI.Path
-                ' Strips the display name and keeps the trailing separator. "C:\A\b.txt" with
-                ' display name "b.txt" gives "C:\A\".
-                strPfadVorher = Strings.Left(CSI.Path, CSI.Path.Length - CSI.DisplayName.Length)
+                ' Strips the display name and the separator before it. "C:\A\b.txt" with
+                ' display name "b.txt" gives "C:\A".
+                strPfadVorher = Strings.Left(CSI.Path, CSI.Path.Length - CSI.DisplayName.Length - 1)
                 If MsgBox("Datei " & strPfadDatei & " löschen?", MsgBoxStyle.YesNo, gSoftwareText) = MsgBoxResult.Yes Then
                     ' Only files are deleted. For a selected folder, confirming does nothing.
                     If CSI.IsFolder = False Then
@@ -249,7 +249,7 @@ Partial Public Class FrmAdressen
                     End If
                 End If
             End If
-        Catch ex As FileLoadException
+        Catch ex As Exception
             MsgBox("Fehler in Explorer! Fehler: " & ex.Message, MsgBoxStyle.Critical, gSoftwareText)
         End Try
     End Sub
@@ -307,7 +307,7 @@ Partial Public Class FrmAdressen
 
     Private Sub DelTree(ByVal sFolder As String)
         Dim s As String
-        s = Dir(sFolder & "\*.*", vbDirectory)
+        s = Dir(sFolder & "\*.*", vbDirectory Or vbHidden)
         Do While Len(s) > 0
             If s <> "." And s <> ".." Then
                 If (GetAttr(sFolder & "\" & s) And vbDirectory) = vbDirectory Then
@@ -315,9 +315,9 @@ Partial Public Class FrmAdressen
                     ' Dir keeps one global enumeration, and the recursive call has reset it. The
                     ' scan therefore restarts from the first entry. Deleted entries no longer
                     ' appear, so the restart does not repeat work.
-                    s = Dir(sFolder & "\*.*", vbDirectory)
+                    s = Dir(sFolder & "\*.*", vbDirectory Or vbHidden)
                 Else
-                    Kill(sFolder & "\" & s)
+                    File.Delete(sFolder & "\" & s)
                     s = Dir()
                 End If
             Else
@@ -327,7 +327,7 @@ Partial Public Class FrmAdressen
         Try
             ' RmDir only succeeds on an empty folder, which is why all contents are removed first.
             RmDir(sFolder)
-        Catch ex As NotImplementedException
+        Catch ex As IOException
             MsgBox("Fehler beim Löschen des Ordners!", MsgBoxStyle.Critical, gSoftwareText)
         End Try
 
@@ -498,15 +498,14 @@ Partial Public Class FrmAdressen
             Try
                 File.Copy(strVorlagenPfad & "Text.txt", ExpTree1.SelectedItem.Path & "\" & strName & ".txt", False)
                 Dim strNamePfad As String = ExpTree1.SelectedItem.Path & "\" & strName
-                ' Turns the name into a path relative to gstrHauptPfad. This requires the selected
-                ' path to start with the main path. With "C:\Daten\" and "C:\Daten\Meier\Notiz",
-                ' it gives "Meier\Notiz", and the absolute path is rebuilt below.
-                strName = Strings.Right(strNamePfad, strNamePfad.Length - gstrHauptPfad.Length)
+                ' Keeps the full path of the new file without extension, so it is opened below
+                ' wherever the selected folder lies.
+                strName = strNamePfad
             Catch ex As IOException
                 MsgBox("Datei mit diesem Namen existiert bereits!", MsgBoxStyle.Critical, gSoftwareText)
                 Exit Sub
             End Try
-            System.Diagnostics.Process.Start(gstrHauptPfad & strName & ".txt")
+            System.Diagnostics.Process.Start(strName & ".txt")
             AfterNodeSelect(ExpTree1.SelectedItem.Path, Me.LastSelectedCSI)
             ExpTree1.Refresh()
         End If
