@@ -32,7 +32,7 @@ Partial Public Class FrmAdressen
             If strTextgelesen.Length > 0 Then
                 ' No field is cleared first. Any field the vCard does not supply keeps its current
                 ' text, and a later line of the same kind overwrites an earlier one.
-                strGelesen = Split(strTextgelesen, Chr(10))
+                strGelesen = Split(strTextgelesen.Replace(vbCrLf, vbLf), Chr(10))
                 ' Indexes 0 and 1 and the last element of the split are never examined, so the
                 ' first two lines of the file are skipped. The Int16 counter overflows once the
                 ' split yields more than 32,768 elements.
@@ -58,6 +58,9 @@ Partial Public Class FrmAdressen
                             ' Example: "TEL;TYPE=WORK,FAX:0441" gives "TYPE=WORK,FAX" and "0441",
                             ' so TxtTel2B becomes "F" and TxtTel2 gets "0441".
                             strSuche = Mid(strGelesen(i), 5, strGelesen(i).Length - 4)
+                            If Mid(strGelesen(i), 4, 1) = ":" Then
+                                strSuche = ":" & strSuche
+                            End If
                             If InStr(strSuche, ":") <> 0 Then
                                 strAnzahl = Split(strSuche, ":")
                             Else
@@ -115,8 +118,8 @@ Partial Public Class FrmAdressen
                                     ' "12a".
                                     strAnzahl = Split(strAnzahl(1), ";")
                                 End If
-                                If strAnzahl.Length > 1 Then
-                                    TxtPostfach.Text = strAnzahl(1) 'Postfach aus vCard
+                                If strAnzahl.Length > 0 Then
+                                    TxtPostfach.Text = strAnzahl(0) 'Postfach aus vCard
                                 End If
                                 If strAnzahl.Length > 2 Then
                                     ' The last space-separated word is taken as the house number
@@ -149,8 +152,8 @@ Partial Public Class FrmAdressen
                                 End If
                             Else
                                 strAnzahl = Split(strSuche, ";")
-                                If strAnzahl.Length > 2 Then
-                                    TxtPostfach.Text = strAnzahl(2) 'Postfach aus vCard
+                                If strAnzahl.Length > 1 Then
+                                    TxtPostfach.Text = strAnzahl(1) 'Postfach aus vCard
                                 End If
                                 If strAnzahl.Length > 3 Then
                                     TxtStrasse.Text = strAnzahl(3) 'Strasse aus vCard
