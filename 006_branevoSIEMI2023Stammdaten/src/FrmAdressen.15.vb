@@ -204,6 +204,8 @@ Partial Public Class FrmAdressen
         Call AfterNodeSelect(Me.ExpTree1.SelectedItem.Path, LastSelectedCSI)
         Me.ExpTree1.Refresh()
     End Sub
+    Private memStreamVorschau As IO.MemoryStream
+
     Private Sub PreviewDok(ByVal strDok As String)
         Dim intAnzahlSeiten As Integer
         If strDok.Trim.Length > 0 Then
@@ -276,7 +278,12 @@ Partial Public Class FrmAdressen
 
                     ' GDI+ needs the source stream to stay open for as long as the image lives, so
                     ' memStream is not disposed here.
+                    Dim imgAlt As Image = TryCast(Me.UltraPictureBoxPreview.Image, Image)
+                    Dim memAlt As IO.MemoryStream = memStreamVorschau
                     Me.UltraPictureBoxPreview.Image = Image.FromStream(memStream)
+                    memStreamVorschau = memStream
+                    If imgAlt IsNot Nothing Then imgAlt.Dispose()
+                    If memAlt IsNot Nothing Then memAlt.Dispose()
                     Me.UltraPictureBoxPreview.AutoSize = True
 
                     Me.intPictureW = Me.UltraPictureBoxPreview.Image.Width
@@ -485,6 +492,8 @@ Partial Public Class FrmAdressen
 
 
                             Call AfterNodeSelect(strNeuZiel, LastSelectedCSI)
+                        ElseIf Not System.IO.File.Exists(strDoppelQuelle) Then
+                            MsgBox(strDoppelQuelle + " nicht vorhanden!", MsgBoxStyle.Information, gSoftwareText)
                         Else
                             MsgBox(strDoppelZiel + " bereits vorhanden!", MsgBoxStyle.Information, gSoftwareText)
                         End If
