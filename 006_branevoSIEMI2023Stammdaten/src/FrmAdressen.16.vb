@@ -239,7 +239,7 @@ Partial Public Class FrmAdressen
 
 
     Private Sub UcSeite_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles UcSeite.Leave
-        If UcSeite.SelectedText Is "" Then
+        If UcSeite.Text = "" Then
             UcSeite.Value = "1"
             UcSeite.Refresh()
         End If
@@ -305,12 +305,12 @@ Partial Public Class FrmAdressen
                 End While
                 MsgBox("Total " & intAnzahl & " Adressen transferiert. ", MsgBoxStyle.Critical, "SIEMI")
 
+            Catch ex As Exception
+                MsgBox("Fehler beim Lesen der Adressen! " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
+            Finally
                 cmdAdressen.Dispose()
                 cnAdressen.Close()
                 cnAdressen.Dispose()
-
-            Catch ex As Exception
-                MsgBox("Fehler beim Lesen der Adressen! " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
             End Try
         ElseIf blnSingle Then
             ' The single transfer passes the trimmed key, but the message shows the untrimmed
