@@ -127,7 +127,7 @@ Partial Public Class FrmAdressen
                     End If
                 End While
                 myReader.Close()
-            Catch myException As DataException
+            Catch myException As SqlException
                 MsgBox(myException.Message)
             End Try
 
@@ -175,7 +175,7 @@ Partial Public Class FrmAdressen
                     End If
                 End While
                 myReader.Close()
-            Catch myException As DataException
+            Catch myException As SqlException
                 MsgBox(myException.Message)
             End Try
 
@@ -212,7 +212,7 @@ Partial Public Class FrmAdressen
                     End If
                 End While
                 myReader.Close()
-            Catch myException As DataException
+            Catch myException As SqlException
                 MsgBox(myException.Message)
             End Try
 
@@ -251,7 +251,7 @@ Partial Public Class FrmAdressen
                     End If
                 End While
                 myReader.Close()
-            Catch myException As DataException
+            Catch myException As SqlException
                 MsgBox(myException.Message)
             End Try
 
@@ -339,35 +339,46 @@ Partial Public Class FrmAdressen
         Catch myException As SqlException
             MsgBox(myException.Message, MsgBoxStyle.Critical, "SIEMI")
             BlueOfficeSchreibenAnsprechperson = True
+            myConnection.Close()
+            Exit Function
         End Try
 
         strTelD = FncStr_TrimAll(strTelD)
         If strTelD.Length > 0 Then
-            ' A leading zero is replaced by the Swiss prefix, e.g. "0441234567" becomes
+            ' A leading double zero is replaced by "+". A single leading zero is replaced by
+            ' the Swiss prefix, e.g. "0441234567" becomes
             ' "+41441234567". Numbers without a leading zero are kept as they are. The same
             ' rule applies to the three numbers below.
-            If Mid(strTelD, 1, 1) = "0" Then
+            If Mid(strTelD, 1, 2) = "00" Then
+                strTelD = "+" & Mid(strTelD, 3)
+            ElseIf Mid(strTelD, 1, 1) = "0" Then
                 strTelD = "+41" & Mid(strTelD, 2, strTelD.Length - 1)
             End If
         End If
 
         strTelG = FncStr_TrimAll(strTelG)
         If strTelG.Length > 0 Then
-            If Mid(strTelG, 1, 1) = "0" Then
+            If Mid(strTelG, 1, 2) = "00" Then
+                strTelG = "+" & Mid(strTelG, 3)
+            ElseIf Mid(strTelG, 1, 1) = "0" Then
                 strTelG = "+41" & Mid(strTelG, 2, strTelG.Length - 1)
             End If
         End If
 
         strTelM = FncStr_TrimAll(strTelM)
         If strTelM.Length > 0 Then
-            If Mid(strTelM, 1, 1) = "0" Then
+            If Mid(strTelM, 1, 2) = "00" Then
+                strTelM = "+" & Mid(strTelM, 3)
+            ElseIf Mid(strTelM, 1, 1) = "0" Then
                 strTelM = "+41" & Mid(strTelM, 2, strTelM.Length - 1)
             End If
         End If
 
         strTelF = FncStr_TrimAll(strTelF)
         If strTelF.Length > 0 Then
-            If Mid(strTelF, 1, 1) = "0" Then
+            If Mid(strTelF, 1, 2) = "00" Then
+                strTelF = "+" & Mid(strTelF, 3)
+            ElseIf Mid(strTelF, 1, 1) = "0" Then
                 strTelF = "+41" & Mid(strTelF, 2, strTelF.Length - 1)
             End If
         End If
@@ -406,7 +417,7 @@ Partial Public Class FrmAdressen
                 myCommand.Parameters.Add("@AAS_Ort", SqlDbType.VarChar, 30, "AAS_Ort").Value = strOrt
                 myCommand.Parameters.Add("@AAS_Internet", SqlDbType.VarChar, 255, "AAS_Internet").Value = strIntenet
                 myCommand.ExecuteNonQuery()
-            Catch myException As DataException
+            Catch myException As SqlException
                 MsgBox(myException.Message, MsgBoxStyle.Critical, "SIEMI")
                 BlueOfficeSchreibenAnsprechperson = True
             End Try
@@ -479,7 +490,7 @@ Partial Public Class FrmAdressen
             End While
             myReader.Close()
             myCommand.Dispose()
-        Catch myException As DataException
+        Catch myException As SqlException
             MsgBox("Fehler beim Lesen der Rechnungsadresse", MsgBoxStyle.Exclamation, "SIEMI")
         End Try
         myConnection.Close()
@@ -529,6 +540,7 @@ Partial Public Class FrmAdressen
                 myReader.Close()
             Catch myException As SqlException
                 MsgBox(myException.Message, MsgBoxStyle.Critical, "SIEMI")
+                intReAdrId_BlueOffice = -1
             End Try
             myCommand.Dispose()
             myConnection.Close()
