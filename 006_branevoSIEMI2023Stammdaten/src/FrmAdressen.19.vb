@@ -21,7 +21,7 @@ Partial Public Class FrmAdressen
     ''' address ID.
     ''' </summary>
     Private Function BlueOfficeSchreibenGruppenLoeschen(intADR_ID As Integer) As Boolean
-        Dim bolReturn As Boolean = False
+        Dim bolReturn As Boolean = True
         Dim mySqlConnection As New SqlConnection()
         Dim mySqlCommand As New SqlCommand
 
@@ -393,9 +393,9 @@ Partial Public Class FrmAdressen
             End If
             If intS_ObjektFelderID > 0 And strWert.Trim.Length = 0 Then 'S_OET Wob Kündigung
                 bolReturn = BlueOfficeUpdate_S_OBJEKTFELDER(intS_ObjektFelderID, strKuendigungen, "Text")
-            ElseIf intKuendSiWob = 1 Then
+            ElseIf intS_ObjektFelderID = 0 And intKuendSiWob = 1 Then
                 bolReturn = BlueOfficeInsert_S_OBJEKTFELDER(intAdrIDbo, "I_Kündigungen", strKuendigungen, 1)
-            Else
+            ElseIf intS_ObjektFelderID = 0 Then
                 bolReturn = BlueOfficeInsert_S_OBJEKTFELDER(intAdrIDbo, "S_Kündigungen", strKuendigungen, 3)
             End If
         End If
@@ -426,7 +426,7 @@ Partial Public Class FrmAdressen
                     intS_ObjektFelderID = BlueOfficeLesen_S_OBJEKTFELDER(intAdrIDbo, "S_Bemerkungen", 4)
                     If intS_ObjektFelderID > 0 Then
                         bolReturn = BlueOfficeUpdate_S_OBJEKTFELDER(intS_ObjektFelderID, strBemerkung, "Memo")
-                    Else
+                    ElseIf intS_ObjektFelderID = 0 Then
                         bolReturn = BlueOfficeInsert_S_OBJEKTFELDER(intAdrIDbo, "S_Bemerkungen", strBemerkung, 4)
                     End If
                 End If
@@ -437,7 +437,7 @@ Partial Public Class FrmAdressen
                     intS_ObjektFelderID = BlueOfficeLesen_S_OBJEKTFELDER(intAdrIDbo, "S_Bemerkung 1", 4)
                     If intS_ObjektFelderID > 0 Then
                         bolReturn = BlueOfficeUpdate_S_OBJEKTFELDER(intS_ObjektFelderID, strBem1, "Text")
-                    Else
+                    ElseIf intS_ObjektFelderID = 0 Then
                         bolReturn = BlueOfficeInsert_S_OBJEKTFELDER(intAdrIDbo, "S_Bemerkung 1", strBem1, 4)
                     End If
                 End If
@@ -446,7 +446,7 @@ Partial Public Class FrmAdressen
                     intS_ObjektFelderID = BlueOfficeLesen_S_OBJEKTFELDER(intAdrIDbo, "S_Bemerkung 2", 4)
                     If intS_ObjektFelderID > 0 Then
                         bolReturn = BlueOfficeUpdate_S_OBJEKTFELDER(intS_ObjektFelderID, strBem2, "Text")
-                    Else
+                    ElseIf intS_ObjektFelderID = 0 Then
                         bolReturn = BlueOfficeInsert_S_OBJEKTFELDER(intAdrIDbo, "S_Bemerkung 2", strBem2, 4)
                     End If
                 End If
@@ -455,7 +455,7 @@ Partial Public Class FrmAdressen
                     intS_ObjektFelderID = BlueOfficeLesen_S_OBJEKTFELDER(intAdrIDbo, "S_Bemerkung 3", 4)
                     If intS_ObjektFelderID > 0 Then
                         bolReturn = BlueOfficeUpdate_S_OBJEKTFELDER(intS_ObjektFelderID, strBem3, "Text")
-                    Else
+                    ElseIf intS_ObjektFelderID = 0 Then
                         bolReturn = BlueOfficeInsert_S_OBJEKTFELDER(intAdrIDbo, "S_Bemerkung 3", strBem3, 4)
                     End If
                 End If
@@ -471,9 +471,9 @@ Partial Public Class FrmAdressen
                         strBemerkung = strCodeS
                     End If
                     If intS_ObjektFelderID > 0 Then
-                        BlueOfficeUpdate_S_OBJEKTFELDER(intS_ObjektFelderID, strBemerkung, "Text")
-                    Else
-                        BlueOfficeInsert_S_OBJEKTFELDER(intAdrIDbo, "S_Bemerkung 4", strBemerkung, 4)
+                        bolReturn = BlueOfficeUpdate_S_OBJEKTFELDER(intS_ObjektFelderID, strBemerkung, "Text")
+                    ElseIf intS_ObjektFelderID = 0 Then
+                        bolReturn = BlueOfficeInsert_S_OBJEKTFELDER(intAdrIDbo, "S_Bemerkung 4", strBemerkung, 4)
                     End If
                 End If
 
@@ -540,7 +540,7 @@ Partial Public Class FrmAdressen
     ''' <summary>
     ''' Returns the SOF_ID of the field with this name and register on the CRM object, or 0 when
     ''' there is none. Callers treat 0 as "insert". With several matching rows the last one read
-    ''' wins. On an error a message is shown and 0 is returned, which makes callers insert.
+    ''' wins. On an error a message is shown and -1 is returned, so callers neither update nor insert.
     ''' </summary>
     Private Function BlueOfficeLesen_S_OBJEKTFELDER(intAdrID As Integer, strSuche As String, intRegister As Short) As Integer
         Dim mySqlConnection As New SqlConnection()
@@ -571,7 +571,7 @@ Partial Public Class FrmAdressen
             myReader = mySqlCommand.ExecuteReader()
 
             Do While (myReader.Read())
-                strText1 = myReader.GetValue(2) 'SOF_ValueText
+                strText1 = myReader.GetValue(2).ToString() 'SOF_ValueText
                 intS_ObjektFelder = myReader.GetValue(3) 'SOF_ID
             Loop
 
@@ -579,6 +579,7 @@ Partial Public Class FrmAdressen
 
         Catch myError As System.Exception
             MsgBox("Fehler beim Suchen von " & strSuche & " in blue office! " & myError.Message, MsgBoxStyle.Critical, "SIEMI")
+            intS_ObjektFelder = -1
         End Try
         mySqlConnection.Close()
         mySqlConnection.Dispose()
