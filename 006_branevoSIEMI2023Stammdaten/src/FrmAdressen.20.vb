@@ -46,7 +46,7 @@ Partial Public Class FrmAdressen
             ' strTyp must be "Text" or "Memo". Only these two add the value parameter that the
             ' statement refers to.
             If strTyp = "Text" Then
-                MySelCommand.Parameters.Add("@SOF_ValueText", SqlDbType.VarChar, 50, "SOF_ValueText").Value = strWert
+                MySelCommand.Parameters.Add("@SOF_ValueText", SqlDbType.VarChar, 255, "SOF_ValueText").Value = strWert
             ElseIf strTyp = "Memo" Then
                 MySelCommand.Parameters.Add("@SOF_ValueMemo", SqlDbType.VarChar, 8000, "SOF_ValueMemo").Value = strWert
             End If
@@ -54,7 +54,7 @@ Partial Public Class FrmAdressen
 
             BlueOfficeUpdate_S_OBJEKTFELDER = True
 
-        Catch eR As System.Data.DataException
+        Catch eR As Exception
             MsgBox("Fehler beim Einfügen des Wertes! " & eR.Message, MsgBoxStyle.Critical, "SIEMI")
         End Try
 
@@ -159,7 +159,7 @@ Partial Public Class FrmAdressen
 
                 BlueOfficeInsert_S_OBJEKTFELDER = True
 
-            Catch eR As System.Data.DataException
+            Catch eR As Exception
                 MsgBox("Fehler beim Einfügen des Wertes! " & eR.Message, MsgBoxStyle.Critical, "SIEMI")
             End Try
 
@@ -219,6 +219,7 @@ Partial Public Class FrmAdressen
 
             Catch eR As Exception
                 MsgBox("Fehler beim Einfügen des Artikels! " & eR.Message, MsgBoxStyle.Critical, "SIEMI")
+                MyConnection.Close()
                 BlueOfficeSchreibenRechnungsadresse = False
             End Try
 
@@ -348,6 +349,7 @@ Partial Public Class FrmAdressen
 
         Catch eR As Exception
             MsgBox("Fehler beim Prüfen, ob die Adresse eine Debitorenadresse ist! " & eR.Message, MsgBoxStyle.Critical, "SIEMI")
+            MyConnection.Close()
             BlueOfficeSchreibenProjekt = False
         End Try
 
@@ -380,7 +382,7 @@ Partial Public Class FrmAdressen
 
                 MySelCommand.ExecuteNonQuery()
 
-            Catch eR As System.Data.DataException
+            Catch eR As Exception
                 MsgBox("Fehler beim Einfügen der Debitorenadresse! " & eR.Message, MsgBoxStyle.Critical, "SIEMI")
                 BlueOfficeSchreibenProjekt = False
             End Try
@@ -537,6 +539,7 @@ Partial Public Class FrmAdressen
                         Try
                             MySelCommand2.Connection = MyConnection2
                             MySelCommand2.CommandText = SqlString
+                            MySelCommand2.Parameters.Clear()
 
                             MySelCommand2.Parameters.Add("@AdrId" & intIndex, SqlDbType.Int, 4, "SOF_ObjektId").Value = intAdrID
                             MySelCommand2.Parameters.Add("@Key" & intIndex, SqlDbType.VarChar, 50, "SOD_Name").Value = strKey
