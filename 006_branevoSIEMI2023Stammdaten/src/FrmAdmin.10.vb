@@ -352,7 +352,7 @@ Partial Public Class FrmAdmin
                     .CommandText = cmd1
                     .ExecuteNonQuery()
                     TxtInfo.Text = TxtInfo.Text & "- Leistung " & LeistCode & " " & Bezeichnung & " erstellt" & vbCrLf
-                Catch exc As System.Data.DataException
+                Catch exc As SqlException
                     MsgBox(exc.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
                     ' A failed row is logged and the loop goes on with the next row. Rows already
                     ' inserted stay, because no transaction wraps the loop.
