@@ -63,4 +63,18 @@ Public Class AdminTests
         Assert.Equal(480.0, CDbl(Wert("SELECT FakturenBetragFW " & strZahlung, intNr)))
     End Sub
 
+    <Fact>
+    Public Sub Admin_RapporteImportWithAnUnreadableDateSkipsTheLine()
+        Anmelden()
+        Dim strDatei As String = Path.Combine(Path.GetTempPath(), "siemi-import-" & Guid.NewGuid.ToString("N") & ".txt")
+        File.WriteAllText(strDatei, "RapporteId¦RapporteNummer¦MitarbeiterId¦RapporteDatum" & vbCrLf & "1¦R1¦1¦kein Datum" & vbCrLf, Text.Encoding.Default)
+        Dim meldung As String = ""
+        Using frm As New FrmAdmin
+            Feld(Of Control)(frm, "TxtVerzDateiImport").Text = strDatei
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnOKRapImport").InvokeOnClick(), meldung)
+        End Using
+        File.Delete(strDatei)
+        Assert.Contains("Total 0 Rapporte eingelesen!", meldung)
+    End Sub
+
 End Class
