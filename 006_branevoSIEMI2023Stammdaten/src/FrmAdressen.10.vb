@@ -187,7 +187,7 @@ Partial Public Class FrmAdressen
         If anzahl > 0 Then
             strHilfe = DataGridAdressen.DisplayLayout.Rows(anzahl - 1).Cells(1).Value
         Else
-            strHilfe = DataGridAdressen.DisplayLayout.Rows(0).Cells(1).Value
+            Exit Sub
         End If
 
         Call DatenLesen(strHilfe)
@@ -202,7 +202,7 @@ Partial Public Class FrmAdressen
         If anzahl > 0 Then
             strHilfe = DataGridAdressen.DisplayLayout.Rows(anzahl - 1).Cells(1).Value
         Else
-            strHilfe = DataGridAdressen.DisplayLayout.Rows(0).Cells(1).Value
+            Exit Sub
         End If
 
         Call DatenLesen(strHilfe)
@@ -220,7 +220,7 @@ Partial Public Class FrmAdressen
         If anzahl > 0 Then
             strHilfe = DataGridAdressen.DisplayLayout.Rows(anzahl - 1).Cells(1).Value
         Else
-            strHilfe = DataGridAdressen.DisplayLayout.Rows(0).Cells(1).Value
+            Exit Sub
         End If
 
         Call DatenLesen(strHilfe)
@@ -242,7 +242,7 @@ Partial Public Class FrmAdressen
         If Anzahl > 0 Then
             strHilfe = DataGridAdressen.DisplayLayout.Rows(Anzahl - 1).Cells(1).Value
         Else
-            strHilfe = DataGridAdressen.DisplayLayout.Rows(0).Cells(1).Value
+            Exit Sub
         End If
 
         Call DatenLesen(strHilfe)
@@ -271,7 +271,7 @@ Partial Public Class FrmAdressen
         If Anzahl > 0 Then
             strHilfe = DataGridAdressen.DisplayLayout.Rows(Anzahl - 1).Cells(1).Value
         Else
-            strHilfe = DataGridAdressen.DisplayLayout.Rows(0).Cells(1).Value
+            Exit Sub
         End If
 
         Call DatenLesen(strHilfe)
