@@ -134,24 +134,28 @@ Partial Public Class FrmAdressen
 
             objConn.ConnectionString = myConnectionString
             objConn.Open()
-            SQLcmd = New SqlCommand
-            SQLcmd.Connection = objConn
-            SQLcmd.CommandText = SqlString
+            Try
+                SQLcmd = New SqlCommand
+                SQLcmd.Connection = objConn
+                SQLcmd.CommandText = SqlString
 
-            SQLcmd.Parameters.Add("@PLZ", SqlDbType.VarChar, 10, "PLZ").Value = FncText(TxtPLZ.Text.Trim())
-            SQLcmd.Parameters.Add("@Ort", SqlDbType.VarChar, 40, "Ort").Value = FncText(TxtOrt.Text.Trim())
+                SQLcmd.Parameters.Add("@PLZ", SqlDbType.VarChar, 10, "PLZ").Value = FncText(TxtPLZ.Text.Trim())
+                SQLcmd.Parameters.Add("@Ort", SqlDbType.VarChar, 40, "Ort").Value = FncText(TxtOrt.Text.Trim())
 
-            If SQLcmd.ExecuteScalar() > 0 Then
-                'Wenn die Kombination Ort und Postleitzahl gefunden wird
-                objConn.Close()
+                If SQLcmd.ExecuteScalar() > 0 Then
+                    'Wenn die Kombination Ort und Postleitzahl gefunden wird
+                    objConn.Close()
+                    objConn.Dispose()
+                Else
+
+                    PLZ()
+                    objConn.Close()
+                    objConn.Dispose()
+
+                End If
+            Finally
                 objConn.Dispose()
-            Else
-
-                PLZ()
-                objConn.Close()
-                objConn.Dispose()
-
-            End If
+            End Try
 
         Else
             PLZ()
@@ -214,6 +218,8 @@ Partial Public Class FrmAdressen
 
         Catch ex As DataException
             MsgBox(ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), gSoftwareText)
+        Finally
+            SQLConnect.Dispose()
         End Try
     End Sub
 
@@ -235,22 +241,26 @@ Partial Public Class FrmAdressen
 
             objConn.ConnectionString = myConnectionString
             objConn.Open()
-            SQLcmd = New SqlCommand
-            SQLcmd.Connection = objConn
-            SQLcmd.CommandText = SqlString
+            Try
+                SQLcmd = New SqlCommand
+                SQLcmd.Connection = objConn
+                SQLcmd.CommandText = SqlString
 
-            SQLcmd.Parameters.Add("@PLZ", SqlDbType.VarChar, 10, "PLZ").Value = FncText(TxtPLZ.Text.Trim())
-            SQLcmd.Parameters.Add("@Ort", SqlDbType.VarChar, 40, "Ort").Value = FncText(TxtOrt.Text.Trim())
+                SQLcmd.Parameters.Add("@PLZ", SqlDbType.VarChar, 10, "PLZ").Value = FncText(TxtPLZ.Text.Trim())
+                SQLcmd.Parameters.Add("@Ort", SqlDbType.VarChar, 40, "Ort").Value = FncText(TxtOrt.Text.Trim())
 
-            If SQLcmd.ExecuteScalar() > 0 Then
-                'Wenn die Kombination Ort und Postleitzahl gefunden wird
-                objConn.Close()
+                If SQLcmd.ExecuteScalar() > 0 Then
+                    'Wenn die Kombination Ort und Postleitzahl gefunden wird
+                    objConn.Close()
+                    objConn.Dispose()
+                Else
+                    Ort()
+                    objConn.Close()
+                    objConn.Dispose()
+                End If
+            Finally
                 objConn.Dispose()
-            Else
-                Ort()
-                objConn.Close()
-                objConn.Dispose()
-            End If
+            End Try
 
         Else
             Ort()
@@ -313,6 +323,8 @@ Partial Public Class FrmAdressen
 
         Catch ex As DataException
             MsgBox(ex.Message, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), gSoftwareText)
+        Finally
+            SQLConnect.Dispose()
         End Try
 
     End Sub
@@ -486,13 +498,13 @@ TxtZusN6.TextChanged, TxtZusN7.TextChanged, TxtZusN8.TextChanged, TxtZusN9.TextC
                 If val.ToString.Length < 10 Then
                     ' Like 3.7.2009 ->WithoutZeros 
                     'And 29/10/2009
-                    If val.ToString.Split("/"c)(0).Length = 1 Then
+                    If val.ToString.Split("/"c, "."c)(0).Length = 1 Then
 
                         'And 29/10/2009
                         '03/07/2009 -> without 0 für Month
                         Return val.ToString.Insert(0, "0")
                     Else
-                        If val.ToString.Split("/"c)(1).Length = 1 Then
+                        If val.ToString.Split("/"c, "."c)(1).Length = 1 Then
                             'And 6/10/2009
                             '03/07/2009 -> without 0 für Date
                             Return val.ToString.Insert(3, "0")
@@ -574,7 +586,7 @@ TxtZusN6.TextChanged, TxtZusN7.TextChanged, TxtZusN8.TextChanged, TxtZusN9.TextC
 
                     End If
 
-                Catch ex As FormatException
+                Catch ex As Exception
                     MsgBox("Fehler beim Öffnen des Sage Mandanten!", CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), gSoftwareText)
                 End Try
 
