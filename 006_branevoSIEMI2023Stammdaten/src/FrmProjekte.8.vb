@@ -601,7 +601,7 @@ Partial Public Class FrmProjekte
 						End Try
 					End If
 
-				Catch ex As NotImplementedException
+				Catch ex As Exception
 					MsgBox("Fehler beim Öffnen des Sage Mandanten!", MsgBoxStyle.Critical, "SIEMI")
 				End Try
 			' This interface only resets the field to "0"; no account is looked up.

@@ -87,7 +87,7 @@ Partial Public Class FrmProjekte
                         End Try
                     End If
 
-                Catch ex As NotImplementedException
+                Catch ex As Exception
                     MsgBox("Fehler beim Öffnen des Sage Mandanten!", MsgBoxStyle.Critical, "SIEMI")
                 End Try
 
