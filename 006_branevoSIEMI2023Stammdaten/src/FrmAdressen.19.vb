@@ -621,7 +621,7 @@ Partial Public Class FrmAdressen
             myReader = mySqlCommand.ExecuteReader()
 
             Do While (myReader.Read())
-                strAdressGruppenRetour = myReader.GetValue(2) 'SOF_ValueText
+                strAdressGruppenRetour = myReader.GetValue(2).ToString() 'SOF_ValueText
                 intS_ObjektFelder = myReader.GetValue(3) 'SOF_ID
 
             Loop
