@@ -407,7 +407,7 @@ Partial Public Class FrmAdressen
 
                 MySelCommand.ExecuteNonQuery()
 
-            Catch eR As System.Data.DataException
+            Catch eR As Exception
                 MsgBox("Fehler beim Einfügen der Debitorenadresse! " & eR.Message, MsgBoxStyle.Critical, "SIEMI")
                 BlueOfficeSchreibenProjekt = False
 
@@ -446,6 +446,7 @@ Partial Public Class FrmAdressen
 
         Catch eR As Exception
             MsgBox("Fehler beim Prüfen, ob die Adresse in den Optionen vorhanden ist! " & eR.Message, MsgBoxStyle.Critical, "SIEMI")
+            MyConnection.Close()
             BlueOfficeSchreibenProjekt = False
         End Try
 
@@ -467,7 +468,7 @@ Partial Public Class FrmAdressen
 
                 MySelCommand.ExecuteNonQuery()
 
-            Catch eR As System.Data.DataException
+            Catch eR As Exception
                 MsgBox("Fehler beim Einfügen der Optionen! " & eR.Message, MsgBoxStyle.Critical, "SIEMI")
                 BlueOfficeSchreibenProjekt = False
             End Try
