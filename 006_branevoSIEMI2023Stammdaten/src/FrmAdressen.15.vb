@@ -307,7 +307,7 @@ Partial Public Class FrmAdressen
                     Me.UlKeinDokument.Visible = True
                     Me.UlKeinDokument.Text = "Dokument " + strDateiname + " nicht vorhanden!"
                 End If
-            Catch ex As System.FormatException
+            Catch ex As Exception
                 MsgBox("Fehler beim Anzeigen der letzten Rechnung! " + ex.Message, MsgBoxStyle.Exclamation, gSoftwareText)
             End Try
         End If
