@@ -100,4 +100,28 @@ Public Class StammdatenTests3
         Assert.EndsWith("¦AND Ort = 'Chur'" & vbCrLf & "OR PLZ = '7000'", CStr(Wert("SELECT Text FROM mFunktionen WHERE Bezeichnung = @p0", strBez)))
     End Sub
 
+    <Fact>
+    Public Sub Adressen_DeletingTheRemarksLeavesAnotherCompanysAddressWithTheSameKey()
+        Anmelden()
+        Dim strKey As String = "BD" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+        ' The other company's address is inserted first, so a lookup by the key alone finds it.
+        Wert("INSERT INTO mAdressen (FirmaId, Suchschluessel, Name, Land, Gesperrt, Status) VALUES (@p0, @p1, 'Andere AG', 'CH', '0', '0')", gFirma + 1000, strKey)
+        Wert("INSERT INTO mAdressen (FirmaId, Suchschluessel, Name, Land, Gesperrt, Status) VALUES (@p0, @p1, 'Eigene AG', 'CH', '0', '0')", gFirma, strKey)
+        Dim intAndere As Integer = CInt(Wert("SELECT AdressenId FROM mAdressen WHERE FirmaId = @p0 AND Suchschluessel = @p1", gFirma + 1000, strKey))
+        Dim intEigene As Integer = CInt(Wert("SELECT AdressenId FROM mAdressen WHERE FirmaId = @p0 AND Suchschluessel = @p1", gFirma, strKey))
+        Wert("INSERT INTO mAdressenBemerkung (AdressenId, Bemerkung, FirmaId) VALUES (@p0, 'andere', @p1)", intAndere, gFirma + 1000)
+        Wert("INSERT INTO mAdressenBemerkung (AdressenId, Bemerkung, FirmaId) VALUES (@p0, 'eigene', @p1)", intEigene, gFirma)
+        Dim meldung As String = ""
+        Using frm As New FrmAdressen
+            frm.Show()
+            Application.DoEvents()
+            Feld(Of Label)(frm, "LblSuchschluessel3").Text = strKey
+            Dim btnDelete3 = Feld(Of Button)(frm, "BtnDelete3")
+            MitMeldung(Function() btnDelete3.InvokeOnClick(), meldung, DialogResult.Yes)
+            frm.Close()
+        End Using
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mAdressenBemerkung WHERE AdressenId = @p0", intEigene)))
+        Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mAdressenBemerkung WHERE AdressenId = @p0", intAndere)))
+    End Sub
+
 End Class
