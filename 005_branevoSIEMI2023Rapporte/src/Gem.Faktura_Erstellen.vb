@@ -885,7 +885,7 @@ Partial Public Class FrmFakturenBearbeiten
                         Try
                             Process.Start(strSaveVerzDateiDocx)
 
-                        Catch ex As IOException
+                        Catch ex As System.ComponentModel.Win32Exception
                             MsgBox("Fehler beim Öffnen des Dokumentes " & strSaveVerzDateiDocx & " : " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
                         End Try
 
