@@ -72,11 +72,8 @@ Public Class FakturierenTests
         Firma.Feld(frm, "UneVonFakNr").Text = "1"
         Firma.Feld(frm, "UneVorlage").Text = "Rechnung.ini"
         Firma.Feld(frm, "URbWord").Checked = True
-        Try
-            Firma.Aufruf(frm, "BtnOK_Click", frm, EventArgs.Empty)
-        Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is ComponentModel.Win32Exception
-            ' Mono cannot open the written document with its program.
-        End Try
+        ' Mono cannot open the written document with its program; the form says so and goes on.
+        Firma.MitMeldungen(Sub() Firma.Aufruf(frm, "BtnOK_Click", frm, EventArgs.Empty))
         frm.Dispose()
         Dim lstTotale As New List(Of String)
         Using doc As DocumentFormat.OpenXml.Packaging.WordprocessingDocument = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(Path.Combine(strOrdner, "ADMIN", "Fakturen", "RE1.DOCX"), False)

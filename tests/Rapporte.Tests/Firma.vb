@@ -115,4 +115,28 @@ Public Class Firma
         Throw New MissingMethodException(strName)
     End Function
 
+    ''' <summary>Runs aufruf and closes each message box it shows; returns their texts.</summary>
+    Public Shared Function MitMeldungen(ByVal aufruf As Action) As String
+        Dim strText As String = ""
+        Dim objTimer As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler objTimer.Tick, Sub()
+                                      For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                          ' Mono's message box keeps its text in this field.
+                                          Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                                          If fi IsNot Nothing Then
+                                              strText &= CStr(fi.GetValue(f)) & vbLf
+                                              f.Close()
+                                          End If
+                                      Next
+                                  End Sub
+        objTimer.Start()
+        Try
+            aufruf()
+        Finally
+            objTimer.Stop()
+            objTimer.Dispose()
+        End Try
+        Return strText
+    End Function
+
 End Class
