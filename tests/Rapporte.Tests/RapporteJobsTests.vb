@@ -88,4 +88,19 @@ Public Class RapporteJobsTests
         mdi.Dispose()
     End Sub
 
+    <Fact>
+    Public Sub Zeit_ueber_Mitternacht_wird_voll_gezaehlt_und_eine_ungueltige_Zeit_gemeldet()
+        Dim objFirma As New Firma()
+        Dim frm As FrmRapporteUebersicht = Firma.Zeigen(New FrmRapporteUebersicht())
+        ' 22:00 to 02:01 is 4 h 1 min, rounded up to whole 3 minutes: 4 h 3 min.
+        Firma.Feld(frm, "TxtZeitVon").Text = "22:00"
+        Firma.Feld(frm, "TxtZeitBis").Text = "02:01"
+        Firma.Aufruf(frm, "ZeitBerechnen")
+        Assert.Equal(4.05, CDbl(Firma.Feld(frm, "UneAnzahl").Value), 6)
+        ' A typed time that is none is answered with the program's message, not an exception.
+        Firma.Feld(frm, "TxtZeitBis").Text = "25:99"
+        Assert.Contains("Bitte gültige Zeit erfassen!", Firma.MitMeldungen(Sub() Firma.Aufruf(frm, "ZeitBerechnen")))
+        frm.Dispose()
+    End Sub
+
 End Class
