@@ -171,7 +171,7 @@ Public Class FrmRapStdAnp
 
         ClsSQLConn.Close()
 
-        CmbVonMit.SelectedIndex = 0
+        If CmbVonMit.Items.Count > 0 Then CmbVonMit.SelectedIndex = 0
         CmbBisMit.SelectedIndex = CmbBisMit.Items.Count - 1
     End Sub
     ''' <summary>
@@ -226,7 +226,7 @@ Public Class FrmRapStdAnp
 
         ClsSQLConn.Close()
 
-        CmbVonLst.SelectedIndex = 0
+        If CmbVonLst.Items.Count > 0 Then CmbVonLst.SelectedIndex = 0
         CmbBisLst.SelectedIndex = intLstCount - 1
 
     End Sub
@@ -277,6 +277,7 @@ Public Class FrmRapStdAnp
             ConnectionMIT = New SqlClient.SqlConnection
             ConnectionMIT.ConnectionString = myConnectionString
             ConnectionMIT.Open()
+            Try
 
             ConvCmd = New SqlClient.SqlCommand
             'Ermitteln der MitarbeiterIds für die Weiterbearbeitung
@@ -284,12 +285,14 @@ Public Class FrmRapStdAnp
             ' Kurzzeichen is compared as text, so the employee range is lexical and matches the
             ' ascending order of the lists.
             message += " WHERE Kurzzeichen >= @vonMit AND Kurzzeichen <= @bisMit "
+            message += " AND FirmaId = @FirmaId "
             Try
                 ConvCmd.CommandText = message
                 ConvCmd.Connection = ConnectionMIT
                 ConvCmd.CommandType = CommandType.Text
                 ConvCmd.Parameters.Add("@vonMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbVonMit.Text.Trim
                 ConvCmd.Parameters.Add("@bisMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = CmbBisMit.Text.Trim
+                ConvCmd.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                 MitDReader = ConvCmd.ExecuteReader
                 strMitarbeiterId = ""
                 While MitDReader.Read
@@ -317,6 +320,8 @@ Public Class FrmRapStdAnp
             Else
                 message += " WHERE ProjekteCode >= @vonPro AND ProjekteCode <= @bisPro "
             End If
+            ' @FirmaId was added to the command with the employee query and is still present.
+            message += " AND FirmaId = @FirmaId "
             Try
                 ConvCmd.CommandText = message
                 ConvCmd.Connection = ConnectionMIT
@@ -346,15 +351,14 @@ Public Class FrmRapStdAnp
             End Try
             'Ermitteln der Leistunsids für die Weiterbearbeitung
             If CmbVonLst.SelectedIndex >= 0 Then
-                ' The six leftmost characters of the list text are converted to the code.
-                ' Six-digit codes fill them exactly, and an entry without a code starts with
-                ' "000000" and gives 0.
-                strVonLst = Strings.Left(CmbVonLst.Text, 6)
+                ' The characters before the " - " separator of the list text are converted to
+                ' the code. An entry without a code starts with "000000" and gives 0.
+                strVonLst = Strings.Left(CmbVonLst.Text, InStr(CmbVonLst.Text, " - ") - 1)
             Else
                 strVonLst = 0
             End If
             If CmbBisLst.SelectedIndex >= 0 Then
-                strBisLst = Strings.Left(CmbBisLst.Text, 6)
+                strBisLst = Strings.Left(CmbBisLst.Text, InStr(CmbBisLst.Text, " - ") - 1)
             Else
                 strBisLst = 0
             End If
@@ -487,6 +491,9 @@ Public Class FrmRapStdAnp
             Else
                 MsgBox("Keine Daten zu den gewählten Kriterien vorhanden!", MsgBoxStyle.Information, "SIEMI Fehlermeldung!")
             End If
+            Finally
+                ConnectionMIT.Dispose()
+            End Try
         End If
     End Sub
 
