@@ -188,7 +188,7 @@ Public Class FrmRapLstAnp
         End Try
         ' Connection schliessen 
         myConnection.Close()
-        CmbVonMit.SelectedIndex = 0
+        If CmbVonMit.Items.Count > 0 Then CmbVonMit.SelectedIndex = 0
         CmbBisMit.SelectedIndex = CmbBisMit.Items.Count - 1
     End Sub
 
@@ -245,7 +245,7 @@ Public Class FrmRapLstAnp
         End Try
         ' Connection schliessen 
         myConnection.Close()
-        CmbVonLst.SelectedIndex = 0
+        If CmbVonLst.Items.Count > 0 Then CmbVonLst.SelectedIndex = 0
         ' iElements counts the added entries, so this is the last one.
         CmbBisLst.SelectedIndex = iElements - 1
     End Sub

@@ -191,7 +191,7 @@ Public Class FrmRapLstCodeAnp
         SqlConnection1.Close()
         ' Names are read in ascending order. "von" starts at the first name and "bis" at the last,
         ' so the default range covers every employee.
-        CmbVonMit.SelectedIndex = 0
+        If CmbVonMit.Items.Count > 0 Then CmbVonMit.SelectedIndex = 0
         CmbBisMit.SelectedIndex = CmbBisMit.Items.Count - 1
     End Sub
 
@@ -247,8 +247,8 @@ Public Class FrmRapLstCodeAnp
         SqlConnection1.Close()
         ' Both service combos start on the first entry, so old and new code are equal until the
         ' user changes one of them.
-        CmbVonLst.SelectedIndex = 0
-        CmbNachLst.SelectedIndex = 0
+        If CmbVonLst.Items.Count > 0 Then CmbVonLst.SelectedIndex = 0
+        If CmbNachLst.Items.Count > 0 Then CmbNachLst.SelectedIndex = 0
     End Sub
 
 

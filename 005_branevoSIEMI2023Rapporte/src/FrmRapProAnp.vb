@@ -145,7 +145,7 @@ Public Class FrmRapProAnp
         End Try
         pConn.Close()
         ' The defaults cover all employees: the first and the last Kurzzeichen in sorted order.
-        CmbVonMit.SelectedIndex = 0
+        If CmbVonMit.Items.Count > 0 Then CmbVonMit.SelectedIndex = 0
         CmbBisMit.SelectedIndex = CmbBisMit.Items.Count - 1
     End Sub
 
@@ -194,7 +194,7 @@ Public Class FrmRapProAnp
             MsgBox("Fehler beim Einlesen der Leistungen: " & myException.Message)
         End Try
         pConn.Close()
-        CmbVonLst.SelectedIndex = 0
+        If CmbVonLst.Items.Count > 0 Then CmbVonLst.SelectedIndex = 0
         ' LstAnz counts only the entries actually added, so this selects the last code. The codes
         ' are sorted ascending, which gives a full range by default.
         CmbBisLst.SelectedIndex = LstAnz - 1
