@@ -1020,10 +1020,12 @@ Public Class FrmRapLstAnp
 
     ''' <summary>
     ''' The code and number combos sort by different columns, so the matching entry is found by
-    ''' ProjekteId rather than by index. Needs a selected item in CmbVonProNr, and relies on the ID
-    ''' being present in CmbVonPro, which holds while both are bound to DsVonProjekt1.
+    ''' ProjekteId rather than by index. Does nothing without a selected item in CmbVonProNr, and
+    ''' relies on the ID being present in CmbVonPro, which holds while both are bound to
+    ''' DsVonProjekt1.
     ''' </summary>
     Private Sub SetVonProjekteCodeItem()
+        If CmbVonProNr.SelectedItem Is Nothing Then Exit Sub
         Dim myID As Integer = CmbVonProNr.SelectedItem.DataValue
         Dim I As Integer = 0
         While CmbVonPro.Items(I).DataValue <> myID
@@ -1036,6 +1038,7 @@ Public Class FrmRapLstAnp
     ''' Same lookup in the other direction, from the code combo to the number combo.
     ''' </summary>
     Private Sub SetVonProjekteNummerItem()
+        If CmbVonPro.SelectedItem Is Nothing Then Exit Sub
         Dim myID As Integer = CmbVonPro.SelectedItem.DataValue
         Dim I As Integer = 0
         While CmbVonProNr.Items(I).DataValue <> myID
@@ -1048,6 +1051,7 @@ Public Class FrmRapLstAnp
     ''' Same lookup for the bis combos, which share DsBisProjekt1.
     ''' </summary>
     Private Sub SetbisProjekteCodeItem()
+        If CmbBisProNr.SelectedItem Is Nothing Then Exit Sub
         Dim myID As Integer = CmbBisProNr.SelectedItem.DataValue
         Dim I As Integer = 0
         While CmbBisPro.Items(I).DataValue <> myID
@@ -1057,6 +1061,7 @@ Public Class FrmRapLstAnp
     End Sub
 
     Private Sub SetBisProjekteNummerItem()
+        If CmbBisPro.SelectedItem Is Nothing Then Exit Sub
         Dim myID As Integer = CmbBisPro.SelectedItem.DataValue
         Dim I As Integer = 0
         While CmbBisProNr.Items(I).DataValue <> myID

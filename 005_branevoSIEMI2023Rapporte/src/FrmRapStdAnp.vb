@@ -861,6 +861,7 @@ Public Class FrmRapStdAnp
     ''' same dataset, so the id is present in both.
     ''' </summary>
     Private Sub SetVonProjekteCodeItem()
+        If CmbVonProNr.SelectedItem Is Nothing Then Exit Sub
         Dim intNummer As Integer = CmbVonProNr.SelectedItem.DataValue
         Dim intIndex As Integer = 0
 
@@ -870,6 +871,7 @@ Public Class FrmRapStdAnp
         CmbVonPro.SelectedItem = CmbVonPro.Items(intIndex)
     End Sub
     Private Sub SetVonProjekteNummerItem()
+        If CmbVonPro.SelectedItem Is Nothing Then Exit Sub
         Dim intNummer As Integer = CmbVonPro.SelectedItem.DataValue
         Dim intIndex As Integer = 0
 
@@ -880,6 +882,7 @@ Public Class FrmRapStdAnp
     End Sub
 
     Private Sub SetbisProjekteCodeItem()
+        If CmbBisProNr.SelectedItem Is Nothing Then Exit Sub
         Dim intNummer As Integer = CmbBisProNr.SelectedItem.DataValue
         Dim intIndex As Integer = 0
 
@@ -890,6 +893,7 @@ Public Class FrmRapStdAnp
     End Sub
 
     Private Sub SetBisProjekteNummerItem()
+        If CmbBisPro.SelectedItem Is Nothing Then Exit Sub
         Dim intNummer As Integer = CmbBisPro.SelectedItem.DataValue
         Dim intIndex As Integer = 0
 
