@@ -118,6 +118,13 @@ Public Class JobsTests
     Public Sub Stundenansatz_wird_angepasst()
         Dim objFirma As New Firma()
         Firma.Rapport(501, 1, 1, 2, 150, 0)
+        ' A service with a two-digit code heads the service list.
+        Firma.Sql("INSERT INTO mLeistungen (LeistungenId, LeistungenCode, Bezeichnung, FirmaId, gesperrt, Einheit, StundenAnsatz1, StundenAnsatzNr, Faktor, MWSTId, Status) VALUES (20, 10, 'Kurz', 1, '0', 'Std', 150, 1, 1, 1, '0')")
+        ' A second firm in the same database, with an employee and a project inside the ranges.
+        Firma.Sql("INSERT INTO mMitarbeiter (MitarbeiterId, FirmaId, Kurzzeichen, Status) VALUES (2, 2, 'ADMIN', '0')")
+        Firma.Sql("INSERT INTO mProjekte (ProjekteId, ProjekteCode, ProjekteNummer, FirmaId, Gesperrt, AdressenId, WaehrungId, MWSTBerechnen, Status) VALUES (3, 'P15', '1003', 2, '0', 1, 1, '0', '0')")
+        Firma.Rapport(502, 3, 1, 2, 150, 0)
+        Firma.Sql("UPDATE mRapporte SET MitarbeiterId = 2 WHERE RapporteId = 502")
         Dim frm As FrmRapStdAnp = Firma.Zeigen(New FrmRapStdAnp())
         For Each strName As String In {"CmbVonPro", "CmbVonMit", "CmbVonLst"}
             Firma.Feld(frm, strName).SelectedIndex = 0
@@ -141,6 +148,7 @@ Public Class JobsTests
         Firma.Feld(frm, "BtnOK").PerformClick()
         tmr.Stop()
         Assert.Equal(180.0, CDbl(Firma.Wert("SELECT AnsatzBetrag FROM mRapporte WHERE RapporteId = 501")))
+        Assert.Equal(150.0, CDbl(Firma.Wert("SELECT AnsatzBetrag FROM mRapporte WHERE RapporteId = 502")))
         frm.Dispose()
     End Sub
 
