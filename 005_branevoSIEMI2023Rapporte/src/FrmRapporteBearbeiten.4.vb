@@ -387,7 +387,9 @@ Partial Public Class FrmRapporteBearbeiten
                         End If
                         'UPGRADE_WARNING: Die Eigenschaft CmbAnsatzNr.Text hat eine neue Verhaltensweise. Klicken Sie hier, um weitere Informationen zu erhalten: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         Me.CmbAnsatzNr.Text = intStdAnsProNr
-                        If intStdAnsProNr > 9 Then
+                        If intStdAnsProNr = 9 Then
+                            Me.UneAnsatzBetrag.Value = dblstdAnsPro
+                        ElseIf intStdAnsProNr > 9 Then
                             'UPGRADE_WARNING: Die Eigenschaft CmbAnsatzNr.Text hat eine neue Verhaltensweise. Klicken Sie hier, um weitere Informationen zu erhalten: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             Me.CmbAnsatzNr.Text = intStdAnsProNr
                             'UPGRADE_WARNING: Die Eigenschaft UneAnsatzBetrag.Value hat eine neue Verhaltensweise. Klicken Sie hier, um weitere Informationen zu erhalten: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
@@ -408,7 +410,7 @@ Partial Public Class FrmRapporteBearbeiten
             ' The service's default number wins over the project's, and the shown number is
             ' replaced by whichever default is used.
             Case Is > 9
-                If intStdAnsLstNr > 0 Then
+                If intStdAnsLstNr > 0 AndAlso intStdAnsLstNr <> 9 Then
                     'UPGRADE_WARNING: Die Eigenschaft CmbAnsatzNr.Text hat eine neue Verhaltensweise. Klicken Sie hier, um weitere Informationen zu erhalten: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                     Me.CmbAnsatzNr.Text = CStr(intStdAnsLstNr)
                     ' A default number above 9 is looked up through AnsatzMitLesen, because the
@@ -429,7 +431,9 @@ Partial Public Class FrmRapporteBearbeiten
                     End If
                     'UPGRADE_WARNING: Die Eigenschaft CmbAnsatzNr.Text hat eine neue Verhaltensweise. Klicken Sie hier, um weitere Informationen zu erhalten: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                     Me.CmbAnsatzNr.Text = intStdAnsProNr
-                    If intStdAnsProNr > 9 Then
+                    If intStdAnsProNr = 9 Then
+                        Me.UneAnsatzBetrag.Value = dblstdAnsPro
+                    ElseIf intStdAnsProNr > 9 Then
                         'UPGRADE_WARNING: Die Eigenschaft UneAnsatzBetrag.Value hat eine neue Verhaltensweise. Klicken Sie hier, um weitere Informationen zu erhalten: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         Me.UneAnsatzBetrag.Value = AnsatzMitLesen(MitarbeiterLesen(intMitarbeiterId), intStdAnsProNr)
                     Else
