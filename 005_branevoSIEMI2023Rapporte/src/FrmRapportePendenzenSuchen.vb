@@ -788,17 +788,16 @@ L0:
             SqlString += " Where M.Kurzzeichen = @Kurzzeichen"
             SqlParameterHinzufuegen("@Kurzzeichen", CmbKurzzeichen.Text.Trim)
             If CmbWelchePendenzen.SelectedIndex = 1 Then
-                ' With status index 1 this clause matches only rows whose DatumErledigt is null.
-                ' The OR term also requires a null DatumErledigt, and DATEADD on a null date
-                ' yields null.
+                ' With status index 1 this clause matches open rows and rows done no more than
+                ' AusblendenNachTage days ago.
                 SqlString += " AND (L.DatumErledigt Is Null "
-                SqlString += " OR (L.DatumErledigt Is Null AND  @Heute <= (DATEADD(Day, CONVERT(INT, L.AusblendenNachTage) , L.DatumErledigt))))"
+                SqlString += " OR (L.DatumErledigt Is Not Null AND  @Heute <= (DATEADD(Day, CONVERT(INT, L.AusblendenNachTage) , L.DatumErledigt))))"
                 ' Today's date is taken from the client and passed as a parameter, so the
                 ' comparison does not use the server clock.
                 SqlParameterHinzufuegen("@Heute", Date.Today)
             ElseIf CmbWelchePendenzen.SelectedIndex = 2 Then
                 SqlString += " AND (L.DatumErledigt Is Null "
-                SqlString += " OR (L.DatumErledigt Is Null AND  @Heute <= (DATEADD(Day, CONVERT(INT, L.AusblendenNachTage) , L.DatumErledigt))))"
+                SqlString += " OR (L.DatumErledigt Is Not Null AND  @Heute <= (DATEADD(Day, CONVERT(INT, L.AusblendenNachTage) , L.DatumErledigt))))"
                 ' Index 2 also keeps tasks whose deadline falls within AnzeigeTageVorher days from
                 ' today, including overdue ones, plus tasks with no deadline. Example: if today is
                 ' day 10 and AnzeigeTageVorher is 5, tasks with DatumFrist up to day 15 match.
@@ -811,7 +810,7 @@ L0:
             SqlString += " Where L.PendenzenListeId > 0 "
             If CmbWelchePendenzen.SelectedIndex = 1 Then
                 SqlString += " AND (L.DatumErledigt Is Null "
-                SqlString += " OR (L.DatumErledigt Is Null AND  @Heute <= (DATEADD(Day, CONVERT(INT, L.AusblendenNachTage) , L.DatumErledigt))))"
+                SqlString += " OR (L.DatumErledigt Is Not Null AND  @Heute <= (DATEADD(Day, CONVERT(INT, L.AusblendenNachTage) , L.DatumErledigt))))"
                 SqlParameterHinzufuegen("@Heute", Date.Today)
             ElseIf CmbWelchePendenzen.SelectedIndex = 2 Then
                 SqlString += " AND (L.DatumErledigt Is Null "
