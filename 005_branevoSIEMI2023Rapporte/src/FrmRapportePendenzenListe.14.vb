@@ -334,7 +334,8 @@ Partial Public Class FrmRapportePendenzenListe
 
     ''' <summary>
     ''' The task list with the columns of SqlStringPendenzenListeAbt, limited by strWhere and by
-    ''' the choice of all (0), open (1) or open and due (2) tasks.
+    ''' the choice of all (0), open (1) or open and due (2) tasks; a task done counts as open for
+    ''' its AusblendenNachTage days.
     ''' </summary>
     Private Function SqlStringPendenzen(ByVal strWhere As String, ByVal intWelche As Integer) As String
         Dim strSQL As String = "SELECT L.PendenzenListeId, P.ProjekteCode, P.ProjekteNummer, A.Art, L.Jahr, L.FallNr, M.Kurzzeichen, L.Kommentar, L.DatumEingang, L.DatumErfassung, L.DatumFrist, L.Prioritaet, L.DatumErledigt, L.Monat2, L.Monat1, L.WiederholungAnzMte, L.UpdatedDate, L.DatumNeu, L.AusblendenNachTage, T.AbteilungName, L.ProzentErledigt, L.gelesen, M2.Kurzzeichen, L.FristIntern, L.Dauer " _
@@ -344,7 +345,7 @@ Partial Public Class FrmRapportePendenzenListe
             & " LEFT OUTER JOIN mProjekte P ON L.ProjekteId = P.ProjekteId " _
             & " LEFT OUTER JOIN mAbteilung T ON L.AbteilungId = T.AbteilungId " _
             & " WHERE L.Status = '0' AND " & strWhere
-        If intWelche >= 1 Then strSQL &= " AND L.DatumErledigt IS NULL"
+        If intWelche >= 1 Then strSQL &= " AND (L.DatumErledigt IS NULL OR DATEDIFF(Day, L.DatumErledigt, GETDATE()) <= L.AusblendenNachTage)"
         If intWelche = 2 Then strSQL &= " AND (L.DatumFrist IS NULL OR L.DatumFrist <= DATEADD(Day, L.AnzeigeTageVorher, GETDATE()))"
         Return strSQL
     End Function
