@@ -27,6 +27,11 @@ Public Class JobsTests
 
         ' The search finds it.
         Dim frmSuchen As FrmRapporteSuchen = Firma.Zeigen(New FrmRapporteSuchen())
+        ' Printing before a search has nothing to write.
+        Dim strProfil As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(strProfil, "Downloads"))
+        Environment.SetEnvironmentVariable("USERPROFILE", strProfil)
+        Firma.Aufruf(frmSuchen, "BtnDrucken_Click", frmSuchen, EventArgs.Empty)
         Firma.Aufruf(frmSuchen, "BtnSuchen_Click", frmSuchen, EventArgs.Empty)
         Assert.Equal(intId, CInt(Firma.Feld(frmSuchen, "DataGridRapport").Rows(0).Cells(0).Value))
         frmSuchen.Dispose()
@@ -54,6 +59,7 @@ Public Class JobsTests
         Firma.Aufruf(frm, "BtnNeuSave_Click", frm, EventArgs.Empty)
         Firma.Feld(frm, "CmbSachbearbeiter").Text = "PM"
         Firma.Feld(frm, "CmbArt").Text = "Abklaerung"
+        Firma.Feld(frm, "UneAusbAnzTage").Value = 10
         Firma.Feld(frm, "CmbProjekteCode").Text = "P1"
         Firma.Feld(frm, "DtpDatFrist").Value = Date.Today.AddDays(7)
         Firma.Feld(frm, "UneJahr").Value = Date.Today.Year
@@ -70,7 +76,26 @@ Public Class JobsTests
         Firma.Aufruf(frm, "BtnErledigt_Click", frm, EventArgs.Empty)
         Assert.Equal(Date.Today, CDate(Firma.Wert("SELECT DatumErledigt FROM mPendenzenListe WHERE PendenzenListeId = " & intId)).Date)
         Assert.Equal(100, CInt(Firma.Wert("SELECT ProzentErledigt FROM mPendenzenListe WHERE PendenzenListeId = " & intId)))
+        ' The open tasks keep it for its 10 days to hide, on the staff and on the department tab.
+        Firma.Feld(frm, "CmbWelchePendenzen").SelectedIndex = 1
+        Firma.Aufruf(frm, "PopulateDataGridPendenzenMit")
+        Assert.Equal(1, frm.DataGridPendenzenMit.Rows.Count)
+        Firma.Feld(frm, "CmbWelchePendenzen3").SelectedIndex = 1
+        Firma.Aufruf(frm, "PopulateDataGridPendenzenAbt")
+        Assert.Equal(1, Firma.Feld(frm, "DataGridPendenzenAbt").Rows.Count)
         frm.Dispose()
+
+        ' Own data only and no staff member given: the search lists the user's own tasks.
+        gKurzz = "PM" : gEigeneDaten = True
+        Try
+            Dim frmSuchen As FrmRapportePendenzenSuchen = Firma.Zeigen(New FrmRapportePendenzenSuchen())
+            Firma.Feld(frmSuchen, "CmbKurzzeichen").Text = ""
+            Firma.Aufruf(frmSuchen, "btnSuchen_Click", frmSuchen, EventArgs.Empty)
+            Assert.Equal(1, Firma.Feld(frmSuchen, "DataGridPendenzen").Rows.Count)
+            frmSuchen.Dispose()
+        Finally
+            gEigeneDaten = False
+        End Try
     End Sub
 
     <Fact>
