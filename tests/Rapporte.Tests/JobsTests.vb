@@ -83,6 +83,22 @@ Public Class JobsTests
         Firma.Feld(frm, "CmbWelchePendenzen3").SelectedIndex = 1
         Firma.Aufruf(frm, "PopulateDataGridPendenzenAbt")
         Assert.Equal(1, Firma.Feld(frm, "DataGridPendenzenAbt").Rows.Count)
+        ' Deleting the first of two tasks on the department tab selects the one left.
+        Firma.Sql("INSERT INTO mPendenzenListe (PendenzArtenId, MitarbeiterId, Kommentar, Status) VALUES (1, 2, 'Zweite', '0')")
+        Firma.Aufruf(frm, "PopulateDataGridPendenzenAbt")
+        Dim grdAbt As Object = Firma.Feld(frm, "DataGridPendenzenAbt")
+        grdAbt.Rows(0).Selected = True
+        grdAbt.Rows(0).Activate()
+        Dim tmr As New Timer With {.Interval = 300}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms
+                                     If f.GetType().Name.Contains("MessageBox") Then f.DialogResult = DialogResult.Yes : Exit For
+                                 Next
+                             End Sub
+        tmr.Start()
+        Firma.Aufruf(frm, "BtnDelete3_Click", frm, EventArgs.Empty)
+        tmr.Stop()
+        Assert.Equal(1, CInt(Firma.Wert("SELECT COUNT(*) FROM mPendenzenListe WHERE Status = '1'")))
         frm.Dispose()
 
         ' Own data only and no staff member given: the search lists the user's own tasks.
