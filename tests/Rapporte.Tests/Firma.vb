@@ -115,8 +115,8 @@ Public Class Firma
         Throw New MissingMethodException(strName)
     End Function
 
-    ''' <summary>Runs aufruf and closes each message box it shows; returns their texts.</summary>
-    Public Shared Function MitMeldungen(ByVal aufruf As Action) As String
+    ''' <summary>Runs aufruf and answers each message box it shows with antwort; returns their texts.</summary>
+    Public Shared Function MitMeldungen(ByVal aufruf As Action, Optional ByVal antwort As DialogResult = DialogResult.OK) As String
         Dim strText As String = ""
         Dim objTimer As New Windows.Forms.Timer With {.Interval = 300}
         AddHandler objTimer.Tick, Sub()
@@ -125,7 +125,7 @@ Public Class Firma
                                           Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
                                           If fi IsNot Nothing Then
                                               strText &= CStr(fi.GetValue(f)) & vbLf
-                                              f.Close()
+                                              f.DialogResult = antwort
                                           End If
                                       Next
                                   End Sub

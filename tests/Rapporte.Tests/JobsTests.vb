@@ -89,15 +89,7 @@ Public Class JobsTests
         Dim grdAbt As Object = Firma.Feld(frm, "DataGridPendenzenAbt")
         grdAbt.Rows(0).Selected = True
         grdAbt.Rows(0).Activate()
-        Dim tmr As New Timer With {.Interval = 300}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms
-                                     If f.GetType().Name.Contains("MessageBox") Then f.DialogResult = DialogResult.Yes : Exit For
-                                 Next
-                             End Sub
-        tmr.Start()
-        Firma.Aufruf(frm, "BtnDelete3_Click", frm, EventArgs.Empty)
-        tmr.Stop()
+        Firma.MitMeldungen(Sub() Firma.Aufruf(frm, "BtnDelete3_Click", frm, EventArgs.Empty), DialogResult.Yes)
         Assert.Equal(1, CInt(Firma.Wert("SELECT COUNT(*) FROM mPendenzenListe WHERE Status = '1'")))
         frm.Dispose()
 
