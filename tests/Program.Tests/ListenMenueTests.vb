@@ -151,6 +151,7 @@ Public Class ListenMenueTests
     <Fact>
     Public Sub Pendenzarten_ErstAbProduktlinie2()
         Dim strMeldung As String = ""
+        Anmelden()
         Sql("DELETE FROM mPendenzArten")
         Sql("INSERT INTO mPendenzArten (Art, Status) VALUES ('Steuererklärung', '0'), ('Buchhaltung', '0')")
         Using frm = Hauptfenster(0)

@@ -51,8 +51,8 @@ Public Class AdminTests
         Dim datum As New Date(1951, 3, 1)
         Dim intProId = CInt(Wert("INSERT INTO mProjekte (FirmaId, ProjekteCode) VALUES (@p0, @p1); SELECT SCOPE_IDENTITY()", gFirma, "RA" & intNr))
         ' An invoice of 1000 (800 in foreign currency) with 400 paid: 600 are open.
-        Wert("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, FakturenBetragFW, MWSTB1, WaehrungId, BankId) VALUES (@p0, @p1, '1', @p2, 1000, 800, 77, 2, 1)", intNr, intProId, datum)
-        Wert("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, FakturenBetragFW, WaehrungId, BankId) VALUES (@p0, @p1, '3', @p2, 400, 320, 2, 1)", intNr, intProId, datum)
+        Wert("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, FakturenBetragFW, MWSTB1, WaehrungId) VALUES (@p0, @p1, '1', @p2, 1000, 800, 77, 2)", intNr, intProId, datum)
+        Wert("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, FakturenBetragFW, WaehrungId) VALUES (@p0, @p1, '3', @p2, 400, 320, 2)", intNr, intProId, datum)
         Dim meldung As String = ""
         Using frm As New FrmAdmin
             Feld(Of Infragistics.Win.UltraWinEditors.UltraDateTimeEditor)(frm, "DtpDatumAusbuchen").Value = datum
