@@ -46,10 +46,11 @@ Partial Public Class FrmAdressen
 
         Catch eSQL As DataException
             MsgBox(eSQL.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, gSoftwareText)
+        Finally
+            myCommand.Dispose()
+            myConnection.Close()
         End Try
 
-        myCommand.Dispose()
-        myConnection.Close()
         TxtFAdressId.Text = intAdrNrbo
 
     End Sub
@@ -110,10 +111,13 @@ Partial Public Class FrmAdressen
         ' Every query below compares with >=, so rows changed exactly at the stored time are
         ' read again in the next run.
         dtLetzterAbgleich = LesenDatumAbgleich()
+        Dim dtAbgleichStart As Date = Date.Now
+        Dim blnFehler As Boolean = False
 
         ' A failure here only shows a message; the import carries on.
         If Not StartDBSQL2("BRANEVO_AG", myServer) Then
             MsgBox("Datenbank BRANEVO_AG auf " + myServer + " konnte nicht geöffnet werden!", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, gSoftware)
+            blnFehler = True
         End If
 
         intAdrNrbo = 0
@@ -178,7 +182,7 @@ Partial Public Class FrmAdressen
                             'Rechnungsadresse lesen und in SIEMI eintragen und mit der Rechnungsadresse weitermachen
                             Dim intRE_Adr_Id As Integer = AdressenLesenFAdressenIdoSuchschluessel(intAdrNr, "")
                             If intRE_Adr_Id = 0 Then
-                                intAdressenId = AdresseBlueOfficeInSIEMIeinlesen(intAdrNr)
+                                intRE_Adr_Id = AdresseBlueOfficeInSIEMIeinlesen(intAdrNr)
                             End If
                             UnterAdresseSIEMI_NeuOderMut(intAdressenId, intRE_Adr_Id)
                         End If
@@ -261,10 +265,14 @@ Partial Public Class FrmAdressen
                 myConnection.Dispose()
             Catch eSQL As SqlClient.SqlException
                 MsgBox(eSQL.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI")
+                myConnection.Close()
+                blnFehler = True
             End Try
         Catch eSQL As SqlClient.SqlException
             'Daten konnten nicht eingefügt werden
             MsgBox(eSQL.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI")
+            myConnection.Close()
+            blnFehler = True
         End Try
 
         Dim intAdressenId1 As Integer
@@ -311,9 +319,9 @@ Partial Public Class FrmAdressen
                     intADR_NrLast = intAdrNrbo
                 End If
                 ' Only group numbers from 1 to 99 contribute text for the current customer.
-                If intAdrNrbo = intADR_NrLast And intMGR_GRUPPE > 0 And intMGR_GRUPPE < 100 Then
+                If intAdrNrbo = intADR_NrLast Then
                     'Kundengruppe darf nicht INT-VW sein
-                    If Math.Abs(monRabatt) > 0 Then
+                    If intMGR_GRUPPE > 0 And intMGR_GRUPPE < 100 And Math.Abs(monRabatt) > 0 Then
                         ' Zero discounts are left out. Group text "A" with a discount of 5
                         ' adds "A 5.00% / ", with the decimal sign following the current
                         ' culture.
@@ -326,6 +334,9 @@ Partial Public Class FrmAdressen
                         SchreibenInProjektBemerkungen(strBemerkungen, "Bemerkungen5", intAdressenId1)
                     End If
                     strBemerkungen = ""
+                    If intMGR_GRUPPE > 0 And intMGR_GRUPPE < 100 And Math.Abs(monRabatt) > 0 Then
+                        strBemerkungen = strMGR_Bezeichnung + " " + FormatNumber(monRabatt, 2) + "% / "
+                    End If
                     strMGR_Bezeichnung = ""
                     'Variablen wieder auf Anfangszustand setzen
                     intADR_NrLast = intAdrNrbo : intAdrNrbo = 0
@@ -333,18 +344,21 @@ Partial Public Class FrmAdressen
             End While
             ' The last customer's collected text is never written inside the loop, so it is
             ' written here. Its id comes from the existing local link, not from a new import.
-            If intAdrNrbo > 0 Then
-                intFAdrIdlast = AdressenLesenFAdressenIdoSuchschluessel(intAdrNrbo, "")
+            If intADR_NrLast > 0 Then
+                intFAdrIdlast = AdressenLesenFAdressenIdoSuchschluessel(intADR_NrLast, "")
                 If intFAdrIdlast > 0 And strBemerkungen.Trim.Length > 0 Then
                     SchreibenInProjektBemerkungen(strBemerkungen, "Bemerkungen5", intFAdrIdlast)
                 End If
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI")
+            blnFehler = True
         End Try
-        ' This is recorded even when a step failed, because every error is caught and only
-        ' shown. The next run then reads only rows changed since this moment.
-        SchreibenLetzterAbgleich(Date.Now)
+        ' This is recorded only when no step failed. The next run then reads only rows
+        ' changed since the start of this run.
+        If Not blnFehler Then
+            SchreibenLetzterAbgleich(dtAbgleichStart)
+        End If
 
     End Sub
 
@@ -433,6 +447,8 @@ Partial Public Class FrmAdressen
             myConnection.Dispose()
         Catch eSQL As SqlClient.SqlException
             MsgBox(eSQL.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI")
+            myConnection.Close()
+            myConnection.Dispose()
         End Try
         If intAnsprenchpersonId > 0 Then
             AnsprechpersonInBlueOfficeVorhanden = True
