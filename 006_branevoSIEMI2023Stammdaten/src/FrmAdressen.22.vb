@@ -27,7 +27,7 @@ Partial Public Class FrmAdressen
 
         Dim myCommandSiemi As New SqlCommand, mySqlCommandSiemi As New SqlCommand
 
-        Dim myReaderSiemi As SqlDataReader
+        Dim myReaderSiemi As SqlDataReader = Nothing
 
         Dim intAdrNR As Integer = 0
 
@@ -769,6 +769,14 @@ Partial Public Class FrmAdressen
 
         Catch mySQLex As SqlClient.SqlException
             MsgBox(mySQLex.Message, MsgBoxStyle.Critical, "SIEMI")
+        Finally
+            If myReaderSiemi IsNot Nothing Then myReaderSiemi.Close()
+            myCommandSiemi.Dispose()
+            myConnectionSqlSiemi.Close()
+            myConnectionSqlSiemi.Dispose()
+            mySqlCommandSiemi.Dispose()
+            mySqlConnectionSiemi.Close()
+            mySqlConnectionSiemi.Dispose()
         End Try
 
         ' If BlueOffice has no row for the number, the loop never runs and 0 is returned.
