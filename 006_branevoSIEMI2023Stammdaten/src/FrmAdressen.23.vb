@@ -306,8 +306,10 @@ Partial Public Class FrmAdressen
                             ' Writes use a second connection to the local database because the
                             ' source connection stays busy with the open reader until the loop
                             ' ends.
-                            objSqlConnectionSIEMI.ConnectionString = myConnectionString
-                            objSqlConnectionSIEMI.Open()
+                            If objSqlConnectionSIEMI.State <> ConnectionState.Open Then
+                                objSqlConnectionSIEMI.ConnectionString = myConnectionString
+                                objSqlConnectionSIEMI.Open()
+                            End If
 
                             objSqlCommandSIEMI.Connection = objSqlConnectionSIEMI
                             objSqlCommandSIEMI.CommandText = SqlString
@@ -334,8 +336,10 @@ Partial Public Class FrmAdressen
                         SqlString = "Insert Into mAdressenAnsprechpersonen (AdressenId, FirmaId, Code, Name, Briefanrede, Tel_direkt, Tel_Natel, EMail, Bemerkungen, UpdatedBy, UpdatedDate)"
                         SqlString &= " Values (@AdressenId" & CStr(intCodeCounter) & ", @FirmaId" & CStr(intCodeCounter) & ", @Code" & CStr(intCodeCounter) & ", @Name" & CStr(intCodeCounter) & ", @Briefanrede" & CStr(intCodeCounter) & ", @Tel_direkt" & CStr(intCodeCounter) & ", @Tel_Natel" & CStr(intCodeCounter) & ", @EMail" & CStr(intCodeCounter) & ", @Bemerkungen" & CStr(intCodeCounter) & ", @UpdatedBy" & CStr(intCodeCounter) & ", @UpdatedDate" & CStr(intCodeCounter) & ") "
                         Try
-                            objSqlConnectionSIEMI.ConnectionString = myConnectionString
-                            objSqlConnectionSIEMI.Open()
+                            If objSqlConnectionSIEMI.State <> ConnectionState.Open Then
+                                objSqlConnectionSIEMI.ConnectionString = myConnectionString
+                                objSqlConnectionSIEMI.Open()
+                            End If
 
                             objSqlCommandSIEMI.Connection = objSqlConnectionSIEMI
                             objSqlCommandSIEMI.CommandText = SqlString
@@ -373,6 +377,13 @@ Partial Public Class FrmAdressen
 
                 MsgBox(objSqlException.Message, MsgBoxStyle.Critical, "SIEMI")
                 bolRecordWritten = False
+
+            Finally
+                If objSqlDatareader IsNot Nothing Then objSqlDatareader.Close()
+                objSqlCommand.Dispose()
+                objSqlCommandSIEMI.Dispose()
+                objSqlConnectionSIEMI.Dispose()
+                objSqlConnection.Dispose()
 
             End Try
 
