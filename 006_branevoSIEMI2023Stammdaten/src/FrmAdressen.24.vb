@@ -532,8 +532,11 @@ Partial Public Class FrmAdressen
             conStamm.Close()
             comStamm.Dispose()
 
-        Catch myerror As DataException
+        Catch myerror As SqlException
             MsgBox("Fehler beim Schreiben des Abgleichdatums der Adressen: " + myerror.Message, MsgBoxStyle.Critical, gSoftwareText)
+        Finally
+            comStamm.Dispose()
+            conStamm.Close()
         End Try
 
     End Sub
@@ -610,7 +613,7 @@ Partial Public Class FrmAdressen
                     comStamm.Connection = conStamm
                     comStamm.CommandText = strSQL
                     comStamm.ExecuteNonQuery()
-                Catch myerror As DataException
+                Catch myerror As SqlException
                     MsgBox(myerror.Message, MsgBoxStyle.Critical, gSoftwareText)
                 End Try
 
@@ -782,6 +785,9 @@ Partial Public Class FrmAdressen
 
             Catch myerror As DataException
                 MsgBox(myerror.Message, MsgBoxStyle.Critical, gSoftwareText)
+            Finally
+                comStamm.Dispose()
+                conStamm.Close()
             End Try
 
         End If
