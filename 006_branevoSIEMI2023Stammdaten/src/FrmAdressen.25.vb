@@ -59,6 +59,9 @@ Partial Public Class FrmAdressen
 
         Catch ex As DataException
             MsgBox(ex.Message, MsgBoxStyle.Critical, gSoftwareText)
+        Finally
+            myConnection.Close()
+            myConnection.Dispose()
         End Try
 
     End Sub
@@ -102,6 +105,8 @@ Partial Public Class FrmAdressen
 
         Catch ex As DataException
             MsgBox("Fehler beim Schreiben des Abgleichdatums der Adressen: " & ex.Message, MsgBoxStyle.Critical, gSoftwareText)
+        Finally
+            myConnection.Close()
         End Try
 
     End Sub
@@ -137,11 +142,14 @@ Partial Public Class FrmAdressen
             Do While myReader.Read
                 intRechnungsAdrNr = CInt(myReader.GetValue(0))
             Loop
+            myReader.Close()
 
             myCommand.Dispose()
 
         Catch ex As SqlException
             MsgBox("Rechnungsadresse konnte in blue office nicht gelesen werden! " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
+        Finally
+            myConnection.Close()
         End Try
 
         Return intRechnungsAdrNr
@@ -395,6 +403,8 @@ Partial Public Class FrmAdressen
 
         Catch ex As DataException
             MsgBox("Fehler beim Lesen des Eintrags in " & strFeldBez & ": " & ex.Message, MsgBoxStyle.Critical, gSoftwareText)
+        Finally
+            myConnection.Close()
         End Try
         Return bolVorhanden
     End Function
