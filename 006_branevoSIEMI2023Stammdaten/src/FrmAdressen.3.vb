@@ -63,6 +63,7 @@ Partial Public Class FrmAdressen
             If regSoftware.GetValue("mitVorschau") = "1" Then CbVorschau.Checked = True Else CbVorschau.Checked = False
             intExpTree = regSoftware.GetValue("ExpTree")
             intZoomVorschau = regSoftware.GetValue("ZoomVorschau")
+            regSoftware.Close()
             regSoftware = Nothing
         Else
 Weiter:
@@ -97,6 +98,7 @@ Weiter:
             intExpTree = 115
             intZoomVorschau = 6
         End If
+        On Error GoTo 0
         ' Values out of range, or missing values read as 0, are forced back to the defaults.
         ' Zoom stays between 1 and 10, and the tree width never goes below 115.
         If intZoomVorschau < 1 Or intZoomVorschau > 10 Then intZoomVorschau = 6
@@ -381,17 +383,17 @@ Weiter:
             If gWoher = "AdressenWahl" Then
                 gAdressenWahl = TxtSuchschluessel.Text
             Else
-                regSoftware.SetValue("Top", Me.Top)
-                regSoftware.SetValue("Left", Me.Left)
+                regSoftware.SetValue("Top", If(WindowState = FormWindowState.Minimized, RestoreBounds.Top, Me.Top))
+                regSoftware.SetValue("Left", If(WindowState = FormWindowState.Minimized, RestoreBounds.Left, Me.Left))
             End If
         End If
 
-        regSoftware.SetValue("Width", Me.Width)
-        regSoftware.SetValue("Height", Me.Height)
+        regSoftware.SetValue("Width", If(WindowState = FormWindowState.Minimized, RestoreBounds.Width, Me.Width))
+        regSoftware.SetValue("Height", If(WindowState = FormWindowState.Minimized, RestoreBounds.Height, Me.Height))
         If WindowState = FormWindowState.Maximized Then
             regSoftware.SetValue("WindowState", 0)
         ElseIf WindowState = FormWindowState.Minimized Then
-            regSoftware.SetValue("WindowState", 1)
+            regSoftware.SetValue("WindowState", 2)
         ElseIf WindowState = FormWindowState.Normal Then
             regSoftware.SetValue("WindowState", 2)
         End If
@@ -430,6 +432,7 @@ Weiter:
         End If
         regSoftware.SetValue("ZoomVorschau", intZoomVorschau)
         regSoftware.SetValue("ExpTree", intExpTree)
+        regSoftware.Close()
 
 
     End Sub
