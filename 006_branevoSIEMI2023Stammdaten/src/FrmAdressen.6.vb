@@ -77,10 +77,12 @@ Partial Public Class FrmAdressen
 
         Catch ex As DataException
             MsgBox(ex.Message, MsgBoxStyle.Critical, gSoftwareText)
+        Finally
+            If MyDataReader IsNot Nothing Then MyDataReader.Close()
+            MyCommand.Dispose()
+            MyConnection.Close()
+            MyConnection.Dispose()
         End Try
-
-        MyConnection.Close()
-        MyConnection.Dispose()
 
     End Sub
 
@@ -208,9 +210,12 @@ Partial Public Class FrmAdressen
 
         Catch ex As DataException
             MsgBox(ex.Message, MsgBoxStyle.Critical, gSoftwareText)
+        Finally
+            If MyDataAdapter IsNot Nothing Then MyDataAdapter.Dispose()
+            If MyDataCommand IsNot Nothing Then MyDataCommand.Dispose()
+            If MyConnection IsNot Nothing Then MyConnection.Close()
+            Cursor.Current = Cursors.Default
         End Try
-
-        Cursor.Current = Cursors.Default
 
     End Sub
 
@@ -443,7 +448,7 @@ Partial Public Class FrmAdressen
         ' Each parameter is added under the same condition as its clause above. The two checks
         ' must stay in step, or the SQL will reference a parameter that was never declared.
         If TxtSucheCode.Text.Trim.Length > 0 Then
-            MyDataAdapter.SelectCommand.Parameters.Add("@Code", SqlDbType.VarChar, 5, "Code").Value = "%" & TxtSucheCode.Text.Trim & "%"
+            MyDataAdapter.SelectCommand.Parameters.Add("@Code", SqlDbType.VarChar, 7, "Code").Value = "%" & TxtSucheCode.Text.Trim & "%"
         End If
 
         If TxtSucheText.Text.Trim.Length > 0 Then
