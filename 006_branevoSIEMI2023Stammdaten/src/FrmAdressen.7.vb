@@ -212,10 +212,12 @@ Partial Public Class FrmAdressen
                     MsgBox(gProjektBezeichnungEZ & " wurde erstellt!", MsgBoxStyle.Information, gSoftwareText)
                 Catch ex As DataException
                     MsgBox(ex.Message, MsgBoxStyle.Critical, gSoftwareText)
+                Catch ex As SqlException
+                    MsgBox(ex.Message, MsgBoxStyle.Critical, gSoftwareText)
                 End Try
 
                 ' The connection is closed here after the insert, whether it succeeded or a
-                ' DataException was shown.
+                ' DataException or SqlException was shown.
                 myConnection3.Close()
             End If
         End If
@@ -277,9 +279,9 @@ Partial Public Class FrmAdressen
         Dim FrmProjekte As New FrmProjekte
         FrmProjekte.MdiParent = MdiParent
         FrmProjekte.Show()
-        ' As soon as any project id was read, the project form opens with "**DIVERSE**"; the other
-        ' branches are reached only when no id was read.
-        If gstrProjekteId.Trim.Length > 0 Then
+        ' When more than one project was found, the project form opens with "**DIVERSE**"; otherwise
+        ' the single project's code is shown, or none when no project exists.
+        If i > 1 Then
             FrmProjekte.TxtProjektCode.Text = "**DIVERSE**"
         ElseIf stCode.Trim() Is "" Then   '=""
             MsgBox("Keine " & gProjektBezeichnungMZ & " zu dieser Adresse definiert!", MsgBoxStyle.Information, gSoftwareText)
