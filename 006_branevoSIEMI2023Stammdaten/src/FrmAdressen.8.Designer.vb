@@ -269,7 +269,7 @@ Partial Public Class FrmAdressen
         Me.BtnPrev2.Location = New System.Drawing.Point(30, 4)
         Me.BtnPrev2.Name = "BtnPrev2"
         Me.BtnPrev2.Size = New System.Drawing.Size(25, 25)
-        Me.BtnPrev2.TabIndex = 464
+        Me.BtnPrev2.TabIndex = 46
         Me.ToolTip2.SetToolTip(Me.BtnPrev2, "vorherige Adresse")
         '
         'BtnNext2
