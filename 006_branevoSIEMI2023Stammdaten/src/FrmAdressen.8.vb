@@ -72,6 +72,8 @@ Partial Public Class FrmAdressen
                 mySqlCommand2.ExecuteNonQuery()
             Catch DbEx As DataException
                 MsgBox(DbEx.Message, MsgBoxStyle.Critical, gSoftwareText)
+            Catch DbEx As SqlException
+                MsgBox(DbEx.Message, MsgBoxStyle.Critical, gSoftwareText)
             End Try
             mySqlConnection.Close()
 
@@ -119,6 +121,8 @@ Partial Public Class FrmAdressen
                 mySqlCommand2.CommandText = strUpdate
                 mySqlCommand2.ExecuteNonQuery()
             Catch DbEx As DataException
+                MsgBox(DbEx.Message, MsgBoxStyle.Critical, gSoftwareText)
+            Catch DbEx As SqlException
                 MsgBox(DbEx.Message, MsgBoxStyle.Critical, gSoftwareText)
             End Try
             mySqlConnection.Close()
