@@ -635,12 +635,15 @@ Fenster:
                 strDPE = Strings.Left(strDPE, strDPE.Length - 1)
             Else
                 MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                drDPE.Close()
+                cnnDPE.Close()
                 Exit Sub
             End If
             cmdDPE.Dispose()
             drDPE.Close()
         Catch sqlexError As SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & sqlexError.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            cnnDPE.Close()
             Exit Sub
         End Try
 
@@ -662,7 +665,7 @@ Fenster:
 
             Do While drDPE.Read
                 intAdress(intActualRow) = drDPE.Item("AdressenId")
-                strGruppen(intActualRow) = drDPE.Item("AdressenGruppen")
+                strGruppen(intActualRow) = If(drDPE.IsDBNull(1), LeereAdressgruppe(), CStr(drDPE.Item("AdressenGruppen")))
                 intActualRow = intActualRow + 1
                 ReDim Preserve intAdress(intActualRow)
                 ReDim Preserve strGruppen(intActualRow)
@@ -699,7 +702,7 @@ Fenster:
 
             Do While drDPE.Read
                 intAdress(intActualRow) = drDPE.Item("AdressenId")
-                strGruppen(intActualRow) = drDPE.Item("AdressenGruppen")
+                strGruppen(intActualRow) = If(drDPE.IsDBNull(1), LeereAdressgruppe(), CStr(drDPE.Item("AdressenGruppen")))
                 intActualRow = intActualRow + 1
                 ReDim Preserve intAdress(intActualRow)
                 ReDim Preserve strGruppen(intActualRow)
@@ -736,7 +739,7 @@ Fenster:
 
             Do While drDPE.Read
                 intAdress(intActualRow) = drDPE.Item("AdressenId")
-                strGruppen(intActualRow) = drDPE.Item("AdressenGruppen")
+                strGruppen(intActualRow) = If(drDPE.IsDBNull(1), LeereAdressgruppe(), CStr(drDPE.Item("AdressenGruppen")))
                 intActualRow = intActualRow + 1
                 ReDim Preserve intAdress(intActualRow)
                 ReDim Preserve strGruppen(intActualRow)
@@ -758,6 +761,7 @@ Fenster:
 
         If strVon.Trim = "" Then
             MsgBox("Keine Einträge gefunden!", MsgBoxStyle.Information, "SIEMI Information")
+            cnnDPE.Close()
             Exit Sub
         End If
 
@@ -792,6 +796,7 @@ Fenster:
 
             Catch sqlexException As SqlClient.SqlException
                 MsgBox("Fehler beim Einlesen der Zusätze! " & sqlexException.Message, MsgBoxStyle.Information, "SIEMI Information")
+                cnnDPE.Close()
                 Exit Sub
             End Try
         End If
@@ -938,7 +943,7 @@ Fenster:
             strSQL1 = "Select distinct A.Suchschluessel,A.Anrede,A.Name,A.Vorname,A.Zusatz1,"
             If strCode.Length > 0 Then
                 If strCode = "alle" Then
-                    strSQL1 = strSQL1 & "Case mAdressenAnsprechpersonen.Code when NULL then A.Zusatz2 else mAdressenAnsprechpersonen.Name end as 'Zusatz2', "
+                    strSQL1 = strSQL1 & "Case when mAdressenAnsprechpersonen.Code is NULL then A.Zusatz2 else mAdressenAnsprechpersonen.Name end as 'Zusatz2', "
                 Else
                     strSQL1 = strSQL1 & "Case mAdressenAnsprechpersonen.Code when @Code then mAdressenAnsprechpersonen.Name else A.Zusatz2 end as 'Zusatz2', "
                 End If
@@ -948,7 +953,7 @@ Fenster:
             strSQL1 = strSQL1 & "A.Strasse, A.Hausnummer, A.Postfach, A.Land, A.PLZ, A.Ort, "
             If strCode.Length > 0 Then
                 If strCode = "alle" Then
-                    strSQL1 = strSQL1 & "Case mAdressenAnsprechpersonen.Code when NULL then A.Briefanrede1 else mAdressenAnsprechpersonen.Briefanrede end as 'Briefanrede1', "
+                    strSQL1 = strSQL1 & "Case when mAdressenAnsprechpersonen.Code is NULL then A.Briefanrede1 else mAdressenAnsprechpersonen.Briefanrede end as 'Briefanrede1', "
                 Else
                     strSQL1 = strSQL1 & "Case mAdressenAnsprechpersonen.Code when @Code then mAdressenAnsprechpersonen.Briefanrede else A.Briefanrede1 end as 'Briefanrede1', "
                 End If
@@ -989,7 +994,7 @@ Fenster:
             strSQL1 = "Select distinct A.Suchschluessel,A.Anrede,A.Name,A.Vorname,A.Zusatz1,"
             If strCode.Length > 0 Then
                 If strCode = "alle" Then
-                    strSQL1 = strSQL1 & "Case mAdressenAnsprechpersonen.Code when NULL then A.Zusatz2 else mAdressenAnsprechpersonen.Name end as 'Zusatz2', "
+                    strSQL1 = strSQL1 & "Case when mAdressenAnsprechpersonen.Code is NULL then A.Zusatz2 else mAdressenAnsprechpersonen.Name end as 'Zusatz2', "
                 Else
                     strSQL1 = strSQL1 & "Case mAdressenAnsprechpersonen.Code when @Code then mAdressenAnsprechpersonen.Name else A.Zusatz2 end as 'Zusatz2', "
                 End If
@@ -1000,7 +1005,7 @@ Fenster:
             strSQL1 = strSQL1 & "A.Strasse,A.Hausnummer,A.AHV,A.AHVN,A.AHVF,A.AHVFN,A.Postfach,A.Land,A.PLZ,A.Ort,mSprache.SpracheName,"
             If strCode.Length > 0 Then
                 If strCode = "alle" Then
-                    strSQL1 = strSQL1 & "Case mAdressenAnsprechpersonen.Code when NULL then A.Briefanrede1 else mAdressenAnsprechpersonen.Briefanrede end as 'Briefanrede1', "
+                    strSQL1 = strSQL1 & "Case when mAdressenAnsprechpersonen.Code is NULL then A.Briefanrede1 else mAdressenAnsprechpersonen.Briefanrede end as 'Briefanrede1', "
                 Else
                     strSQL1 = strSQL1 & "Case mAdressenAnsprechpersonen.Code when @Code then mAdressenAnsprechpersonen.Briefanrede else A.Briefanrede1 end as 'Briefanrede1', "
                 End If
@@ -1011,7 +1016,7 @@ Fenster:
             strSQL1 = strSQL1 & "A.Bemerkung1,A.Bemerkung2,A.Bemerkung3,A.Bemerkung4,"
             If strCode.Length > 0 Then
                 If strCode = "alle" Then
-                    strSQL1 = strSQL1 & "Case mAdressenAnsprechpersonen.Code when NULL then A.Email1 else mAdressenAnsprechpersonen.Email end as 'Email1', "
+                    strSQL1 = strSQL1 & "Case when mAdressenAnsprechpersonen.Code is NULL then A.Email1 else mAdressenAnsprechpersonen.Email end as 'Email1', "
                 Else
                     strSQL1 = strSQL1 & "Case mAdressenAnsprechpersonen.Code when @Code then mAdressenAnsprechpersonen.EMail else A.Email1 end as 'Email1', "
                 End If
@@ -1037,7 +1042,7 @@ Fenster:
             strSQL1 = strSQL1 & "left join mAdressenAnsprechpersonen ON A.AdressenId = mAdressenAnsprechpersonen.AdressenId "
         End If
 
-        strSQL1 = strSQL1 & " where A.FirmaId = " & gFirma & " and (A.AdressenId in (" & strVon & ")"
+        strSQL1 = strSQL1 & " where A.FirmaId = " & gFirma & " and ((A.AdressenId in (" & strVon & ")"
 
         If Not strBis = "" Then
             If Rboder1.Checked Then
@@ -1053,6 +1058,7 @@ Fenster:
                 strSQL1 = strSQL1 & "and not A.AdressenId in (" & strAdrGru3 & ")"
             End If
         End If
+        strSQL1 = strSQL1 & ")"
 
         If bolDon Then
             If Not strZwa = "" Then
@@ -1121,7 +1127,11 @@ Fenster:
             Loop
             strmFile.Close()
         Catch sqlexError As SqlClient.SqlException
+            MsgBox("Fehler beim Export der Adressen: " & sqlexError.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            Exit Sub
+        Finally
             strmFile.Close()
+            cnnDPE.Close()
         End Try
 
         Process.Start(strDatei)
