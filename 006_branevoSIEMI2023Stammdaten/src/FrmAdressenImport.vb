@@ -41,6 +41,7 @@ Public Class FrmAdressenImport
             Else
                 RbAscii.Checked = True
             End If
+            registry.Close()
             registry = Nothing
         Else
 L0:
@@ -75,6 +76,8 @@ L1:
         Else
             registry.SetValue("Excel", 0)
         End If
+
+        registry.Close()
 
     End Sub
 
@@ -419,15 +422,16 @@ L1:
 
             bolUpdate = False
 
-            ' The lookup matches by key only, not by FirmaID, so a key present under any company
+            ' The lookup matches by key and FirmaID, so only a key present under the current company
             ' counts as existing. The UPDATE statements below match the same way.
-            strQuery = "SELECT AdressenId, Suchschluessel from mAdressen where Suchschluessel = @Suchschluessel1 "
+            strQuery = "SELECT AdressenId, Suchschluessel from mAdressen where Suchschluessel = @Suchschluessel1 and FirmaID = @FirmaID1 "
 
             cm1.Connection = cn
             cm1.CommandText = strQuery
             ' The key is trimmed and uppercased, and its first 50 characters are passed through
             ' FncText2, matching the VarChar 50 parameter.
             cm1.Parameters.Add("@Suchschluessel1", SqlDbType.VarChar, 50, "Suchschluessel").Value = FncText2(Mid(arrAdr(0).Trim.ToUpper, 1, 50))
+            cm1.Parameters.Add("@FirmaID1", SqlDbType.Int, 4, "FirmaID").Value = gFirma
 
             ' ExecuteScalar returns the AdressenId of the first match, or Nothing when there is
             ' none. The late-bound comparison treats Nothing as 0, so a missing key goes on to the
@@ -452,10 +456,10 @@ L1:
             strAdrGru = AdressGruppenZuString()
             strFrauVerwenden = ""
 
-            ' Any row with more than 20 fields is handled as the detailed layout for language,
-            ' birthdays and FrauVerwenden. The language code is field 17 in the short layout and
+            ' A row of the detailed layout is handled as such for language, birthdays and
+            ' FrauVerwenden. The language code is field 17 in the short layout and
             ' field 25 in the detailed one.
-            If arrAdr.Length > 20 Then
+            If RbAdresse.Checked = False Then
                 ' Only the exact text "1" turns FrauVerwenden on. An empty field or any other
                 ' value stores "0".
                 If arrAdr(43) = "" Then
@@ -507,8 +511,8 @@ L1:
             If RbAdresse.Checked = True Then    'Adressliste
 
                 If bolUpdate = True Then
-                    strStrasse = Mid(FncText(arrAdr(4).Trim), 1, 30)
-                    strStrasse2 = Mid(FncText(arrAdr(5).Trim), 1, 30)
+                    strStrasse = Mid(FncText(arrAdr(4).Trim), 1, 50)
+                    strStrasse2 = Mid(FncText(arrAdr(5).Trim), 1, 50)
 
                     strQuery = "UPDATE mAdressen Set "
                     strQuery = strQuery & " Anrede = @Anrede, "
@@ -534,7 +538,7 @@ L1:
                     ' An update also resets Status and gesperrt to 0 on the existing address.
                     strQuery = strQuery & " Status = 0, "
                     strQuery = strQuery & " gesperrt = 0 "
-                    strQuery = strQuery & " Where Suchschluessel = @Suchschluessel "
+                    strQuery = strQuery & " Where Suchschluessel = @Suchschluessel and FirmaID = @FirmaID "
 
                     Try
                         cm.Connection = cn
@@ -561,6 +565,7 @@ L1:
                         cm.Parameters.Add("@UpdatedDate", SqlDbType.SmallDateTime, 4, "UpdatedDate").Value = dteUpdatedDate
 
                         cm.Parameters.Add("@Suchschluessel", SqlDbType.VarChar, 50, "Suchschluessel").Value = FncText2(Mid(arrAdr(0).Trim.ToUpper, 1, 50))
+                        cm.Parameters.Add("@FirmaID", SqlDbType.Int, 4, "FirmaID").Value = gFirma
 
                         cm.ExecuteNonQuery()
                         DatenSpeichern = True
@@ -711,7 +716,7 @@ L1:
                     strQuery = strQuery & " UpdatedDate = @UpdatedDate,"
                     strQuery = strQuery & " Status = 0, "
                     strQuery = strQuery & " gesperrt = 0 "
-                    strQuery = strQuery & " Where Suchschluessel = @Suchschluessel"
+                    strQuery = strQuery & " Where Suchschluessel = @Suchschluessel and FirmaID = @FirmaID"
                     Try
                         cm.Connection = cn
                         cm.CommandText = strQuery
@@ -766,6 +771,7 @@ L1:
                         cm.Parameters.Add("@UpdatedBy", SqlDbType.Int, 4, "UpdatedBy").Value = gUserId
                         cm.Parameters.Add("@UpdatedDate", SqlDbType.SmallDateTime, 4, "UpdatedDate").Value = CDate(dteUpdatedDate)
                         cm.Parameters.Add("@Suchschluessel", SqlDbType.VarChar, 50, "Suchschluessel").Value = FncText2(Mid(arrAdr(0).Trim.ToUpper, 1, 50))
+                        cm.Parameters.Add("@FirmaID", SqlDbType.Int, 4, "FirmaID").Value = gFirma
                         cm.ExecuteNonQuery()
                         DatenSpeichern = True
                     Catch ex As Exception
@@ -893,6 +899,8 @@ L1:
             ' Connection errors, the key lookup, date and language handling, and indexes past the
             ' end of arrAdr land here. The row is reported by its key and is not counted.
             MsgBox("Suchschlüssel <" & FncText2(arrAdr(0)) & " > konnte nicht gespeichert werden! " & ex.Message, MsgBoxStyle.Exclamation, gSoftwareText)
+
+            cn.Close()
 
             DatenSpeichern = False
 
