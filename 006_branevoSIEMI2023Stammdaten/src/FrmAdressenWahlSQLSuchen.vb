@@ -57,6 +57,7 @@ Public Class FrmAdressenWahlSQLSuchen
             intHeight = stakey.GetValue("Height")
             intSpalten(1) = stakey.GetValue("Spalte1w")
             intSpalten(2) = stakey.GetValue("Spalte2w")
+            stakey.Close()
             stakey = Nothing
 
         Else
@@ -104,10 +105,12 @@ LabError:
 
     Private Sub FrmAdressenWahlSQLSuchen_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
-        ' Requires the grid to have its three columns, which exist only after a successful fill.
+        ' Widths are read only when the grid has its three columns, which exist only after a successful fill.
         ' Values are always written under gPfadReg, even when loading fell back to gPfadRegVV.
-        intSpalten(1) = DataGridSQLSuchen.Columns(1).Width
-        intSpalten(2) = DataGridSQLSuchen.Columns(2).Width
+        If DataGridSQLSuchen.ColumnCount > 2 Then
+            intSpalten(1) = DataGridSQLSuchen.Columns(1).Width
+            intSpalten(2) = DataGridSQLSuchen.Columns(2).Width
+        End If
 
         'Die neuen Werte in die Registry schreiben:
 
@@ -118,6 +121,7 @@ LabError:
         MyKey.SetValue("Height", Me.Height)
         MyKey.SetValue("Spalte1w", intSpalten(1))
         MyKey.SetValue("Spalte2w", intSpalten(2))
+        MyKey.Close()
 
     End Sub
 
