@@ -637,7 +637,7 @@ Partial Class FrmBanken
         Me.BtnLast1.Cursor = System.Windows.Forms.Cursors.Hand
         Me.BtnLast1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.BtnLast1.ForeColor = System.Drawing.SystemColors.Control
-        Me.BtnLast1.Image = My.Resources.Resources.branevo_siemi_icons_20px_pfeil_vor1
+        Me.BtnLast1.Image = My.Resources.Resources.branevo_siemi_icons_20px_pfeil_ende1
         Me.BtnLast1.Location = New System.Drawing.Point(82, 4)
         Me.BtnLast1.Name = "BtnLast1"
         Me.BtnLast1.Size = New System.Drawing.Size(25, 25)
@@ -673,7 +673,7 @@ Partial Class FrmBanken
         Me.BtnNext1.Cursor = System.Windows.Forms.Cursors.Hand
         Me.BtnNext1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.BtnNext1.ForeColor = System.Drawing.SystemColors.Control
-        Me.BtnNext1.Image = My.Resources.Resources.branevo_siemi_icons_20px_pfeil_ende1
+        Me.BtnNext1.Image = My.Resources.Resources.branevo_siemi_icons_20px_pfeil_vor1
         Me.BtnNext1.Location = New System.Drawing.Point(56, 4)
         Me.BtnNext1.Name = "BtnNext1"
         Me.BtnNext1.Size = New System.Drawing.Size(25, 25)
