@@ -35,6 +35,7 @@ Partial Public Class FrmBanken
                 intSpalten(4) = .GetValue("Spalte4w")
                 intSpalten(5) = .GetValue("Spalte5w")
                 intSpalten(6) = .GetValue("Spalte6w")
+                .Close()
             End With
         Else
 ' Reached through the Else branch when no stored settings exist, and also by On Error from any
@@ -53,6 +54,7 @@ keineRechte:
             intSpalten(6) = 90
         End If
 
+        On Error GoTo 0
         Left = lngLeft
         Top = lngTop
         Width = lngWidth
@@ -119,6 +121,7 @@ keineRechte:
             .SetValue("Spalte4w", intSpalten(4))
             .SetValue("Spalte5w", intSpalten(5))
             .SetValue("Spalte6w", intSpalten(6))
+            .Close()
         End With
 
     End Sub
@@ -219,7 +222,7 @@ keineRechte:
             Dim lngRecords As Integer = (DataGridBanken.BindingContext(DataGridBanken.DataSource, DataGridBanken.DataMember)).Count
             Dim lngZeile As Integer = DataGridBanken.CurrentCellAddress.Y
             If lngZeile >= 0 And lngZeile < lngRecords Then
-                Dim strText As String = DataGridBanken(1, 0).Value
+                Dim strText As String = DataGridBanken(0, lngZeile).Value
                 DatenLesen(FncInteger(strText))
             End If
 
@@ -337,7 +340,7 @@ keineRechte:
     End Sub
 
     ''' <summary>
-    ''' Returns True only when the user picks Cancel. The prompt appears only while BtnNeu1 reads
+    ''' Returns True when the user picks Cancel or saving fails. The prompt appears only while BtnNeu1 reads
     ''' "Speichern".
     ''' </summary>
     Private Function FunkStop() As Boolean
@@ -348,6 +351,7 @@ keineRechte:
             Select Case MsgBox("Änderungen der Bank speichern?", MsgBoxStyle.YesNoCancel, "SIEMI")
                 Case MsgBoxResult.Yes
                     If Not DatenSpeichern() Then
+                        FunkStop = True
                         TabControl1.SelectedTab = TabPage2
                     Else
                         strMode = ""
