@@ -160,6 +160,8 @@ Partial Public Class FrmBanken
                     myCommand.Dispose()
                 Catch ex As SqlException
                     MsgBox("Fehler beim Speichern in dBank: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
+                    myConnection1.Close()
+                    Cursor.Current = Cursors.Default
                     Return False
                 End Try
 
@@ -374,12 +376,13 @@ Partial Public Class FrmBanken
                 Catch ex As SqlException
                     MsgBox("Fehler beim Speichern in dBank: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
                     bolBank = False
+                    bolDefault = False
                 End Try
                 myCommand.Dispose()
 
-                ' Same switch as in the edit branch. A failure here only shows a warning and
-                ' leaves bolBank unchanged, so the save still reports success while two banks may
-                ' carry the flag.
+                ' Same switch as in the edit branch. A failure here shows a warning and sets
+                ' bolBank to False, so the save reports failure while two banks may carry the
+                ' flag.
                 If bolDefault Then
                     strSQL = "UPDATE dBank" & " Set "
                     strSQL = strSQL & " BankFlag = 0,"
@@ -396,6 +399,7 @@ Partial Public Class FrmBanken
                         myCommand.Dispose()
                     Catch ex As SqlException
                         MsgBox("Fehler beim Wechseln der Standardbank: " & ex.Message, MsgBoxStyle.Exclamation, "SIEMI")
+                        bolBank = False
                     End Try
                 End If
 
