@@ -578,11 +578,13 @@ Partial Public Class FrmBanken
             ' With codes 3, 5, 7, deleting 7 shows 5.
             strSqlString = "SELECT BankCode FROM dBank "
             strSqlString += " WHERE BankCode < @BankCode1 "
+            strSqlString += " AND FirmaId = @FirmaId1 "
             strSqlString += " ORDER BY BankCode Desc"
             Try
                 mycommand.Connection = myConnection
                 mycommand.CommandText = strSqlString
                 mycommand.Parameters.Add("@BankCode1", SqlDbType.Int, 4, "BankCode").Value = intBankCode
+                mycommand.Parameters.Add("@FirmaId1", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                 Sqlreader = mycommand.ExecuteReader()
                 bolRead = False
                 While Not bolRead And Sqlreader.Read()
@@ -605,17 +607,21 @@ Partial Public Class FrmBanken
             ' value above 0 blocks the delete.
             strSqlString = "SELECT mRechnung.FakturenId, dBank.BankCode FROM mRechnung "
             strSqlString += "Left outer Join dBank on mRechnung.BankId = dBank.BankId where dBank.BankCode = @BankCode2 "
+            strSqlString += " AND dBank.FirmaId = @FirmaId2 "
 
             Try
                 mycommand.Connection = myConnection
                 mycommand.CommandText = strSqlString
                 mycommand.Parameters.Add("@BankCode2", SqlDbType.Int, 4, "BankCode").Value = intBankCode
+                mycommand.Parameters.Add("@FirmaId2", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                 If mycommand.ExecuteScalar > 0 Then
                     MsgBox("Bank wird noch verwendet und kann nicht gelöscht werden!", Microsoft.VisualBasic.MsgBoxStyle.OkOnly + Microsoft.VisualBasic.MsgBoxStyle.Exclamation, "SIEMI")
                     bolBrowse = False
                 End If
             Catch myerror As SqlException
                 strBuchstabe = ""
+                MsgBox(myerror.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "SIEMI")
+                bolBrowse = False
             End Try
 
 
@@ -625,9 +631,11 @@ Partial Public Class FrmBanken
                 ' in either step shows a message and stops the rest.
                 strSqlString = "DELETE FROM dBank Where BankCode = @BankCode3 "
                 strSqlString += " AND FirmaId = @FirmaId3 "
+                Dim myTrans As SqlTransaction = myConnection.BeginTransaction()
 
                 Try
                     mycommand2.Connection = myConnection
+                    mycommand2.Transaction = myTrans
                     mycommand2.CommandText = strSqlString
                     mycommand2.Parameters.Add("@FirmaId3", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                     mycommand2.Parameters.Add("@BankCode3", SqlDbType.Int, 4, "BankCode").Value = intBankCode
@@ -635,6 +643,10 @@ Partial Public Class FrmBanken
                     mycommand2.Dispose()
                 Catch myerror As SqlException
                     MsgBox("Fehler beim Löschen der dBank: " + myerror.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "SIEMI")
+                    myTrans.Rollback()
+                    myConnection.Close()
+                    myConnection.Dispose()
+                    Cursor.Current = Cursors.Default
                     Exit Sub
                 End Try
 
@@ -642,12 +654,18 @@ Partial Public Class FrmBanken
 
                 Try
                     mycommand2.Connection = myConnection
+                    mycommand2.Transaction = myTrans
                     mycommand2.CommandText = strSqlString
                     mycommand2.Parameters.Add("@BankCode4", SqlDbType.Int, 4, "BankCode").Value = intBankCode
                     mycommand2.ExecuteNonQuery()
                     mycommand2.Dispose()
+                    myTrans.Commit()
                 Catch myerror As SqlException
                     MsgBox("Fehler beim Löschen der mBank: " + myerror.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "SIEMI")
+                    myTrans.Rollback()
+                    myConnection.Close()
+                    myConnection.Dispose()
+                    Cursor.Current = Cursors.Default
                     Exit Sub
                 End Try
 
