@@ -30,13 +30,17 @@ Partial Public Class FrmBanken
             cmd.Parameters.Add("@Ort", SqlDbType.VarChar, 40, "Ort").Value = TxtBankOrt.Text.Trim
             ' ExecuteScalar returns the first column of the first matching row, so only a positive
             ' value in that column keeps the pair unchanged.
-            If cmd.ExecuteScalar() > 0 Then
+            Try
+                If cmd.ExecuteScalar() > 0 Then
+                    Exit Sub
+                End If
+            Catch ex As Exception
+                MsgBox(ex.Message, vbCritical, "SIEMI")
+                Exit Sub
+            Finally
                 sqlConnection1.Close()
                 sqlConnection1.Dispose()
-                Exit Sub
-            End If
-            sqlConnection1.Close()
-            sqlConnection1.Dispose()
+            End Try
         End If
         PLZ()
     End Sub
@@ -81,6 +85,10 @@ Partial Public Class FrmBanken
                 sqlConnection1.Dispose()
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message, vbCritical, "SIEMI")
+            Finally
+                If reader IsNot Nothing Then reader.Close()
+                sqlConnection1.Close()
+                sqlConnection1.Dispose()
             End Try
         End If
     End Sub
@@ -110,13 +118,17 @@ Partial Public Class FrmBanken
 
             cmd.Parameters.Add("@PLZ", SqlDbType.VarChar, 10, "PLZ").Value = TxtBankPLZ.Text.Trim
             cmd.Parameters.Add("@Ort", SqlDbType.VarChar, 40, "Ort").Value = TxtBankOrt.Text.Trim
-            If cmd.ExecuteScalar() > 0 Then
+            Try
+                If cmd.ExecuteScalar() > 0 Then
+                    Exit Sub
+                End If
+            Catch ex As Exception
+                MsgBox(ex.Message, vbCritical, "SIEMI")
+                Exit Sub
+            Finally
                 sqlConnection1.Close()
                 sqlConnection1.Dispose()
-                Exit Sub
-            End If
-            sqlConnection1.Close()
-            sqlConnection1.Dispose()
+            End Try
         End If
         Ort()
     End Sub
@@ -158,6 +170,10 @@ Partial Public Class FrmBanken
                 sqlConnection1.Dispose()
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message, vbCritical, "SIEMI")
+            Finally
+                If reader IsNot Nothing Then reader.Close()
+                sqlConnection1.Close()
+                sqlConnection1.Dispose()
             End Try
         End If
     End Sub
@@ -186,13 +202,17 @@ Partial Public Class FrmBanken
 
             cmd.Parameters.Add("@PLZ", SqlDbType.VarChar, 10, "PLZ").Value = TxtKundenPLZ.Text.Trim
             cmd.Parameters.Add("@Ort", SqlDbType.VarChar, 40, "Ort").Value = TxtKundenOrt.Text.Trim
-            If cmd.ExecuteScalar() > 0 Then
+            Try
+                If cmd.ExecuteScalar() > 0 Then
+                    Exit Sub
+                End If
+            Catch ex As Exception
+                MsgBox(ex.Message, vbCritical, "SIEMI")
+                Exit Sub
+            Finally
                 sqlConnection1.Close()
                 sqlConnection1.Dispose()
-                Exit Sub
-            End If
-            sqlConnection1.Close()
-            sqlConnection1.Dispose()
+            End Try
         End If
         PLZ_Kunden()
     End Sub
@@ -232,6 +252,10 @@ Partial Public Class FrmBanken
                 sqlConnection1.Dispose()
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message, vbCritical, "SIEMI")
+            Finally
+                If reader IsNot Nothing Then reader.Close()
+                sqlConnection1.Close()
+                sqlConnection1.Dispose()
             End Try
         End If
     End Sub
@@ -257,13 +281,17 @@ Partial Public Class FrmBanken
 
             cmd.Parameters.Add("@PLZ", SqlDbType.VarChar, 10, "PLZ").Value = TxtKundenPLZ.Text.Trim
             cmd.Parameters.Add("@Ort", SqlDbType.VarChar, 40, "Ort").Value = TxtKundenOrt.Text.Trim
-            If cmd.ExecuteScalar() > 0 Then
+            Try
+                If cmd.ExecuteScalar() > 0 Then
+                    Exit Sub
+                End If
+            Catch ex As Exception
+                MsgBox(ex.Message, vbCritical, "SIEMI")
+                Exit Sub
+            Finally
                 sqlConnection1.Close()
                 sqlConnection1.Dispose()
-                Exit Sub
-            End If
-            sqlConnection1.Close()
-            sqlConnection1.Dispose()
+            End Try
         End If
         Ort_Kunden()
     End Sub
@@ -303,6 +331,10 @@ Partial Public Class FrmBanken
                 sqlConnection1.Dispose()
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message, vbCritical, "SIEMI")
+            Finally
+                If reader IsNot Nothing Then reader.Close()
+                sqlConnection1.Close()
+                sqlConnection1.Dispose()
             End Try
         End If
     End Sub
