@@ -71,11 +71,13 @@ Partial Public Class FrmBenutzer
             intSpaltenStatus(12) = CType(MyKeyLocal.GetValue("Spalte12StatusW"), Int32)
             intSpaltenStatus(13) = CType(MyKeyLocal.GetValue("Spalte13StatusW"), Int32)
 
+            MyKeyLocal.Close()
             MyKeyLocal = Nothing
 
         Else
 ' Reached both by the Else branch and by the On Error jump.
 Fehler:
+            If MyKeyLocal IsNot Nothing Then MyKeyLocal.Close()
             intLeft = 0
             intTop = 0
             intWidth = 800
@@ -226,6 +228,7 @@ Fehler:
             MyKeyLocal.SetValue("Spalte11StatusW", intSpaltenStatus(11))
             MyKeyLocal.SetValue("Spalte12StatusW", intSpaltenStatus(12))
             MyKeyLocal.SetValue("Spalte13StatusW", intSpaltenStatus(13))
+            MyKeyLocal.Close()
 
         Else
             e.Cancel = True
@@ -571,8 +574,9 @@ Fehler:
     Private Sub DataGridBenutzer_ColumnWidthChanged(ByVal sender As Object, ByVal e As EventArgs)
 
         If bolChange Then
-            If intSortExpression > 0 Then
-                intSpalten(intSortExpression) = DataGridBenutzer.Columns(intSortExpression).Width
+            Dim intSpalte As Int32 = CType(e, DataGridViewColumnEventArgs).Column.Index
+            If intSpalte > 0 Then
+                intSpalten(intSpalte) = DataGridBenutzer.Columns(intSpalte).Width
 
             End If
         End If
@@ -586,8 +590,8 @@ Fehler:
 
         ' Keeps the handlers guarded by bolChange from reacting while the read runs.
         bolChange = False
-        ' Each apostrophe becomes a LIKE wildcard: "O'Neil" is searched as "O%Neil".
-        strSuche = Replace(strSuche, "'", "%")
+        ' Each apostrophe is bracketed so LIKE matches it literally: "O'Neil" is searched as "O[']Neil".
+        strSuche = Replace(strSuche, "'", "[']")
 
         Dim strSqlString As String
         ' No % is appended, so this matches the whole name, apart from wildcards already in it.
@@ -613,9 +617,10 @@ Fehler:
         myCommand.Parameters.Add(New SqlClient.SqlParameter("@FirmaId", SqlDbType.Int, 4, "FirmaId")).Value = gFirma
         myCommand.Parameters.Add(New SqlClient.SqlParameter("@BenutzerName", SqlDbType.VarChar, 50, "BenutzerName")).Value = strSuche
 
-        Dim myReader As SqlClient.SqlDataReader = myCommand.ExecuteReader()
+        Dim myReader As SqlClient.SqlDataReader
 
         Try
+            myReader = myCommand.ExecuteReader()
             ' If several rows match, the last one ends up in the controls. If none match, the
             ' controls keep their previous values.
             While myReader.Read
