@@ -150,18 +150,22 @@ Partial Public Class FrmBenutzer
                     intStatus = 3
                     ' All rows of the target status are removed first. The loop below then writes
                     ' one row per grid menu.
-                    sqlString = "DELETE FROM mStatusFunktion2 Where StatusId = @StatusId1 "
+                    sqlString = "DELETE FROM mStatusFunktion2 Where StatusId = @StatusId1 AND FirmaId = @FirmaId1 "
                     Try
                         cn.ConnectionString = ModuleVariablen.myConnectionString
                         cn.Open()
                         com.Connection = cn
                         com.CommandText = sqlString
                         com.Parameters.Add("@StatusId1", SqlDbType.Int, 4, "StatusId").Value = intStatus
+                        com.Parameters.Add("@FirmaId1", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                         com.ExecuteNonQuery()
                         com.Dispose()
                         cn.Close()
                     Catch myerror As SqlException
                         MsgBox(myerror.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "SIEMI")
+                        Exit Sub
+                    Finally
+                        cn.Close()
                     End Try
 
                     For intRow1 = 0 To DataGridStatus.Rows.Count - 1
@@ -221,18 +225,22 @@ Partial Public Class FrmBenutzer
                     ' Column c is stored as status c-2 and copies from column c-1. For example,
                     ' column 6 becomes status 4 with flags from column 5.
                     intStatus = intSpalte - 2
-                    sqlString = "DELETE FROM mStatusFunktion2 Where StatusId = @StatusId2Del "
+                    sqlString = "DELETE FROM mStatusFunktion2 Where StatusId = @StatusId2Del AND FirmaId = @FirmaId2Del "
                     Try
                         cn.ConnectionString = ModuleVariablen.myConnectionString
                         cn.Open()
                         com.Connection = cn
                         com.CommandText = sqlString
                         com.Parameters.Add("@StatusId2Del", SqlDbType.Int, 4, "StatusId").Value = intStatus
+                        com.Parameters.Add("@FirmaId2Del", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                         com.ExecuteNonQuery()
                         com.Dispose()
                         cn.Close()
                     Catch myerror As SqlException
                         MsgBox(myerror.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "SIEMI")
+                        Exit Sub
+                    Finally
+                        cn.Close()
                     End Try
 
                     For intRow1 = 0 To DataGridStatus.Rows.Count - 1
@@ -298,7 +306,7 @@ Partial Public Class FrmBenutzer
         ' An empty combo is set back to its first item when the list has items. Text that matches
         ' no item is kept, and a message is shown. A matched entry is replaced by that item's
         ' display text.
-        If CmbKurzz.Text Is "" Then
+        If CmbKurzz.Text = "" Then
             If CmbKurzz.Items.Count > 0 Then
                 MsgBox("Bitte Mitarbeiter wählen!", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI")
                 CmbKurzz.SelectedIndex = 0
@@ -315,7 +323,7 @@ Partial Public Class FrmBenutzer
 
     Private Sub CmbStatus_Leave(sender As Object, e As EventArgs) Handles CmbStatus.Leave
         ' Same rules as the employee combo, applied to the status list.
-        If CmbStatus.Text Is "" Then
+        If CmbStatus.Text = "" Then
             If CmbStatus.Items.Count > 0 Then
                 MsgBox("Bitte Status wählen!", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SIEMI")
                 CmbStatus.SelectedIndex = 0
