@@ -45,6 +45,8 @@ Partial Public Class FrmBenutzer
                     ' Only SqlException is caught. The message is shown and the loop goes on with
                     ' the next status. Any other exception type leaves this method.
                     MsgBox(exp.Message, MsgBoxStyle.Critical, "SIEMI")
+                Finally
+                    conn.Close()
                 End Try
             Next
 
