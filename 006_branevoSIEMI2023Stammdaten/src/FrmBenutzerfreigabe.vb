@@ -34,6 +34,7 @@ Public Class FrmBenutzerfreigabe
             If StartDBSQL() = False Then
                 MsgBox("Datenbank konnte nicht gestartet werden!", 16)
                 Application.Exit()
+                Exit Sub
             End If
 
             SQLCon.ConnectionString = myConnectionString
