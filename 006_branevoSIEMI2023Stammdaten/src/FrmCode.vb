@@ -62,6 +62,7 @@ Public Class FrmCode
             ' is descending.
             intSortexpression = CShort(rkFenster.GetValue("SortExpression", 1))
             strSortDirection = CStr(rkFenster.GetValue("SortDirection", "1"))
+            rkFenster.Close()
             rkFenster = Nothing
             GoTo L1
         End If
@@ -183,8 +184,10 @@ L1:
             Try
                 objDataAdapter.SelectCommand = objCommand
                 objDataAdapter.Fill(objDataSet, "Auswertung")
-            Catch erg As DataException
+            Catch erg As Exception When TypeOf erg Is DataException OrElse TypeOf erg Is SqlClient.SqlException
                 MsgBox("Fehler beim Einlesen der Code:" & erg.Message)
+                objConnection.Close()
+                Me.Cursor = Cursors.Default
                 Exit Sub
             End Try
             objDataAdapter.Dispose()
@@ -282,7 +285,9 @@ L1:
     Private Sub BtnAlle_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAlle.Click
         TxtSucheCode.Text = ""
         PopulateDataGridCode()
-        DataGridCode.Rows(0).Selected = True
+        If DataGridCode.Rows.Count > 0 Then
+            DataGridCode.Rows(0).Selected = True
+        End If
     End Sub
 
     ''' <summary>
@@ -307,7 +312,7 @@ L1:
         End If
 
         Dim intID As Integer = CInt(DataGridCode.DisplayLayout.Rows(gIntRow).Cells(0).Value)
-        DatenLesen(intCodeId)
+        DatenLesen(intID)
         Seite1Sperren()
         TabControl1.SelectedTab = TabPage2
         ToolStripStatusLabel2.Text = ""
@@ -337,8 +342,9 @@ L1:
 
         objCommand.CommandText = strSQLString
         objCommand.Parameters.Add("@CodeId", SqlDbType.Int, 4, "CodeId").Value = intSucheId
-        Dim dr As SqlClient.SqlDataReader = objCommand.ExecuteReader
+        Dim dr As SqlClient.SqlDataReader
         Try
+            dr = objCommand.ExecuteReader
             ' When no row matches, the fields keep the defaults from FelderNeu and intCodeId keeps
             ' its previous value.
             While dr.Read
@@ -495,9 +501,9 @@ L1:
     End Sub
 
     ''' <summary>
-    ''' Returns True only when the user picks Cancel, which tells the caller to stop navigating. Yes
-    ''' saves and No discards; both return False. A pending change is recognised by BtnNeu1 showing
-    ''' "Speichern".
+    ''' Returns True when the user picks Cancel or the save fails, which tells the caller to stop
+    ''' navigating. A successful Yes save and No discard return False. A pending change is
+    ''' recognised by BtnNeu1 showing "Speichern".
     ''' </summary>
     Private Function FunkStop() As Boolean
         Dim bolReturn As Boolean = False
@@ -510,7 +516,7 @@ L1:
                         Exit Function
                     Else
                         TabControl1.SelectedTab = TabPage2
-                        Exit Function
+                        Return True
                     End If
                 Case MsgBoxResult.No
                     Seite1Sperren()
@@ -585,6 +591,7 @@ L1:
                 myCommand.Dispose()
             Catch erg As SqlClient.SqlException
                 MsgBox("Fehler beim Speichern in mCode: " & erg.Message, MsgBoxStyle.Critical, gSoftware)
+                Sqlconnection.Close()
                 Return False
             End Try
             Sqlconnection.Close()
@@ -617,6 +624,7 @@ L1:
                     myCommand.Dispose()
                 Catch erg As SqlClient.SqlException
                     MsgBox("Fehler beim Updaten der Ansprechpersonen: " & erg.Message, MsgBoxStyle.Critical, gSoftware)
+                    Sqlconnection.Close()
                     Return False
                 End Try
                 strSql = "UPDATE mAdressenUnterAdressen Set UnterAdressenCode = @Code2, "
@@ -634,6 +642,7 @@ L1:
                     myCommand.Dispose()
                 Catch erg As SqlClient.SqlException
                     MsgBox("Fehler beim Updaten der Unteradressen: " & erg.Message, MsgBoxStyle.Critical, gSoftware)
+                    Sqlconnection.Close()
                     Return False
                 End Try
                 Sqlconnection.Close()
@@ -813,6 +822,7 @@ L1:
                     myCommand.Dispose()
                 Catch erg As SqlClient.SqlException
                     MsgBox("Fehler beim Löschen des Codes: " & erg.Message, MsgBoxStyle.Critical, gSoftware)
+                    myConnection.Close()
                     Exit Sub
                 End Try
                 myConnection.Close()
@@ -908,7 +918,7 @@ L1:
             If lngCount > 0 Then
                 intCodeId = CInt(DataGridCode.DisplayLayout.Rows(lngCount - 1).Cells(0).Value)
             Else
-                intCodeId = CInt(DataGridCode.DisplayLayout.Rows(0).Cells(0).Value)
+                Exit Sub
             End If
             DatenLesen(intCodeId)
             gIntRow = lngCount - 1
@@ -955,7 +965,7 @@ L1:
                     PopulateDataGridCode()
                     lngCount = DataGridCode.Rows.Count
                     gIntRow = intZeilenNr
-                    If intZeilenNr < lngCount Then
+                    If intZeilenNr >= 0 And intZeilenNr < lngCount Then
                         If intZeilenNr + 16 < lngCount Then
                             DataGridCode.ActiveRowScrollRegion.ScrollRowIntoView(DataGridCode.Rows(intZeilenNr + 15))
                         Else
@@ -966,7 +976,7 @@ L1:
                 Else
                     TabControl1.SelectedTab = TabPage2
                 End If
-            ElseIf TabControl1.SelectedIndex = 1 Then
+            ElseIf TabControl1.SelectedIndex = 1 AndAlso BtnNeu1.Text <> "Speichern" Then
                 System.Windows.Forms.Cursor.Current = Cursors.AppStarting
                 ' On the detail tab, Löschen takes the code shown in the detail field.
                 intTabWoher = 1
@@ -1019,8 +1029,8 @@ L1:
 
     ''' <summary>
     ''' "AP" checks contact persons by Code, and any other value checks sub-addresses by
-    ''' UnterAdressenCode. Any matching row means the code is in use. An empty code, or an SQL error
-    ''' after its message, returns False.
+    ''' UnterAdressenCode. Any matching row means the code is in use. An empty code returns False;
+    ''' an SQL error, after its message, returns True so the code is treated as in use.
     ''' </summary>
     Private Function CodeVerwendet(strCode As String, strWoher As String) As Boolean
         Dim bolReturn As Boolean = False
@@ -1047,6 +1057,7 @@ L1:
                 dr.Close()
             Catch erg As SqlClient.SqlException
                 MsgBox(erg.Message, MsgBoxStyle.Critical, "SIEMI")
+                bolReturn = True
             End Try
             objCommand.Dispose()
             Sqlconnection.Close()
