@@ -37,7 +37,7 @@ Partial Public Class FrmFirmaBearbeiten
                 strSQL &= ", 0 as FileStream "
             End If
             ' gibt es seit 1.02 also zukünftig immer
-            If dblRelease > 1.02 Then
+            If dblRelease >= 1.02 Then
                 strSQL &= ", TelArt "
             Else
                 strSQL &= ", 0 as TelArt "
@@ -431,6 +431,9 @@ Partial Public Class FrmFirmaBearbeiten
 
         Catch slFehler
             MsgBox("Fehler beim Lesen des Firmadaten: " & slFehler.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung")
+        Finally
+            myReader.Close()
+            myConnection.Close()
         End Try
     End Sub
 
