@@ -374,6 +374,7 @@ Partial Public Class FrmFirmaBearbeiten
                 End If
                 If gBelegeFileStream = False Then MsgBox(strMeldungFileStream, vbInformation, gSoftware)
             End If
+            FrmFirmenNameBearbeitung.Dispose()
 
         End If
 
@@ -459,6 +460,7 @@ Partial Public Class FrmFirmaBearbeiten
             If cmd0.ExecuteScalar > 0 Then
                 Dbconn.Close()
             Else
+                Dbconn.Close()
                 Ort()
             End If
 
