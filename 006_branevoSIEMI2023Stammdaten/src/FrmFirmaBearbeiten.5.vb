@@ -45,6 +45,9 @@ Partial Public Class FrmFirmaBearbeiten
                 myConnection.Close()
             Catch SQLexception As SqlException
                 MsgBox(SQLexception.Message, MsgBoxStyle.Critical, "SIEMI")
+            Finally
+                If myReader IsNot Nothing Then myReader.Close()
+                myConnection.Close()
             End Try
         End If
     End Sub
@@ -374,11 +377,6 @@ Partial Public Class FrmFirmaBearbeiten
                 End If
             End If
 
-            ' Enter and Esc follow the visible tab: its own Save and Quit buttons become the
-            ' form's accept and cancel buttons.
-            AcceptButton = BtnSpeichern
-            CancelButton = BtnQuit
-
         ElseIf TabControl1.SelectedIndex = 1 Then
             If BtnSpeichern.Enabled Then
                 ergebnis = MsgBox("Änderungen in den Lizenzangaben speichern?", MsgBoxStyle.YesNoCancel, "SIEMI")
@@ -389,8 +387,6 @@ Partial Public Class FrmFirmaBearbeiten
                 Else
                     TabControl1.SelectedIndex = 0
                 End If
-                AcceptButton = BtnSpeichern1
-                CancelButton = BtnQuit1
 
             ElseIf BtnSpeichern2.Enabled Then
                 ergebnis = MsgBox("Änderungen in den Schnittstellen speichern?", MsgBoxStyle.YesNoCancel, "SIEMI")
@@ -403,9 +399,6 @@ Partial Public Class FrmFirmaBearbeiten
                 End If
 
             End If
-
-            AcceptButton = BtnSpeichern1
-            CancelButton = BtnQuit1
 
         ElseIf TabControl1.SelectedIndex = 2 Then
             If BtnSpeichern.Enabled Then
@@ -430,9 +423,19 @@ Partial Public Class FrmFirmaBearbeiten
 
             End If
 
+        End If
+
+        ' Enter and Esc follow the visible tab: its own Save and Quit buttons become the
+        ' form's accept and cancel buttons.
+        If TabControl1.SelectedIndex = 0 Then
+            AcceptButton = BtnSpeichern
+            CancelButton = BtnQuit
+        ElseIf TabControl1.SelectedIndex = 1 Then
+            AcceptButton = BtnSpeichern1
+            CancelButton = BtnQuit1
+        Else
             AcceptButton = BtnSpeichern2
             CancelButton = BtnQuit2
-
         End If
 
     End Sub
