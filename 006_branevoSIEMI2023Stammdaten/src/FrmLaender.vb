@@ -99,8 +99,10 @@ Fortfahren:
         PopulateDataGridLaender()
         gIntRow = 0
         ' bolChange is still False, so selecting row 0 does not load it into the detail tab.
-        DataGridLaender.ActiveRowScrollRegion.ScrollRowIntoView(DataGridLaender.Rows.Item(0))
-        DataGridLaender.Rows.Item(0).Selected = True
+        If DataGridLaender.Rows.Count > 0 Then
+            DataGridLaender.ActiveRowScrollRegion.ScrollRowIntoView(DataGridLaender.Rows.Item(0))
+            DataGridLaender.Rows.Item(0).Selected = True
+        End If
         strMode = ""
         strTabWoher = "Seite2"
         Seite1Sperren()
@@ -110,8 +112,8 @@ Fortfahren:
     End Sub
 
     Private Sub FrmLaender_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ' FunkStop returns True only when the user cancels the save prompt, which keeps the form
-        ' open.
+        ' FunkStop returns True when the user cancels the save prompt or saving fails, which keeps
+        ' the form open.
         If Not FunkStop() Then
             Dim regKey As RegistryKey
             ' Widths and sort are read back only when rows exist, since FormatDataGridLaender
@@ -149,6 +151,7 @@ Fortfahren:
             regKey.SetValue("Spalte4w", intSpalten(4))
             regKey.SetValue("SortExpression", intSortexpression)
             regKey.SetValue("SortDirection", strSortDirection)
+            regKey.Close()
         Else
             e.Cancel = True
         End If
@@ -295,7 +298,8 @@ Fortfahren:
         ' define parameters
         '                @name,             size, sourcecolumn
         parameter = cmd.Parameters.Add("@landID", SqlDbType.Int, 4, "landID")
-        parameter = cmd.Parameters.Add("@code", SqlDbType.VarChar, 3, "code")
+        parameter = cmd.Parameters.Add("@SpracheId", SqlDbType.Int, 4, "SpracheId")
+        parameter = cmd.Parameters.Add("@Name", SqlDbType.VarChar, 50, "Name")
         da.InsertCommand = cmd
         ' === UPDATE COMMAND ===
         cmd = New SqlCommand("UPDATE dLand SET landID = @landID, " & _
@@ -303,10 +307,11 @@ Fortfahren:
         ' define parameters
         '                @name,              size, sourcecolumn
         parameter = cmd.Parameters.Add("@landID", SqlDbType.Int, 4, "landID")
-        parameter = cmd.Parameters.Add("@code", SqlDbType.VarChar, 3, "code")
+        parameter = cmd.Parameters.Add("@SpracheId", SqlDbType.Int, 4, "SpracheId")
+        parameter = cmd.Parameters.Add("@Name", SqlDbType.VarChar, 50, "Name")
         ' add parameter that is NOT used to set a value to the
         ' update command but is used in the WHERE clause for concurrency
-        parameter = cmd.Parameters.Add("@oldID", SqlDbType.Int, 4, "oldID")
+        parameter = cmd.Parameters.Add("@oldLandID", SqlDbType.Int, 4, "landID")
         parameter.SourceVersion = DataRowVersion.Original
         da.UpdateCommand = cmd
         ' === DELETE COMMAND ===
@@ -370,19 +375,20 @@ Fortfahren:
 
     ''' <summary>
     ''' This prompts only while BtnNeu1 shows "Speichern", that is, in edit or new mode. It returns
-    ''' True only on Cancel, so callers stop navigating or closing.
+    ''' True on Cancel or a failed save, so callers stop navigating or closing.
     ''' </summary>
     Private Function FunkStop() As Boolean
         FunkStop = False
         If BtnNeu1.Text = "Speichern" Then
             Select Case MsgBox("Änderungen der Laender speichern?", MsgBoxStyle.YesNoCancel, "SIEMI Sicherheitsabfrage")
                 Case MsgBoxResult.Yes
-                    ' If saving fails, the detail tab is shown, but False is still returned and
-                    ' the caller goes on.
+                    ' If saving fails, the detail tab is shown and True is returned, so the
+                    ' caller stops.
                     If DatenSpeichern() Then
                         strMode = ""
                         Seite1Sperren()
                     Else
+                        FunkStop = True
                         TabControl1.SelectedTab = TabPage2
                     End If
                 Case MsgBoxResult.No
@@ -871,13 +877,14 @@ Fortfahren:
             Dim intZeile As Integer
             Dim intAnzahl As Integer
             intAnzahl = DataGridLaender.Rows.Count
+            If intAnzahl = 0 Then Exit Sub
             If intAnzahl > 0 Then
                 intZeile = CInt(DataGridLaender.DisplayLayout.Rows.Item(intAnzahl - 1).Cells(0).Value)
             Else
                 intZeile = CInt(DataGridLaender.DisplayLayout.Rows.Item(0).Cells(0).Value)
             End If
             DatenLesen(intZeile)
-            ' With an empty grid this leaves gIntRow at -1.
+            ' gIntRow points at the last row.
             gIntRow = intAnzahl - 1
         End If
     End Sub
@@ -973,6 +980,8 @@ Fortfahren:
                     End With
                 Catch Err As SqlException
                     MsgBox("Fehler beim Löschen des Landes: " & Err.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung")
+                    myConnection.Close()
+                    myConnection.Dispose()
                     Return
                 End Try
                 myConnection.Close()
@@ -985,6 +994,8 @@ Fortfahren:
                 ElseIf intAnzahl > 0 Then
                     gIntRow = 0
                 End If
+                intAnzahl = DataGridLaender.Rows.Count
+                If gIntRow >= intAnzahl Then gIntRow = intAnzahl - 1
 
                 If gIntRow >= 0 Then
                     intLandId = CInt(DataGridLaender.DisplayLayout.Rows.Item(gIntRow).Cells(0).Value)
