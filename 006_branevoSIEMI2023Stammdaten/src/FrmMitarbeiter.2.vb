@@ -76,6 +76,7 @@ Partial Public Class FrmMitarbeiter
                 CbMitGespSollzeit.Checked = False
             End If
 
+            subKey.Close()
             subKey = Nothing
             ' Skips the defaults. Without this jump, the values just read would be overwritten.
             GoTo FensterSetzen
@@ -112,6 +113,7 @@ DefaultValues:
         CbMitGespSollzeit.Checked = False
 
 FensterSetzen:
+        On Error GoTo 0
         Me.Left = LeftPos
         Me.Top = TopPos
         Me.Width = WidthPos
@@ -293,6 +295,8 @@ FensterSetzen:
             myReg.SetValue("mitGesperrteSollZeiten", 0)
         End If
 
+        myReg.Close()
+
         ' Clears the global short code when the form closes.
         gUeKurzz = ""
     End Sub
@@ -382,6 +386,11 @@ FensterSetzen:
         Catch myException As DataException
             MsgBox("Fehler beim Einlesen der Rapporte :" & myException.Message)
             Exit Sub
+        Catch myException As SqlException
+            MsgBox("Fehler beim Einlesen der Rapporte :" & myException.Message)
+            Exit Sub
+        Finally
+            cnAdoXX.Close()
         End Try
 
         mySda.Dispose()
