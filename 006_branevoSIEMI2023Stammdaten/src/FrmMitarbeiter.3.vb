@@ -208,7 +208,7 @@ Partial Public Class FrmMitarbeiter
         Dim mySqlConnection As SqlConnection
         Dim mySqlDataAdapter As SqlDataAdapter
         Dim mySqlCommand As SqlCommand
-        Dim myDataReader As SqlDataReader
+        Dim myDataReader As SqlDataReader = Nothing
         Dim strText As String
         Dim strText1 As String
         Dim strTitel As String
@@ -248,6 +248,7 @@ Partial Public Class FrmMitarbeiter
         mySqlConnection = New SqlConnection
         mySqlDataAdapter = New SqlDataAdapter
         mySqlConnection.ConnectionString = myConnectionString
+        Try
         mySqlConnection.Open()
         mySqlCommand = New SqlCommand
         mySqlCommand.Connection = mySqlConnection
@@ -258,8 +259,6 @@ Partial Public Class FrmMitarbeiter
         mySqlCommand.Parameters.Add("@Kurzzeichen", SqlDbType.VarChar, 6, "Kurzzeichen").Value = strSuche
 
         myDataReader = mySqlCommand.ExecuteReader()
-
-        Try
             ' Several rows can match once % is in the pattern; each row overwrites the fields, so
             ' the last row read wins. If no row matches, the fields, ids and dates keep the
             ' previously loaded employee's values, while the caption ends with an empty name.
@@ -543,8 +542,12 @@ Partial Public Class FrmMitarbeiter
             Else
                 Me.BtnNeu1.Enabled = True
             End If
-        Catch exc As DataException
+        Catch exc As Exception
             MsgBox(exc.Message, MsgBoxStyle.Critical)
+        Finally
+            If Not myDataReader Is Nothing Then
+                myDataReader.Close()
+            End If
         End Try
 
         mySqlConnection.Close()
