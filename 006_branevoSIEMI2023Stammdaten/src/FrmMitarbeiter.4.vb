@@ -58,6 +58,9 @@ Partial Public Class FrmMitarbeiter
                 ' be corrected.
                 If TestObMitarbeiterVorhanden(TxtKurzzeichen.Text.Trim, intMitarbeiterId) = False Then
                     Me.DialogResult = DialogResult.None
+                    mySqlcommand.Dispose()
+                    mySqlConnection.Close()
+                    mySqlConnection.Dispose()
                     Return False
                 End If
                 intAbteilungId = AbteilungIdLesen(CmbAbteilung.Text.Trim)
@@ -176,6 +179,9 @@ Partial Public Class FrmMitarbeiter
                 Catch err As DataException
                     MsgBox(err.Message, MsgBoxStyle.Critical)
                     blnWeiterMitarbeiter = False
+                Catch err As SqlException
+                    MsgBox(err.Message, MsgBoxStyle.Critical)
+                    blnWeiterMitarbeiter = False
                 End Try
                 mySqlcommand.Dispose()
                 mySqlConnection.Close()
@@ -191,6 +197,9 @@ Partial Public Class FrmMitarbeiter
                 mySqlConnection.Open()
                 If TestObMitarbeiterVorhanden(TxtKurzzeichen.Text.Trim, intMitarbeiterId) = False Then
                     Me.DialogResult = DialogResult.None
+                    mySqlcommand.Dispose()
+                    mySqlConnection.Close()
+                    mySqlConnection.Dispose()
                     Return False
                 End If
                 ' The two INSERT texts differ only in the AbteilungId column. A department id of 0
@@ -310,6 +319,9 @@ Partial Public Class FrmMitarbeiter
                 Catch err As DataException
                     MsgBox(err.Message, MsgBoxStyle.Critical)
                     blnWeiterMitarbeiter = False
+                Catch err As SqlException
+                    MsgBox(err.Message, MsgBoxStyle.Critical)
+                    blnWeiterMitarbeiter = False
                 End Try
                 mySqlcommand.Dispose()
                 mySqlConnection.Close()
@@ -381,6 +393,9 @@ Partial Public Class FrmMitarbeiter
                             mySqlcommand.ExecuteNonQuery()
                             mySqlcommand.Dispose()
                         Catch err As DataException
+                            blnWeiterMitarbeiter = False
+                            MsgBox("Fehler beim Löschen des Benutzers: " + err.Message, MsgBoxStyle.Exclamation)
+                        Catch err As SqlException
                             blnWeiterMitarbeiter = False
                             MsgBox("Fehler beim Löschen des Benutzers: " + err.Message, MsgBoxStyle.Exclamation)
                         End Try
