@@ -78,6 +78,8 @@ Partial Public Class FrmMitarbeiter
                     ' deleting the user.
                     If strBenutzerName = "Admin" Then
                         MsgBox("Mitarbeiter wird als Benutzer 'Administrator' verwendet und kann nicht gelöscht werden!", MsgBoxStyle.Exclamation)
+                        sqlConnection1.Close()
+                        sqlConnection1.Dispose()
                         Exit Sub
                     End If
                     ' The user row is deleted here, before the project and login checks run, so a
@@ -93,12 +95,16 @@ Partial Public Class FrmMitarbeiter
                             cmdDelLogin.Parameters.Add("@BenutzerName", SqlDbType.VarChar, 50, "BenutzerName").Value = strBenutzerName
                             cmdDelLogin.ExecuteNonQuery()
                             cmdDelLogin.Dispose()
-                        Catch objExc As DataException
+                        Catch objExc As Exception
                             MsgBox("Fehler beim Löschen des Benutzers: " & objExc.Message, MsgBoxStyle.Exclamation)
+                            sqlConnection1.Close()
+                            sqlConnection1.Dispose()
                             Exit Sub
                         End Try
 
                     Else
+                        sqlConnection1.Close()
+                        sqlConnection1.Dispose()
                         Exit Sub
                     End If
                 End If
@@ -157,7 +163,7 @@ Partial Public Class FrmMitarbeiter
                         cmdDelSollIst.Parameters.Add("@FirmaId4", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                         cmdDelSollIst.ExecuteNonQuery()
                         cmdDelSollIst.Dispose()
-                    Catch objExc As DataException
+                    Catch objExc As Exception
                         MsgBox("Fehler beim Löschen der Sollzeiten des Mitarbeiters: " & objExc.Message, MsgBoxStyle.Exclamation)
                         sqlConnection1.Close()
                         sqlConnection1.Dispose()
@@ -186,11 +192,15 @@ Partial Public Class FrmMitarbeiter
                             cmdDelRapZeit.Parameters.Add("@MitarbeiterId5", SqlDbType.Int, 4, "MitarbeiterId").Value = intMitarbeiterId
                             cmdDelRapZeit.ExecuteNonQuery()
                             cmdDelRapZeit.Dispose()
-                        Catch objExc As DataException
+                        Catch objExc As Exception
                             MsgBox("Fehler beim Löschen der Rapportzeiten des Mitarbeiters: " & objExc.Message, MsgBoxStyle.Exclamation)
+                            sqlConnection1.Close()
+                            sqlConnection1.Dispose()
                             Exit Sub
                         End Try
                     Else
+                        sqlConnection1.Close()
+                        sqlConnection1.Dispose()
                         Exit Sub
                     End If
                     cmd1.Dispose()
@@ -207,6 +217,8 @@ Partial Public Class FrmMitarbeiter
                     cmd.Dispose()
                 Catch objExc As DataException
                     MsgBox(objExc.Message, MsgBoxStyle.Critical)
+                Catch objSqlExc As SqlException
+                    MsgBox(objSqlExc.Message, MsgBoxStyle.Critical)
                 End Try
 
                 'Mitarbeiterfelder leeren
