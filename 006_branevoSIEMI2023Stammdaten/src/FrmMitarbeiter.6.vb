@@ -188,7 +188,7 @@ Partial Public Class FrmMitarbeiter
         Cursor.Current = Cursors.AppStarting
 
         i = Today.Year
-        rows = DataGridMitarbeiter.BindingContext(DataGridMitarbeiter.DataSource, DataGridMitarbeiter.DataMember).Count
+        rows = DataGridSollIst.BindingContext(DataGridSollIst.DataSource, DataGridSollIst.DataMember).Count
         intDsIndex = DataGridSollIst.CurrentCellAddress.Y
 
 
@@ -312,6 +312,7 @@ Partial Public Class FrmMitarbeiter
 
         ' The bounds are built day-first, so CDate needs a culture that reads dd.MM.yyyy; strGJ
         ' must be a year, e.g. "2023" gives 01.01.2023 to 31.12.2023.
+        If Not IsNumeric(strGJ) Then Return 0
         strRapporteDateMinVon = "01.01." + strGJ
         datRapporteDateMinVon = CDate(strRapporteDateMinVon)
         strRapporteDateMinBis = "31.12." + strGJ
@@ -369,7 +370,7 @@ Partial Public Class FrmMitarbeiter
         Try
             mycmd.Connection = myconn
             mycmd.CommandText = SqlString
-            mycmd.Parameters.Add("@GJahr2", SqlDbType.VarChar, 10, "GJahr").Value = strSollIstCode.Trim
+            mycmd.Parameters.Add("@GJahr2", SqlDbType.VarChar, 10, "GJahr").Value = strGJ.Trim
             mycmd.Parameters.Add("@MitarbeiterId2", SqlDbType.Int, 4, "MitarbeiterId").Value = intMitId
             myDatareader = mycmd.ExecuteReader()
             While myDatareader.Read
