@@ -40,7 +40,7 @@ Partial Public Class FrmMitarbeiter
         Try
             myCommand.Connection = myConnection
             myCommand.CommandText = SqlString
-            myCommand.Parameters.Add("@MitarbeiterId", SqlDbType.Int, 4, "MitarbeiterId").Value = intMitarbeiterId
+            myCommand.Parameters.Add("@MitarbeiterId", SqlDbType.Int, 4, "MitarbeiterId").Value = intMitId
             myCommand.Parameters.Add("@RapporteDatumVon", SqlDbType.SmallDateTime, 8, "RapporteDatum").Value = dblGVon
             myCommand.Parameters.Add("@RapporteDatumBis", SqlDbType.SmallDateTime, 8, "RapporteDatum").Value = dblGBis
             myReader = myCommand.ExecuteReader
@@ -108,9 +108,10 @@ Partial Public Class FrmMitarbeiter
             Next
             myReader.Close()
             dblGSollZeit = FormatNumber(dblGSollZeit, 2, , , )
-        Catch dbex As DataException
+        Catch dbex As SqlException
             MsgBox("Fehler beim Einlesen der Stammdaten des Mitarbeiters: " + dbex.Message, MsgBoxStyle.Critical, "SIEMI")
         End Try
+        myConnection.Close()                                    'Datenbankverbinung getrennt
 
         Return dblGSumme + dblGFerienJahr - dblGSollZeit
     End Function
@@ -141,7 +142,7 @@ Partial Public Class FrmMitarbeiter
                 End If
             Loop
             myReader.Close()
-        Catch dbex As DataException
+        Catch dbex As SqlException
             MsgBox("Fehler beim Einlesen der Abteilungen :" & dbex.Message)
         End Try
         myConnection.Close()                                    'Datenbankverbinung getrennt
