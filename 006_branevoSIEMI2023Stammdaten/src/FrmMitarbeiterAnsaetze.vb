@@ -51,6 +51,7 @@ Public Class FrmMitarbeiterAnsaetze
             intWidth = CType(keyMyKey1.GetValue("Width"), Integer)
             intHeight = CType(keyMyKey1.GetValue("Height"), Integer)
             intWindowState = CType(keyMyKey1.GetValue("WindowState"), Integer)
+            keyMyKey1.Close()
         Else
 ' Defaults for a first start or a failed read: top-left corner, 800 x 600, state code 2 (Normal).
 Readini:
@@ -113,6 +114,7 @@ Readini:
         ElseIf Me.WindowState = FormWindowState.Normal Then
             keyMyKey1.SetValue("WindowState", 2)
         End If
+        keyMyKey1.Close()
 
     End Sub
 
@@ -211,6 +213,11 @@ Readini:
             '-------------------------------------------------------------------------------------------------------------
         Catch ex As DataException
             MsgBox(ex.Message, MsgBoxStyle.Critical, gSoftwareText)
+        Catch ex As SqlException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, gSoftwareText)
+        Finally
+            If myConnection IsNot Nothing Then myConnection.Close()
+            System.Windows.Forms.Cursor.Current = Cursors.Default
         End Try
         '------------------------------------------------------------
         System.Windows.Forms.Cursor.Current = Cursors.Default
@@ -453,10 +460,11 @@ Readini:
 
                 Catch ex As SqlException
                     MsgBox("Fehler beim Löschen der Ansatz-Nr.: " & ex.Message, MsgBoxStyle.Critical, gSoftware)
+                Finally
+                    '---------------------------------------------------------------------------------
+                    myCommand.Dispose()
+                    myConnection.Close()
                 End Try
-                '---------------------------------------------------------------------------------
-                myCommand.Dispose()
-                myConnection.Close()
             Else
                 MsgBox("Die Ansatz-Nr. wird in einem " & gProjektBezeichnungEZ & " oder mehrere " & gProjektBezeichnungMZ & " verwendet und kann nicht gelöscht werden!", MsgBoxStyle.Critical, gSoftware)
             End If
@@ -568,19 +576,22 @@ Readini:
             myCommand = New SqlCommand
             myConnection.ConnectionString = myConnectionString
             myConnection.Open()
-            myCommand.Connection = myConnection
-            myCommand.CommandText = sqlString
-            '-----------------------------------------------------------------
-            myCommand.Parameters.Add("@AnsatzNummer", SqlDbType.Int, 4, "AnsatzNummer").Value = intAnsatzNr
-            ' ExecuteScalar returns the ProjekteId of the first matching project. With no match it
-            ' returns Nothing, which does not compare as greater than zero, so the function
-            ' returns False.
-            If myCommand.ExecuteScalar > 0 Then
-                AnsatzNrProjektVorhanden = True
-            End If
-            '-----------------------------------------------------------------
-            myCommand.Dispose()
-            myConnection.Close()
+            Try
+                myCommand.Connection = myConnection
+                myCommand.CommandText = sqlString
+                '-----------------------------------------------------------------
+                myCommand.Parameters.Add("@AnsatzNummer", SqlDbType.Int, 4, "AnsatzNummer").Value = intAnsatzNr
+                ' ExecuteScalar returns the ProjekteId of the first matching project. With no match it
+                ' returns Nothing, which does not compare as greater than zero, so the function
+                ' returns False.
+                If myCommand.ExecuteScalar > 0 Then
+                    AnsatzNrProjektVorhanden = True
+                End If
+                '-----------------------------------------------------------------
+            Finally
+                myCommand.Dispose()
+                myConnection.Close()
+            End Try
         End If
 
     End Function
