@@ -11,6 +11,7 @@ Partial Public Class FrmOutlookSync
     Private Sub FrmOutlookSync_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim Wert As Integer
         Dim Pruefung As Boolean
+        Dim Schluessel As Microsoft.Win32.RegistryKey = Nothing
         Dim Su As String = ModuleVariablen.gSoftware
         Dim Pf As String = ModuleVariablen.gPfadReg
         '------------------------------------------------------------------------------------
@@ -26,7 +27,6 @@ Partial Public Class FrmOutlookSync
         End If
         Pruefung = ModuleTools.FuncRegistry("CurrentUser", "ExtrasOutlook", "Art", Su)
         If Pruefung = True Then
-            Dim Schluessel As Microsoft.Win32.RegistryKey
             ' Any error while reading, such as a missing key leaving Schluessel as Nothing or a
             ' non-numeric value, jumps to the defaults below and overwrites whatever was already
             ' applied.
@@ -97,11 +97,13 @@ Partial Public Class FrmOutlookSync
                 CbMitGesp.Checked = False
             End If
             '-----------------------------------------------
+            Schluessel.Close()
             Schluessel = Nothing
         Else
 ' Also reached by On Error, so these values must stay consistent with what Closing writes.
 AnzeigeStandartEinstellungen:
             'Gewisse radiobuttons müssen angeklickt werden
+            If Schluessel IsNot Nothing Then Schluessel.Close()
             RbKontakte.Checked = True
             RbExport.Checked = True
             CbErinnerung.Checked = True
@@ -215,6 +217,7 @@ AnzeigeStandartEinstellungen:
         ' Stored as text and read back straight into the combo text.
         Schluessel.SetValue("Zeit", CmbErinnerungsZeit.Text)
         Schluessel.SetValue("ErrMinuten", UneErrMinuten.Value)
+        Schluessel.Close()
     End Sub
 
     Private Sub BtnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnOK.Click
