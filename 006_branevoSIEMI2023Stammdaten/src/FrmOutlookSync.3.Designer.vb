@@ -675,7 +675,7 @@ Partial Class FrmOutlookSync
         Me.CmbVonProNr.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend
         Me.CmbVonProNr.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
         Me.CmbVonProNr.DataMember = "mProjekte"
-        Me.CmbVonProNr.DataSource = Me.DsBisProjekt1
+        Me.CmbVonProNr.DataSource = Me.DsVonProjekt1
         Me.CmbVonProNr.DisplayMember = "ProjekteNummer"
         Me.CmbVonProNr.HasMRUList = True
         Me.CmbVonProNr.LimitToList = True
