@@ -71,7 +71,8 @@ Partial Public Class FrmOutlookSync
             nAnzahl = contacts.Folders.Count
             ' Outlook collections are 1-based. inttestnew keeps the index of the subfolder whose
             ' trimmed name matches the combo text, ignoring case. It is used again when contacts
-            ' are looked up and created. If no name matches, it stays 1.
+            ' are looked up and created. If no name matches, it stays 0 and the method stops.
+            inttestnew = 0
             For nAnzahlSub = 1 To nAnzahl
 
                 contactsfolder = contacts.Folders.Item(nAnzahlSub)
@@ -86,6 +87,12 @@ Partial Public Class FrmOutlookSync
             Next
 
             contacts = Nothing
+
+            If inttestnew = 0 And Not (CmbSubfolder.Text.Trim = "Kein Unterordner" Or CmbSubfolder.Text.Trim = "") Then
+                MsgBox("Der Unterordner wurde nicht gefunden!", MsgBoxStyle.Critical, "SIEMI Hinweis!")
+                Cursor.Current = Cursors.Default
+                Exit Sub
+            End If
 
         End If
 
@@ -155,6 +162,10 @@ Partial Public Class FrmOutlookSync
 
         Catch
             MsgBox("Fehler beim Einlesen der Adressen", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            If myReader IsNot Nothing Then myReader.Close()
+            myConnection.Close()
+            sw.Close()
+            fs.Close()
             Exit Sub
         End Try
 
@@ -175,7 +186,11 @@ Partial Public Class FrmOutlookSync
             ReDim Preserve tmpGruppen(0)
             Do While myReader.Read = True
                 tmpAdressen(lngZaehler) = myReader.GetInt32(0)
-                tmpGruppen(lngZaehler) = myReader.GetString(1)
+                If myReader.IsDBNull(1) Then
+                    tmpGruppen(lngZaehler) = ""
+                Else
+                    tmpGruppen(lngZaehler) = myReader.GetString(1)
+                End If
                 lngZaehler = lngZaehler + 1
                 ReDim Preserve tmpAdressen(lngZaehler)
                 ReDim Preserve tmpGruppen(lngZaehler)
@@ -200,6 +215,8 @@ Partial Public Class FrmOutlookSync
             ' stops here without touching Outlook.
             If temp.Trim.Length = 0 Then
                 MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Hinweis!")
+                sw.Close()
+                fs.Close()
                 Exit Sub
             End If
 
@@ -222,7 +239,11 @@ Partial Public Class FrmOutlookSync
             ReDim Preserve tmpProjekteGruppen(0)
             Do While myReader.Read = True
                 tmpProjekteID(lngZaehler2) = myReader("AdressenId")
-                tmpProjekteGruppen(lngZaehler2) = myReader("ProjekteGruppen")
+                If myReader.IsDBNull(1) Then
+                    tmpProjekteGruppen(lngZaehler2) = ""
+                Else
+                    tmpProjekteGruppen(lngZaehler2) = myReader("ProjekteGruppen")
+                End If
                 lngZaehler2 = lngZaehler2 + 1
                 ReDim Preserve tmpProjekteID(lngZaehler2)
                 ReDim Preserve tmpProjekteGruppen(lngZaehler2)
@@ -234,10 +255,16 @@ Partial Public Class FrmOutlookSync
             myConnection.Close()
             Wert = ProjektGruppenZuString()
 
-            ' If no project group matches, ProjekteGruppen stays "" and no project filter is added
-            ' to the query.
+            ' If no project group matches, ProjekteGruppen stays "" and the method stops without
+            ' exporting any address.
             If Not tmpProjekteID Is Nothing And Not tmpProjekteGruppen Is Nothing And Wert <> Nothing Then
                 ProjekteGruppen = ModuleTools.GruppenText(tmpProjekteID, tmpProjekteGruppen, Wert, False)
+            End If
+            If ProjekteGruppen Is Nothing OrElse ProjekteGruppen.Trim.Length = 0 Then
+                MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Hinweis!")
+                sw.Close()
+                fs.Close()
+                Exit Sub
             End If
 
         End If
@@ -559,7 +586,7 @@ Partial Public Class FrmOutlookSync
                     ' An existing contact is found by FileAs equal to the search key, so repeated
                     ' runs update that contact. A record without a match goes to the else branch
                     ' and is created from objMail2. Only the first match is updated.
-                    objMail = Contact2.Items.Find("[FileAs] = '" & strFileAs & "'")
+                    objMail = Contact2.Items.Find("[FileAs] = '" & strFileAs.Replace("'", "''") & "'")
 
                     ' TypeName returns "Nothing" when Find returned no item.
                     If TypeName(objMail) <> "Nothing" Then
