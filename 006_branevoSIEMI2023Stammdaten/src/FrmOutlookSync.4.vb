@@ -256,8 +256,8 @@ Partial Public Class FrmOutlookSync
 
                         ' The note text is cut into four pieces of at most about 50 characters for
                         ' Bemerkung1 to Bemerkung4. Each cut is the first carriage return inside
-                        ' its window, or the window end (50, 100, 150, 200) when none is found
-                        ' there.
+                        ' the 50 characters after the previous cut, or the end of those 50 when
+                        ' none is found there.
                         If Sign = vbCr And Pos < 51 And Pos1 = 0 Then
                             Pos1 = Pos
                         ElseIf Pos = 50 And Pos1 = 0 Then
@@ -268,25 +268,28 @@ Partial Public Class FrmOutlookSync
                         ' Pos > Pos1 keeps the carriage return that ended the first piece from
                         ' also ending the second. The later blocks compare with all earlier cuts
                         ' for the same reason.
-                        If Sign = vbCr And Pos > Pos1 And Pos < 101 And Pos2 = 0 Then
+                        If Sign = vbCr And Pos > Pos1 And Pos < Pos1 + 51 And Pos2 = 0 Then
                             Pos2 = Pos
-                        ElseIf Pos = 100 And Pos2 = 0 Then
+                        ElseIf Pos = Pos1 + 50 And Pos2 = 0 Then
                             Pos2 = Pos
                         End If
 
-                        If Sign = vbCr And Pos > Pos1 And Pos > Pos2 And Pos < 151 And Pos3 = 0 Then
+                        If Sign = vbCr And Pos > Pos1 And Pos > Pos2 And Pos < Pos2 + 51 And Pos3 = 0 Then
                             Pos3 = Pos
-                        ElseIf Pos = 150 And Pos3 = 0 Then
+                        ElseIf Pos2 > 0 And Pos = Pos2 + 50 And Pos3 = 0 Then
                             Pos3 = Pos
                         End If
 
-                        If Sign = vbCr And Pos > Pos1 And Pos > Pos2 And Pos > Pos3 And Pos < 201 And Pos4 = 0 Then
+                        If Sign = vbCr And Pos > Pos1 And Pos > Pos2 And Pos > Pos3 And Pos < Pos3 + 51 And Pos4 = 0 Then
                             Pos4 = Pos
-                        ElseIf Pos = 200 And Pos4 = 0 Then
+                        ElseIf Pos3 > 0 And Pos = Pos3 + 50 And Pos4 = 0 Then
                             Pos4 = Pos
                         End If
 
                     Next
+                    If Pos1 = 0 Then
+                        Pos1 = LStg
+                    End If
                     ' A negative difference means the later cut stayed 0 because the text ended
                     ' first, so the piece takes up to 50 of the remaining characters. Example:
                     ' "Line A" & vbCrLf & "Line B" gives Pos1 = 7, Pos2 = 0 and L2 = 50.
@@ -366,6 +369,7 @@ Partial Public Class FrmOutlookSync
                         SiemiConn.Close()
                     Catch ex As SqlException
                         MsgBox(ex.Message)
+                        SiemiConn.Close()
                     End Try
 
                     ' The update overwrites every listed column with the Outlook values, empty
