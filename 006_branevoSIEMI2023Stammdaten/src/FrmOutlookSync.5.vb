@@ -81,6 +81,10 @@ Partial Public Class FrmOutlookSync
             Mitarbeiter.Close()
             DatenQuelle.Close()
         Catch
+            If Mitarbeiter IsNot Nothing Then Mitarbeiter.Close()
+            DatenQuelle.Close()
+            fsExportProtokoll.Close()
+            fsExportDatei.Close()
             MsgBox("Fehler beim Einlesen der Mitarbeiter", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
             Exit Sub
         End Try
@@ -115,6 +119,10 @@ Partial Public Class FrmOutlookSync
             If strProjekte.Trim.Length > 0 Then
                 strProjekte = Microsoft.VisualBasic.Strings.Left(strProjekte, strProjekte.Length - 1)
             Else
+                Projekte.Close()
+                DatenQuelle.Close()
+                fsExportProtokoll.Close()
+                fsExportDatei.Close()
                 MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
                 Exit Sub
             End If
@@ -153,10 +161,12 @@ Partial Public Class FrmOutlookSync
             ' so the group filter runs only when ProjektGruppenZuString returns some text.
             If ProjektGruppen IsNot Nothing And ProjektGruppenCode IsNot Nothing And strGruppen <> Nothing Then 'Prüfen ob Projektgruppe ausgewählt
                 strProjektGruppe = GruppenText(ProjektGruppen, ProjektGruppenCode, strGruppen, False)
-                If strProjektGruppe = "" Then
-                    MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
-                    Exit Sub
-                End If
+            End If
+            If strProjektGruppe = "" Then
+                fsExportProtokoll.Close()
+                fsExportDatei.Close()
+                MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                Exit Sub
             End If
         Else
             ' Without project groups, every project from the code range, and the department if one
@@ -174,7 +184,7 @@ Partial Public Class FrmOutlookSync
         SQLString &= "INNER JOIN mAdressen ON mMitarbeiter.AdressenId = mAdressen.AdressenId "
         SQLString &= "AND mRapporte.MitarbeiterId in (" & strMitarbeiter & ") "
         SQLString &= "AND mProjekte.ProjekteId in (" & strProjektGruppe & ") "
-        SQLString &= " and (mRapporte.RapporteDatum >= '" & Me.DtpVonDat.Value & "' and mRapporte.RapporteDatum <= '" & Me.DtpBisDat.Value & "') "
+        SQLString &= " and (mRapporte.RapporteDatum >= '" & Me.DtpVonDat.Value.Date & "' and mRapporte.RapporteDatum <= '" & Me.DtpBisDat.Value & "') "
         SQLString &= " and mRapporte.FakturenArt = '8'" 'Ticket-Rapporte
 
         Dim cmd As SqlClient.SqlCommand
@@ -185,15 +195,19 @@ Partial Public Class FrmOutlookSync
         cmd.CommandText = SQLString
         DrAufgabe = cmd.ExecuteReader()
         If DrAufgabe.HasRows() = False Then
+            DrAufgabe.Close()
+            DatenQuelle.Close()
+            fsExportProtokoll.Close()
+            fsExportDatei.Close()
             MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
             Exit Sub
         End If
         Try
             While DrAufgabe.Read()
-                If DrAufgabe.IsDBNull(0) Then
+                If DrAufgabe.IsDBNull(7) Then
                     intRapporteId = 0
                 Else
-                    intRapporteId = DrAufgabe.GetInt32(0)
+                    intRapporteId = CInt(DrAufgabe.GetValue(7))
                 End If
                 If DrAufgabe.IsDBNull(1) Then
                     strAufgabe = ""
@@ -235,7 +249,7 @@ Partial Public Class FrmOutlookSync
                 ' MyApp is an Object, so CreateItem and the Subject, StartDate and Reminder
                 ' members are resolved at run time against the Outlook task item.
                 MyAufgabe = MyApp.CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olTaskItem)
-                ' A NULL in column 0 is mapped to 0, so such titles get no number prefix.
+                ' A NULL in column 7 is mapped to 0, so such titles get no number prefix.
                 If intRapporteId > 0 Then
                     strAufgabenTitel = intRapporteId & " - " & strAufgabe
                 Else
