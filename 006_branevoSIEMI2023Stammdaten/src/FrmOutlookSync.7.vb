@@ -429,6 +429,7 @@ Partial Public Class FrmOutlookSync
             ProjektGruppenLesen(strProGru)
             LbProjektGruppen.Refresh()
         End If
+        FrmProjektGruppen.Dispose()
 
     End Sub
 
@@ -598,9 +599,8 @@ Partial Public Class FrmOutlookSync
 
         Next
 
-        ' The check above used the trimmed name, but the folder is created from the untrimmed
-        ' text.
-        MainFolder.Folders.Add(TxtOrdner.Text)
+        ' The folder is created from the trimmed name, the same one the check above used.
+        MainFolder.Folders.Add(TxtOrdner.Text.Trim)
 
         'Ladevorgang Outlook-Unterordner
         UnterOrdner()
