@@ -25,6 +25,8 @@ Partial Public Class FrmOutlookSync
         CmbSubfolder.Items.Add("Kein Unterordner")
 
         If CDbl(folder.Folders.Count.ToString) < 1.0# Then
+            ' When there are no subfolders, index 0 is the "Kein Unterordner" entry.
+            CmbSubfolder.SelectedIndex = 0
         Else
             If TxtOrdner.Text = "" Then
                 CmbSubfolder.Text = "Kein Unterordner"
@@ -33,8 +35,6 @@ Partial Public Class FrmOutlookSync
             End If
         End If
 
-        ' When there are no subfolders, index 0 is the "Kein Unterordner" entry.
-        CmbSubfolder.SelectedIndex = 0
         ' Logoff ends the MAPI session opened above.
         NamesSpace.Logoff()
 
@@ -101,7 +101,7 @@ Partial Public Class FrmOutlookSync
         If CmbVonProNr.Text.Length > 0 Then
             If CmbVonProNr.SelectedIndex < 0 Then
                 MsgBox("Von " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-                CmbVonPro.Focus()
+                CmbVonProNr.Focus()
             Else
                 CmbVonProNr.Text = CmbVonProNr.Items(CmbVonProNr.SelectedIndex).DisplayText
                 CmbVonProNr.Refresh()
@@ -118,7 +118,7 @@ Partial Public Class FrmOutlookSync
             Else
                 CmbVonProNr.Text = CmbVonProNr.Items(CmbVonProNr.SelectedIndex).DisplayText
                 CmbVonProNr.Refresh()
-                CmbVonPro.SelectedIndex = CmbVonPro.SelectedIndex
+                CmbVonPro.SelectedIndex = CmbVonProNr.SelectedIndex
             End If
         End If
 
