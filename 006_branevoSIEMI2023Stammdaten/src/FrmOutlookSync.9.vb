@@ -92,10 +92,11 @@ Partial Public Class FrmOutlookSync
                 CmbSubfolder.Focus()
             End If
         Else
-            ' Text typed that matches no item gives SelectedIndex -1 and resets to the first item.
+            ' Text typed that matches no item gives SelectedIndex -1 and resets to the first item,
+            ' or clears the text when the list has no items.
             If CmbSubfolder.SelectedIndex < 0 Then
                 MsgBox("Unterordner für Export nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-                CmbSubfolder.SelectedIndex = 0
+                If CmbSubfolder.Items.Count > 0 Then CmbSubfolder.SelectedIndex = 0 Else CmbSubfolder.Text = ""
                 CmbSubfolder.Focus()
             Else
                 CmbSubfolder.Text = CmbSubfolder.Items.Item(CmbSubfolder.SelectedIndex).DisplayText
