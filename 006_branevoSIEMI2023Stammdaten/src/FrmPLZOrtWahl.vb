@@ -41,6 +41,7 @@ Public Class FrmPLZOrtWahl
             intSpalten(0) = CType(reg.GetValue("Spalte0w"), Integer)
             intSpalten(1) = CType(reg.GetValue("Spalte1w"), Integer)
             intSpalten(2) = CType(reg.GetValue("Spalte2w"), Integer)
+            reg.Close()
             reg = Nothing
         Else
 ' The label sits inside the Else branch, so both a missing registry entry and a read error reach
@@ -79,6 +80,7 @@ NimmVorgabewerte:
         reg.SetValue("Spalte0w", intSpalten(0))
         reg.SetValue("Spalte1w", intSpalten(1))
         reg.SetValue("Spalte2w", intSpalten(2))
+        reg.Close()
     End Sub
 
     Private Sub BtnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnQuit.Click
@@ -100,10 +102,7 @@ NimmVorgabewerte:
             DataGridPLZOrt.Width = Me.Width - 4 * Me.BtnOK.Location.X
             DataGridPLZOrt.Height = Me.Height - 2 * Me.BtnOK.Location.Y - 4 * Me.BtnOK.Height
             DataGridPLZOrt.Location = New Point(BtnOK.Location.X, BtnOK.Location.Y + 30)
-            DataGridPLZOrt.Anchor = AnchorStyles.Top
-            DataGridPLZOrt.Anchor = AnchorStyles.Left
-            DataGridPLZOrt.Anchor = AnchorStyles.Bottom
-            DataGridPLZOrt.Anchor = AnchorStyles.Right
+            DataGridPLZOrt.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Bottom Or AnchorStyles.Right
             ModuleTools.DataGridFormatieren(DataGridPLZOrt)
             ' The bolFormatGrid guard keeps these handlers from being attached twice.
             AddHandler DataGridPLZOrt.DoubleClick, AddressOf DataGridPLZOrt_DoubleClick
@@ -238,7 +237,7 @@ NimmVorgabewerte:
         maxrows = Me.DataGridPLZOrt.BindingContext.Item(Me.DataGridPLZOrt.DataSource, _
                    Me.DataGridPLZOrt.DataMember).Count
         liRow = DataGridPLZOrt.CurrentCellAddress.Y
-        If liRow > 0 And liRow < maxrows And maxrows > 0 Then
+        If liRow >= 0 And liRow < maxrows And maxrows > 0 Then
             ' ---------Icon-Anpassung------------------------
             Cursor.Current = Cursors.AppStarting
             ' ------------------------------------------------
