@@ -18,7 +18,7 @@ Public Class FrmPendenzArten
     Private SqlString As String                 '# SQL-Befehl 
     Private intPendenzArtenId As Integer        '# Aktueller Pendenzart
     Private strMode As String                   '# Aktueller Modus (Neu, Edit, '')
-    Private strPendenzArtenNameAlt As String    '# Name der Pendenzart
+    Private strPendenzArtenNameAlt As String = ""    '# Name der Pendenzart
     ''' <summary>
     ''' This is "Seite1" only while BtnDel_Click runs, so that delete takes the name from the grid.
     ''' Otherwise the name is taken from the detail text box.
@@ -418,25 +418,25 @@ ErrLblDef:
                         " Order By Monat2 "
             Case 8
                 SqlString +=
-                        " Order By FallNr "
+                        " Order By Wiederholung "
             Case 9
                 SqlString +=
-                        " Order By Jahr "
+                        " Order By FallNr "
             Case 10
                 SqlString +=
-                        " Order By AusblendenNachTage"
+                        " Order By Jahr "
             Case 11
                 SqlString +=
-                        " Order By TageVorherAnzeigen"
+                        " Order By AusblendenNachTage"
             Case 12
                 SqlString +=
-                        " Order By ProzentErledigt"
+                        " Order By TageVorherAnzeigen"
             Case 13
                 SqlString +=
-                        " Order By FristIntern"
+                        " Order By ProzentErledigt"
             Case 14
                 SqlString +=
-                        " Order By ProzentErledigt"
+                        " Order By FristIntern"
             Case 15
                 SqlString +=
                         " Order By Dauer"
@@ -784,6 +784,8 @@ ErrLblDef:
                     MsgBox("Fehler beim Speichern in mPendenzArten: " & Exc.Message, MsgBoxStyle.Critical, "SIEMI")
                     ' Returning here skips Seite1Sperren, so the form stays in "Edit" mode and the
                     ' user can correct the input and save again.
+                    myConnection.Close()
+                    myConnection.Dispose()
                     Return False
                 End Try
 
@@ -907,9 +909,11 @@ ErrLblDef:
 
                 ' The insert returns no key, so the new id is read back by name. This relies on
                 ' the duplicate check above keeping Art unique.
-                intPendenzArtenId = PendenzArtenIdLesen(TxtPendenzArt.Text)
+                If DatenSpeichern Then
+                    intPendenzArtenId = PendenzArtenIdLesen(TxtPendenzArt.Text)
 
-                Seite1Sperren()
+                    Seite1Sperren()
+                End If
 
 
             End If
@@ -1809,6 +1813,9 @@ ErrLblDef:
                     cmdInsert.Dispose()
                 Catch ex As Exception
                     MsgBox("Fehler beim Löschen der Pendenzart: " & ex.Message, vbOKOnly Or vbExclamation, "SIEMI")
+                    myConnection.Close()
+                    myConnection.Dispose()
+                    Cursor.Current = Cursors.Default
                     Exit Sub
                 End Try
                 ' With no predecessor, the detail fields are cleared.
