@@ -62,12 +62,14 @@ Partial Public Class FrmProjekte
             ' Missing sort values default to column 1 ascending.
             intSortExpression = rKey.GetValue("SortExpression", 1)
             strSortDirection = rKey.GetValue("SortDirection", "1")
+            rKey.Close()
             rKey = Nothing
         Else
 ' On Error jumps here, so a missing or unconvertible registry value discards everything read so
 ' far and applies these defaults. In query order, columns 0 and 4 are ProjekteId and AbteilungId
 ' and get width 0.
 Fehlerbehandlung:
+            If rKey IsNot Nothing Then rKey.Close()
             iLeft = 0
             iTop = 0
             iWidth = 900
@@ -83,6 +85,7 @@ Fehlerbehandlung:
             strSortDirection = "1"
             CbMitGesp.Checked = False
         End If
+        On Error GoTo 0
 
         gMandantBuchhaltung = LesenMandantBuchhaltung()
 
@@ -308,6 +311,7 @@ Fehlerbehandlung:
         Else
             rKey.SetValue("mitGesperrteProjekte", 0)
         End If
+        rKey.Close()
         gAdressenIdProjekt = 0
 
     End Sub
