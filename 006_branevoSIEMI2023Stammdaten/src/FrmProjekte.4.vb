@@ -144,7 +144,7 @@ Partial Public Class FrmProjekte
     Public Sub DatenLesen(ByVal strSuche As String)
         'Es werden die Daten gelesen
 
-        strSuche = Replace(strSuche, "'", "%")
+        strSuche = Replace(strSuche, "'", "[']")
         FelderNeu()
         ' bolChange stays False while the controls are filled and is set True only after the read,
         ' even when a SqlException was caught.
@@ -190,7 +190,13 @@ Partial Public Class FrmProjekte
 
         ' Errors from Open or ExecuteReader happen before the Try and are not caught here; they
         ' reach the caller.
-        Dim sqlReader As SqlDataReader = sqlCommand01.ExecuteReader
+        Dim sqlReader As SqlDataReader = Nothing
+        Try
+            sqlReader = sqlCommand01.ExecuteReader
+        Catch
+            sqlCon01.Dispose()
+            Throw
+        End Try
         Try
             ' Every matching row overwrites the same fields, so with several matches the values of
             ' the last row read stay on the form.
@@ -517,6 +523,9 @@ Partial Public Class FrmProjekte
             strProjekteCodeMut = strProjekteCodeAlt
         Catch myException As SqlException
             MsgBox(myException.Message, MsgBoxStyle.Critical, "SIEMI")
+        Finally
+            sqlReader.Close()
+            sqlCon01.Dispose()
         End Try
         bolChange = True
         Text = gProjektBezeichnungMZ & " bearbeiten" & " - " & strProjekteCode
