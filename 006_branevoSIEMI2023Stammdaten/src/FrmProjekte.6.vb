@@ -275,6 +275,8 @@ Partial Public Class FrmProjekte
                         intLeistungNr = CInt(Strings.Left(CStr(LbProjektLeistungen.Items(x)), 6))
                     Catch ex As FormatException
                         intLeistungNr = 0
+                    Catch ex As InvalidCastException
+                        intLeistungNr = 0
                     End Try
 
                     intLeistungenId = LeistungenIdLesen(intLeistungNr)
