@@ -149,7 +149,7 @@ Partial Public Class FrmProjekte
     End Sub
     Private Sub BtnFirst1_Click(ByVal Sender As System.Object, ByVal E As System.EventArgs) Handles BtnFirst1.Click
         'erster
-        If FunkStop() Then Exit Sub
+        If FunkStop() OrElse DataGridProjekte.Rows.Count = 0 Then Exit Sub
         DatenLesen(CType(DataGridProjekte.DisplayLayout.Rows(0).Cells(1).Value, String))
         gIntRow = 0
     End Sub
@@ -164,7 +164,7 @@ Partial Public Class FrmProjekte
         If (intAnzahl > 0) Then
             strAchema = CType(DataGridProjekte.DisplayLayout.Rows(intAnzahl - 1).Cells(1).Value, String)
         Else
-            strAchema = CType(DataGridProjekte.DisplayLayout.Rows(0).Cells(1).Value, String)
+            Exit Sub
         End If
 
         DatenLesen(strAchema)
@@ -328,10 +328,12 @@ Partial Public Class FrmProjekte
                     Exit Sub
                 End If
 
+                Dim tran As SqlTransaction = sqlConnection1.BeginTransaction()
                 Dim cmd5 As New SqlCommand()
 
                 strSql = "SELECT ProjekteLeistungenId,ProjekteId from mProjekteLeistungen where ProjekteId  = " & intProjekteId
                 cmd5.Connection = sqlConnection1
+                cmd5.Transaction = tran
                 cmd5.CommandText = strSql
 
                 'Hier wird > 0, da projektleistungen gelöscht werden sollen
@@ -341,10 +343,14 @@ Partial Public Class FrmProjekte
                     strSql = "DELETE FROM mProjekteLeistungen Where ProjekteId = " & intProjekteId & " AND FirmaId = " & gFirma
                     Try
                         command4.Connection = sqlConnection1
+                        command4.Transaction = tran
                         command4.CommandText = strSql
                         command4.ExecuteNonQuery()
                     Catch ex As SqlException
                         MsgBox("Fehler beim Löschen der " + gProjektBezeichnungEZ + "leistungen: " + ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "SIEMI")
+                        tran.Rollback()
+                        sqlConnection1.Close()
+                        Exit Sub
                     End Try
                 End If
 
@@ -352,6 +358,7 @@ Partial Public Class FrmProjekte
 
                 strSql = "SELECT ProjekteMitarbeiterId,ProjekteId from mProjekteMitarbeiter where ProjekteId  = " & intProjekteId
                 cmd6.Connection = sqlConnection1
+                cmd6.Transaction = tran
                 cmd6.CommandText = strSql
 
                 'Hier wird > 0, da projektleistungen gelöscht werden sollen
@@ -361,10 +368,14 @@ Partial Public Class FrmProjekte
                     strSql = "DELETE FROM mProjekteMitarbeiter Where ProjekteId = " & intProjekteId & " AND FirmaId = " & gFirma
                     Try
                         command5.Connection = sqlConnection1
+                        command5.Transaction = tran
                         command5.CommandText = strSql
                         command5.ExecuteNonQuery()
                     Catch ex As SqlException
                         MsgBox("Fehler beim Löschen der " + gProjektBezeichnungEZ + "leistungen: " + ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "SIEMI")
+                        tran.Rollback()
+                        sqlConnection1.Close()
+                        Exit Sub
                     End Try
                 End If
 
@@ -372,22 +383,29 @@ Partial Public Class FrmProjekte
 
                 Try
                     cmd.Connection = sqlConnection1
+                    cmd.Transaction = tran
                     cmd.CommandText = strSql
                     cmd.ExecuteNonQuery()
+                    tran.Commit()
+                    cmd.Transaction = Nothing
                 Catch ex As SqlException
                     MsgBox(ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "SIEMI")
+                    tran.Rollback()
+                    sqlConnection1.Close()
+                    Exit Sub
                 End Try
                 FelderNeu()
 
                 'Ein Datensatz weiter lesen
                 '..........................
                 Try
-                    strSql = "SELECT ProjekteCode From mProjekte Where ProjekteCode < @ProjekteCode order by ProjekteCode desc"
+                    strSql = "SELECT ProjekteCode From mProjekte Where FirmaId = @FirmaId AND ProjekteCode < @ProjekteCode order by ProjekteCode desc"
 
                     cmd.Connection = sqlConnection1
                     cmd.CommandText = strSql
                     ' A Nothing code is passed as an empty string.
                     cmd.Parameters.AddWithValue("@ProjekteCode", If(strCode, ""))
+                    cmd.Parameters.AddWithValue("@FirmaId", gFirma)
                     readerDS = cmd.ExecuteReader()
 
                     If readerDS.HasRows Then
@@ -406,13 +424,14 @@ Partial Public Class FrmProjekte
                     Else
                         readerDS.Close()
                         'Vor diesen lesen
-                        strSql = "SELECT ProjekteCode From mProjekte Where ProjekteCode > @ProjekteCode order by ProjekteCode"
+                        strSql = "SELECT ProjekteCode From mProjekte Where FirmaId = @FirmaId AND ProjekteCode > @ProjekteCode order by ProjekteCode"
 
                         Dim command2 As New SqlCommand
 
                         command2.Connection = sqlConnection1
                         command2.CommandText = strSql
                         command2.Parameters.AddWithValue("@ProjekteCode", If(strCode, ""))
+                        command2.Parameters.AddWithValue("@FirmaId", gFirma)
                         readerDS = command2.ExecuteReader()
                         bolOK = False
                         While Not bolOK And readerDS.Read()
