@@ -77,6 +77,7 @@ Public Class FrmProjekteSuchen
             ' as descending.
             intSortExpression = CType(regKey.GetValue("SortExpression", 0), Short)
             strSortDirection = CType(regKey.GetValue("SortDirection", "2"), String)
+            regKey.Close()
             regKey = Nothing
         Else
 NoReg:
@@ -173,6 +174,7 @@ NoReg:
             regKey.SetValue("SortExpression", intSortExpression)
             regKey.SetValue("SortDirection", strSortDirection)
         End If
+        regKey.Close()
         regKey = Nothing
     End Sub
     ''' <summary>
@@ -253,8 +255,8 @@ NoReg:
         SqlConnection = New SqlConnection
         SqlCommand = New SqlCommand
         SqlConnection.ConnectionString = myConnectionString
-        SqlConnection.Open()
         Try
+            SqlConnection.Open()
             Dim SqlDataAdapter As New SqlDataAdapter
 
             SqlDataAdapter = CreateSqlDataAdapter(SqlConnection)
