@@ -102,6 +102,7 @@ Public Class FrmTextKons
 
                 myCommandPruef.ExecuteNonQuery()
                 myCommandPruef.Dispose()
+                Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Catch ex As Exception
                 MsgBox("Fehler beim Updaten der Leistung: " & ex.Message, MsgBoxStyle.Critical, "SIEMI")
             End Try
@@ -109,8 +110,6 @@ Public Class FrmTextKons
             myConnectionPruef.Close()
             myConnectionPruef.Dispose()
             myConnectionPruef.Close()
-
-            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Else
             sqlStringPruef = "SELECT TextKonservenId,Code from mTextkonserven where Code = @CodePruef AND"
             sqlStringPruef = sqlStringPruef & " FirmaId = " & gFirma
@@ -224,6 +223,7 @@ Public Class FrmTextKons
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
+        myConnection.Close()
     End Sub
 
     Private Function DatenUeberpruefung() As Boolean
