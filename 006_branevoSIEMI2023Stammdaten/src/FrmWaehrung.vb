@@ -66,6 +66,9 @@ Public Class FrmWaehrung
             rdr.Close()
         Catch e As Exception
             MsgBox(e.Message)
+        Finally
+            rdr.Close()
+            sqlConnection1.Close()
         End Try
 
     End Sub
@@ -171,7 +174,7 @@ Public Class FrmWaehrung
                     SQLCommand1.Connection = sqlConnection1
                     SQLCommand1.CommandText = Sqlaktion
                     SQLCommand1.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
-                    SQLCommand1.Parameters.Add("@Code", SqlDbType.VarChar, 10, "Code").Value = FncText(TxtCode.Text)
+                    SQLCommand1.Parameters.Add("@Code", SqlDbType.VarChar, 10, "Code").Value = FncText(TxtCode.Text.Trim)
                     SQLCommand1.Parameters.Add("@Faktor", SqlDbType.Float, 8, "Faktor").Value = UneFaktor.Value
                     ' New entries always start with flag 0. The update leaves the stored flag
                     ' untouched.
