@@ -71,11 +71,12 @@ Partial Public Class FrmAdmin
             TxtInfo.Text &= "- Adressen überprüft/angepasst " & vbCrLf
             TxtInfo.Text &= "- Projekte überprüft/angepasst " & vbCrLf
             TxtInfo.Text &= "- Rapporte überprüft/angepasst " & vbCrLf
-        Catch ex As DataException
+        Catch ex As SqlException
             TxtInfo.Text &= "> Fehler beim Updaten der Rapporte (Rabatt, ProAnzahl), Projekte oder Adressen: " & ex.Message & vbCrLf
             TxtInfo.Text &= vbCrLf
             TxtInfo.Text &= "Überprüfung der Datenintegrität mit Fehler abgebrochen!" & vbCrLf
             MsgBox("Fehler beim Update der Rapporte (Rabatt, ProAnzahl): " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            myConnection.Close()
             Exit Sub
         End Try
 
@@ -93,11 +94,12 @@ Partial Public Class FrmAdmin
             myCMD.ExecuteNonQuery()
             myCMD.Dispose()
             TxtInfo.Text &= "- Leitwährung Projekte überprüft/angepasst " & vbCrLf
-        Catch ex As DataException
+        Catch ex As SqlException
             TxtInfo.Text &= "> Fehler beim Updaten der Projekte (Leitwährung): " & ex.Message & vbCrLf
             TxtInfo.Text &= vbCrLf
             TxtInfo.Text &= "Überprüfung der Datenintegrität mit Fehler abgebrochen!" & vbCrLf
             MsgBox("Fehler beim Update der Projekte (Leitwährung): " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            myConnection.Close()
             Exit Sub
         End Try
 
@@ -110,11 +112,12 @@ Partial Public Class FrmAdmin
             myCMD.ExecuteNonQuery()
             myCMD.Dispose()
             TxtInfo.Text &= "- Pendenzen überprüft " & vbCrLf
-        Catch ex As DataException
+        Catch ex As SqlException
             TxtInfo.Text &= "> Fehler beim Updaten der Pendenzen (gelesen): " & ex.Message & vbCrLf
             TxtInfo.Text &= vbCrLf
             TxtInfo.Text &= "Überprüfung der Datenintegrität mit Fehler abgebrochen!" & vbCrLf
             MsgBox("Fehler beim Update der Pendenzen (gelesen): " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            myConnection.Close()
             Exit Sub
         End Try
         ' The handler runs on the UI thread, so the text box only repaints where Refresh is
@@ -154,10 +157,11 @@ Partial Public Class FrmAdmin
             End While
             myDatareader.Close()
             myCMD.Dispose()
-        Catch ex As DataException
+        Catch ex As SqlException
             TxtInfo.Text &= "> Fehler beim Prüfen der Reportseinträge: " & ex.Message & vbCrLf
             TxtInfo.Text &= vbCrLf
             MsgBox("Fehler beim Prüfen der Reportseinträge: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+            myConnection.Close()
             Exit Sub
         End Try
         If mReportsIdLoesch.Trim.Length > 0 Then
@@ -172,10 +176,11 @@ Partial Public Class FrmAdmin
                 myCMD.ExecuteNonQuery()
                 myCMD.Dispose()
                 TxtInfo.Text &= "- Reportseinträge bereinigt!" & vbCrLf
-            Catch ex As DataException
+            Catch ex As SqlException
                 TxtInfo.Text &= "> Fehler beim Korrigieren der Reportseinträge: " & ex.Message & vbCrLf
                 TxtInfo.Text &= vbCrLf
                 MsgBox("Fehler beim Korrigieren der Reportseinträge: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung!")
+                myConnection.Close()
                 Exit Sub
             End Try
         End If
@@ -221,6 +226,7 @@ Partial Public Class FrmAdmin
             TxtInfo.Refresh()
         Catch myExcept As SqlException
             MsgBox(myExcept.Message, MsgBoxStyle.Critical, "SIEMI")
+            myConnection.Close()
         End Try
 
         'Code Unteradressen überprüfen und einfügen, wo noch nicht vorhanden
@@ -250,6 +256,7 @@ Partial Public Class FrmAdmin
             TxtInfo.Refresh()
         Catch myExcept As SqlException
             MsgBox(myExcept.Message, MsgBoxStyle.Critical, "SIEMI")
+            myConnection.Close()
         End Try
         TxtInfo.Text &= "- Code überprüft und eingefügt, wo noch nicht vorhanden, Total (" & lAnzahlCodes & ")" & vbCrLf
 
@@ -357,7 +364,7 @@ Partial Public Class FrmAdmin
                             myCMD.CommandText = lSqlLoesch
                             myCMD.ExecuteNonQuery()
                             TxtInfo.Text &= "  >> Belegeinträge ohne Belegdatei gelöscht!" & vbCrLf
-                        Catch myExcept As NotImplementedException
+                        Catch myExcept As SqlException
                             MsgBox(myExcept.Message, MsgBoxStyle.Critical, "SIEMI")
                         End Try
                         myCMD.Dispose()
@@ -370,10 +377,11 @@ Partial Public Class FrmAdmin
                 End If
             End If
 
-        Catch ex As DataException
+        Catch ex As Exception
             TxtInfo.Text &= "> Fehler beim Prüfen ob Belege zu den  vorhanden sind! " & ex.Message & vbCrLf
             TxtInfo.Text &= vbCrLf
             MsgBox("Fehler beim Prüfen ob Belege zu den Einträgen vorhanden sind! " & ex.Message, MsgBoxStyle.Critical, gSoftware)
+            myConnection.Close()
             Exit Sub
         End Try
 
@@ -381,10 +389,10 @@ Partial Public Class FrmAdmin
         If lAnhangIdVerlustAll.Trim.Length > 0 Then
             lAnhangIdVerlustAll = Mid(lAnhangIdVerlustAll, 1, lAnhangIdVerlustAll.Length - 1)
             If gBelegeFileStream Then
-                ' Both statements run as one batch. The closing parenthesis is enough to separate
-                ' them for T-SQL.
-                lSqlLoesch = "DELETE FROM mAnhang Where AnhangDatenId in (" & lAnhangIdVerlustAll & ")"
-                lSqlLoesch &= "DELETE FROM mAnhangDaten Where AnhangDatenId in (" & lAnhangIdVerlustAll & ")"
+                ' Both statements run as one batch. The data rows are deleted first, while the
+                ' attachment rows still name them.
+                lSqlLoesch = "DELETE FROM mAnhangDaten Where AnhangDatenId in (SELECT AnhangDatenId FROM mAnhang Where AnhangId in (" & lAnhangIdVerlustAll & ")) "
+                lSqlLoesch &= "DELETE FROM mAnhang Where AnhangId in (" & lAnhangIdVerlustAll & ")"
             Else
                 ' DelBelegDateien is called before the database rows are deleted.
                 DelBelegDateien(lAnhangIdVerlustAll)
@@ -408,8 +416,8 @@ Partial Public Class FrmAdmin
         If lRapporteVerlust.Trim.Length > 0 Then
             lRapporteVerlust = Mid(lRapporteVerlust, 1, lRapporteVerlust.Length - 1)
             If gBelegeFileStream Then
-                lSqlLoesch = "DELETE FROM mAnhang Where AnhangDatenId in (" & lRapporteVerlust & ")"
-                lSqlLoesch &= "DELETE FROM mAnhangDaten Where AnhangDatenId in (" & lRapporteVerlust & ")"
+                lSqlLoesch = "DELETE FROM mAnhangDaten Where AnhangDatenId in (SELECT AnhangDatenId FROM mAnhang Where AnhangId in (" & lRapporteVerlust & ")) "
+                lSqlLoesch &= "DELETE FROM mAnhang Where AnhangId in (" & lRapporteVerlust & ")"
             Else
                 DelBelegDateien(lRapporteVerlust)
                 lSqlLoesch = "DELETE FROM mBelege Where BelegeId in (" & lRapporteVerlust & ")"
@@ -432,8 +440,8 @@ Partial Public Class FrmAdmin
         If lPendenzenVerlust.Trim.Length > 0 Then
             lPendenzenVerlust = Mid(lPendenzenVerlust, 1, lPendenzenVerlust.Length - 1)
             If gBelegeFileStream Then
-                lSqlLoesch = "DELETE FROM mAnhang Where AnhangDatenId in (" & lPendenzenVerlust & ")"
-                lSqlLoesch &= "DELETE FROM mAnhangDaten Where AnhangDatenId in (" & lPendenzenVerlust & ")"
+                lSqlLoesch = "DELETE FROM mAnhangDaten Where AnhangDatenId in (SELECT AnhangDatenId FROM mAnhang Where AnhangId in (" & lPendenzenVerlust & ")) "
+                lSqlLoesch &= "DELETE FROM mAnhang Where AnhangId in (" & lPendenzenVerlust & ")"
             Else
                 DelBelegDateien(lPendenzenVerlust)
                 lSqlLoesch = "DELETE FROM mBelege Where BelegeId in (" & lPendenzenVerlust & ")"
