@@ -32,9 +32,9 @@ Partial Public Class FrmAdressen
     End Sub
 
     Public Sub GitterFormatieren()
-        ' This runs on every resize. Whenever TabIndex is not 4, the preview image is dropped and
-        ' intSeitenNummer goes back to 0.
-        If TabControl1.TabIndex <> 4 Then
+        ' This runs on every resize. Whenever the selected tab index is not 4, the preview image is
+        ' dropped and intSeitenNummer goes back to 0.
+        If TabControl1.SelectedIndex <> 4 Then
             Me.UltraPictureBoxPreview.Image = Nothing
             intSeitenNummer = 0
         End If
