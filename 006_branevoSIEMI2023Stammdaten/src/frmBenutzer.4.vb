@@ -142,7 +142,7 @@ Partial Public Class FrmBenutzer
             Try
                 ' Kleiner
                 oneString = "SELECT mBenutzer.BenutzerName FROM mBenutzer WHERE " &
-                            "BenutzerName < @BenutzerName2  AND mBenutzer.FirmaId = @FirmaId2 order by BenutzerName"
+                            "BenutzerName < @BenutzerName2  AND mBenutzer.FirmaId = @FirmaId2 order by BenutzerName DESC"
                 ' A name that sorts before the deleted one in the same company is tried first. A
                 ' name after it is tried only when none exists. Names compare by the database
                 ' collation. If neither exists, the fields stay empty from FelderNeu.
