@@ -76,7 +76,9 @@ Partial Public Class FrmProjekte
                 Else
                     DtpDatumEroeffnung = UmeDatEroeffnung.Value
                 End If
-            Catch ex As SqlException
+            Catch ex As InvalidCastException
+                DtpDatumEroeffnung = dtpLeer
+            Catch ex As FormatException
                 DtpDatumEroeffnung = dtpLeer
             End Try
 
@@ -87,6 +89,8 @@ Partial Public Class FrmProjekte
                 Else
                     DtpDatumEnde = UmeDatEnde.Value
                 End If
+            Catch ex As InvalidCastException
+                DtpDatumEnde = dtpLeer
             Catch ex As FormatException
                 DtpDatumEnde = dtpLeer
             End Try
@@ -110,11 +114,15 @@ Partial Public Class FrmProjekte
                 If Not TestObProjektVorhanden(TxtProCode.Text.ToUpper.Trim(), intProjekteId, True) Then
                     ' Returning here skips every write. Passing this project's own id lets the
                     ' check ignore the row being edited.
+                    SQLConnection1.Close()
+                    Windows.Forms.Cursor.Current = Cursors.Default
                     Return False
                 End If
 
                 'Prüfung ob Nummer noch nicht als Nummer an anderes "MZProjekt" vergeben wurde --->>> ProjekteNummer neu automatisch vergeben
                 If Not TestObProjektNummerVorhanden(TxtProNr.Text.ToUpper.Trim(), intProjekteId) Then
+                    SQLConnection1.Close()
+                    Windows.Forms.Cursor.Current = Cursors.Default
                     Return False
                 End If
 
@@ -338,9 +346,8 @@ Partial Public Class FrmProjekte
 
                         End If
 
-                        SQLConnection1.Close()
-
                     End If
+                    SQLConnection1.Close()
                 End If
 
                 ' AndAlso means staff are saved only after the services were saved. The page is
@@ -373,11 +380,13 @@ Partial Public Class FrmProjekte
                 If Not TestObProjektVorhanden(TxtProCode.Text.ToUpper.Trim(), 0, True) Then
                     ' For a new project, 0 is passed as the id, so any existing row with this code
                     ' counts as a duplicate.
+                    SQLConnection1.Close()
                     Return False
                 End If
 
                 'Prüfung ob Nummer noch nicht als Nummer an anderes "MZProjekt" vergeben wurde --->>> ProjekteNummer neu automatisch vergeben
                 If Not TestObProjektNummerVorhanden(TxtProNr.Text.ToUpper.Trim(), 0) Then
+                    SQLConnection1.Close()
                     Return False
                 End If
 
