@@ -164,9 +164,9 @@ Public Class FrmProjekteGruppen
                     sqlConnection1.Close()
                     Exit Sub
                 End If
-                ' Answering No skips both the project rewrite and the group update, yet the dialog
-                ' still closes with OK.
-                If MsgBox(strMsg, MsgBoxStyle.YesNo, gSoftwareText) = MsgBoxResult.Yes Then
+                ' The question comes only when position or letter changed. Answering No skips both
+                ' the project rewrite and the group update, yet the dialog still closes with OK.
+                If strAltCode.Trim = TxtStelle.Text.Trim & TxtCode.Text.ToUpper.Trim OrElse MsgBox(strMsg, MsgBoxStyle.YesNo, gSoftwareText) = MsgBoxResult.Yes Then
                     ' The project strings are only touched when position or letter actually
                     ' changed. A change of description alone skips the loop.
                     If strAltCode.Trim <> TxtStelle.Text.Trim & TxtCode.Text.ToUpper.Trim Then
@@ -341,13 +341,14 @@ Public Class FrmProjekteGruppen
                         sqlCommand1.Connection = sqlConnection1
                         sqlCommand1.CommandText = strUpdate1
                         sqlCommand1.ExecuteNonQuery()
-                    Catch ex As DataException
+                    Catch ex As Exception
                         MsgBox(ex.Message)
+                        sqlConnection1.Close()
+                        Exit Sub
                     End Try
                 End If
 
-                ' Reached whether or not the update ran, so the caller always receives OK on this
-                ' path.
+                ' Reached when the update ran or was declined; a failed update stays in the dialog.
                 sqlConnection1.Close()
                 DialogResult = System.Windows.Forms.DialogResult.OK
                 Me.Close()
@@ -397,12 +398,13 @@ Public Class FrmProjekteGruppen
                     sqlCommand1.ExecuteNonQuery()
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Critical)
+                    sqlConnection1.Close()
+                    Exit Sub
                 End Try
 
                 sqlConnection1.Close()
 
-                ' Lets the caller read the new code after the dialog closes. A failed insert only
-                ' shows a message, and OK is still returned.
+                ' Lets the caller read the new code after the dialog closes.
                 strCode = TxtStelle.Text.Trim & TxtCode.Text.Trim.ToUpper
                 DialogResult = System.Windows.Forms.DialogResult.OK
                 Me.Close()
