@@ -33,6 +33,7 @@ Public Class FrmAuswahlFirma
             dTop = CInt(topalKey.GetValue("Top"))
             dWidth = CInt(topalKey.GetValue("Width"))
             dHeight = CInt(topalKey.GetValue("Height"))
+            topalKey.Close()
         Else
 L0:
             dLeft = 0
@@ -56,6 +57,7 @@ L0:
         topalKey.SetValue("Left", Me.Left)
         topalKey.SetValue("Width", Me.Width)
         topalKey.SetValue("Height", Me.Height)
+        topalKey.Close()
     End Sub
 
     Private Sub BtnQuit_Click(sender As System.Object, e As System.EventArgs) Handles btnQuit.Click
@@ -65,9 +67,9 @@ L0:
     Private Sub BtnOK_Click(sender As System.Object, e As System.EventArgs) Handles btnOK.Click, ListBox1.DoubleClick
         Dim datensatz() As String
         ' An item "12-Muster AG" gives strId "12" and strFirma "Muster AG"; any text after a
-        ' second "-" is dropped. With nothing selected, Split returns one element and the message
+        ' second "-" stays part of strFirma. With nothing selected, Split returns one element and the message
         ' appears.
-        datensatz = Split(CStr(ListBox1.SelectedItem), "-")
+        datensatz = Split(CStr(ListBox1.SelectedItem), "-", 2)
 
         If datensatz.Length > 1 Then
             strId = datensatz(0)
