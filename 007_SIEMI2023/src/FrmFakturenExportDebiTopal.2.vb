@@ -55,6 +55,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                 ' reg is reused here as the SSL flag. Only 1 checks the SSL box.
                 reg = .GetValue("SSL")
                 Me.TxtCertificate.Text = .GetValue("SSL_Cert")
+                .Close()
             End With
         Else
 Reg_Vorbelegung_FrmFakturenExportFibu_Load_Error:
@@ -222,6 +223,7 @@ Reg_Vorbelegung_FrmFakturenExportFibu_Load_Error:
         End If
         ' Written unconditionally, unlike the account and payment fields.
         strreg.SetValue("SSL_Cert", Me.TxtCertificate.Text)
+        strreg.Close()
     End Sub
 
     Private Sub BtnClose_Click(sender As Object, e As EventArgs) Handles BtnClose.Click
