@@ -26,10 +26,12 @@ Partial Public Class FrmFakturenExportDebiTopal
         Cursor = Cursors.AppStarting
 
         Try
-            ' The text is converted implicitly to Integer. A FormatException leaves the default
+            ' The text is converted implicitly to Integer. A failed conversion leaves the default
             ' account at 0.
             intStandardKonto = TxtFibuKontoDebi.Text
         Catch exep As System.FormatException
+            intStandardKonto = 0
+        Catch exep As System.InvalidCastException
             intStandardKonto = 0
         End Try
         intKontoNr = intStandardKonto
@@ -43,6 +45,7 @@ Partial Public Class FrmFakturenExportDebiTopal
         If Not bolTopalOpen Then
             If Not TopalMandantOeffnen() Then
                 RichTextBox1.Text += "ACHTUNG: Transfer abgebrochen!" & vbLf & vbLf
+                Cursor = Cursors.Default
                 Exit Sub
             End If
         End If
@@ -93,6 +96,7 @@ Partial Public Class FrmFakturenExportDebiTopal
         If Not bolTopalOpen Then
             If Not TopalMandantOeffnen() Then
                 RichTextBox1.Text += "ACHTUNG: Transfer abgebrochen!" & vbLf & vbLf
+                Cursor = Cursors.Default
                 Exit Sub
             End If
         End If
@@ -139,6 +143,8 @@ Partial Public Class FrmFakturenExportDebiTopal
         Try
             intFibuDebi = TxtFibuKontoDebi.Text
         Catch exep As System.FormatException
+
+        Catch exep As System.InvalidCastException
 
         End Try
 
@@ -248,6 +254,7 @@ Partial Public Class FrmFakturenExportDebiTopal
         If Not bolTopalOpen Then
             If Not TopalMandantOeffnen() Then
                 RichTextBox1.Text += "ACHTUNG: Transfer abgebrochen!" & vbLf & vbLf
+                Cursor = Cursors.Default
                 ' Leaving here returns the Boolean default, False.
                 Exit Function
             End If
@@ -297,8 +304,9 @@ Partial Public Class FrmFakturenExportDebiTopal
                     rdrKonto = cmdKonto.ExecuteReader()
 
                     While rdrKonto.Read()
-                        ' A NULL column keeps the value read from the previous row, so the message
-                        ' for such a row can name the earlier service's code or account.
+                        ' A NULL code or name keeps the value read from the previous row, so the
+                        ' message for such a row can name the earlier service's code. A NULL
+                        ' account is checked as 0.
                         If Not rdrKonto.IsDBNull(0) Then
                             intLeistungenCode = rdrKonto.GetInt32(0)
                         End If
@@ -307,6 +315,8 @@ Partial Public Class FrmFakturenExportDebiTopal
                         End If
                         If Not rdrKonto.IsDBNull(2) Then
                             intFibuKonto = rdrKonto.GetInt32(2)
+                        Else
+                            intFibuKonto = 0
                         End If
 
                         Try
@@ -368,6 +378,7 @@ Partial Public Class FrmFakturenExportDebiTopal
         If Not bolTopalOpen Then
             If Not TopalMandantOeffnen() Then
                 RichTextBox1.Text += "ACHTUNG: Transfer abgebrochen!" & vbLf & vbLf
+                Cursor = Cursors.Default
                 Exit Function
             End If
         End If
@@ -400,18 +411,21 @@ Partial Public Class FrmFakturenExportDebiTopal
             Catch exep As System.FormatException
                 intVonFakturakNr = 0
                 intBisFakturaNr = 0
+            Catch exep As System.InvalidCastException
+                intVonFakturakNr = 0
+                intBisFakturaNr = 0
             End Try
 
             ' The account text is passed as it stands to the debtor create and update calls.
             strFibuKontoDebi = TxtFibuKontoDebi.Text
+            Dim CmdAlle As New SqlClient.SqlConnection
             Try
-                Dim CmdAlle As New SqlClient.SqlConnection
                 Dim mySqlComm As New SqlClient.SqlCommand
                 Dim SQLAlle As String
                 Dim aryAuswahl() As String
 
                 If alle Then
-                    SQLAlle = "SELECT DISTINCT mProjekte.ProjekteCode, mProjekte.PersonenKonto, mProjekte.FibuKonto, mProjekte.ProjekteId "
+                    SQLAlle = "SELECT DISTINCT 0 AS FakturenNummer, mProjekte.ProjekteNummer, mProjekte.ProjekteId, mProjekte.ProjekteCode, mProjekte.PersonenKonto, mProjekte.FibuKonto "
                     SQLAlle += " FROM mProjekte "
                     SQLAlle += " where FirmaId = @FirmaId "
                     SQLAlle += " and gesperrt= '0'"
@@ -506,7 +520,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                     ' decides how later rows are handled.
                     If intKundenId = 0 Then
                         If bolContinue Then
-                            If bolContinue Then
+                            If intRegelAusfuehren Or Not alleAuf Then
                                 ' A positive result from TopalDebitorErstellen counts as success.
                                 ' Anything else stops further creation for this row.
                                 If TopalDebitorErstellen(intProjekteId, strFibuKontoDebi) > 0 Then
@@ -567,7 +581,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                                                         intRegelAusfuehren = True
                                                         alleAuf = True
                                                     Else
-                                                        alleAuf = False
+                                                        alleAuf = True
                                                     End If
                                                 End If
                                             Else
@@ -618,6 +632,10 @@ Partial Public Class FrmFakturenExportDebiTopal
                 CmdAlle.Close()
             Catch exep As NotImplementedException
                 RichTextBox1.Text += "Fehler beim Überprüfen der " & gProjektBezeichnungMZ & "!" & vbLf & vbLf
+                bolContinue = False
+            Catch exep As SqlException
+                RichTextBox1.Text += "Fehler beim Überprüfen der " & gProjektBezeichnungMZ & "!" & vbLf & vbLf
+                CmdAlle.Close()
                 bolContinue = False
             End Try
         End If
