@@ -75,7 +75,7 @@ Partial Public Class FrmFakturenExportDebiTopal
         TpManager.Parties.Reset()
         i = TpManager.LoadParties()
         If i < 0 Then
-            MsgBox("Fehler beim Öffnen der Debitoren in Topal!" & TpManager.ErrorMessage(errCode), MsgBoxStyle.Exclamation Or MsgBoxStyle.DefaultButton1, "SIEMI")
+            MsgBox("Fehler beim Öffnen der Debitoren in Topal!" & TpManager.ErrorMessage(i), MsgBoxStyle.Exclamation Or MsgBoxStyle.DefaultButton1, "SIEMI")
             RichTextBox1.Text = RichTextBox1.Text & "- Fehler beim Öffnen der Debitoren in Topal!" & vbLf
             isOK = False
         Else
@@ -88,7 +88,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                 If tpParty.IsHaveDebtor Then
                     If CBfreieRgNr.Checked Then
                         If tpParty.FreePartyNum = "" Then
-                            debiNr = 0
+                            ' leere freie Nummer zählt nicht
                         Else
                             ' A non-numeric free number stops the debtor from being saved, but the
                             ' scan still runs to the end and a number is still worked out.
@@ -134,8 +134,8 @@ Partial Public Class FrmFakturenExportDebiTopal
                 ' A second connection is needed because the open reader keeps the first one busy,
                 ' and SqlClient rejects another command on a connection with an open reader unless
                 ' MARS is enabled.
-                Dim mConnection As New SqlConnection()
-                Dim mConnection2 As New SqlConnection()
+                Using mConnection As New SqlConnection()
+                Using mConnection2 As New SqlConnection()
                 Dim myCommand As New SqlCommand()    '   Befehl zum Lesen der Projekt- und Adressdaten
                 Dim myUpdateCommand As New SqlCommand()  '   Befehl zum Update des Projekts
 
@@ -147,7 +147,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                 myCommand.CommandText = strSQl
                 myCommand.Parameters.Add("@ProjekteId", SqlDbType.Int, 4, "ProjekteId").Value = intProjekteId
 
-                Dim reader = myCommand.ExecuteReader()   '   Projekt lesen
+                Using reader = myCommand.ExecuteReader()   '   Projekt lesen
                 ' Each row creates its own debtor, so every field is cleared first and no value
                 ' carries over from a previous row.
                 While reader.Read()    '   Alle Stammdaten leeren, damit keine alten Werte bleiben
@@ -260,7 +260,6 @@ Partial Public Class FrmFakturenExportDebiTopal
                         strPostfach = reader.GetString(24)
                     End If
 
-                    strSprache = ""
 
                     If strSprache Is "" Then
                         strSprache = "deutsch"
@@ -433,9 +432,12 @@ Partial Public Class FrmFakturenExportDebiTopal
                     End If
 
                 End While
+                End Using
                 myCommand.Dispose()
                 mConnection2.Close()
                 mConnection.Close()
+                End Using
+                End Using
 
             Catch ex As SqlException
                 RichTextBox1.Text = RichTextBox1.Text & "Fehler beim Erstellen des Debitors " & strProjektenummer & "!" & vbLf & vbLf
