@@ -62,6 +62,7 @@ Public Class FrmFakturenExportFibuZahlungenSage200
             txtStartBelegNr.Text = objRegKey.GetValue("StartBelegNr")
             strOrdnerExport = objRegKey.GetValue("OrdnerSage200")
             bolSaldosatz = objRegKey.GetValue("Saldosatz")
+            objRegKey.Close()
             objRegKey = Nothing
             GoTo Fortsetzen
         End If
@@ -161,6 +162,7 @@ Fortsetzen:
         Else
             objRegKey.SetValue("Saldosatz", False)
         End If
+        objRegKey.Close()
         objRegKey = Nothing
 
     End Sub
@@ -355,7 +357,12 @@ Fortsetzen:
 
         ' An empty start number begins the document numbers at 1.
         If txtStartBelegNr.Text.Trim.Length > 0 Then
-            intStartBelegnr = CInt(txtStartBelegNr.Text)
+            Try
+                intStartBelegnr = CInt(txtStartBelegNr.Text)
+            Catch Exp As Exception
+                MsgBox("Bitte eine richtige Start-Belegnummer angeben!", MsgBoxStyle.Information, "SIEMI Information")
+                Exit Sub
+            End Try
         Else
             intStartBelegnr = 1
         End If
@@ -401,6 +408,12 @@ Fortsetzen:
             End If
 
 
+            Dim cn1 As New SqlConnection
+            ' The reader on cn1 stays open while the UPDATE for the same invoice runs, so the
+            ' update needs its own connection cn2. A single connection cannot run a second
+            ' command while a reader is still open on it.
+            Dim cn2 As New SqlConnection
+
             Try
 
                 ' Declining both questions ends the run before the file is opened or any invoice
@@ -423,11 +436,6 @@ Fortsetzen:
 
                 Cursor.Current = System.Windows.Forms.Cursors.AppStarting
 
-                Dim cn1 As New SqlConnection
-                ' The reader on cn1 stays open while the UPDATE for the same invoice runs, so the
-                ' update needs its own connection cn2. A single connection cannot run a second
-                ' command while a reader is still open on it.
-                Dim cn2 As New SqlConnection
                 Dim comm1 As New SqlCommand
 
                 Dim comm2 As New SqlCommand
@@ -958,11 +966,21 @@ ErrHandle:
                 RichTextBox1.Text &= vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
 
                 ostrmBy.Close()
+                If dR IsNot Nothing AndAlso Not dR.IsClosed Then
+                    dR.Close()
+                End If
+                cn1.Close()
+                cn2.Close()
 
             Catch exp As System.Exception
 
                 MsgBox("Fehler beim Export in Infoniqa ONE 50!", MsgBoxStyle.Critical, "SIEMI")
-                RichTextBox1.Text &= vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf & RichTextBox1.Text
+                RichTextBox1.Text &= vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
+                If ostrmBy IsNot Nothing Then
+                    ostrmBy.Close()
+                End If
+                cn1.Close()
+                cn2.Close()
             End Try
 
         End If
