@@ -264,12 +264,15 @@ Partial Public Class FrmAusFakUe
 
                             dblZeile = -dblMenge
 
-                        ' Ids outside all ranges keep dblZeile from the previous row.
                         Case 800000 To 899999                   'Preisangaben "keine Rab/Aufschlag verrechnen"
 
                             dblZeile = -dblMenge * dblPreis * dblProAnzahl * (100 - dblRabatt) / 100  ' Bei Gutschrift Rabattbetrag negativ
 
                         Case 900000 To 999999
+
+                            dblZeile = 0
+
+                        Case Else
 
                             dblZeile = 0
 

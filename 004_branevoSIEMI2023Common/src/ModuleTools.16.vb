@@ -488,8 +488,7 @@ Partial Public Module ModuleTools
                     ' Amount per service code range. Example for 100000-399999: Anzahl 2 × Faktor
                     ' 1 × AnsatzBetrag 50 × ProAnzahl 1 × (100 − Rabatt 10)/100 = 90. Codes
                     ' 700000-700199 take Anzahl itself as the amount, and 700200-700499 take it
-                    ' negated. There is no Case Else, so a code outside these ranges keeps the
-                    ' previous row's dblBuchBetrag.
+                    ' negated. A code outside these ranges gives 0.
                     Select Case intLeistungsCode
                         Case 100000 To 399999
                             ' Betrag errechnen
@@ -511,6 +510,8 @@ Partial Public Module ModuleTools
                             dblBuchBetrag = -dblAnzahl * dblFaktor * dblFaktorSteuer * (100 - dblProzentanteil) / 100
                         Case 900000 To 999999
                             ' Rundung
+                            dblBuchBetrag = 0
+                        Case Else
                             dblBuchBetrag = 0
                     End Select
 

@@ -1217,8 +1217,8 @@ eventhandler:
                                         ' for 100000–399999: 2 × 1 × 120 × 1 × (100 − 10) / 100 =
                                         ' 216. The 400000–699999 ranges leave out AnsatzBetrag.
                                         ' 700000–700199 use Anzahl as the amount, 700200–700499
-                                        ' and 800000–899999 are negative, and 900000–999999 give
-                                        ' 0. There is no Case Else.
+                                        ' and 800000–899999 are negative, and 900000–999999 and
+                                        ' any other code give 0.
                                         Select Case intLeistungenCode
                                             Case 100000 To 399999
                                                 dblEpfBetrag = dblMenge * dblLeistungenFaktor * dblAnsatz * dblProAnzahl * (100 - dblRabatt) / 100
@@ -1233,6 +1233,8 @@ eventhandler:
                                             Case 800000 To 899999
                                                 dblEpfBetrag = -dblMenge * dblLeistungenFaktor * dblProAnzahl * (100 - dblRabatt) / 100
                                             Case 900000 To 999999
+                                                dblEpfBetrag = 0
+                                            Case Else
                                                 dblEpfBetrag = 0
                                         End Select
 

@@ -1473,7 +1473,7 @@ errorhandler1:
                                         ' 100000–399999 uses AnsatzBetrag. The 400000–899999
                                         ' ranges use quantity × factor × ProAnzahl less Rabatt
                                         ' percent, the 700000 ranges use the quantity alone, and
-                                        ' 900000–999999 yields 0. Example for the first range:
+                                        ' 900000–999999 and any other code yield 0. Example for the first range:
                                         ' Anzahl 2, Faktor 1, Ansatz 150, ProAnzahl 1, Rabatt 10
                                         ' gives 2 × 1 × 150 × 1 × 90 / 100 = 270.
                                         Select Case iprimaerIdPos
@@ -1497,6 +1497,8 @@ errorhandler1:
                                                 dblBetragOP = -ianzahl * dblFaktor1 * dblAnsatzKorrR * (100 - dblAnsatzKorrRab) / 100
                                             Case 900000 To 999999
                                                 '(Shilfs-/Bestandeskonten)
+                                                dblBetragOP = 0
+                                            Case Else
                                                 dblBetragOP = 0
                                         End Select
 

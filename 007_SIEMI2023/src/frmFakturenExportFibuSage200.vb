@@ -859,9 +859,8 @@ err_Renamed:
                                 ' The line amount depends on the code range. 100000–399999:
                                 ' quantity * factor * rate. 400000–699999: quantity * factor.
                                 ' 700000–700100: quantity. 700200–700400: minus quantity.
-                                ' 800000–899999: minus quantity * factor. 900000–999999: zero. A
-                                ' code outside these ranges matches no case and keeps the previous
-                                ' row's amount.
+                                ' 800000–899999: minus quantity * factor. 900000–999999 and any
+                                ' other code: zero.
                                 Select Case lngLeistungenId
                                     Case 100000 To 399999 'Aufwand
                                         dblLeistungenFibuKonto = dblRapporteAnzahl * dblLeistungenFaktor * dblAnsatzBetrag
@@ -876,6 +875,8 @@ err_Renamed:
                                     Case 800000 To 899999 'Ertrag
                                         dblLeistungenFibuKonto = -dblRapporteAnzahl * dblLeistungenFaktor
                                     Case 900000 To 999999 'Statistik
+                                        dblLeistungenFibuKonto = 0
+                                    Case Else
                                         dblLeistungenFibuKonto = 0
                                 End Select
 
