@@ -721,7 +721,7 @@ L0:
             ReDim Preserve pstrArr(0)
             While myReader.Read()
                 piArr(I) = CInt(myReader("AdressenId"))
-                pstrArr(I) = CStr(myReader("AdressenGruppen"))
+                pstrArr(I) = If(IsDBNull(myReader("AdressenGruppen")), LeereAdressgruppe(), CStr(myReader("AdressenGruppen")))
                 I += 1
                 ReDim Preserve piArr(I)
                 ReDim Preserve pstrArr(I)
@@ -754,7 +754,7 @@ L0:
             ReDim Preserve pstrArr2(0)
             While myReader.Read()
                 piArr2(I) = CInt(myReader("AdressenId"))
-                pstrArr2(I) = CStr(myReader("AdressenGruppen"))
+                pstrArr2(I) = If(IsDBNull(myReader("AdressenGruppen")), LeereAdressgruppe(), CStr(myReader("AdressenGruppen")))
                 I += 1
                 ReDim Preserve piArr2(I)
                 ReDim Preserve pstrArr2(I)
@@ -784,7 +784,7 @@ L0:
             ReDim Preserve pstrArr3(0)
             While myReader.Read()
                 piArr3(I) = CInt(myReader("AdressenId"))
-                pstrArr3(I) = CStr(myReader("AdressenGruppen"))
+                pstrArr3(I) = If(IsDBNull(myReader("AdressenGruppen")), LeereAdressgruppe(), CStr(myReader("AdressenGruppen")))
                 I += 1
                 ReDim Preserve piArr3(I)
                 ReDim Preserve pstrArr3(I)
@@ -1091,7 +1091,7 @@ L0:
             ' the detail and tax-client lists get the long group text.
             If RbListeDetail.Checked Or RbListeSteuerkunden.Checked Then
                 For Each row As DataRow In dsArtikel.Tables(0).Rows
-                    strGruDetail = CStr(row.Item("AdressenGruppen"))
+                    strGruDetail = If(IsDBNull(row.Item("AdressenGruppen")), "", CStr(row.Item("AdressenGruppen")))
                     row.Item("AdressenGruppenLang") = LesenAdressenGruppen(strGruDetail, False)
                 Next
             End If
