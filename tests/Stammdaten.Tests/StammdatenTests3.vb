@@ -101,6 +101,38 @@ Public Class StammdatenTests3
     End Sub
 
     <Fact>
+    Public Sub AdressenExport_TheGroupsTheQueryAndTheContactCodeChooseTheExportedAddresses()
+        Anmelden()
+        Dim strKey As String = "EX" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+        ' A has group K at position 7, B has no groups stored (NULL), C has group L at position 8.
+        Dim strLeer As String = New String("."c, 60)
+        Wert("INSERT INTO mAdressen (FirmaId, Suchschluessel, Name, Zusatz2, Ort, Land, AdressenGruppen, Gesperrt, Status) VALUES (@p0, @p1, 'A AG', 'Zusatz A', 'Chur', 'CH', @p2, '0', '0')", gFirma, strKey & "A", strLeer.Substring(0, 6) & "K" & strLeer.Substring(7))
+        Wert("INSERT INTO mAdressen (FirmaId, Suchschluessel, Name, Zusatz2, Ort, Land, Gesperrt, Status) VALUES (@p0, @p1, 'B AG', 'Zusatz B', 'Bern', 'CH', '0', '0')", gFirma, strKey & "B")
+        Wert("INSERT INTO mAdressen (FirmaId, Suchschluessel, Name, Zusatz2, Ort, Land, AdressenGruppen, Gesperrt, Status) VALUES (@p0, @p1, 'C AG', 'Zusatz C', 'Bern', 'CH', @p2, '0', '0')", gFirma, strKey & "C", strLeer.Substring(0, 7) & "L" & strLeer.Substring(8))
+        Dim strOrdner As String = IO.Path.GetTempPath()
+        Using frm As New FrmAdressenExport
+            Feld(Of Control)(frm, "TxtFileName").Text = strOrdner
+            Feld(Of Control)(frm, "TxtDateiName").Text = strKey
+            Feld(Of Control)(frm, "CmbVonAdr").Text = strKey & "A"
+            Feld(Of Control)(frm, "CmbBisAdr").Text = strKey & "C"
+            Feld(Of Control)(frm, "CmbCode").Text = "alle"
+            ' Group K or group L, and then the query Ort = 'Bern': only C is left.
+            Feld(Of ListBox)(frm, "LbAdressgruppen").Items.Add("07K")
+            Feld(Of ListBox)(frm, "LbAdressgruppen2").Items.Add("08L")
+            Feld(Of RadioButton)(frm, "Rboder1").Checked = True
+            Feld(Of ListBox)(frm, "LbSQL").Items.Add("AND Ort = 'Bern'")
+            Try
+                Feld(Of Button)(frm, "BtnOK").InvokeOnClick()
+            Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is ComponentModel.Win32Exception
+                ' Mono cannot open the written file with its program.
+            End Try
+        End Using
+        Dim zeilen = IO.File.ReadAllLines(IO.Path.Combine(strOrdner, strKey & ".CSV")).Skip(1).ToList()
+        ' C has no contact person, so with the code "alle" its own Zusatz2 is exported.
+        Assert.Equal({strKey & "C;;C AG;;;Zusatz C;"}, zeilen.Select(Function(z) z.Substring(0, z.IndexOf("Zusatz C;") + 9)))
+    End Sub
+
+    <Fact>
     Public Sub Adressen_DeletingTheRemarksLeavesAnotherCompanysAddressWithTheSameKey()
         Anmelden()
         Dim strKey As String = "BD" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
