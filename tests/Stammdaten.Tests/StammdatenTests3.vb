@@ -133,6 +133,30 @@ Public Class StammdatenTests3
     End Sub
 
     <Fact>
+    Public Sub AdressenImport_ImportsAShortRowWithATrailingSemicolonAndKeepsAnotherCompanysAddress()
+        Anmelden()
+        Dim strKey As String = "IM" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+        ' The other company already has the second key.
+        Wert("INSERT INTO mAdressen (FirmaId, Suchschluessel, Name, Land, Gesperrt, Status) VALUES (@p0, @p1, 'Andere AG', 'CH', '0', '0')", gFirma + 1000, strKey & "B")
+        Dim strDatei As String = IO.Path.Combine(IO.Path.GetTempPath(), strKey & ".csv")
+        IO.File.WriteAllLines(strDatei, {"Suchschluessel;Anrede;Name;Vorname;Zusatz1;Zusatz2;Strasse;Hausnummer;Postfach;Land;PLZ;Ort;Briefanrede1;Briefanrede2;Kurzadresse;FrauName;FrauVorname;Sprache;Code_AP;Frei",
+                                         strKey & "A;Herr;Erste AG;;;;Weg;1;;CH;7000;Chur;;;;;;;;;",
+                                         strKey & "B;Frau;Zweite AG;;;;Weg;2;;CH;7000;Chur;;;;;;;;"})
+        Dim meldung As String = ""
+        Using frm As New FrmAdressenImport
+            Feld(Of Control)(frm, "TxtFileName").Text = strDatei
+            Feld(Of RadioButton)(frm, "RbAdresse").Checked = True
+            Feld(Of RadioButton)(frm, "RbAscii").Checked = True
+            Feld(Of CheckBox)(frm, "CbMutieren").Checked = True
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnOK").InvokeOnClick(), meldung)
+        End Using
+        Assert.Contains("Total 2 Adressen importiert.", meldung)
+        Assert.Equal("Erste AG", Wert("SELECT Name FROM mAdressen WHERE FirmaId = @p0 AND Suchschluessel = @p1", gFirma, strKey & "A"))
+        Assert.Equal("Zweite AG", Wert("SELECT Name FROM mAdressen WHERE FirmaId = @p0 AND Suchschluessel = @p1", gFirma, strKey & "B"))
+        Assert.Equal("Andere AG", Wert("SELECT Name FROM mAdressen WHERE FirmaId = @p0 AND Suchschluessel = @p1", gFirma + 1000, strKey & "B"))
+    End Sub
+
+    <Fact>
     Public Sub Adressen_DeletingTheRemarksLeavesAnotherCompanysAddressWithTheSameKey()
         Anmelden()
         Dim strKey As String = "BD" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
