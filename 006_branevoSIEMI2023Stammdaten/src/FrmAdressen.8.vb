@@ -12,7 +12,7 @@ Partial Public Class FrmAdressen
         ' The remark row is found through the address whose key is shown in LblSuchschluessel3,
         ' limited to the current company. If no row comes back, strStatus stays "Neu" and a remark
         ' row is inserted instead of updated.
-        Dim strSQL2 As String = "Select AdressenId From mAdressenBemerkung Where AdressenId = (Select AdressenId From mAdressen Where Suchschluessel = @Suchschluessel)"
+        Dim strSQL2 As String = "Select AdressenId From mAdressenBemerkung Where AdressenId = (Select AdressenId From mAdressen Where Suchschluessel = @Suchschluessel And FirmaId = @FirmaId)"
         strSQL2 = strSQL2 & " And FirmaId = @FirmaId "
         ' The current time is held as a string and handed to SmallDateTime parameters, which store
         ' it to the minute.
@@ -78,13 +78,13 @@ Partial Public Class FrmAdressen
             mySqlConnection.Close()
 
         ElseIf strStatus = "Neu" Then
-            ' This lookup filters by key only, not by company, and the key passes through
-            ' FncText2, unlike the first query. intID stays 0 when no address matches.
-            strSQL = "Select AdressenId From mAdressen Where Suchschluessel = @Suchschluessel1"
+            ' This lookup filters by key and company, and the key passes through FncText2,
+            ' unlike the first query. intID stays 0 when no address matches.
+            strSQL = "Select AdressenId From mAdressen Where Suchschluessel = @Suchschluessel1 And FirmaId = @FirmaId"
             mySqlConnection.ConnectionString = myConnectionString
             mySqlConnection.Open()
             ' mySqlCommand6 still holds @FirmaId and @Suchschluessel from the first query; this
-            ' statement references only @Suchschluessel1.
+            ' statement references @FirmaId and @Suchschluessel1.
             mySqlCommand6.Connection = mySqlConnection
             mySqlCommand6.CommandText = strSQL
             mySqlCommand6.Parameters.Add("@Suchschluessel1", SqlDbType.VarChar, 50, "Suchschluessel").Value = FncText2(LblSuchschluessel3.Text.Trim.ToUpper)
