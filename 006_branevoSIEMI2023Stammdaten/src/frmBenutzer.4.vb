@@ -402,7 +402,7 @@ Partial Public Class FrmBenutzer
                     ' row, without a transaction. If an insert fails, the group keeps only the
                     ' rows written before it.
                     sqlString = "DELETE FROM mStatusFunktion2 Where " &
-                        "StatusId = @StatusId_" & CStr(intSpeicher)
+                        "StatusId = @StatusId_" & CStr(intSpeicher) & " AND FirmaId = @FirmaId_" & CStr(intSpeicher)
                     Try
                         cmd.Connection = sqlConnection1
                         cmd.CommandText = sqlString
@@ -410,6 +410,7 @@ Partial Public Class FrmBenutzer
                         ' passes, which are sent again. The number suffix keeps each name
                         ' distinct, so no name is declared twice.
                         cmd.Parameters.Add("@StatusId_" & CStr(intSpeicher), System.Data.SqlDbType.Int, 4, "StatusId").Value = intStatusId
+                        cmd.Parameters.Add("@FirmaId_" & CStr(intSpeicher), System.Data.SqlDbType.Int, 4, "FirmaId").Value = gFirma
                         cmd.ExecuteNonQuery()
                         cmd.Dispose()
                     Catch myException As SqlException
