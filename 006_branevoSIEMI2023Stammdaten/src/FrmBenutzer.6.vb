@@ -25,7 +25,7 @@ Partial Public Class FrmBenutzer
                 ' The parameter name carries c, so pass 3 uses @StatusId3 and pass 11 uses
                 ' @StatusId11. The same oCmd is used on every pass, so each pass adds its own
                 ' parameter under its own name.
-                sqlString = "DELETE FROM mStatusFunktion2 Where StatusId = @StatusId" & c
+                sqlString = "DELETE FROM mStatusFunktion2 Where StatusId = @StatusId" & c & " AND FirmaId = @FirmaId" & c
                 Try
                     ' Each status is deleted on its own open and close of the connection, not
                     ' inside one transaction. If a later status fails, the earlier statuses stay
@@ -38,6 +38,7 @@ Partial Public Class FrmBenutzer
                     ' deleted. The status range here must match the grid loop below, which also
                     ' runs from 3 to 11.
                     oCmd.Parameters.Add("@StatusId" & c, SqlDbType.Int, 4, "StatusId").Value = c
+                    oCmd.Parameters.Add("@FirmaId" & c, SqlDbType.Int, 4, "FirmaId").Value = gFirma
                     oCmd.ExecuteNonQuery()
                     oCmd.Dispose()
                     conn.Close()
