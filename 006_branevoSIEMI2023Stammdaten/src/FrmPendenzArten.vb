@@ -1798,6 +1798,8 @@ ErrLblDef:
                 End If
             Catch Exc As Exception
                 strLastName = ""
+                MsgBox(Exc.Message, MsgBoxStyle.Critical, "SIEMI")
+                myBoolean = False
             End Try
             '# Pendenzart ist noch in Liste vorhanden -> Löschen abbrechen
             If myBoolean Then
