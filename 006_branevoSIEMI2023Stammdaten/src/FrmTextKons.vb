@@ -143,7 +143,7 @@ Public Class FrmTextKons
                 myCommandPruef2.CommandText = sqlString
 
                 myCommandPruef2.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
-                myCommandPruef2.Parameters.Add("@Code", SqlDbType.VarChar, 10, "Code").Value = FncText(TxtCode.Text)
+                myCommandPruef2.Parameters.Add("@Code", SqlDbType.VarChar, 10, "Code").Value = FncText(TxtCode.Text.Trim)
                 myCommandPruef2.Parameters.Add("@Text", SqlDbType.VarChar, 3000, "Text").Value = TxtKommentar.Text
                 myCommandPruef2.Parameters.Add("@Anzahl", SqlDbType.Float, 8, "Anzahl").Value = UneAnzahl.Value
                 myCommandPruef2.Parameters.Add("@Updatedby", SqlDbType.Int, 4, "UpdatedBy").Value = gUserId
