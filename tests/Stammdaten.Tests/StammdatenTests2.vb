@@ -122,8 +122,14 @@ Public Class StammdatenTests2
             ' User2 (column 6) gets the first menu, User1 (column 5) loses it.
             dg.Rows(0).Cells(5).Value = False
             dg.Rows(0).Cells(6).Value = True
-            Assert.True(frm.DatenStatusSpeichern())
             Dim intMenu As Integer = CInt(dg.Rows(0).Cells(0).Value)
+            ' The statuses are shared by all companies: another company's rights stay as they are.
+            Dim intAndereFirma As Integer = gFirma + 1000
+            Wert("DELETE FROM mStatusFunktion2 WHERE FirmaId = @p0", intAndereFirma)
+            Wert("INSERT INTO mStatusFunktion2 (StatusId, FirmaId, MenuId, StatusFlag) VALUES (@p0, @p1, @p2, '1')", StatusIdLesen("User3"), intAndereFirma, intMenu)
+            Assert.True(frm.DatenStatusSpeichern())
+            Assert.Equal("1", Wert("SELECT StatusFlag FROM mStatusFunktion2 WHERE StatusId = @p0 AND FirmaId = @p1", StatusIdLesen("User3"), intAndereFirma))
+            Wert("DELETE FROM mStatusFunktion2 WHERE FirmaId = @p0", intAndereFirma)
             Assert.Equal("1", Wert("SELECT StatusFlag FROM mStatusFunktion2 WHERE StatusId = @p0 AND MenuId = @p1", StatusIdLesen("User2"), intMenu))
             Assert.Equal("0", Wert("SELECT StatusFlag FROM mStatusFunktion2 WHERE StatusId = @p0 AND MenuId = @p1", StatusIdLesen("User1"), intMenu))
 

@@ -56,6 +56,37 @@ Public Class StammdatenTests3
     End Sub
 
     <Fact>
+    Public Sub Banken_ClosingWithASaveThatFailsKeepsTheFormAndItsInput()
+        Anmelden()
+        Dim meldung As String = ""
+        Using frm As New FrmBanken
+            Dim btnNeu = Feld(Of Button)(frm, "BtnNeu1")
+            btnNeu.InvokeOnClick()
+            Feld(Of Control)(frm, "TxtBankNummer").Text = "1040"
+            ' "Yes, save" meets the missing bank name: the closing is cancelled, the input stays.
+            Dim schliessen As New ComponentModel.CancelEventArgs
+            Dim closing = frm.GetType().GetMethod("FrmBanken_Closing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            MitMeldung(Function() closing.Invoke(frm, {frm, schliessen}), meldung, DialogResult.Yes)
+            Assert.Contains("Bitte Bank erfassen!", meldung)
+            Assert.True(schliessen.Cancel)
+            Assert.Equal("Speichern", btnNeu.Text)
+            Assert.Equal("1040", Feld(Of Control)(frm, "TxtBankNummer").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Waehrung_ANewCodeIsStoredAsTheDuplicateCheckReadsIt()
+        Anmelden()
+        Dim strCode As String = "W" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
+        Using frm As New FrmWaehrung
+            Feld(Of Control)(frm, "TxtCode").Text = "  " & strCode
+            Feld(Of Infragistics.Win.UltraWinEditors.UltraNumericEditor)(frm, "UneFaktor").Value = 1.5
+            Feld(Of Button)(frm, "BtnSpeichern").InvokeOnClick()
+        End Using
+        Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mWaehrung WHERE Code = @p0 AND FirmaId = @p1", strCode, gFirma)))
+    End Sub
+
+    <Fact>
     Public Sub Seed_StatusNamesAreFoundAndTheDefaultRightsLetEveryUserQuit()
         Anmelden()
         Using cnn As New SqlClient.SqlConnection(myConnectionString)
