@@ -118,6 +118,11 @@ Partial Public Class FrmFakturenExportDebiTopal
         Try
             vonFaktura = CInt(CmbVonFakNr.Text)
             bisFaktura = CInt(CmbBisFakNr.Text)
+        Catch ex As InvalidCastException
+
+            vonFaktura = 0
+            bisFaktura = 0
+
         Catch ex As FormatException
 
             ' Unreadable numbers give the range 0 to 0, which finds no invoices unless a selection
@@ -185,6 +190,12 @@ Partial Public Class FrmFakturenExportDebiTopal
                 If strFaktura.Length > 0 Then
                     strFaktura = Mid(strFaktura, 1, strFaktura.Length - 1)
                 End If
+
+            Catch sqlEx As SqlException
+
+                mySqlConnection.Close()
+                MsgBox("Fehler beim Einlesen der gewählten Fakturen: " & sqlEx.Message, MsgBoxStyle.Critical, "SIEMI")
+                Exit Sub
 
             Catch ex As DataException
 
@@ -370,6 +381,11 @@ Partial Public Class FrmFakturenExportDebiTopal
         Try
             vonFaktura = CInt(CmbVonFakNr.Text)
             bisFaktura = CInt(CmbBisFakNr.Text)
+        Catch ex As InvalidCastException
+
+            vonFaktura = 0
+            bisFaktura = 0
+
         Catch ex As FormatException
 
             vonFaktura = 0
@@ -864,7 +880,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                                             SammelAccountFID = TpManager.FindAccountID(OldSammelPerKto)
                                             If SammelAccountFID < 0 Then
                                                 RichTextBox1.Text += ".." & "Fehler: Fibukonto Debitoren" & OldSammelPerKto & " nicht vorhanden!" & Chr(10)
-                                                Exit Sub
+                                                GoTo adios
                                             End If
 
                                             ' "ohne" in the export code means the posting carries
@@ -876,11 +892,11 @@ Partial Public Class FrmFakturenExportDebiTopal
                                                 tpVat = TpManager.FindVAT(rMWSTSatzTotal)
                                                 If tpVat Is Nothing Then
                                                     RichTextBox1.Text += ".." & "Fehler: MWST " & rMWSTSatzTotal & " in Topal nicht vorhanden!" & Chr(10)
-                                                    Exit Sub
+                                                    GoTo adios
                                                 End If
                                                 If tpVat.ID < 0 Then
                                                     RichTextBox1.Text += ".." & "Fehler: MWST " & rMWSTSatzTotal & " in Topal nicht vorhanden!" & Chr(10)
-                                                    Exit Sub
+                                                    GoTo adios
                                                 End If
 
                                                 VatFID = tpVat.ID
@@ -1095,7 +1111,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                                     ' 100000–399999 use the rate (AnsatzBetrag), 400000–699999
                                     ' leave it out, 700000–700199 take Anzahl as a plus amount,
                                     ' 700200–700499 as a minus amount, 800000–899999 are negative,
-                                    ' 900000–999999 count 0.
+                                    ' 900000–999999 and all other codes count 0.
                                     Select Case rLeistungenCode
 
                                         Case 100000 To 399999
@@ -1120,6 +1136,9 @@ Partial Public Class FrmFakturenExportDebiTopal
                                             rBetragZeile = (-rMenge * rMengeFaktor * rProMenge * (100 - rRabatt)) / 100
 
                                         Case 900000 To 999999
+                                            rBetragZeile = 0
+
+                                        Case Else
                                             rBetragZeile = 0
                                     End Select
 
@@ -1225,7 +1244,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                                 SammelAccountFID = TpManager.FindAccountID(rLeistungenKonto)
                                 If SammelAccountFID < 0 Then
                                     RichTextBox1.Text += ".." & "Fehler: Fibukonto Debitoren" & rLeistungenKonto & " nicht vorhanden!" & Chr(10)
-                                    Exit Sub
+                                    GoTo adios
                                 End If
 
                                 If rMWSTSatzTotal = "ohne" Then       'rMWSTSatzTotal ist Code Template aus der Buchhaltung
@@ -1236,11 +1255,11 @@ Partial Public Class FrmFakturenExportDebiTopal
 
                                         If tpVat Is Nothing Then
                                             RichTextBox1.Text += ".." & "Fehler: MWST " & rMWSTSatzTotal & " in Topal nicht vorhanden!" & Chr(10)
-                                            Exit Sub
+                                            GoTo adios
                                         End If
                                         If tpVat.ID < 0 Then
                                             RichTextBox1.Text += ".." & "Fehler: MWST " & rMWSTSatzTotal & " in Topal nicht vorhanden!" & Chr(10)
-                                            Exit Sub
+                                            GoTo adios
                                         End If
                                         VatFID = tpVat.ID
 
@@ -1428,7 +1447,7 @@ adios:
 
             MsgBox("Fehler beim Erstellen der OP in Topal!", MsgBoxStyle.Critical, "SIEMI")
 
-            RichTextBox1.Text += Chr(10) & Chr(10) & "ACHTUNG: Im Transfer sind Fehler beim Erstellen der OP in Topal aufgetreten!" & Chr(10) & RichTextBox1.Text
+            RichTextBox1.Text += Chr(10) & Chr(10) & "ACHTUNG: Im Transfer sind Fehler beim Erstellen der OP in Topal aufgetreten!" & Chr(10)
 
         End Try
 
