@@ -138,7 +138,7 @@ L1:
 
         strSql = "SELECT distinct(mRechnung.FakturenNummer), mProjekte.ProjekteNummer, mProjekte.ProjekteId "
         strSql += " FROM mProjekte INNER JOIN mRechnung ON mProjekte.ProjekteId = mRechnung.ProjekteId "
-        strSql += " where mProjekte.Gesperrt = '0'"
+        strSql += " where mProjekte.FirmaId=@FirmaId1 and mProjekte.Gesperrt = '0'"
         strSql += " and (mRechnung.FakturenArt = '1' or mRechnung.FakturenArt = '2') "
         strSql += " and mRechnung.BuchungFibu = '0' "
         strSql += " order by FakturenNummer ASC "
@@ -149,6 +149,7 @@ L1:
         Try
             myCommand.Connection = myConnection
             myCommand.CommandText = strSql
+            myCommand.Parameters.Add("@FirmaId1", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
             myReader = myCommand.ExecuteReader
             Do While (myReader.Read() = True)
@@ -824,6 +825,7 @@ L1:
                             sqlmyConnectionKunden.Close()
                         Catch exc As Exception
                             MsgBox("Fehler beim Einlesen der Adressen!", MsgBoxStyle.Information, "SIEMI")
+                            sqlmyConnectionKunden.Close()
                             RichTextBox1.Text = RichTextBox1.Text & "..Fehler " & vbLf
                             GoTo ZuSchnell
                         End Try
@@ -1567,6 +1569,7 @@ L1:
 
                     Catch exc As Exception
                         RichTextBox1.Text = RichTextBox1.Text & "...Fehler" & vbLf
+                        GoTo ZuSchnell
                     End Try
                 Next
 
@@ -1581,7 +1584,10 @@ L1:
 
             Catch exc As Exception
                 MsgBox("Fehler beim Export der XML-Datei für Abacus!", MsgBoxStyle.Critical, "SIEMI")
-                RichTextBox1.Text = RichTextBox1.Text & vbLf & vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf & RichTextBox1.Text
+                If xmlWriter IsNot Nothing Then xmlWriter.Close()
+                If xmlDeliveryWriter IsNot Nothing Then xmlDeliveryWriter.Close()
+                myConnection.Close()
+                RichTextBox1.Text = RichTextBox1.Text & vbLf & vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
             End Try
 
             RichTextBox1.Text = RichTextBox1.Text & vbLf & "Transfer abgeschlossen" & vbLf
