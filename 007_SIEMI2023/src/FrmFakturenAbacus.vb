@@ -344,8 +344,9 @@ L1:
                     MsgBox("Keine noch nicht transferierte Rechnungen vorhanden!", MsgBoxStyle.Information, "SIEMI")
                     Exit Sub
                 End If
-            Catch exc As System.Data.DataException
+            Catch exc As Exception
                 MsgBox("Fehler beim Einlesen der gewählten Fakturen: " & exc.Message, MsgBoxStyle.Critical, "SIEMI")
+                myConnection.Close()
                 Exit Sub
             End Try
 
@@ -395,8 +396,9 @@ L1:
                     MsgBox("Keine noch nicht transferierte Rechnungen vorhanden!", MsgBoxStyle.Information, "SIEMI")
                     Exit Sub
                 End If
-            Catch exc As System.Data.DataException
+            Catch exc As Exception
                 MsgBox("Fehler beim Einlesen der gewählten Fakturen: " & exc.Message, MsgBoxStyle.Critical, "SIEMI")
+                myConnection.Close()
 
                 Exit Sub
             End Try
@@ -1389,6 +1391,8 @@ L1:
                                                 dblRapportbetrag = -dblLEISTUNGANZAHL * dblLEISTUNGFAKTOR * dblRAPPORTEINHEIT * (100 - dblRAPPORTRABATT) / 100
                                             End If
                                         Case 900000 To 999999
+                                            dblRapportbetrag = 0
+                                        Case Else
                                             dblRapportbetrag = 0
                                     End Select
 
