@@ -60,6 +60,7 @@ Public Class FrmFakturenExportDebiBuspro
             bolSaldosatz = regkey.GetValue("Saldosatz")
             bolNullTransfer = regkey.GetValue("NullTransfer")
             TxtOrdner.Text = regkey.GetValue("Pfad")
+            regkey.Close()
             regkey = Nothing
         Else
 error_handler:
@@ -155,6 +156,7 @@ error_handler:
         Else
             regkey.SetValue("Skonto", "0")
         End If
+        regkey.Close()
     End Sub
 
     Private Sub BtnClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnClose.Click
@@ -316,7 +318,7 @@ error_handler:
             Try
                 intVonRechnung = CInt(CmbVonFakNr.Text)
                 intBisRechnung = CInt(CmbBisFakNr.Text)
-            Catch ex As FormatException
+            Catch ex As InvalidCastException
                 intVonRechnung = 0
                 intBisRechnung = 0
             End Try
@@ -371,8 +373,9 @@ error_handler:
                     ' Drops the trailing comma so that Split yields no empty last entry.
                     strAbsatz = Mid(strAbsatz, 1, strAbsatz.Length - 1)
                 End If
-            Catch Myerror As DataException
+            Catch Myerror As SqlException
                 MsgBox("Fehler beim Einlesen der gewählten Fakturen: " & Myerror.Message, MsgBoxStyle.Critical, "SIEMI")
+                sqlconn.Close()
                 Exit Sub
             End Try
         End If
@@ -445,6 +448,7 @@ error_handler:
                         objWriter = New IO.StreamWriter(strFileName, bolAnhaengen, sprache)
                     Catch Myerror As IO.IOException
                         MsgBox("Die Datei " & strFileName & " ist offen. Bitte SIEMI verlassen und neu starten! ", MsgBoxStyle.Information, "SIEMI")
+                        sqlconn.Close()
                         Exit Sub
                     End Try
 
@@ -1363,7 +1367,7 @@ error_handler:
                 End Try
             Catch Myerror As SqlException
                 MsgBox("Fehler beim Export in Exportdatei für Buspro!", MsgBoxStyle.Critical, "SIEMI")
-                RichTextBox1.Text = RichTextBox1.Text & vbLf & vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf & RichTextBox1.Text
+                RichTextBox1.Text = RichTextBox1.Text & vbLf & vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
             End Try
 
             RichTextBox1.Text = RichTextBox1.Text & vbLf & "Transfer abgeschlossen" & vbLf
@@ -1387,6 +1391,7 @@ error_handler:
 error1:
         objWriter.Close()
         objWriter.Dispose()
+        sqlconn.Close()
 
 
         RichTextBox1.Text = RichTextBox1.Text & vbLf & vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
