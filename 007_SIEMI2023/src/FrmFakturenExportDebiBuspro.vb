@@ -1185,6 +1185,8 @@ error_handler:
                                                     dblTotalLeistung = -dblAnzahl * dblLeistungsFaktor * dblProzent * (100 - dblProzentMwst) / 100
                                                 Case 900000 To 999999
                                                     dblTotalLeistung = 0.0
+                                                Case Else
+                                                    dblTotalLeistung = 0.0
                                             End Select
 
                                             ' A project flag of "0" means VAT is computed per row.
