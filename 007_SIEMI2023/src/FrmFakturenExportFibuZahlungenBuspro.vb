@@ -61,7 +61,7 @@ Public Class FrmFakturenExportFibuZahlungenBuspro
             Dim intmitFak As Integer = CInt(objSubKey.GetValue("mitFakNr"))
             Dim intmitProj As Integer = CInt(objSubKey.GetValue("mitProNr"))
             TxtOrdner.Text = CStr(objSubKey.GetValue("Pfad"))
-            objSubKey = Nothing
+            objSubKey.Close()
         Else
 Minimum:
             X = 0
@@ -138,6 +138,7 @@ Minimum:
         If TxtFibuKontoMWST.Text.Trim.Length > 0 Then
             objSubKey.SetValue("FibuKontoMWST", TxtFibuKontoMWST.Text)
         End If
+        objSubKey.Close()
     End Sub
 
     Private Sub BtnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.Click
@@ -360,9 +361,9 @@ Minimum:
                 intFibuKontoZahlungen = 0
             End Try
 
+            Dim Myconn As New SqlClient.SqlConnection
+            Dim MyConnAdress As New SqlClient.SqlConnection
             Try
-                Dim Myconn As New SqlClient.SqlConnection
-                Dim MyConnAdress As New SqlClient.SqlConnection
                 Dim MyCommand As New SqlClient.SqlCommand
                 Dim MyCommandAdress As New SqlClient.SqlCommand
                 Dim MyCommandAdressData As SqlClient.SqlDataReader
@@ -373,7 +374,7 @@ Minimum:
                 ' Alle fakturierten Fakturen holen
                 MyCommandText = "SELECT distinct(mRechnung.FakturenNummer), mProjekte.ProjekteNummer, mProjekte.ProjekteId "
                 MyCommandText &= " FROM mProjekte INNER JOIN mRechnung ON mProjekte.ProjekteId = mRechnung.ProjekteId "
-                MyCommandText &= " where mProjekte.Gesperrt = '0' "
+                MyCommandText &= " where mProjekte.FirmaId = @FirmaId and mProjekte.Gesperrt = '0' "
                 MyCommandText &= " and (mRechnung.FakturenArt = '3' or mRechnung.FakturenArt = '4' or mRechnung.FakturenArt = '5' or mRechnung.FakturenArt = '6') "
                 MyCommandText &= " and mRechnung.ZahlungFibu = '0' "
 
@@ -400,6 +401,7 @@ Minimum:
                 Try
                     MyCommand.Connection = Myconn
                     MyCommand.CommandText = MyCommandText
+                    MyCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
                     MyCommandData = MyCommand.ExecuteReader
 
@@ -1158,8 +1160,8 @@ Minimum:
                                     Else ' Betrag = 0
 
                                         ' Update Fakturen/Gutschriften
-                                        strSQL = "UPDATE mRechnung Set ZahlungFibu = '1', UpdatedBy = @UpdatedbyZZZ" & c &
-                                                 ", UpdatedDate = @UpdatedDateZZZ" & c & " Where FakturenNummer = @FakNrZZZ" & c
+                                        strSQL = "UPDATE mRechnung Set ZahlungFibu = '1', UpdatedBy = @UpdatedbyZZZ" & c & intZeilen &
+                                                 ", UpdatedDate = @UpdatedDateZZZ" & c & intZeilen & " Where FakturenNummer = @FakNrZZZ" & c & intZeilen
                                         ' A zero amount is marked as transferred without a file
                                         ' record, so the invoice drops out of the next selection.
                                         ' The ZZZ names cannot clash with the ZZ names of the
@@ -1167,11 +1169,11 @@ Minimum:
                                         Try
                                             MyCommandAdress.Connection = MyConnAdress
                                             MyCommandAdress.CommandText = strSQL
-                                            MyCommandAdress.Parameters.Add("@FakNrZZZ" & c, SqlDbType.Int, 4, "FaktruenNummer").Value =
+                                            MyCommandAdress.Parameters.Add("@FakNrZZZ" & c & intZeilen, SqlDbType.Int, 4, "FaktruenNummer").Value =
                                                 intFakNr
-                                            MyCommandAdress.Parameters.Add("@UpdatedbyZZZ" & c, SqlDbType.Int, 4, "UpdatedBy").Value =
+                                            MyCommandAdress.Parameters.Add("@UpdatedbyZZZ" & c & intZeilen, SqlDbType.Int, 4, "UpdatedBy").Value =
                                                 gUserId
-                                            MyCommandAdress.Parameters.Add("@UpdatedDateZZZ" & c, SqlDbType.DateTime, 8,
+                                            MyCommandAdress.Parameters.Add("@UpdatedDateZZZ" & c & intZeilen, SqlDbType.DateTime, 8,
                                                                  "UpdatedDate").Value = strDateCreate
 
                                             MyCommandAdress.ExecuteNonQuery()
@@ -1202,18 +1204,22 @@ Minimum:
                 sw.Dispose()
                 Exit Sub
 
-' Fehler only closes the file. Records already written stay in it and invoices already marked stay
-' marked, so a rerun picks up only the unmarked ones.
+' Fehler closes the file and both connections. Records already written stay in it and invoices
+' already marked stay marked, so a rerun picks up only the unmarked ones.
 Fehler:
                 RichTextBox1.Text &= vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
                 sw.Close()
                 sw.Dispose()
+                Myconn.Close()
+                MyConnAdress.Close()
 
-            Catch NotImplementedException As NotImplementedException
+            Catch myexception As Exception
                 MsgBox("Fehler beim Export in Infoniqa ONE 50!", MsgBoxStyle.Critical, "SIEMI")
-                RichTextBox1.Text &= vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf & RichTextBox1.Text
+                RichTextBox1.Text &= vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
                 sw.Close()
                 sw.Dispose()
+                Myconn.Close()
+                MyConnAdress.Close()
             End Try
         End If
     End Sub
