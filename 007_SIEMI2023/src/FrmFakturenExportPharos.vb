@@ -347,8 +347,9 @@ step_3:
                     MsgBox("Keine noch nicht transferierte Rechnungen vorhanden!", MsgBoxStyle.Information, "SIEMI")
                     Exit Sub
                 End If
-            Catch exc As DataException
+            Catch exc As Exception
                 MsgBox("Fehler beim Einlesen der gewählten Fakturen: " & exc.Message, MsgBoxStyle.Critical, "SIEMI")
+                myConnectionR.Close()
                 Exit Sub
             End Try
         Else
@@ -399,8 +400,9 @@ step_3:
                     MsgBox("Keine noch nicht transferierte Rechnungen vorhanden!", MsgBoxStyle.Information, "SIEMI")
                     Exit Sub
                 End If
-            Catch exc As DataException
+            Catch exc As Exception
                 MsgBox("Fehler beim Einlesen der gewählten Fakturen: " & exc.Message, MsgBoxStyle.Critical, "SIEMI")
+                myConnectionR.Close()
                 Exit Sub
             End Try
         End If
@@ -1243,10 +1245,16 @@ step_3:
                     objWriterA.Close()
                     objWriterO.Close()
                 Catch exc As Exception
+                    MsgBox("Fehler beim Export in Pharos! " & exc.Message, MsgBoxStyle.Critical, "SIEMI")
+                    GoTo bottom3
+                Finally
+                    If objWriterA IsNot Nothing Then objWriterA.Close()
+                    If objWriterO IsNot Nothing Then objWriterO.Close()
+                    myConnectionR.Close()
                 End Try
             Catch exc As Exception
                 MsgBox("Fehler beim Export in Pharos!", MsgBoxStyle.Critical, "SIEMI")
-                Me.RichTextBox1.Text &= Chr(10) & Chr(10) & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & Chr(10) & Me.RichTextBox1.Text
+                Me.RichTextBox1.Text &= Chr(10) & Chr(10) & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & Chr(10)
             End Try
 
             Me.RichTextBox1.Text &= Chr(10) & "Transfer abgeschlossen" & Chr(10)
