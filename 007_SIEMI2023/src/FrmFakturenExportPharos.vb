@@ -1138,6 +1138,8 @@ step_3:
                                             dblBetragL = -dblAnzahl * dblFaktor * dblProzentAnzahl * (100 - dblRabatt) / 100
                                         Case 900000 To 999999      'MwStBuchungen nicht berücksichtigen
                                             dblBetragL = 0.0
+                                        Case Else
+                                            dblBetragL = 0.0
                                     End Select
 
                                     'MwST berechnen (wird aufgrund der Projektdaten beeinflusst)
