@@ -296,6 +296,9 @@ Minimum:
         Catch exFormat As FormatException
             intFakNrVon = 0
             intFakNrBis = 0
+        Catch exCast As InvalidCastException
+            intFakNrVon = 0
+            intFakNrBis = 0
         End Try
 
         If strAuswahlFakturen.Trim.Length > 0 Then
