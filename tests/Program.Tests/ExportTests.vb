@@ -39,4 +39,46 @@ Public Class ExportTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The Buspro payment export over a number range: only the logged-in firm's payments are written
+    ''' and marked as transferred; another firm's payment in the same range stays open.
+    ''' </summary>
+    <Fact>
+    Public Sub BusproZahlungenNurDerEigenenFirmaWerdenTransferiert()
+        Dim strOrdner As String = Path.Combine(Path.GetTempPath(), "siemi-program-tests-buspro") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(strOrdner)
+        If File.Exists(strOrdner & "ExportSIEMI_BusproZahlungen.txt") Then File.Delete(strOrdner & "ExportSIEMI_BusproZahlungen.txt")
+
+        Anmelden()
+        Sql("DELETE FROM mRechnung WHERE FakturenNummer IN (9101, 9102)")
+        Sql("DELETE FROM mProjekte WHERE ProjekteCode IN ('BUSPRO1', 'BUSPRO2')")
+        Sql("UPDATE mAdressen SET FAdressenId = '1001', PLZ = '8000', Ort = 'Zürich' WHERE AdressenId = 1")
+        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId) VALUES ('Eigene', 1, '0', 'BUSPRO1', 1)")
+        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId) VALUES ('Andere', 2, '0', 'BUSPRO2', 1)")
+        Sql("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenBetrag, ZahlungFibu) VALUES (9101, @p0, '3', 0, '0')",
+            CInt(Wert("SELECT ProjekteId FROM mProjekte WHERE ProjekteCode = 'BUSPRO1'")))
+        Sql("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenBetrag, ZahlungFibu) VALUES (9102, @p0, '3', 0, '0')",
+            CInt(Wert("SELECT ProjekteId FROM mProjekte WHERE ProjekteCode = 'BUSPRO2'")))
+
+        Using frm As New FrmFakturenExportFibuZahlungenBuspro
+            Feld(Of Control)(frm, "TxtOrdner").Text = strOrdner
+            Feld(Of Control)(frm, "CmbVonFakNr").Text = "9101"
+            Feld(Of Control)(frm, "CmbBisFakNr").Text = "9102"
+            frm.GetType().GetField("strAuswahlFakturen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, "")
+            ' The export's questions are answered with Yes.
+            Using timer As New Timer With {.Interval = 300}
+                AddHandler timer.Tick, Sub()
+                                           For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                               f.DialogResult = DialogResult.Yes
+                                           Next
+                                       End Sub
+                timer.Start()
+                frm.GetType().GetMethod("BtnOK_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {frm, EventArgs.Empty})
+            End Using
+        End Using
+
+        Assert.Equal("1", CStr(Wert("SELECT ZahlungFibu FROM mRechnung WHERE FakturenNummer = 9101")))
+        Assert.Equal("0", CStr(Wert("SELECT ZahlungFibu FROM mRechnung WHERE FakturenNummer = 9102")))
+    End Sub
+
 End Class
