@@ -427,6 +427,7 @@ Partial Public Class FrmFirmaBearbeiten
 
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message, vbCritical, "SIEMI")
+                dbConnection.Close()
             End Try
 
         End If
