@@ -55,6 +55,7 @@ Public Class FrmLaender
             ' When no sort is saved, it defaults to column 1 (Code) ascending.
             intSortexpression = CType(regKey.GetValue("SortExpression", 1), Int16)
             strSortDirection = CType(regKey.GetValue("SortDirection", "1"), String)
+            regKey.Close()
             regKey = Nothing
             GoTo Fortfahren
         End If
