@@ -131,7 +131,7 @@ Partial Public Class FrmOutlookSync
         If CmbBisProNr.Text.Length > 0 Then
             If CmbBisProNr.SelectedIndex < 0 Then
                 MsgBox("Bis " & gProjektBezeichnungEZ & "-Nr. nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
-                CmbBisProNr.SelectedIndex = 0
+                If CmbBisProNr.Items.Count > 0 Then CmbBisProNr.SelectedIndex = 0 Else CmbBisProNr.Text = ""
                 CmbBisProNr.Focus()
             Else
                 CmbBisProNr.Text = CmbBisProNr.Items(CmbBisProNr.SelectedIndex).DisplayText
