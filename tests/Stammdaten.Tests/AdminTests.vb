@@ -35,6 +35,35 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub Admin_DatenintegritaetRemovesOnlyTheAttachmentOfADeletedReport()
+        Anmelden()
+        Dim intAndere = CInt(Wert("INSERT INTO mAnhangDaten (DateiName) VALUES ('andere.pdf'); SELECT SCOPE_IDENTITY()"))
+        Dim intDaten = CInt(Wert("INSERT INTO mAnhangDaten (DateiName) VALUES ('verwaist.pdf'); SELECT SCOPE_IDENTITY()"))
+        Dim intDatenBleibt = CInt(Wert("INSERT INTO mAnhangDaten (DateiName) VALUES ('bleibt.pdf'); SELECT SCOPE_IDENTITY()"))
+        Dim intVerwaist = CInt(Wert("INSERT INTO mAnhang (AnhangDatenId, RapporteId, DateiName) VALUES (@p0, @p1, 'verwaist.pdf'); SELECT SCOPE_IDENTITY()", intDaten, 2000000000))
+        Dim intBleibt = CInt(Wert("INSERT INTO mAnhang (AnhangDatenId, DateiName) VALUES (@p0, 'bleibt.pdf'); SELECT SCOPE_IDENTITY()", intDatenBleibt))
+        Dim bolFileStream As Boolean = gBelegeFileStream
+        gBelegeFileStream = True
+        gLeitWaehrung = "CHF"
+        Dim meldung As String = ""
+        Try
+            Using frm As New FrmAdmin
+                Dim klick = frm.GetType().GetMethod("BtnDBrefresh_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                MitMeldung(Function() klick.Invoke(frm, {Nothing, EventArgs.Empty}), meldung)
+                Assert.Contains("Überprüfung erfolgreich abgeschlossen!", Feld(Of Control)(frm, "TxtInfo").Text)
+            End Using
+        Finally
+            gBelegeFileStream = bolFileStream
+        End Try
+        Assert.Equal("", meldung)
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mAnhang WHERE AnhangId = @p0", intVerwaist)))
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mAnhangDaten WHERE AnhangDatenId = @p0", intDaten)))
+        Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mAnhang WHERE AnhangId = @p0", intBleibt)))
+        Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mAnhangDaten WHERE AnhangDatenId = @p0", intDatenBleibt)))
+        Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mAnhangDaten WHERE AnhangDatenId = @p0", intAndere)))
+    End Sub
+
+    <Fact>
     Public Sub Admin_UpdateFibuWithoutInvoiceNumbersAsksForThem()
         Anmelden()
         Dim meldung As String = ""

@@ -25,6 +25,23 @@ Public Class StammdatenTests4
     End Sub
 
     <Fact>
+    Public Sub Code_OkOnTheListOpensTheChosenCode()
+        Anmelden()
+        Wert("INSERT INTO mCode (Code, Ansprechperson, Unteradresse) VALUES (@p0, 1, 1)", "A" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Dim meldung As String = ""
+        Using frm As New FrmCode
+            frm.Show()
+            Application.DoEvents()
+            ' The first row is selected at load; OK opens it without asking for a choice.
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnOK").InvokeOnClick(), meldung)
+            Dim strCode As String = Feld(Of Control)(frm, "TxtCode").Text
+            frm.Close()
+            Assert.Equal("", meldung)
+            Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mCode WHERE Code = @p0", strCode)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Land_AfterSavingANewCountryTheDetailPageKeepsIt()
         Anmelden()
         Dim strCode As String = "Z" & Guid.NewGuid.ToString("N").Substring(0, 2).ToUpper
@@ -36,6 +53,20 @@ Public Class StammdatenTests4
             Feld(Of Control)(frm, "TxtName").Text = "Neu " & strCode
             Feld(Of Button)(frm, "BtnNeu1").InvokeOnClick()
             Assert.Equal(strCode, Feld(Of Control)(frm, "TxtCode").Text)
+            Feld(Of Control)(frm, "TxtName").Text = "Geändert " & strCode
+            Feld(Of Button)(frm, "BtnNeu1").InvokeOnClick()
+            ' Saving on close fails (no name): the form stays open with the entry.
+            Dim meldung As String = ""
+            Feld(Of Control)(frm, "TxtName").Text = ""
+            Dim bolAbgebrochen As Boolean = False
+            AddHandler frm.Closing, Sub(o, ev) bolAbgebrochen = ev.Cancel
+            MitMeldung(Function()
+                           frm.Close()
+                           Return bolAbgebrochen
+                       End Function, meldung, DialogResult.Yes)
+            Assert.True(bolAbgebrochen)
+            Assert.Contains("Bitte Name erfassen!", meldung)
+            Assert.Equal("Speichern", Feld(Of Button)(frm, "BtnNeu1").Text)
             Feld(Of Control)(frm, "TxtName").Text = "Geändert " & strCode
             Feld(Of Button)(frm, "BtnNeu1").InvokeOnClick()
             frm.Close()
