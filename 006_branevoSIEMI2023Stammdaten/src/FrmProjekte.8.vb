@@ -164,6 +164,8 @@ Partial Public Class FrmProjekte
 							If String.Compare(strGruppe.Trim, strCode.Trim) = 0 Then
 								bolSave = False
 								MsgBox(gProjektBezeichnungEZ & "gruppe wird noch verwendet und kann nicht gelöscht werden!", MsgBoxStyle.Exclamation, "SIEMI")
+								dr.Close()
+								cn.Close()
 								Exit Sub
 							End If
 						Next
