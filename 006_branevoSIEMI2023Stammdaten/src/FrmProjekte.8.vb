@@ -247,10 +247,7 @@ Partial Public Class FrmProjekte
 
 			cn.ConnectionString = myConnectionString
 			cn.Open()
-			SqlString = "Select ProjekteGruppenId, " &
-					   "Code, " &
-					   "Beschreibung From mProjekteGruppen Where "
-			SqlString += "FirmaID = " & gFirma & " Order By Code"
+			SqlString = SqlStringProjektGruppen()
 
 			cmd = New SqlCommand
 			Try
@@ -260,9 +257,8 @@ Partial Public Class FrmProjekte
 
 				aZeile = 0
 				While dr.Read
-					' This counts the group's position in a list sorted by Code ascending. That
-					' position becomes the grid row index, so it matches the grid only when the
-					' grid shows the same rows in that order.
+					' This counts the group's position in the list the grid was filled from (same
+					' search filter and sort). That position becomes the grid row index.
 					If dr.GetString(1) = strCode Then
 						Exit While
 					Else
