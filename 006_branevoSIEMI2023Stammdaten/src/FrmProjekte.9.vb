@@ -180,6 +180,7 @@ Partial Public Class FrmProjekte
 
             Seite1Geaendert()
         End If
+        FrmProjMita.Dispose()
     End Sub
 
     Private Sub UmeDatEroeffnung_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles UmeDatEroeffnung.MouseClick
