@@ -212,6 +212,7 @@ Partial Public Class FrmProjekte
                 ProjektGruppenLesen(strProGru)
                 Seite1Geaendert()
             End If
+            frmProjektGruppen.Dispose()
         Else
             MsgBox("Bitte zuerst " & gProjektBezeichnungEZ & " speichern!", vbOKOnly + vbCritical, "SIEMI")
         End If

@@ -396,6 +396,7 @@ Partial Public Class FrmProjekte
 			LbProjektLeistungen.Refresh()
 			Seite1Geaendert()
 		End If
+		frmLeistungen.Dispose()
 
 	End Sub
 #End Region
