@@ -217,8 +217,14 @@ Partial Public Class FrmMitarbeiter
                     cmd.Dispose()
                 Catch objExc As DataException
                     MsgBox(objExc.Message, MsgBoxStyle.Critical)
+                    sqlConnection1.Close()
+                    sqlConnection1.Dispose()
+                    Exit Sub
                 Catch objSqlExc As SqlException
                     MsgBox(objSqlExc.Message, MsgBoxStyle.Critical)
+                    sqlConnection1.Close()
+                    sqlConnection1.Dispose()
+                    Exit Sub
                 End Try
 
                 'Mitarbeiterfelder leeren
@@ -226,10 +232,11 @@ Partial Public Class FrmMitarbeiter
 
                 Try
                     'Letztes nicht leeres Element lesen
-                    strSQl1 = "SELECT Kurzzeichen From mMitarbeiter Where Kurzzeichen < @Kurzzeichen order by Kurzzeichen desc"
+                    strSQl1 = "SELECT Kurzzeichen From mMitarbeiter Where FirmaId = @FirmaId7 AND Kurzzeichen < @Kurzzeichen order by Kurzzeichen desc"
                     cmd.Connection = sqlConnection1
                     cmd.CommandText = strSQl1
                     cmd.Parameters.Add("@Kurzzeichen", SqlDbType.VarChar, 6, "Kurzzeichen").Value = strKurzz
+                    cmd.Parameters.Add("@FirmaId7", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
                     rdr = cmd.ExecuteReader()
                     If rdr.HasRows Then
@@ -253,10 +260,11 @@ Partial Public Class FrmMitarbeiter
                         Dim cmdKurz As New SqlCommand
 
                         'Ersten nicht leeren Datensatz lesen
-                        strSQl1 = "SELECT Kurzzeichen From mMitarbeiter Where Kurzzeichen > @Kurzzeichen2 order by Kurzzeichen"
+                        strSQl1 = "SELECT Kurzzeichen From mMitarbeiter Where FirmaId = @FirmaId8 AND Kurzzeichen > @Kurzzeichen2 order by Kurzzeichen"
                         cmdKurz.Connection = sqlConnection1
                         cmdKurz.CommandText = strSQl1
                         cmdKurz.Parameters.Add("@Kurzzeichen2", SqlDbType.VarChar, 6, "Kurzzeichen").Value = strKurzz
+                        cmdKurz.Parameters.Add("@FirmaId8", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                         rdr = cmdKurz.ExecuteReader()
                         'Kurzzeichen des neuen Mitarbeiters lesen
                         bolLeseOk = False
