@@ -23,6 +23,7 @@ Partial Public Class FrmMitarbeiter
         Dim myReader As SqlClient.SqlDataReader                 'Datenbankdreader
         ' The year is joined into "dd.MM.yyyy" text and converted implicitly, so strGJ must be
         ' a year and the current culture must read day first.
+        If Not IsNumeric(strGJ) Then Return 0
         dblGVon = "01.01." & strGJ
         dblGBis = "31.12." & strGJ
         myConnection.ConnectionString = ModuleVariablen.myConnectionString      'Datenbankverbindung aufbauen
@@ -73,7 +74,7 @@ Partial Public Class FrmMitarbeiter
             myCommand.Connection = myConnection
             myCommand.CommandText = SqlString
             'Für dieses Jahr auslesen
-            myCommand.Parameters.Add("@GJahr2", SqlDbType.VarChar, 10, "GJahr").Value = strSollIstJahr.Trim
+            myCommand.Parameters.Add("@GJahr2", SqlDbType.VarChar, 10, "GJahr").Value = strGJ.Trim
             myCommand.Parameters.Add("@MitarbeiterId2", SqlDbType.Int, 4, "MitarbeiterId").Value = intMitId
             myReader = myCommand.ExecuteReader
             'Mitarbeiterstammdaten
