@@ -19,12 +19,14 @@ Partial Public Class FrmMitarbeiter
             Dim strVornameName As String
             Try
                 ' An empty masked date shows only its separators, so ".." and blank both count as
-                ' no date. A FormatException while reading Value is treated the same way.
+                ' no date. A conversion error while reading Value is treated the same way.
                 If UmeEinDat.Text.Trim = ".." Or UmeEinDat.Text.Trim Is "" Then
                     dtpEinDat = dtpLeer
                 Else
                     dtpEinDat = UmeEinDat.Value
                 End If
+            Catch ex As InvalidCastException
+                dtpEinDat = dtpLeer
             Catch ex As FormatException
                 dtpEinDat = dtpLeer
             End Try
@@ -34,6 +36,8 @@ Partial Public Class FrmMitarbeiter
                 Else
                     dtpAusDat = UmeAusDat.Value
                 End If
+            Catch ex As InvalidCastException
+                dtpAusDat = dtpLeer
             Catch ex As FormatException
                 dtpAusDat = dtpLeer
             End Try
@@ -43,6 +47,8 @@ Partial Public Class FrmMitarbeiter
                 Else
                     DtpDatumVisum1 = UmeDatumVisum1.Value
                 End If
+            Catch ex As InvalidCastException
+                DtpDatumVisum1 = dtpLeer
             Catch ex As FormatException
                 DtpDatumVisum1 = dtpLeer
             End Try
