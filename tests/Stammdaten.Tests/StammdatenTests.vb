@@ -160,6 +160,50 @@ Public Class StammdatenTests
     End Sub
 
     <Fact>
+    Public Sub Mitarbeiter_ANewYearFromAChosenYearCarriesOverItsHolidaysAndFlexitime()
+        Anmelden()
+        Dim strCode As String = New Random().Next(10000, 99999).ToString()
+        Wert("INSERT INTO mSollZeit (FirmaId, SollZeitCode, Status) VALUES (@p0, @p1, '0')", gFirma, strCode)
+        Dim intSollZeitId As Integer = CInt(Wert("SELECT SollZeitId FROM mSollZeit WHERE FirmaId = @p0 AND SollZeitCode = @p1", gFirma, strCode))
+        Dim intMitId As Integer = CInt(Wert("SELECT MitarbeiterId FROM mMitarbeiter WHERE FirmaId = @p0 AND Status = '0'", gFirma))
+        Dim strKurzz As String = CStr(Wert("SELECT Kurzzeichen FROM mMitarbeiter WHERE MitarbeiterId = @p0", intMitId))
+        Dim strJahr As String = CStr(New Random().Next(2030, 2078)) ' the bookings' dates are smalldatetime
+        ' The chosen year: 25 days plus 3 carried over, 12 hours of flexitime carried over, no bookings.
+        Wert("INSERT INTO mMitarbeiterSollIst (FirmaId, MitarbeiterId, GJahr, SollZeitId, Ferien, FerienVJ, Vorjahr) VALUES (@p0, @p1, @p2, @p3, 25, 3, 12)", gFirma, intMitId, strJahr, intSollZeitId)
+        Dim objFerienVJ As Object = Nothing, objGleitzeitVJ As Object = Nothing, strNeuesJahr As String = ""
+        Using timer As New Timer With {.Interval = 300}
+            AddHandler timer.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                           If TypeOf f Is FrmMitarbeiterSollIst Then
+                                               objFerienVJ = Feld(Of Infragistics.Win.UltraWinEditors.UltraNumericEditor)(f, "UneFerienVJ").Value
+                                               objGleitzeitVJ = Feld(Of Infragistics.Win.UltraWinEditors.UltraNumericEditor)(f, "UneGleitzeitVJ").Value
+                                               strNeuesJahr = Feld(Of TextBox)(f, "TxtGJahr").Text
+                                               f.DialogResult = DialogResult.Cancel
+                                           ElseIf f.GetType().Name = "MessageBoxForm" Then
+                                               f.Close()
+                                           End If
+                                       Next
+                                   End Sub
+            timer.Start()
+            Using frm As New FrmMitarbeiter
+                frm.Show()
+                Application.DoEvents()
+                Feld(Of TabControl)(frm, "TabControl1").SelectedIndex = 1
+                frm.DatenLesen(strKurzz)
+                Dim grid = CType(frm.GetType().GetField("DataGridSollIst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), DataGridView)
+                For Each row As DataGridViewRow In grid.Rows
+                    If CStr(row.Cells(1).Value).Trim = strJahr Then grid.CurrentCell = row.Cells(1)
+                Next
+                Feld(Of Button)(frm, "BtnNeuSIVJ").InvokeOnClick()
+            End Using
+            timer.Stop()
+        End Using
+        Assert.Equal(CStr(CInt(strJahr) + 1), strNeuesJahr)
+        Assert.Equal(28, CDbl(objFerienVJ))
+        Assert.Equal(12, CDbl(objGleitzeitVJ))
+    End Sub
+
+    <Fact>
     Public Sub FirmaSichern_WritesTheBackupOfTheCompanyDatabase()
         Anmelden()
         Dim strOrdner As String = IO.Path.Combine(IO.Path.GetTempPath(), "siemi-sichern-" & Guid.NewGuid.ToString("N"))
