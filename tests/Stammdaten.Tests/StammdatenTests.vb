@@ -204,6 +204,25 @@ Public Class StammdatenTests
     End Sub
 
     <Fact>
+    Public Sub ProjekteGruppen_ANewDescriptionAloneIsSavedWithoutAskingAboutTheProjects()
+        Anmelden()
+        Dim strCode As String = CStr(New Random().Next(30, 40)) & Chr(New Random().Next(65, 90))
+        Wert("DELETE FROM mProjekteGruppen WHERE FirmaId = @p0 AND Code = @p1", gFirma, strCode)
+        Wert("INSERT INTO mProjekteGruppen (FirmaId, Code, Beschreibung) VALUES (@p0, @p1, 'Alt')", gFirma, strCode)
+        Dim meldung As String = ""
+        Using frm As New FrmProjekteGruppen
+            frm.strCode = strCode
+            frm.DatenLesen()
+            Feld(Of Control)(frm, "TxtBeschreibung").Text = "Neu"
+            ' A question about the projects would be answered No.
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnSpeichern").InvokeOnClick(), meldung, DialogResult.No)
+            Assert.Equal(DialogResult.OK, frm.DialogResult)
+        End Using
+        Assert.Equal("", meldung)
+        Assert.Equal("Neu", CStr(Wert("SELECT Beschreibung FROM mProjekteGruppen WHERE FirmaId = @p0 AND Code = @p1", gFirma, strCode)))
+    End Sub
+
+    <Fact>
     Public Sub FirmaSichern_WritesTheBackupOfTheCompanyDatabase()
         Anmelden()
         Dim strOrdner As String = IO.Path.Combine(IO.Path.GetTempPath(), "siemi-sichern-" & Guid.NewGuid.ToString("N"))
