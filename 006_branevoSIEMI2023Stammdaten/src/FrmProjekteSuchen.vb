@@ -242,7 +242,7 @@ NoReg:
         End If
 
         'DataGridProjekte Datasource angeben
-        SqlString = SqlStringDataGrid()
+        SqlString = SqlStringDataGrid() & " AND mProjekte.FirmaId = @FirmaId"
 
         ' This relies on SqlStringDataGrid returning a statement that ends inside its WHERE
         ' clause, so the filter can start with AND.
@@ -265,6 +265,7 @@ NoReg:
             ' "BA" matches "XBA12". A % or _ typed by the user keeps its LIKE meaning. The
             ' parameter is added even when the filter is not appended.
             SqlDataAdapter.SelectCommand.Parameters.AddWithValue("@Suche", "%" & txtProjekteCode.Text.Trim & "%")
+            SqlDataAdapter.SelectCommand.Parameters.AddWithValue("@FirmaId", gFirma)
             SqlDataAdapter.SelectCommand.ExecuteReader()
             SqlDataAdapter.SelectCommand.Connection.Close()
 

@@ -46,11 +46,13 @@ Public Class ProjektWahlTests
     <Fact>
     Public Sub ProjekteSuchen_WaehlenGibtDenCodeDerAktivenZeile()
         Anmelden()
-        Sql("DELETE FROM mProjekte WHERE ProjekteId IN (9801, 9802, 9803)", "DELETE FROM mAdressen WHERE AdressenId = 9801",
+        Sql("DELETE FROM mProjekte WHERE ProjekteId IN (9801, 9802, 9803, 9804)", "DELETE FROM mAdressen WHERE AdressenId = 9801",
             "INSERT INTO mAdressen (AdressenId, FirmaId, Suchschluessel) VALUES (9801, 1, 'IGKUNDE')")
         For Each strProjekt In {"9801, 'IGZ'", "9802, 'IGA'", "9803, 'IGM'"}
             Sql("INSERT INTO mProjekte (ProjekteId, ProjekteCode, FirmaId, ProjekteNummer, AdressenId, ProjekteGruppen, Gesperrt) VALUES (" & strProjekt & ", 1, '1', 9801, '', 0)")
         Next
+        ' Another company's project is not offered.
+        Sql("INSERT INTO mProjekte (ProjekteId, ProjekteCode, FirmaId, ProjekteNummer, AdressenId, ProjekteGruppen, Gesperrt) VALUES (9804, 'IGF', 2, '1', 9801, '', 0)")
         Using frm As New FrmProjekteSuchen
             frm.Show()
             Application.DoEvents()
@@ -58,6 +60,7 @@ Public Class ProjektWahlTests
             Dim astrCodes = Enumerable.Range(0, grid.Rows.Count).Select(Function(i) CStr(grid.DisplayLayout.Rows(i).Cells(1).Value)).ToList()
             Assert.Contains("IGA", astrCodes)
             Assert.Contains("IGZ", astrCodes)
+            Assert.DoesNotContain("IGF", astrCodes)
 
             ' The user clicks the row of IGA (wherever the saved sort put it) and presses "Wählen".
             Dim row = grid.Rows(astrCodes.IndexOf("IGA"))
