@@ -80,9 +80,6 @@ Partial Public Class FrmBanken
                         End If
                     End If
                 Loop
-                reader.Close()
-                sqlConnection1.Close()
-                sqlConnection1.Dispose()
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message, vbCritical, "SIEMI")
             Finally
@@ -165,9 +162,6 @@ Partial Public Class FrmBanken
                         End If
                     End If
                 Loop
-                reader.Close()
-                sqlConnection1.Close()
-                sqlConnection1.Dispose()
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message, vbCritical, "SIEMI")
             Finally
@@ -247,9 +241,6 @@ Partial Public Class FrmBanken
                         End If
                     End If
                 Loop
-                reader.Close()
-                sqlConnection1.Close()
-                sqlConnection1.Dispose()
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message, vbCritical, "SIEMI")
             Finally
@@ -326,9 +317,6 @@ Partial Public Class FrmBanken
                         End If
                     End If
                 Loop
-                reader.Close()
-                sqlConnection1.Close()
-                sqlConnection1.Dispose()
             Catch ex As SqlClient.SqlException
                 MsgBox(ex.Message, vbCritical, "SIEMI")
             Finally
