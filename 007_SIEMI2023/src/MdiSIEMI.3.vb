@@ -62,6 +62,8 @@ ReadDefaults:
             gZoomAuswertungen = 175
         End If
 
+        On Error GoTo 0
+
         ' A DPI value outside 50..150 counts as invalid and is reset to 96.
         If gDPI_Faktor < 50 Then
             gDPI_Faktor = 96
@@ -310,9 +312,8 @@ TabProNrDefault:
         ' registry already holds.
         rk.SetValue("KW", gKWKorr)
 
-        ' This check uses <= 50 while Load uses < 50, so a stored 50 is accepted at start but
-        ' written back as 96.
-        If gDPI_Faktor <= 50 Then
+        ' This check uses the same 50..150 range as Load.
+        If gDPI_Faktor < 50 Then
             gDPI_Faktor = 96
         ElseIf gDPI_Faktor > 150 Then
             gDPI_Faktor = 96
