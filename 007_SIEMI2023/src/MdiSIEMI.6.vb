@@ -217,6 +217,7 @@ Partial Public Class MdiSIEMI
             daFill.Fill(dsList, "Auswertung")
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Adressgruppen :" & ex.Message)
+            sqlConnection1.Close()
             Exit Sub
         End Try
 
@@ -732,6 +733,7 @@ Partial Public Class MdiSIEMI
             daFill.Fill(dsList, "Projektgruppen")
         Catch ex As SqlException
             MsgBox("Fehler beim Einlesen der Adressgruppen :" & ex.Message)
+            sqlConnection1.Close()
             Exit Sub
         End Try
 
