@@ -32,6 +32,7 @@ Public Class frmAuswahlKonto
             ltop = fensterReg.GetValue("Top")
             lwidth = fensterReg.GetValue("Width")
             lheight = fensterReg.GetValue("Height")
+            fensterReg.Close()
             GoTo UMS0
         End If
 ' Any error while reading lands here; 550×450 matches the form's MinimumSize.
@@ -58,6 +59,7 @@ UMS0:
         FensterKey.SetValue("Left", Me.Left)
         FensterKey.SetValue("Width", Me.Width)
         FensterKey.SetValue("Height", Me.Height)
+        FensterKey.Close()
 
     End Sub
 
