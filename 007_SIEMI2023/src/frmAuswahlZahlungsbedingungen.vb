@@ -33,6 +33,7 @@ Public Class frmAuswahlZahlungsbedingungen
             intTop = CInt(key.GetValue("Top"))
             intWidth = CInt(key.GetValue("Width"))
             intHeight = CInt(key.GetValue("Height"))
+            key.Close()
             GoTo ResponseEvent
         End If
 ErrHandler: ' Fehlerauswertung
@@ -57,6 +58,7 @@ ResponseEvent:  'Ende der Aktion mit Rücksprung
         key.SetValue("Left", Left)
         key.SetValue("Width", Width)
         key.SetValue("Height", Height)
+        key.Close()
     End Sub
 
     Private Sub BtnQuit_Click(sender As Object, e As EventArgs) Handles btnQuit.Click
