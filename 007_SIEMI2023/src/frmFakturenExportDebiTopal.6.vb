@@ -43,9 +43,9 @@ Partial Public Class FrmFakturenExportDebiTopal
             GoTo ExitFunktion
         End Try
 
+        Dim myConnection As New SqlClient.SqlConnection
+        Dim myConnection2 As New SqlClient.SqlConnection
         Try
-            Dim myConnection As New SqlClient.SqlConnection
-            Dim myConnection2 As New SqlClient.SqlConnection
             Dim myCommand As New SqlClient.SqlCommand
             Dim myCommand4 As New SqlClient.SqlCommand
             Dim mystrSQL As String
@@ -133,7 +133,6 @@ Partial Public Class FrmFakturenExportDebiTopal
                 If Not myReader.IsDBNull(23) Then strTel4 = myReader.GetString(23)
                 If Not myReader.IsDBNull(24) Then strPostfach = myReader.GetString(24)
 
-                strSprache = ""
                 If strSprache = "" Then strSprache = "deutsch"
                 strSprache = Mid(strSprache, 1, 2).ToUpper()
                 ' Languages and accounts are reloaded for every row before the Find calls, so each
@@ -228,8 +227,8 @@ Partial Public Class FrmFakturenExportDebiTopal
                     Else
                         tpDebitor = New TopalServerAPI.Debtor
                         tpDebitor = tpParty.Debtor
-                        tpDebitor.Person.FirstName = strName
-                        tpDebitor.Person.LastName = strVorname
+                        tpDebitor.Person.FirstName = strVorname
+                        tpDebitor.Person.LastName = strName
                         tpDebitor.PayTermFID = tpPayTerm.ID   ' Zahlungsbedingung Topal setzen, wenn einer Debitor angelegt wird. Evt. später in mutieren übernehmen
 
                         errCode = TpManager.SaveDebtor(tpDebitor)
@@ -278,6 +277,9 @@ Partial Public Class FrmFakturenExportDebiTopal
         Catch exp As SqlClient.SqlException
             RichTextBox1.Text += "Fehler beim Mutieren des Debitors " & strAction & "!" & vbLf & vbLf
             bolFehlerTopal = False
+        Finally
+            myConnection2.Close()
+            myConnection.Close()
         End Try
 
         If bolFehlerTopal = False Then i = -1 Else i = 1
@@ -367,6 +369,7 @@ ExitFunktion:
                 System.IO.Directory.CreateDirectory(strDokument)
             Catch ex As System.IO.IOException
                 MsgBox("Bitte Verzeichnis " & strDokument & " anlegen und für Export freigeben!", MsgBoxStyle.Critical, "SIEMI Fehlermeldung")
+                Exit Sub
             End Try
         End If
         ' The log is saved to the same file each time, replacing the previous export, and is then
@@ -437,7 +440,7 @@ ExitFunktion:
         ' Topal öffnen
         If Not bolTopalOpen Then Call TopalMandantOeffnen()
         If bolTopalOpen = False Then
-            If Not TopalMandantOeffnen() Then
+            If Not bolTopalOpen Then
                 RichTextBox1.Text += "ACHTUNG: Transfer abgebrochen!" + vbLf + vbLf
                 Exit Sub
             End If
