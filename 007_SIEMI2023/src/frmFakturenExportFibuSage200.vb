@@ -64,6 +64,7 @@ Public Class frmFakturenExportFibuSage200
             strFibuKontoDebi = FibuReg.GetValue("FibuKontoDebi")
             strOrdnerExport = FibuReg.GetValue("OrdnerSage200")
             bolSaldosatz = FibuReg.GetValue("Saldosatz")
+            FibuReg.Close()
             FibuReg = Nothing
         Else
 ' Defaults: window state 2 (normal) at 0,0 with 800x600, debtor account "0", the documents folder,
@@ -147,6 +148,7 @@ err_Renamed:
         Else
             FibuReg.SetValue("Saldosatz", False)
         End If
+        FibuReg.Close()
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
@@ -370,6 +372,7 @@ err_Renamed:
         If MsgBox(strMsg, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             Cursor.Current = System.Windows.Forms.Cursors.AppStarting
 
+            Dim cn As New System.Data.SqlClient.SqlConnection
             Try
                 ' Existing file: the first No leads to the overwrite question, and a second No
                 ' leaves without touching the file or the database.
@@ -389,7 +392,6 @@ err_Renamed:
                 End If
 
                 Cursor.Current = System.Windows.Forms.Cursors.AppStarting
-                Dim cn As New System.Data.SqlClient.SqlConnection
                 Dim cmd As New System.Data.SqlClient.SqlCommand
                 Dim dr, drSteuern, drKopf As SqlClient.SqlDataReader
                 Dim strSql As String
@@ -537,6 +539,7 @@ err_Renamed:
                             ' 0 doubles as "not yet set" for the account and VAT code.
                             lngMWSTFibuRapport = 0
                             lngMWSTFibuAlt = 0
+                            PKKlngKontoArt = 0
                             lngFibuKontoAlt = 0
                             lngFibuKontoExport = 0
                             lngLeistungenKostenart = 0
@@ -1160,14 +1163,17 @@ err_Renamed:
 
                 Exit Sub
 
-' Reached on a read error, on the 1000-invoice limit, or on a failed flag update. The file is
-' closed, keeping whatever was written before the error.
+' Reached on a read error, on the 1000-invoice limit, or on a failed flag update. The file and the
+' connection are closed, keeping whatever was written before the error.
 err_Ende:
                 RichTextBox1.Text += "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
                 FibuDatei.Close()
+                cn.Close()
 
             Catch exc As Exception
                 MsgBox("Fehler beim Export in Sage 200! " & exc.Message, MsgBoxStyle.Critical, "SIEMI")
+                If FibuDatei IsNot Nothing Then FibuDatei.Close()
+                cn.Close()
                 RichTextBox1.Text += vbLf & "ACHTUNG: Im Transfer sind Fehler aufgetreten!" & vbLf
             End Try
             RichTextBox1.Text += vbLf & "Transfer abgeschlossen" & vbLf
