@@ -5,6 +5,7 @@ Imports SIEMI2023
 ''' <summary>
 ''' The Topal debtor export: a project with an invoice is opened as a debtor in Topal (the
 ''' accounting stand-in writes what it gets to its journal) and the project keeps the debtor number.
+''' Checking the invoice's projects again updates that debtor, with first and last name in place.
 ''' </summary>
 Public Class ExportTests
 
@@ -17,7 +18,7 @@ Public Class ExportTests
         Anmelden()
         Sql("DELETE FROM mRechnung WHERE ProjekteId IN (SELECT ProjekteId FROM mProjekte WHERE ProjekteCode = 'TOPALTEST')")
         Sql("DELETE FROM mProjekte WHERE ProjekteCode = 'TOPALTEST'")
-        Sql("UPDATE mAdressen SET Name = @p0, PLZ = '8000', Ort = 'Zürich' WHERE AdressenId = 1", "Muster Treuhand")
+        Sql("UPDATE mAdressen SET Name = @p0, Vorname = 'Anna', PLZ = '8000', Ort = 'Zürich' WHERE AdressenId = 1", "Muster Treuhand")
         Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId) VALUES ('Mandat', 1, '0', 'TOPALTEST', 1)")
         Dim intProjekteId = CInt(Wert("SELECT ProjekteId FROM mProjekte WHERE ProjekteCode = 'TOPALTEST'"))
         Sql("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenBetrag, BuchungFibu) VALUES (9001, @p0, '1', 540, '0')", intProjekteId)
@@ -36,6 +37,13 @@ Public Class ExportTests
             Assert.Contains("Party", strTopal)
             Assert.Contains("Muster Treuhand", strTopal)
             Assert.Contains("Zürich", strTopal)
+
+            Feld(Of Control)(frm, "CmbVonFakNr").Text = "9001"
+            Feld(Of Control)(frm, "CmbBisFakNr").Text = "9001"
+            frm.GetType().GetField("strAuswahlFakturen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, "")
+            frm.PKTesten(False, "1100")
+            Dim strDebitor = File.ReadAllLines(Path.Combine(strJournal, "Topal.txt")).Last(Function(z) z.Contains(vbTab & "Debtor" & vbTab))
+            Assert.EndsWith(vbTab & "Anna" & vbTab & "Muster Treuhand", strDebitor)
         End Using
     End Sub
 
