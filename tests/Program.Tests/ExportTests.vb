@@ -89,4 +89,56 @@ Public Class ExportTests
         Assert.Equal("0", CStr(Wert("SELECT ZahlungFibu FROM mRechnung WHERE FakturenNummer = 9102")))
     End Sub
 
+    ''' <summary>
+    ''' The Sage 200 ledger export over a number range: each invoice is written and flagged. Two
+    ''' invoices of one revenue account and VAT code, the first in the second rate's period and the
+    ''' next before it, are each one booking, not a collective booking.
+    ''' </summary>
+    <Fact>
+    Public Sub Sage200BuchungenJeRechnungOhneSammelbuchung()
+        Dim strOrdner As String = Path.Combine(Path.GetTempPath(), "siemi-program-tests-sage200") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(strOrdner)
+        If File.Exists(strOrdner & "Buchungen_SIEMI_Sage200.txt") Then File.Delete(strOrdner & "Buchungen_SIEMI_Sage200.txt")
+
+        Anmelden()
+        Sql("DELETE FROM mRapporte WHERE FakturenNummer IN (9201, 9202)")
+        Sql("DELETE FROM mRechnung WHERE FakturenNummer IN (9201, 9202)")
+        Sql("DELETE FROM mProjekte WHERE ProjekteCode = 'SAGE200'")
+        Sql("DELETE FROM mLeistungen WHERE LeistungenCode = 100500")
+        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId) VALUES ('Mandat', 1, '0', 'SAGE200', 1)")
+        Sql("INSERT INTO mLeistungen (LeistungenCode, FibuKonto, FirmaId) VALUES (100500, 3400, 1)")
+        Dim intProjekteId = CInt(Wert("SELECT ProjekteId FROM mProjekte WHERE ProjekteCode = 'SAGE200'"))
+        Dim intLeistungenId = CInt(Wert("SELECT LeistungenId FROM mLeistungen WHERE LeistungenCode = 100500"))
+        Dim intMwstId = CInt(Wert("SELECT Mwstid FROM dMWST WHERE MWSTCode = 3"))
+        For Each rechnung In {(9201, #3/1/2024#, 108.1), (9202, #3/1/2023#, 107.7)}
+            Sql("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, BuchungFibu) VALUES (@p0, @p1, '1', @p2, @p3, '0')",
+                rechnung.Item1, intProjekteId, rechnung.Item2, rechnung.Item3)
+            Sql("INSERT INTO mRapporte (LeistungenId, FakturenNummer, RapporteDatum, Anzahl, LeistungenFaktor, AnsatzBetrag, MWSTId, ProjekteId) VALUES (@p0, @p1, @p2, 1, 1, 100, @p3, @p4)",
+                intLeistungenId, rechnung.Item1, rechnung.Item2, intMwstId, intProjekteId)
+        Next
+
+        Using frm As New frmFakturenExportFibuSage200
+            Feld(Of Control)(frm, "txtOrdner").Text = strOrdner
+            Feld(Of Control)(frm, "txtFibuKontoDebi").Text = "1100"
+            Feld(Of Control)(frm, "cmbVonFakNr").Text = "9201"
+            Feld(Of Control)(frm, "cmbBisFakNr").Text = "9202"
+            frm.GetType().GetField("strAuswahlFakturen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, "")
+            ' The export's question is answered with Yes.
+            Using timer As New Timer With {.Interval = 300}
+                AddHandler timer.Tick, Sub()
+                                           For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                               f.DialogResult = DialogResult.Yes
+                                           Next
+                                       End Sub
+                timer.Start()
+                frm.GetType().GetMethod("btnOK_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {frm, EventArgs.Empty})
+            End Using
+        End Using
+
+        Dim strBuchungen = File.ReadAllText(strOrdner & "Buchungen_SIEMI_Sage200.txt")
+        Assert.Contains("9202", strBuchungen)
+        Assert.DoesNotContain("Sammelbuchung", strBuchungen)
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mRechnung WHERE FakturenNummer IN (9201, 9202) AND BuchungFibu = '0'")))
+    End Sub
+
 End Class
