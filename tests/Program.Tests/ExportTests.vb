@@ -72,17 +72,7 @@ Public Class ExportTests
             Feld(Of Control)(frm, "TxtOrdner").Text = strOrdner
             Feld(Of Control)(frm, "CmbVonFakNr").Text = "9101"
             Feld(Of Control)(frm, "CmbBisFakNr").Text = "9102"
-            frm.GetType().GetField("strAuswahlFakturen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, "")
-            ' The export's questions are answered with Yes.
-            Using timer As New Timer With {.Interval = 300}
-                AddHandler timer.Tick, Sub()
-                                           For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                               f.DialogResult = DialogResult.Yes
-                                           Next
-                                       End Sub
-                timer.Start()
-                frm.GetType().GetMethod("BtnOK_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {frm, EventArgs.Empty})
-            End Using
+            ExportMitJa(frm, "BtnOK_Click")
         End Using
 
         Assert.Equal("1", CStr(Wert("SELECT ZahlungFibu FROM mRechnung WHERE FakturenNummer = 9101")))
@@ -122,23 +112,28 @@ Public Class ExportTests
             Feld(Of Control)(frm, "txtFibuKontoDebi").Text = "1100"
             Feld(Of Control)(frm, "cmbVonFakNr").Text = "9201"
             Feld(Of Control)(frm, "cmbBisFakNr").Text = "9202"
-            frm.GetType().GetField("strAuswahlFakturen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, "")
-            ' The export's question is answered with Yes.
-            Using timer As New Timer With {.Interval = 300}
-                AddHandler timer.Tick, Sub()
-                                           For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                               f.DialogResult = DialogResult.Yes
-                                           Next
-                                       End Sub
-                timer.Start()
-                frm.GetType().GetMethod("btnOK_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {frm, EventArgs.Empty})
-            End Using
+            ExportMitJa(frm, "btnOK_Click")
         End Using
 
         Dim strBuchungen = File.ReadAllText(strOrdner & "Buchungen_SIEMI_Sage200.txt")
         Assert.Contains("9202", strBuchungen)
         Assert.DoesNotContain("Sammelbuchung", strBuchungen)
         Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mRechnung WHERE FakturenNummer IN (9201, 9202) AND BuchungFibu = '0'")))
+    End Sub
+
+    ''' <summary>Runs the export handler over the number range (no invoices chosen one by one),
+    ''' answering its questions with Yes.</summary>
+    Private Sub ExportMitJa(frm As Form, strHandler As String)
+        frm.GetType().GetField("strAuswahlFakturen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, "")
+        Using timer As New Timer With {.Interval = 300}
+            AddHandler timer.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                           f.DialogResult = DialogResult.Yes
+                                       Next
+                                   End Sub
+            timer.Start()
+            frm.GetType().GetMethod(strHandler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {frm, EventArgs.Empty})
+        End Using
     End Sub
 
 End Class
