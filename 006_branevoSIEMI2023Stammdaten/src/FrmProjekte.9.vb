@@ -305,11 +305,11 @@ Partial Public Class FrmProjekte
         Dim arrLeistungen() As String
         Dim arrMitarbeiter() As String
         Dim intLoop As Integer
-        Dim intAdrID As Integer ''---------- Issue 3835 
+        Dim intAdrID As Integer
 
         ' The address id is kept here and written back after FelderNeu, so the copy gets the
         ' source project's address.
-        intAdrID = intAdressenId ''---------- Issue 3835 
+        intAdrID = intAdressenId
 
         strProjekteCodeAlt = TxtProCode.Text.Trim '--------------------------------------------- 
         strProjekteCodeMut = ""
@@ -383,8 +383,8 @@ Partial Public Class FrmProjekte
         BtnFirst1.Enabled = False
         ' A copy cannot be copied again while it is still in new mode.
         BtnKopieren.Enabled = False     '---------- Kopieren im Neue Daten Modus nicht erlauben
-        ToolTip1.SetToolTip(BtnNeu1, gProjektBezeichnungEZ & " speichern")  '--------- Issue #3627 
-        ToolTip1.SetToolTip(BtnClose1, "Erfassung abbrechen")   '--------- Issue #3627 
+        ToolTip1.SetToolTip(BtnNeu1, gProjektBezeichnungEZ & " speichern")
+        ToolTip1.SetToolTip(BtnClose1, "Erfassung abbrechen")
 
         '-------------------------------------------------------------------------------------------------------------------
         If strProCode.Length > 44 Then
@@ -437,8 +437,7 @@ Partial Public Class FrmProjekte
         TxtRabattRechnungen.Text = strRabattR
         TxtRabattLeistungen.Text = strRabattL
 
-        '------------ Issue #3835 - Notbremse 
-        intAdressenId = intAdrID ''---------- Issue 3835 
+        intAdressenId = intAdrID
         ' LblAdresse was cleared above and is filled again from the restored id.
         LblAdresse.Text = AdressenLesen(intAdressenId, False, False, False, False)
 
@@ -456,7 +455,7 @@ Partial Public Class FrmProjekte
             LbProjektMitarbeiter.Items.Add(arrMitarbeiter(intLoop))
         Next intLoop
 
-        bolChange = True '------------ END Issue 3096 
+        bolChange = True
         TxtProCode.Focus()
 
     End Sub
@@ -501,7 +500,6 @@ Partial Public Class FrmProjekte
     End Sub
 
     Private Sub CbProjektGesperrt_CheckedChanged(sender As Object, e As EventArgs) Handles CbProjektGesperrt.CheckedChanged
-        '---------------- Issue 1843 ----------------------
         Seite1Geaendert()
 
         If CbProjektGesperrt.Checked Then
@@ -516,7 +514,6 @@ Partial Public Class FrmProjekte
             TxtProCode.BackColor = Color.FromName("Window")
         End If
 
-        '--------------------------------------- Issue 1843 - ENDE --------------------------------------------------------------
 
     End Sub
 
@@ -528,7 +525,6 @@ Partial Public Class FrmProjekte
             CmbWaehrung.Text = gLeitWaehrung
         End If
         '------------------
-        '------------ Issue 298 
         CmbWaehrung.Text = CmbWaehrung.Items(CmbWaehrung.SelectedIndex).DisplayText
         '--------------------------------------------------------------------------------
 
