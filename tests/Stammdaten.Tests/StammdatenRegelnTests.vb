@@ -3,7 +3,7 @@
 ''' changed after its insert, the seed's statuses, rights, VAT rates and company versions, and
 ''' the saved queries of the address export.
 ''' </summary>
-Public Class StammdatenTests3
+Public Class StammdatenRegelnTests
 
     <Fact>
     Public Sub Adressen_ReadingAnAddressIsNoChangeAndTheSaveChecksTheName()

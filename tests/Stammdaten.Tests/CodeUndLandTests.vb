@@ -1,7 +1,8 @@
 ''' <summary>
-''' Master data as a new user meets it: the codes' detail page deletes the code it shows.
+''' Master data as a new user meets it: the codes' detail page deletes the code it shows, and the
+''' countries' detail page keeps a new country after its save.
 ''' </summary>
-Public Class StammdatenTests4
+Public Class CodeUndLandTests
 
     <Fact>
     Public Sub Code_DeleteOnTheDetailPageTakesTheCodeJustSaved()

@@ -2,7 +2,7 @@
 ''' Master-data screens and their choosers as a new user meets them: banks, the place chooser,
 ''' the address list after a save, the address groups list, the company settings' checks.
 ''' </summary>
-Public Class StammdatenTests2
+Public Class StammdatenMaskenTests
 
     <Fact>
     Public Sub Banken_ANewBankGetsItsNumberAndOnlyBanksAfterTheThirdCanBeDeleted()
