@@ -135,8 +135,8 @@ keineRegistry0:
         FuncRegistry("CurrentUser", "AuswertungenFakturenDetOffeneLeistungen", "Liste", "SIEMI2023")
         RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(gPfadReg & "AuswertungenFakturenDetOffeneLeistungen", True)
         If RegKey Is Nothing Then Exit Sub
-        RegKey.SetValue("Top", CInt(Me.Top))
-        RegKey.SetValue("Left", CInt(Me.Left))
+        RegKey.SetValue("Top", Me.Top)
+        RegKey.SetValue("Left", Me.Left)
         RegKey.SetValue("Liste", If(RbProforma.Checked, 2, If(RbDetPro.Checked, 3, 1)))
         RegKey.SetValue("mitFr", If(CbMitFr.Checked, 1, 0))
         RegKey.SetValue("mitOffFak", If(CbMitOff.Checked, 1, 0))

@@ -186,8 +186,8 @@ keineRegistry0:
         ' Always writes under gPfadReg, so settings read from the gPfadRegVV location are saved
         ' under gPfadReg on close.
         RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(gPfadReg & "AuswertungenFakturenUeOffeneLeistungen", True)
-        RegKey.SetValue("Top", CInt(Me.Top))
-        RegKey.SetValue("Left", CInt(Me.Left))
+        RegKey.SetValue("Top", Me.Top)
+        RegKey.SetValue("Left", Me.Left)
         If CbMitLimiten.Checked = True Then
             RegKey.SetValue("MitLimiten", 1)
         Else

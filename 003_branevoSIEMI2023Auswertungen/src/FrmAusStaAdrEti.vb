@@ -649,7 +649,7 @@ L1:
 
         ' Each id is appended once per label. For example, counts 2, 0, 1 for ids 5, 7, 9 give "5,
         ' 5, 9". A count of 0 leaves the address out.
-        For iLoop = 0 To CInt(intAnzahlZeilen - 1)
+        For iLoop = 0 To intAnzahlZeilen - 1
             For iLoop2 = 1 To CInt(ItemsGridEti.Item(iLoop, 0))
                 strIds = strIds & CStr(ItemsGridEti.Item(iLoop, 1)) + ", "
             Next

@@ -422,8 +422,8 @@ Partial Public Class FrmAusUms
     ''' day.
     ''' </summary>
     Private Sub DtpVonDat_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles DtpVonDat.Enter
-        DtpVonDat.SelectionStart = CInt(0)
-        DtpVonDat.SelectionLength = CInt(2)
+        DtpVonDat.SelectionStart = 0
+        DtpVonDat.SelectionLength = 2
     End Sub
 
     Private Sub DtpVonDat_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles DtpVonDat.Leave
@@ -442,40 +442,40 @@ Partial Public Class FrmAusUms
         ' the day, so the arrows cycle through the three parts.
         If e.KeyCode = Keys.Left Then
             If DtpVonDat.SelectionStart = 0 Then
-                DtpVonDat.SelectionStart = CInt(6)
-                DtpVonDat.SelectionLength = CInt(10)
+                DtpVonDat.SelectionStart = 6
+                DtpVonDat.SelectionLength = 10
             End If
         ElseIf e.KeyCode = Keys.Right Then
             If DtpVonDat.SelectionStart = 10 Then
-                DtpVonDat.SelectionStart = CInt(0)
-                DtpVonDat.SelectionLength = CInt(2)
+                DtpVonDat.SelectionStart = 0
+                DtpVonDat.SelectionLength = 2
             ElseIf DtpVonDat.SelectionStart = 3 Then
-                DtpVonDat.SelectionLength = CInt(2)
+                DtpVonDat.SelectionLength = 2
             ElseIf DtpVonDat.SelectionStart = 6 Then
-                DtpVonDat.SelectionLength = CInt(4)
+                DtpVonDat.SelectionLength = 4
             End If
         Else
             If DtpVonDat.SelectionStart = 0 Then
-                DtpVonDat.SelectionLength = CInt(2)
+                DtpVonDat.SelectionLength = 2
             ElseIf DtpVonDat.SelectionStart = 2 Then
                 ' Mid is 1-based, so (1,1) is the first day digit. The caret jumps to the month
                 ' once the day has been typed.
                 If IsNumeric(Mid(Me.DtpVonDat.Text, 1, 1)) = True Then
-                    DtpVonDat.SelectionStart = CInt(3)
-                    DtpVonDat.SelectionLength = CInt(2)
+                    DtpVonDat.SelectionStart = 3
+                    DtpVonDat.SelectionLength = 2
                 End If
             ElseIf DtpVonDat.SelectionStart = 3 Then
-                DtpVonDat.SelectionLength = CInt(2)
+                DtpVonDat.SelectionLength = 2
             ElseIf DtpVonDat.SelectionStart = 5 Then
                 ' (4,1) is the first month digit. Once it is filled, the caret moves on to the
                 ' four-digit year.
                 If IsNumeric(Mid(Me.DtpVonDat.Text, 4, 1)) = True Then
-                    DtpVonDat.SelectionStart = CInt(6)
-                    DtpVonDat.SelectionLength = CInt(4)
+                    DtpVonDat.SelectionStart = 6
+                    DtpVonDat.SelectionLength = 4
                 End If
             ElseIf DtpVonDat.SelectionStart = 6 Then
-                DtpVonDat.SelectionStart = CInt(6)
-                DtpVonDat.SelectionLength = CInt(4)
+                DtpVonDat.SelectionStart = 6
+                DtpVonDat.SelectionLength = 4
             End If
         End If
     End Sub

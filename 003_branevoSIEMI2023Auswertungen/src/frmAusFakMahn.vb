@@ -380,7 +380,7 @@ L0:
             myConnection.Close()
 
             strB = 1
-            Dim iAnz As Integer = CType(myDataSet.Tables(0).Rows.Count, Integer)
+            Dim iAnz As Integer = myDataSet.Tables(0).Rows.Count
 
             If iAnz = 0 Then
                 MsgBox("Keine Daten zu den gewählten Kriterien vorhanden!")
