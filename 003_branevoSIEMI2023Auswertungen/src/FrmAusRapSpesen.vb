@@ -262,7 +262,7 @@ L1:
 
         ' Holding Ctrl while pressing OK opens the layout designer instead of the viewer.
         If My.Computer.Keyboard.CtrlKeyDown Then
-            MsgBox("Design Modus wird gestartet!", 64 + 0, "Beispiel AG")
+            MsgBox("Design Modus wird gestartet!", MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "Beispiel AG")
             blnDesign = True
         Else
             blnDesign = False
@@ -561,13 +561,13 @@ L1:
         If Me.CmbVonMit.Text Is "" Then
             ' An empty "von" employee is reset to the first list entry after the message.
             If CmbVonMit.Items.Count > 0 Then
-                MsgBox("Bitte von Mitarbeiter wählen!", 16, "SIEMI")
+                MsgBox("Bitte von Mitarbeiter wählen!", MsgBoxStyle.Critical, "SIEMI")
                 Me.CmbVonMit.SelectedIndex = 0
             End If
         Else
             ' check if nummer in list
             If Me.CmbVonMit.SelectedIndex < 0 Then
-                MsgBox("Von Mitarbeiter nicht vorhanden!", 16, "SIEMI")
+                MsgBox("Von Mitarbeiter nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
             Else
                 ' Replaces typed text with the display text of the matched list entry.
                 Me.CmbVonMit.Text = CmbVonMit.Items(CmbVonMit.SelectedIndex).DisplayText
@@ -581,14 +581,14 @@ L1:
         ' Validation no text or number
         If Me.CmbBisMit.Text Is "" Then
             If CmbBisMit.Items.Count > 0 Then
-                MsgBox("Bitte bis Mitarbeiter wählen!", 16, "SIEMI")
+                MsgBox("Bitte bis Mitarbeiter wählen!", MsgBoxStyle.Critical, "SIEMI")
                 ' An empty "bis" employee takes the index of the "von" employee.
                 Me.CmbBisMit.SelectedIndex = Me.CmbVonMit.SelectedIndex
             End If
         Else
             ' check if nummer in list
             If Me.CmbBisMit.SelectedIndex < 0 Then
-                MsgBox("Bis Mitarbeiter nicht vorhanden!", 16, "SIEMI")
+                MsgBox("Bis Mitarbeiter nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
             Else
                 Me.CmbBisMit.Text = CmbBisMit.Items(CmbBisMit.SelectedIndex).DisplayText
                 CmbBisMit.Refresh()
@@ -601,13 +601,13 @@ L1:
         ' Validation no text or number
         If Me.CmbVonLst.Text Is "" Then
             If CmbVonLst.Items.Count > 0 Then
-                MsgBox("Bitte Leistungscode wählen! Wenn alle Leistungscode, dann Alle wählen.", 16, "SIEMI")
+                MsgBox("Bitte Leistungscode wählen! Wenn alle Leistungscode, dann Alle wählen.", MsgBoxStyle.Critical, "SIEMI")
                 Me.CmbVonLst.SelectedIndex = 0
             End If
         Else
             ' check if nummer in list
             If Me.CmbVonLst.SelectedIndex < 0 Then
-                MsgBox("Leistungscode nicht vorhanden!", 16, "SIEMI")
+                MsgBox("Leistungscode nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
             Else
                 Me.CmbVonLst.Text = CmbVonLst.Items(CmbVonLst.SelectedIndex).DisplayText
                 CmbVonLst.Refresh()
@@ -626,7 +626,7 @@ L1:
         Else
             ' check if nummer in list
             If Me.CmbGruppe.SelectedIndex < 0 Then
-                MsgBox("Gruppe nicht vorhanden!", 16, "SIEMI")
+                MsgBox("Gruppe nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
             Else
                 Me.CmbGruppe.Text = CmbGruppe.Items(CmbGruppe.SelectedIndex).DisplayText
                 CmbGruppe.Refresh()
@@ -643,7 +643,7 @@ L1:
             ' check if nummer in list
             If Me.ComboInstalledPrinters.SelectedIndex < 0 Then
                 If ComboInstalledPrinters.Items.Count >= 0 Then
-                    MsgBox("Drucker nicht vorhanden!", 16, "SIEMI")
+                    MsgBox("Drucker nicht vorhanden!", MsgBoxStyle.Critical, "SIEMI")
                     Beep()
                     Me.ComboInstalledPrinters.Focus()
                 End If

@@ -977,12 +977,12 @@ constructor_error2:
   End Sub
   Private Sub DtpVonDat_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles DtpVonDat.KeyUp
 
-    If e.KeyCode = 37 Then
+    If e.KeyCode = Keys.Left Then
       If DtpVonDat.SelectionStart = 0 Then
         DtpVonDat.SelectionStart = 6
         DtpVonDat.SelectionLength = 10
       End If
-    ElseIf e.KeyCode = 39 Then
+    ElseIf e.KeyCode = Keys.Right Then
       If DtpVonDat.SelectionStart = 10 Then
         DtpVonDat.SelectionStart = 0
         DtpVonDat.SelectionLength = 2
@@ -1045,12 +1045,12 @@ constructor_error2:
 
   End Sub
   Private Sub DtpBisDat_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles DtpBisDat.KeyUp
-    If e.KeyCode = 37 Then
+    If e.KeyCode = Keys.Left Then
       If DtpBisDat.SelectionStart = 0 Then
         DtpBisDat.SelectionStart = 6
         DtpBisDat.SelectionLength = 10
       End If
-    ElseIf e.KeyCode = 39 Then
+    ElseIf e.KeyCode = Keys.Right Then
       If DtpBisDat.SelectionStart = 10 Then
         DtpBisDat.SelectionStart = 0
         DtpBisDat.SelectionLength = 2
