@@ -15,7 +15,7 @@ Partial Public Class FrmAusPendListe
 #Region "Declarations"
 #End Region
 
-    Private Sub FrmAusRapLei_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmAusPendListe_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
 		PopulateInstalledPrintersCombo()
 
@@ -50,7 +50,7 @@ Partial Public Class FrmAusPendListe
 			tops = Insobj.GetValue("Top")
 			lValue = Insobj.GetValue("Liste")
 
-			' These codes must match the numbers written in FrmAusRapLei_Closing.
+			' These codes must match the numbers written in FrmAusPendListe_Closing.
 			Select Case lValue
 				Case 1
 					RbUebersicht.Checked = True
@@ -230,7 +230,7 @@ ErrorEx1:
 		CmbVonMit.Focus()
 	End Sub
 
-	Private Sub FrmAusRapLei_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+	Private Sub FrmAusPendListe_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 		Dim Insobj As Microsoft.Win32.RegistryKey
 		Dim sListe As Integer
 		Dim sSort As Integer

@@ -113,7 +113,7 @@ L1:
         CmbVonMit.Focus()
 
     End Sub
-    Private Sub FrmAusRapLei_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub FrmAusRapArbU_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim regKey As Microsoft.Win32.RegistryKey
         Dim inty As Integer
         ' The numbers 1 to 7 must match the Select Case in the Load handler.

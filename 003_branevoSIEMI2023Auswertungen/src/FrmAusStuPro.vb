@@ -182,7 +182,7 @@ HoleVoreinstellung:
    ''' Writes back what the Load handler reads: Top, Left, Leistungen 1 to 5, NachFakturaDatum 0 or
    ''' 1, SortPro and Export. Values always go to gPfadReg.
    ''' </summary>
-   Private Sub FrmAusArbPro1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+   Private Sub FrmAusStuPro_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
       Dim kWhere As Integer
       Dim objREG As RegistryKey
 

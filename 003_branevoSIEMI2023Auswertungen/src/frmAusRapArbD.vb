@@ -183,7 +183,7 @@ Registryende:
 
     End Sub
 
-    Private Sub FrmAusRapLei_Closing(ByVal sender As Object,
+    Private Sub FrmAusRapArbD_Closing(ByVal sender As Object,
                                   ByVal e As System.ComponentModel.CancelEventArgs) _
                               Handles Me.Closing
 
