@@ -17,7 +17,7 @@ Partial Public Module ModuleTools
         ' this module follow the same pattern.
         Connection.Open()
         Try
-            If strProjektCode.Trim.Length > 0 Then   '546
+            If strProjektCode.Trim.Length > 0 Then
 
 
                 strSQL = "SELECT RabattLeistungen from mProjekte where FirmaId = @FirmaId "
@@ -63,7 +63,7 @@ Partial Public Module ModuleTools
         Connection.ConnectionString = myConnectionString
         Connection.Open()
         Try
-            If intProId > 0 Then   '546
+            If intProId > 0 Then
 
 
                 strSQL = "SELECT RabattRechnungen from mProjekte where "
@@ -110,7 +110,7 @@ Partial Public Module ModuleTools
         Connection.ConnectionString = myConnectionString
         Connection.Open()
         Try
-            If intProId > 0 Then   '546
+            If intProId > 0 Then
 
 
                 strSQL = "SELECT Gesperrt from mProjekte where "
@@ -162,7 +162,7 @@ Partial Public Module ModuleTools
         Connection.ConnectionString = myConnectionString
         Connection.Open()
         Try
-            If intMitId > 0 Then   '546
+            If intMitId > 0 Then
 
 
                 strSQL = "SELECT status from mMitarbeiter where "
@@ -272,7 +272,7 @@ Partial Public Module ModuleTools
 
         Try
             ' A non-positive id from MitarbeiterIdLesen skips the query and returns 0.
-            If intMitId > 0 Then   '546
+            If intMitId > 0 Then
 
 
                 strSQL = "SELECT RapporteNummer from mRapporte where MitarbeiterId = @MitarbeiterId "
@@ -508,7 +508,7 @@ Partial Public Module ModuleTools
 
         BankIdLesen = strResult
     End Function
-    Function BankIdLesenFibu(ByVal strCode As String) As Integer '976
+    Function BankIdLesenFibu(ByVal strCode As String) As Integer
         Dim strResult As Integer = 0
 
 
@@ -552,7 +552,7 @@ Partial Public Module ModuleTools
     ''' <summary>
     ''' Unlike BankIdLesenFibu, this lookup is limited to the current firm gFirma.
     ''' </summary>
-    Function BankangabenLesen(ByVal strBankNr As String) As String '976
+    Function BankangabenLesen(ByVal strBankNr As String) As String
         Dim strResult As String = ""
 
 
@@ -600,7 +600,7 @@ Partial Public Module ModuleTools
     ''' <summary>
     ''' Returns ESR1 for this ESR within gFirma, or "" when no row matches or the value is NULL.
     ''' </summary>
-    Public Function PostkontoLesen(ByVal strESR As String) As String '732
+    Public Function PostkontoLesen(ByVal strESR As String) As String
         Dim strResult As String = ""
 
 
