@@ -103,7 +103,6 @@ Partial Public Module ModuleTools
     ''' </summary>
     Public Function DatumZuKW(ByVal dDate As DateTime) As String
 
-        Dim strReturn As String
         Dim dtStart, dtEnd As DateTime
 
         dtStart = CalendarWeek(1, dDate.Year)
@@ -123,8 +122,7 @@ Partial Public Module ModuleTools
         ' its first six characters. With a dd.MM.yyyy format, a week starting 13 January 2020
         ' gives "13.01. - 19.01.2020". The dates carry no time part, so none appears in the
         ' text.
-        strReturn = Mid(dtStart, 1, 6) & " - " & dtStart.AddDays(6)
-        DatumZuKW = strReturn
+        DatumZuKW = Mid(dtStart, 1, 6) & " - " & dtStart.AddDays(6)
     End Function
 
     ''' <summary>

@@ -485,7 +485,6 @@ L1:
 
     Public Function FormatBetrag(ByVal dblBetrag As Double, ByVal intAnz As Int16) As String
 
-        Dim strBetrag As String
         Dim strBet As String
         Dim I As Int16
 
@@ -499,8 +498,7 @@ L1:
         ' intAnz 10 and 1234,5 → "1.234,50" after 10 spaces → "   1.234,50". A longer number loses
         ' digits on the left.
         strBet = Mid(strBet, Len(strBet) - intAnz, Len(strBet))
-        strBetrag = strBet
-        Return strBetrag
+        Return strBet
     End Function
 
     ''' <summary>
