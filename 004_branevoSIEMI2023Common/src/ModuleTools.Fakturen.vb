@@ -247,7 +247,7 @@ Partial Public Module ModuleTools
 
     Public Function NeueProjektNummerBestimmen() As Integer
 
-        Dim strReturn As Long
+        Dim lngReturn As Long
         Dim strSQL As String
 
         ' Only the first non-null row in this order decides the result. ProjekteNummer is read as
@@ -266,7 +266,7 @@ Partial Public Module ModuleTools
 
         Try
 
-            strReturn = 0
+            lngReturn = 0
             ProdComm.Connection = ProdConnection
             ProdComm.CommandText = strSQL
             ProdReader = ProdComm.ExecuteReader
@@ -278,8 +278,8 @@ Partial Public Module ModuleTools
 
                     If IsNumeric(strProjektNummer) = True Then
                         lngProjektNummer = FncLongInteger(strProjektNummer)
-                        If lngProjektNummer > strReturn Then
-                            strReturn = lngProjektNummer
+                        If lngProjektNummer > lngReturn Then
+                            lngReturn = lngProjektNummer
                         Else
                             ' A top value of 0 or less stops the search and leaves the result at
                             ' 0, so 1 is returned.
@@ -299,9 +299,9 @@ Partial Public Module ModuleTools
             End While
 
             ' At the limit the numbering restarts: 0 + 1 is returned.
-            If strReturn = 9999999999 Then
+            If lngReturn = 9999999999 Then
                 MsgBox("Höchste " & gProjektBezeichnungEW & "-Nr. erreicht!", MsgBoxStyle.Exclamation, "SIEMI")
-                strReturn = 0
+                lngReturn = 0
             End If
 
             ProdReader.Close()
@@ -314,8 +314,8 @@ Partial Public Module ModuleTools
 
         ' Returns 1 for an empty table, a non-numeric top value, a top value of 0 or less, or when
         ' the 9999999999 limit is reached. CInt throws OverflowException, outside the Try, once
-        ' strReturn + 1 exceeds 2147483647.
-        Return CInt(strReturn + 1)
+        ' lngReturn + 1 exceeds 2147483647.
+        Return CInt(lngReturn + 1)
 
     End Function
 

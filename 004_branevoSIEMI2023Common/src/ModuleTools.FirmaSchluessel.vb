@@ -17,7 +17,7 @@ Partial Public Module ModuleTools
         Dim arrA As String
         Dim arrG() As String
         Dim strT() As String
-        Dim bolTreffer As Integer
+        Dim intTreffer As Integer
 
         GruppenText = ""
         ' Empty criteria give a single empty token that never matches, so with bolOder False no
@@ -27,13 +27,13 @@ Partial Public Module ModuleTools
         ' arrProAddId is read with the same index as arrGruppen.
         For i = LBound(arrGruppen) To UBound(arrGruppen) - 1
             arrA = AddressGroupRetrival(arrGruppen(i).Trim)
-            bolTreffer = 0
+            intTreffer = 0
             If arrA IsNot "" Then
                 strT = Split(arrA, ", ")
                 For j = LBound(arrG) To UBound(arrG)
                     For k = LBound(strT) To UBound(strT)
                         If arrG(j) = strT(k) Then
-                            bolTreffer += 1
+                            intTreffer += 1
                             ' This leaves only the inner loop, so each search token is counted at
                             ' most once even if it occurs twice in the address groups.
                             Exit For
@@ -45,7 +45,7 @@ Partial Public Module ModuleTools
                 ' bolOder, when at least one is. For example, search "T.K" gives tokens '01T' and
                 ' '03K'. Address group "TXK" hits both (2 = UBound + 1) and matches; "TX" hits one
                 ' and matches only with bolOder.
-                If bolTreffer = UBound(arrG) + 1 Or (bolOder And (bolTreffer > 0)) Then
+                If intTreffer = UBound(arrG) + 1 Or (bolOder And (intTreffer > 0)) Then
                     GruppenText = GruppenText & arrProAddId(i) & ","
                 End If
             End If

@@ -171,7 +171,7 @@ Partial Public Module ModuleTools
     Public Function LeistungenCodeOK(ByVal strLeistungenCode As String, ByVal strLeistungenBez As String) As Boolean
         LeistungenCodeOK = True
         Dim sLstSuch As String
-        Dim dblResult As Integer
+        Dim intResult As Integer
         Dim bez As String
 
         Dim blOK As Boolean = False
@@ -179,22 +179,22 @@ Partial Public Module ModuleTools
             ' Only the first six characters count. "123456 - Beratung" searches code 123456. "12 -
             ' X" is not numeric as a whole, so it gives 0 and returns False without a query.
             If IsNumeric(Left(strLeistungenCode, 6)) Then
-                dblResult = Left(strLeistungenCode, 6)
+                intResult = Left(strLeistungenCode, 6)
             Else
-                dblResult = 0
+                intResult = 0
             End If
             bez = ""
         Else
-            dblResult = 0
+            intResult = 0
             bez = strLeistungenBez.Trim
         End If
 
         ' With neither a positive code nor a name, nothing is queried and the result is False.
-        If dblResult > 0 Or bez.Length > 0 Then
+        If intResult > 0 Or bez.Length > 0 Then
             Dim sqlConnection1 As New SqlConnection()
             Dim cmd As New SqlCommand()
 
-            If dblResult > 0 Then
+            If intResult > 0 Then
                 sLstSuch = "SELECT LeistungenId from mLeistungen where FirmaId = @FirmaId "
                 sLstSuch += " AND LeistungenCode = @LeistungenCode "
             Else
@@ -209,8 +209,8 @@ Partial Public Module ModuleTools
                 cmd.Connection = sqlConnection1
                 cmd.CommandText = sLstSuch
                 cmd.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
-                If dblResult > 0 Then
-                    cmd.Parameters.Add("@LeistungenCode", SqlDbType.Int, 4, "LeistungenCode").Value = dblResult
+                If intResult > 0 Then
+                    cmd.Parameters.Add("@LeistungenCode", SqlDbType.Int, 4, "LeistungenCode").Value = intResult
                 Else
                     ' The parameter size is 50, so ADO.NET cuts longer names to 50 characters
                     ' before the exact comparison.

@@ -6,7 +6,7 @@ Partial Public Module ModuleTools
     ''' or unknown code and a NULL value all give 0.
     ''' </summary>
     Function ProjekteLeistungsrabattLesen(ByVal strProjektCode As String) As Double
-        Dim strResult As Double = 0
+        Dim dblResult As Double = 0
         Dim strSQL As String
         Dim Connection As New SqlClient.SqlConnection
         Dim Command As New SqlClient.SqlCommand
@@ -34,7 +34,7 @@ Partial Public Module ModuleTools
                 Dim datareader As SqlClient.SqlDataReader = Command.ExecuteReader
                 While datareader.Read()
                     If Not datareader.IsDBNull(0) Then
-                        strResult = datareader.GetValue(0)
+                        dblResult = datareader.GetValue(0)
                     End If
                 End While
                 datareader.Close()
@@ -48,14 +48,14 @@ Partial Public Module ModuleTools
         Command.Dispose()
         Connection.Close() : Connection.Dispose()
 
-        Return strResult
+        Return dblResult
     End Function
     ''' <summary>
     ''' Looks up RabattRechnungen by id without a gFirma filter. A non-positive id, a missing row or
     ''' NULL gives 0.
     ''' </summary>
     Function ProjekteRabattLesen(ByVal intProId As Integer) As Double
-        Dim strResult As Double = 0
+        Dim dblResult As Double = 0
         Dim strSQL As String
         Dim Connection As New SqlClient.SqlConnection
         Dim Command As New SqlClient.SqlCommand
@@ -79,7 +79,7 @@ Partial Public Module ModuleTools
                 Dim datareader As SqlClient.SqlDataReader = Command.ExecuteReader
                 While datareader.Read()
                     If Not datareader.IsDBNull(0) Then
-                        strResult = datareader.GetValue(0)
+                        dblResult = datareader.GetValue(0)
                     End If
                 End While
                 datareader.Close()
@@ -93,7 +93,7 @@ Partial Public Module ModuleTools
         Command.Dispose()
         Connection.Close() : Connection.Dispose()
 
-        Return strResult
+        Return dblResult
     End Function
     ''' <summary>
     ''' A non-positive id returns True, so an absent project counts as locked. For a positive id, a
@@ -102,7 +102,7 @@ Partial Public Module ModuleTools
     Function ProjektGesperrt(ByVal intProId As Integer) As Boolean
 
         ProjektGesperrt = False
-        Dim strResult As Boolean = "0"
+        Dim bolResult As Boolean = "0"
         Dim strSQL As String
         Dim Connection As New SqlClient.SqlConnection
         Dim Command As New SqlClient.SqlCommand
@@ -127,8 +127,8 @@ Partial Public Module ModuleTools
                 While datareader.Read()
                     If Not datareader.IsDBNull(0) Then
                         ' Gesperrt is read with GetString, so the column must hold text. The
-                        ' string is then converted into the Boolean strResult.
-                        strResult = datareader.GetString(0)
+                        ' string is then converted into the Boolean bolResult.
+                        bolResult = datareader.GetString(0)
                     End If
                 End While
                 datareader.Close()
@@ -143,7 +143,7 @@ Partial Public Module ModuleTools
         Command.Dispose()
         Connection.Close() : Connection.Dispose()
 
-        If strResult = "1" Then
+        If bolResult = "1" Then
             ProjektGesperrt = True
         End If
     End Function
@@ -154,7 +154,7 @@ Partial Public Module ModuleTools
     Function MitarbeiterGesperrt(ByVal intMitId As Integer) As Boolean
 
         MitarbeiterGesperrt = False
-        Dim strResult As Boolean = "0"
+        Dim bolResult As Boolean = "0"
         Dim strSQL As String
         Dim Connection As New SqlClient.SqlConnection
         Dim Command As New SqlClient.SqlCommand
@@ -178,7 +178,7 @@ Partial Public Module ModuleTools
                 Dim datareader As SqlClient.SqlDataReader = Command.ExecuteReader
                 While datareader.Read()
                     If Not datareader.IsDBNull(0) Then
-                        strResult = datareader.GetString(0)
+                        bolResult = datareader.GetString(0)
                     End If
                 End While
                 datareader.Close()
@@ -193,7 +193,7 @@ Partial Public Module ModuleTools
         Command.Dispose()
         Connection.Close() : Connection.Dispose()
 
-        If strResult = "1" Then
+        If bolResult = "1" Then
             MitarbeiterGesperrt = True
         End If
     End Function
@@ -261,7 +261,7 @@ Partial Public Module ModuleTools
     End Function
 
     Function RapporteNrLesen(ByVal strKurzz As String, ByVal strArt1 As Char, ByVal strArt2 As Char) As Integer
-        Dim strRapporteNummer As Integer = 0
+        Dim intRapporteNummer As Integer = 0
         Dim intMitId As Integer = MitarbeiterIdLesen(strKurzz)
         Dim strSQL As String
         Dim Connection As New SqlClient.SqlConnection
@@ -296,7 +296,7 @@ Partial Public Module ModuleTools
                 While datareader.Read()
                     ' The value is assigned to an Integer, so RapporteNummer in the newest row
                     ' must be numeric and not NULL.
-                    strRapporteNummer = datareader.GetValue(0)
+                    intRapporteNummer = datareader.GetValue(0)
                     Exit While
                 End While
                 datareader.Close()
@@ -309,7 +309,7 @@ Partial Public Module ModuleTools
         Command.Dispose()
         Connection.Close()
 
-        RapporteNrLesen = strRapporteNummer
+        RapporteNrLesen = intRapporteNummer
     End Function
     ''' <summary>
     ''' Returns "" for a non-positive id, an unknown report or a NULL FakturenArt.
@@ -351,7 +351,7 @@ Partial Public Module ModuleTools
         RapportFakturenArt = strResult
     End Function
     Function RapportFixSpesen(ByVal intRapId As Integer) As Boolean
-        Dim strResult As Boolean = False
+        Dim bolResult As Boolean = False
         Dim strSQL As String
         Dim Connection As New SqlClient.SqlConnection
         Dim Command As New SqlClient.SqlCommand
@@ -376,7 +376,7 @@ Partial Public Module ModuleTools
                         ' Only the text "1" counts as True. Any other value, NULL or a missing
                         ' report gives False.
                         If datareader.GetString(0) = "1" Then
-                            strResult = True
+                            bolResult = True
                         End If
                     End If
                 End While
@@ -388,13 +388,13 @@ Partial Public Module ModuleTools
         Command.Dispose()
         Connection.Close()
 
-        RapportFixSpesen = strResult
+        RapportFixSpesen = bolResult
     End Function
     ''' <summary>
     ''' Returns 0 for an empty name or when nothing matches. The name is passed untrimmed.
     ''' </summary>
     Function SpracheIdLesen(ByVal strSprache As String) As Integer
-        Dim strResult As Integer = 0
+        Dim intResult As Integer = 0
 
 
         If strSprache.Length > 0 Then
@@ -415,7 +415,7 @@ Partial Public Module ModuleTools
 
                 Dim datareader As SqlClient.SqlDataReader = Command.ExecuteReader
                 While datareader.Read()
-                    strResult = datareader.GetInt32(0)
+                    intResult = datareader.GetInt32(0)
                 End While
 
                 datareader.Close()
@@ -428,7 +428,7 @@ Partial Public Module ModuleTools
 
         End If
 
-        SpracheIdLesen = strResult
+        SpracheIdLesen = intResult
     End Function
     Public Function SpracheLesen(intSpracheId As Integer) As String
         ' "d" is the fallback when no row matches. Because it is not empty, the check below always
@@ -471,7 +471,7 @@ Partial Public Module ModuleTools
     End Function
 
     Function BankIdLesen(ByVal intCode As Integer) As Integer
-        Dim strResult As Integer = 0
+        Dim intResult As Integer = 0
 
 
         If intCode > 0 Then
@@ -493,7 +493,7 @@ Partial Public Module ModuleTools
                 Dim datareader As SqlClient.SqlDataReader = Command.ExecuteReader
                 ' If several banks share a BankCode, the last row read wins.
                 While datareader.Read()
-                    strResult = datareader.GetInt32(0)
+                    intResult = datareader.GetInt32(0)
                 End While
 
                 datareader.Close()
@@ -506,10 +506,10 @@ Partial Public Module ModuleTools
 
         End If
 
-        BankIdLesen = strResult
+        BankIdLesen = intResult
     End Function
     Function BankIdLesenFibu(ByVal strCode As String) As Integer
-        Dim strResult As Integer = 0
+        Dim intResult As Integer = 0
 
 
         ' A whitespace-only code returns 0, but a non-empty code is passed to the query untrimmed.
@@ -533,7 +533,7 @@ Partial Public Module ModuleTools
 
                 Dim datareader As SqlClient.SqlDataReader = Command.ExecuteReader
                 While datareader.Read()
-                    strResult = datareader.GetInt32(0)
+                    intResult = datareader.GetInt32(0)
 
                 End While
 
@@ -547,7 +547,7 @@ Partial Public Module ModuleTools
 
         End If
 
-        BankIdLesenFibu = strResult
+        BankIdLesenFibu = intResult
     End Function
     ''' <summary>
     ''' Unlike BankIdLesenFibu, this lookup is limited to the current firm gFirma.
@@ -723,7 +723,7 @@ Partial Public Module ModuleTools
     ''' ranges below. Returns 0 for a non-positive id.
     ''' </summary>
     Function OffeneStdLesen(ByVal intProjekteId As Integer) As Double
-        Dim strResult As Double = 0
+        Dim dblResult As Double = 0
         If intProjekteId > 0 Then
 
             Dim strSQL As String
@@ -751,7 +751,7 @@ Partial Public Module ModuleTools
                     ' SUM over no rows yields NULL, which leaves the result at 0. GetDouble
                     ' requires the sum to arrive as float.
                     If Not datareader.IsDBNull(0) Then
-                        strResult = datareader.GetDouble(0)
+                        dblResult = datareader.GetDouble(0)
                     End If
                 End While
                 datareader.Close()
@@ -762,10 +762,10 @@ Partial Public Module ModuleTools
             Command.Dispose()
             Connection.Close()
         End If
-        OffeneStdLesen = strResult
+        OffeneStdLesen = dblResult
     End Function
     Function OffeneLeistungenVorhanden(Optional ByVal strProId As String = "0") As Boolean
-        Dim strResult As Boolean = False
+        Dim bolResult As Boolean = False
         Dim strSQL As String
 
         Dim Connection As New SqlClient.SqlConnection
@@ -804,7 +804,7 @@ Partial Public Module ModuleTools
             ' Only existence is tested. HasRows is True once a single matching report exists, and
             ' no row is read.
             If datareader.HasRows Then
-                strResult = True
+                bolResult = True
             End If
             datareader.Close()
         Catch ex As SqlException
@@ -814,6 +814,6 @@ Partial Public Module ModuleTools
         Command.Dispose()
         Connection.Close()
 
-        OffeneLeistungenVorhanden = strResult
+        OffeneLeistungenVorhanden = bolResult
     End Function
 End Module

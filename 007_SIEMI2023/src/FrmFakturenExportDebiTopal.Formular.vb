@@ -142,7 +142,7 @@ Reg_Vorbelegung_FrmFakturenExportFibu_Load_Error:
     End Sub
 
     Private Sub FrmFakturenExportFibu_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        Dim strreg As RegistryKey
+        Dim RegKey As RegistryKey
         Dim strMeldung As String
         Dim strMeldungTitle As String
 
@@ -160,70 +160,70 @@ Reg_Vorbelegung_FrmFakturenExportFibu_Load_Error:
         End If
 
         '** Fensterposition Registry beschreiben **
-        strreg = Registry.CurrentUser.CreateSubKey(gPfadReg + "FakturenExport")
+        RegKey = Registry.CurrentUser.CreateSubKey(gPfadReg + "FakturenExport")
 
         If Me.WindowState = FormWindowState.Maximized Then
-            strreg.SetValue("WindowState", 0)
+            RegKey.SetValue("WindowState", 0)
         Else
             If Me.WindowState = FormWindowState.Minimized Then
-                strreg.SetValue("WindowState", 1)
+                RegKey.SetValue("WindowState", 1)
             Else
                 If Me.WindowState = FormWindowState.Normal Then
-                    strreg.SetValue("WindowState", 2)
-                    strreg.SetValue("Top", Me.Top)
-                    strreg.SetValue("Left", Me.Left)
-                    strreg.SetValue("Width", Me.Width)
-                    strreg.SetValue("Height", Me.Height)
+                    RegKey.SetValue("WindowState", 2)
+                    RegKey.SetValue("Top", Me.Top)
+                    RegKey.SetValue("Left", Me.Left)
+                    RegKey.SetValue("Width", Me.Width)
+                    RegKey.SetValue("Height", Me.Height)
                 End If
             End If
         End If
 
         If Me.TxtFibuKontoDebi.Text.Trim.Length > 0 Then
-            strreg.SetValue("FibuKontoDebi", Me.TxtFibuKontoDebi.Text)
+            RegKey.SetValue("FibuKontoDebi", Me.TxtFibuKontoDebi.Text)
         End If
 
         If Me.TxtFibuKontoDiff.Text.Trim.Length > 0 Then
-            strreg.SetValue("FibuKontoDiff", Me.TxtFibuKontoDiff.Text)
+            RegKey.SetValue("FibuKontoDiff", Me.TxtFibuKontoDiff.Text)
         End If
 
         If Me.TxtZahlBed.Text.Trim.Length > 0 Then
             ' Registry value names are case-insensitive, so this is the same value Load reads as
             ' "ZahlungsBedingung".
-            strreg.SetValue("Zahlungsbedingung", Me.TxtZahlBed.Text)
+            RegKey.SetValue("Zahlungsbedingung", Me.TxtZahlBed.Text)
         End If
 
         If Me.CBSaldosatz.Checked = True Then
-            strreg.SetValue("Saldosatz", True)
+            RegKey.SetValue("Saldosatz", True)
         Else
-            strreg.SetValue("Saldosatz", False)
+            RegKey.SetValue("Saldosatz", False)
         End If
 
         If Me.TxtId.Text.Trim.Length > 0 Then
-            strreg.SetValue("Server", Me.TxtId.Text)
+            RegKey.SetValue("Server", Me.TxtId.Text)
         Else
-            strreg.SetValue("Server", "")
+            RegKey.SetValue("Server", "")
         End If
 
         If Me.TxtUser.Text.Trim.Length > 0 Then
-            strreg.SetValue("User", Me.TxtUser.Text)
+            RegKey.SetValue("User", Me.TxtUser.Text)
         Else
-            strreg.SetValue("User", "")
+            RegKey.SetValue("User", "")
         End If
 
         If Me.TxTGJ.Text.Trim.Length > 0 Then
-            strreg.SetValue("GJ", Me.TxTGJ.Text)
+            RegKey.SetValue("GJ", Me.TxTGJ.Text)
         Else
-            strreg.SetValue("GJ", "")
+            RegKey.SetValue("GJ", "")
         End If
 
         If Me.CbSSL.Checked = True Then
-            strreg.SetValue("SSL", 1)
+            RegKey.SetValue("SSL", 1)
         Else
-            strreg.SetValue("SSL", 0)
+            RegKey.SetValue("SSL", 0)
         End If
         ' Written unconditionally, unlike the account and payment fields.
-        strreg.SetValue("SSL_Cert", Me.TxtCertificate.Text)
-        strreg.Close()
+        RegKey.SetValue("SSL_Cert", Me.TxtCertificate.Text)
+        RegKey.Close()
     End Sub
 
     Private Sub BtnClose_Click(sender As Object, e As EventArgs) Handles BtnClose.Click

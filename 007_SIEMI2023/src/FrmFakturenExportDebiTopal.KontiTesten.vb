@@ -369,7 +369,7 @@ Partial Public Class FrmFakturenExportDebiTopal
         Dim strMessage As String
         Dim intYesNo As MsgBoxResult
         Dim intKundenId As Integer
-        Dim intRegelAusfuehren As Boolean
+        Dim bolRegelAusfuehren As Boolean
         Dim strPKNummer As String
 
         bolContinue = True
@@ -520,7 +520,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                     ' decides how later rows are handled.
                     If intKundenId = 0 Then
                         If bolContinue Then
-                            If intRegelAusfuehren Or Not alleAuf Then
+                            If bolRegelAusfuehren Or Not alleAuf Then
                                 ' A positive result from TopalDebitorErstellen counts as success.
                                 ' Anything else stops further creation for this row.
                                 If TopalDebitorErstellen(intProjekteId, strFibuKontoDebi) > 0 Then
@@ -537,10 +537,10 @@ Partial Public Class FrmFakturenExportDebiTopal
                                         ' set again afterwards.
                                         Cursor.Current = Cursors.AppStarting
                                         If intYesNo = MsgBoxResult.Yes Then
-                                            intRegelAusfuehren = True
+                                            bolRegelAusfuehren = True
                                             alleAuf = True
                                         Else
-                                            intRegelAusfuehren = False
+                                            bolRegelAusfuehren = False
                                             alleAuf = True
                                         End If
                                     End If
@@ -565,7 +565,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                                     ' Once the user has agreed to create debtors for all projects,
                                     ' further missing debtors are created without asking per
                                     ' project.
-                                    If Not intRegelAusfuehren Then
+                                    If Not bolRegelAusfuehren Then
                                         strMessage = "Wollen Sie einen Debitor für " & gProjektBezeichnungEZ & " " & strProjektBez & " in Topal erstellen?"
                                         ' Yes creates the debtor, No skips it silently, and Cancel
                                         ' logs the abort for this row.
@@ -578,7 +578,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                                                     intYesNo = MsgBox(strMessage, vbYesNo)
                                                     Cursor.Current = Cursors.AppStarting
                                                     If intYesNo = MsgBoxResult.Yes Then
-                                                        intRegelAusfuehren = True
+                                                        bolRegelAusfuehren = True
                                                         alleAuf = True
                                                     Else
                                                         alleAuf = True
@@ -599,7 +599,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                                                 intYesNo = MsgBox(strMessage, vbYesNo)
                                                 Cursor.Current = Cursors.AppStarting
                                                 If intYesNo = MsgBoxResult.Yes Then
-                                                    intRegelAusfuehren = True
+                                                    bolRegelAusfuehren = True
                                                     alleAuf = True
                                                 Else
                                                     alleAuf = True
