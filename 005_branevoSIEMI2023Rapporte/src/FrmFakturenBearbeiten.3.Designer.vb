@@ -1,4 +1,0 @@
-Partial Class FrmFakturenBearbeiten
-    Inherits System.Windows.Forms.Form
-
-End Class

@@ -1,4 +1,0 @@
-Partial Class FrmFakturenFakturieren
-    Inherits System.Windows.Forms.Form
-
-End Class
