@@ -53,8 +53,8 @@ funcEnd:
         ' The colour array is in A, R, G, B order, with alpha first.
         Me.BackColor = Color.FromArgb(myArrColorBackColor(0), myArrColorBackColor(1), myArrColorBackColor(2), myArrColorBackColor(3))
 
-        UneFakNrKreisVon.Text = CInt(intFakNrVon)
-        UneFakNrKreisBis.Text = CInt(intFakNrBis)
+        UneFakNrKreisVon.Text = intFakNrVon
+        UneFakNrKreisBis.Text = intFakNrBis
 
         LblBemerkungen.Text = ""
         LblBemerkungen.Visible = False
@@ -87,8 +87,8 @@ funcEnd:
         PopulateWaehrung()
         PopulateProjekte()
 
-        UneFakNrKreisVon.Text = CInt(intFakNrVon)
-        UneFakNrKreisBis.Text = CInt(intFakNrBis)
+        UneFakNrKreisVon.Text = intFakNrVon
+        UneFakNrKreisBis.Text = intFakNrBis
 
         LblProCode.Text = gProjektBezeichnungEZ
         LblProNummer.Text = gProjektBezeichnungEW & "-Nr."

@@ -77,7 +77,7 @@ Public Class FrmFakturenZahlungenBearbeiten
             ' The bank code is read from the first three characters of the entry text, which
             ' PopulateBanken builds as code, number and name. A code has to fit in those three
             ' characters to be found again.
-            intGeldKonto = BankIdLesen(FncInteger(Mid(CStr(CmbBanken.Text), 1, 3)))
+            intGeldKonto = BankIdLesen(FncInteger(Mid(CmbBanken.Text, 1, 3)))
         End If
 
         ' Item 0 of CmbWaehrung is always gLeitWaehrung (see PopulateWaehrung), so index 0, no
@@ -183,7 +183,7 @@ Public Class FrmFakturenZahlungenBearbeiten
                     myCommand.Connection = myConnection
                     myCommand.CommandText = strSQL
                     myCommand.Parameters.Add("@FakturenDatum", SqlDbType.DateTime, 8, "FakturenDatum").Value = dtFakDatum
-                    myCommand.Parameters.Add("@FakturenText", SqlDbType.VarChar, 50, "FakturenText").Value = FncText(CStr(TxtBezeichnung.Text.Trim))
+                    myCommand.Parameters.Add("@FakturenText", SqlDbType.VarChar, 50, "FakturenText").Value = FncText(TxtBezeichnung.Text.Trim)
                     myCommand.Parameters.Add("@FakturenBetrag", SqlDbType.Float, 8, "FakturenBetrag").Value = dblFakturenBetrag
                     myCommand.Parameters.Add("@FakturenBetragFW", SqlDbType.Float, 8, "FakturenBetragFW").Value = dblFakturenBetragFW
                     myCommand.Parameters.Add("@WaehrungId", SqlDbType.Int, 4, "WaehrungId").Value = intWaehrung
@@ -264,7 +264,7 @@ Public Class FrmFakturenZahlungenBearbeiten
                     myCommand.Parameters.Add("@FakturenArt", SqlDbType.VarChar, 1, "FakturenArt").Value = strArt
                     myCommand.Parameters.Add("@Updatedby", SqlDbType.Int, 4, "UpdatedBy").Value = gUserId
                     myCommand.Parameters.Add("@UpdatedDate", SqlDbType.DateTime, 8, "UpdatedDate").Value = strDate
-                    myCommand.Parameters.Add("@FakturenText", SqlDbType.VarChar, 50, "FakturenText").Value = FncText(CStr(TxtBezeichnung.Text.Trim))
+                    myCommand.Parameters.Add("@FakturenText", SqlDbType.VarChar, 50, "FakturenText").Value = FncText(TxtBezeichnung.Text.Trim)
                     myCommand.Parameters.Add("@Kommentar", SqlDbType.VarChar, 255, "Kommentar").Value = TxtKommentar.Text.Trim
                     myCommand.Parameters.Add("@BankId", SqlDbType.Int, 4, "BankId").Value = intGeldKonto
                     myCommand.ExecuteNonQuery()

@@ -392,7 +392,7 @@ Partial Public Class FrmRapportePendenzenListe
         Dim myConnection As New SqlConnection(myConnectionString)
         Try
             myConnection.Open()
-            For Each strId As String In CStr(strIds).Split(","c)
+            For Each strId As String In strIds.Split(","c)
                 Dim myCommand As New SqlCommand("INSERT INTO mPendenzenListe (" & strSpalten & ") SELECT " & strSpalten & " FROM mPendenzenListe WHERE PendenzenListeId = @PendenzenListeId", myConnection)
                 myCommand.Parameters.Add("@PendenzenListeId", SqlDbType.Int, 4, "PendenzenListeId").Value = CInt(strId)
                 myCommand.ExecuteNonQuery()

@@ -340,7 +340,7 @@ Partial Public Class FrmRapporteUebersicht
                 ' The hours bar compares open hours from the second query with the hours budget.
                 ' 30 open hours against a budget of 120 give 25%.
                 dblBudgetLeistungProzent = System.Math.Round((100 / dblBudgetStdInfo) * dblStundenoffen)
-                LbBudgetStdProzent.Text = FncSetFormatControl(CDbl(dblBudgetLeistungProzent)) & "%"
+                LbBudgetStdProzent.Text = FncSetFormatControl(dblBudgetLeistungProzent) & "%"
                 PbBudgetStd.Visible = True
                 LblBudgetStd.Visible = True
                 LbBudgetStdProzent.Visible = True
@@ -369,7 +369,7 @@ Partial Public Class FrmRapporteUebersicht
                 ' The credit-limit bar uses the same sum as the open amount, in which
                 ' AkontoFakturen are already deducted.
                 dblBudgetOffeneProzent = System.Math.Round((100 / dblLimiteInfo) * (dblStdFranken + dblPauschFranken + dblSpesen + dblSpesenpauschale + dblZuschlaegeFranken - dblAbzuegeFranken))
-                LbLimProzent.Text = FncSetFormatControl(CDbl(dblBudgetOffeneProzent)) & "%"
+                LbLimProzent.Text = FncSetFormatControl(dblBudgetOffeneProzent) & "%"
                 PbLimite.Visible = True
                 LblLim.Visible = True
                 LbLimProzent.Visible = True

@@ -86,9 +86,6 @@ Partial Public Class FrmRapporteUebersicht
             Rabatt = CDbl(UneRabatt.Value)
             dblAnsatzBetrag = CDbl(UneAnsatzBetrag.Value)
             AnzahlFW = CDbl(UneAnzahlFW.Value)
-            Anzahl = CDbl(Anzahl)
-            ProAnzahl = CDbl(ProAnzahl)
-            Rabatt = CDbl(Rabatt)
             ' A blank currency is stored as the lead currency gLeitWaehrung.
             If CmbWaehrung.Text.Trim.Length = 0 Then
                 intWaehrungsId = WaehrungIdLesen(gLeitWaehrung)

@@ -266,7 +266,7 @@ Partial Public Class FrmRapporteUebersicht
     Private Sub UneAnzahl_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles UneAnzahl.KeyDown
         ' Ctrl+W restores the last quantity and selects it.
         If e.KeyCode = Keys.W AndAlso e.Control = True Then
-            UneAnzahl.Value = CDbl(dblAnzahlLast)
+            UneAnzahl.Value = dblAnzahlLast
             UneAnzahl.Editor.SelectionStart = 0
             UneAnzahl.Editor.SelectionLength = 14
         End If
