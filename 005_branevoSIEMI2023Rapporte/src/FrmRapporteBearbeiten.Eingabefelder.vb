@@ -59,13 +59,13 @@ Partial Public Class FrmRapporteBearbeiten
 		End Try
 	End Sub
 	Private Sub UneAnzahl_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles UneAnzahl.KeyDown
-		' KeyCode 87 is Keys.W. Ctrl+W puts strAnzahlLast back into the field.
-		If e.KeyCode = 87 AndAlso e.Control Then
+		' Ctrl+W puts strAnzahlLast back into the field.
+		If e.KeyCode = Keys.W AndAlso e.Control Then
 			UneAnzahl.text = strAnzahlLast
 		End If
 	End Sub
 	Private Sub CmbLeistungsCode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CmbLeistungsCode.KeyDown
-		If e.KeyCode = 87 AndAlso e.Control Then
+		If e.KeyCode = Keys.W AndAlso e.Control Then
 			CmbLeistungsCode.text = strLeistungLast
 		End If
 	End Sub
@@ -166,12 +166,12 @@ Partial Public Class FrmRapporteBearbeiten
 	Private Sub DtpRapDat_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DtpRapDat.KeyUp
 		' The date text is laid out as day at 0-1, month at 3-4 and year at 6-9. The left arrow at
 		' the start wraps to the year, and the right arrow at the end wraps to the day.
-		If e.KeyCode = 37 Then '<-
+		If e.KeyCode = Keys.Left Then '<-
 			If DtpRapDat.SelectionStart=0 Then
 				DtpRapDat.SelectionStart = 6
 				DtpRapDat.SelectionLength = 10
 			End If
-		ElseIf e.KeyCode = 39 Then '->
+		ElseIf e.KeyCode = Keys.Right Then '->
 			If DtpRapDat.SelectionStart=10 Then
 				DtpRapDat.SelectionStart = 0
 				DtpRapDat.SelectionLength = 2
