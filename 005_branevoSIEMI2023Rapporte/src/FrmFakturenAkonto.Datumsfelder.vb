@@ -45,12 +45,12 @@ Partial Public Class FrmFakturenAkonto
         ' UneFakNr must hold a number here, because CInt throws on empty text.
         gFakturenNummer = CInt(UneFakNr.Text) - 1
 
-        Dim FrmApfel As New FrmFakturenBearbeiten
+        Dim frmBearbeiten As New FrmFakturenBearbeiten
 
         ' The new form must share this form's MDI parent before Show so that it opens inside the
         ' same container window.
-        FrmApfel.MdiParent = Me.MdiParent
-        FrmApfel.Show()
+        frmBearbeiten.MdiParent = Me.MdiParent
+        frmBearbeiten.Show()
         ' Only NotImplementedException is caught and shown as information; any other exception
         ' from the arrangement call propagates.
         Try

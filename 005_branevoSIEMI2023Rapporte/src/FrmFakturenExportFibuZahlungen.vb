@@ -469,7 +469,7 @@ L0:     intLeft = 0
         Dim strDatum As String = CStr([DateTime].Now)
         Dim dblMWST As Double
         Dim strMWSTExportCode As String
-        Dim intMWSTSatz As Double
+        Dim dblMWSTSatz As Double
 
         'Einlesen Benutzer für die Tranfers
         If Me.CbSaldosatz.Checked = True Then
@@ -884,22 +884,22 @@ L0:     intLeft = 0
                                                     ' zero, code 0 with rate 0 is used.
                                                     If Math.Abs(dblBeitragO100) > 0.0 Then
                                                         strMWSTExportCode = LesenMWSTExportCode(dtmRezDatum, CStr(2))
-                                                        intMWSTSatz = LesenMWSTSatz(2, dtmRezDatum)
+                                                        dblMWSTSatz = LesenMWSTSatz(2, dtmRezDatum)
                                                     ElseIf Math.Abs(dblBeitragO80) > 0.0 Then
                                                         strMWSTExportCode = LesenMWSTExportCode(dtmRezDatum, CStr(3))
-                                                        intMWSTSatz = LesenMWSTSatz(3, dtmRezDatum)
+                                                        dblMWSTSatz = LesenMWSTSatz(3, dtmRezDatum)
                                                     ElseIf Math.Abs(dblBeitragI100) > 0.0 Then
                                                         strMWSTExportCode = LesenMWSTExportCode(dtmRezDatum, CStr(6))
-                                                        intMWSTSatz = LesenMWSTSatz(6, dtmRezDatum)
+                                                        dblMWSTSatz = LesenMWSTSatz(6, dtmRezDatum)
                                                     ElseIf Math.Abs(dblBeitragI80) > 0.0 Then
                                                         strMWSTExportCode = LesenMWSTExportCode(dtmRezDatum, CStr(7))
-                                                        intMWSTSatz = LesenMWSTSatz(7, dtmRezDatum)
+                                                        dblMWSTSatz = LesenMWSTSatz(7, dtmRezDatum)
                                                     ElseIf Math.Abs(dblBeitragIB) > 0.0 Then
                                                         strMWSTExportCode = LesenMWSTExportCode(dtmRezDatum, CStr(9))
-                                                        intMWSTSatz = LesenMWSTSatz(9, dtmRezDatum)
+                                                        dblMWSTSatz = LesenMWSTSatz(9, dtmRezDatum)
                                                     Else
                                                         strMWSTExportCode = LesenMWSTExportCode(dtmRezDatum, CStr(0))
-                                                        intMWSTSatz = 0.0
+                                                        dblMWSTSatz = 0.0
                                                     End If
                                                     SteuerObj = CType(MandObj.NeuSteuer, OSteuer)
                                                     intRc = SteuerObj.Lesen(strMWSTExportCode)
@@ -917,8 +917,8 @@ L0:     intLeft = 0
                                                     ' 7.70; if dblMWST is 7.60, the difference 0.10
                                                     ' exceeds 0.04 and a warning is logged. The booking
                                                     ' still goes ahead.
-                                                    If Math.Abs(dblBuchungsbetrag / (100 + intMWSTSatz) * intMWSTSatz - dblMWST) > 0.04 Then
-                                                        RichTextBox1.Text &= "...MWST für Abzug " & CStr(intFak) & " nicht korrekt (" & CStr(dblBuchungsbetrag / (100 + intMWSTSatz) * intMWSTSatz - dblMWST) & "), bitte in Fibu korrigieren! (ev. mehrere MWST-Sätze auf der Rechnung)" & vbLf
+                                                    If Math.Abs(dblBuchungsbetrag / (100 + dblMWSTSatz) * dblMWSTSatz - dblMWST) > 0.04 Then
+                                                        RichTextBox1.Text &= "...MWST für Abzug " & CStr(intFak) & " nicht korrekt (" & CStr(dblBuchungsbetrag / (100 + dblMWSTSatz) * dblMWSTSatz - dblMWST) & "), bitte in Fibu korrigieren! (ev. mehrere MWST-Sätze auf der Rechnung)" & vbLf
                                                     End If
                                                     'Buchung von Abzug und MWST
                                                     BelegObj = CType(MandObj.NeuBeleg, OBeleg)
@@ -1008,22 +1008,22 @@ L0:     intLeft = 0
                                                 dblMWST = Math.Round(dblMWST * 20) / 20
                                                 If Math.Abs(dblBeitragO100) > 0.0 Then
                                                     strMWSTExportCode = LesenMWSTExportCode(dtmRezDatum, CStr(2))
-                                                    intMWSTSatz = LesenMWSTSatz(2, dtmRezDatum)
+                                                    dblMWSTSatz = LesenMWSTSatz(2, dtmRezDatum)
                                                 ElseIf Math.Abs(dblBeitragO80) > 0.0 Then
                                                     strMWSTExportCode = LesenMWSTExportCode(dtmRezDatum, CStr(3))
-                                                    intMWSTSatz = LesenMWSTSatz(3, dtmRezDatum)
+                                                    dblMWSTSatz = LesenMWSTSatz(3, dtmRezDatum)
                                                 ElseIf Math.Abs(dblBeitragI100) > 0.0 Then
                                                     strMWSTExportCode = LesenMWSTExportCode(dtmRezDatum, CStr(6))
-                                                    intMWSTSatz = LesenMWSTSatz(6, dtmRezDatum)
+                                                    dblMWSTSatz = LesenMWSTSatz(6, dtmRezDatum)
                                                 ElseIf Math.Abs(dblBeitragI80) > 0.0 Then
                                                     strMWSTExportCode = LesenMWSTExportCode(dtmRezDatum, CStr(7))
-                                                    intMWSTSatz = LesenMWSTSatz(7, dtmRezDatum)
+                                                    dblMWSTSatz = LesenMWSTSatz(7, dtmRezDatum)
                                                 ElseIf Math.Abs(dblBeitragIB) > 0.0 Then
                                                     strMWSTExportCode = LesenMWSTExportCode(dtmRezDatum, CStr(9))
-                                                    intMWSTSatz = LesenMWSTSatz(9, dtmRezDatum)
+                                                    dblMWSTSatz = LesenMWSTSatz(9, dtmRezDatum)
                                                 Else
                                                     strMWSTExportCode = LesenMWSTExportCode(dtmRezDatum, CStr(0))
-                                                    intMWSTSatz = 0.0
+                                                    dblMWSTSatz = 0.0
                                                 End If
                                                 SteuerObj = CType(MandObj.NeuSteuer, OSteuer)
                                                 intRc = SteuerObj.Lesen(strMWSTExportCode)
@@ -1036,8 +1036,8 @@ L0:     intLeft = 0
                                                 dblMWST = Math.Round(dblMWST, 2)
                                                 dblMWST = Math.Abs(dblMWST)
 
-                                                If Math.Abs(dblBuchungsbetrag / (100 + intMWSTSatz) * intMWSTSatz - dblMWST) > 0.04 Then
-                                                    RichTextBox1.Text &= "...MWST für Abzug " & CStr(intFak) & " nicht korrekt (" & CStr(dblBuchungsbetrag / (100 + intMWSTSatz) * intMWSTSatz - dblMWST) & "), bitte in Fibu korrigieren! (ev. mehrere MWST-Sätze auf der Rechnung)" & vbLf
+                                                If Math.Abs(dblBuchungsbetrag / (100 + dblMWSTSatz) * dblMWSTSatz - dblMWST) > 0.04 Then
+                                                    RichTextBox1.Text &= "...MWST für Abzug " & CStr(intFak) & " nicht korrekt (" & CStr(dblBuchungsbetrag / (100 + dblMWSTSatz) * dblMWSTSatz - dblMWST) & "), bitte in Fibu korrigieren! (ev. mehrere MWST-Sätze auf der Rechnung)" & vbLf
                                                 End If
                                                 'Buchung Zahlung und MWST
                                                 BelegObj = CType(MandObj.NeuBeleg, OBeleg)

@@ -397,7 +397,7 @@ Weiter:
     ''' project. With no such report, the date stays as it was. A null date gives today.
     ''' </summary>
     Public Sub ErsteLeistungProjektLesen()
-        Dim strDatum As Date
+        Dim datDatum As Date
 
         intProjekteId = ProjekteIdLesen(CmbVonPro.Text, False)
 
@@ -423,8 +423,8 @@ Weiter:
                 If mySqlDataReader.IsDBNull(0) Then
                     DtpVonDat.Value = Date.Today
                 Else
-                    strDatum = mySqlDataReader.GetDateTime(0)
-                    DtpVonDat.Value = strDatum
+                    datDatum = mySqlDataReader.GetDateTime(0)
+                    DtpVonDat.Value = datDatum
                 End If
 
             Loop

@@ -358,7 +358,7 @@ L0:
         Dim strZeile As String
         Dim strPath As String
 
-        Dim strBookingDate As Date
+        Dim datBookingDate As Date
         Dim strValueDate As String
         Dim strDomain As String = ""
         Dim strFamily As String = ""
@@ -607,15 +607,15 @@ L0:
                         ' An unreadable value date books the payment with 01.01.1900 instead of
                         ' failing.
                         If Not IsDate(strValueDate) Then
-                            strBookingDate = CDate("01.01.1900")
+                            datBookingDate = CDate("01.01.1900")
                         Else
-                            strBookingDate = CDate(strValueDate)
+                            datBookingDate = CDate(strValueDate)
                         End If
 
-                        strTransferDatum = DatumString(strBookingDate)
+                        strTransferDatum = DatumString(datBookingDate)
                         ' The date is kept as text and converted back for each parameter, so both
                         ' conversions use the same current culture.
-                        strCornerDatum = strBookingDate
+                        strCornerDatum = datBookingDate
                         ' The payment-slip reference is read by position. Characters 21 to 26 give
                         ' the project id for the check below, and characters 13 to 20 give the
                         ' invoice number; later characters are not read. Example:

@@ -250,8 +250,8 @@ Public Class FrmRapStdAnp
         Dim MitDReader As SqlClient.SqlDataReader
         Dim ProDReader As SqlClient.SqlDataReader
         Dim LstDReader As SqlClient.SqlDataReader
-        Dim strBisLst As Integer
-        Dim strVonLst As Integer
+        Dim intBisLst As Integer
+        Dim intVonLst As Integer
         Dim ex As SqlClient.SqlException
         Dim dr4 As SqlClient.SqlDataReader
         Dim strAktive() As Integer
@@ -353,20 +353,20 @@ Public Class FrmRapStdAnp
             If CmbVonLst.SelectedIndex >= 0 Then
                 ' The characters before the " - " separator of the list text are converted to
                 ' the code. An entry without a code starts with "000000" and gives 0.
-                strVonLst = Strings.Left(CmbVonLst.Text, InStr(CmbVonLst.Text, " - ") - 1)
+                intVonLst = Strings.Left(CmbVonLst.Text, InStr(CmbVonLst.Text, " - ") - 1)
             Else
-                strVonLst = 0
+                intVonLst = 0
             End If
             If CmbBisLst.SelectedIndex >= 0 Then
-                strBisLst = Strings.Left(CmbBisLst.Text, InStr(CmbBisLst.Text, " - ") - 1)
+                intBisLst = Strings.Left(CmbBisLst.Text, InStr(CmbBisLst.Text, " - ") - 1)
             Else
-                strBisLst = 0
+                intBisLst = 0
             End If
 
             message = "SELECT LeistungenId FROM mLeistungen "
             ' The bounds are swapped when "von" is above "bis", so the order of the picks does not
             ' matter. Equal codes take the Else branch and match that single code.
-            If strVonLst < strBisLst Then
+            If intVonLst < intBisLst Then
                 message += " WHERE LeistungenCode >= @vonLst AND "
                 message += " LeistungenCode <= @bisLst "
             Else
@@ -377,8 +377,8 @@ Public Class FrmRapStdAnp
                 ConvCmd.CommandText = message
                 ConvCmd.Connection = ConnectionMIT
                 ConvCmd.CommandType = CommandType.Text
-                ConvCmd.Parameters.Add("@vonLst", SqlDbType.Int, 4, "LeistungenCode").Value = strVonLst
-                ConvCmd.Parameters.Add("@bisLst", SqlDbType.Int, 4, "LeistungenCode").Value = strBisLst
+                ConvCmd.Parameters.Add("@vonLst", SqlDbType.Int, 4, "LeistungenCode").Value = intVonLst
+                ConvCmd.Parameters.Add("@bisLst", SqlDbType.Int, 4, "LeistungenCode").Value = intBisLst
                 LstDReader = ConvCmd.ExecuteReader
                 strLeistungenId = ""
                 While LstDReader.Read

@@ -161,7 +161,7 @@ FehlerLabel:
             PopulateLeistungen()
             If CmbLeistungsCode.Items.Count > 0 Then
                 CmbLeistungsCode.Text = strLeistungLast
-                CmbAnsatzNr.Text = strStdAnsatzNrLast
+                CmbAnsatzNr.Text = intStdAnsatzNrLast
                 UneAnsatzBetrag.Value = dblStdAnsatzLast
             End If
 
@@ -402,7 +402,7 @@ FehlerLabel:
                     CmbAnsatzNr.Text = dtrRappDaten.GetInt32(1)
                 End If
 
-                strStdAnsatzNrLast = CmbAnsatzNr.Text
+                intStdAnsatzNrLast = CmbAnsatzNr.Text
 
                 If dtrRappDaten.IsDBNull(2) Then
                     TxtRapJahr.Text = ""

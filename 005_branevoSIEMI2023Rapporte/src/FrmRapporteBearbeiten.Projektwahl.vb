@@ -11,12 +11,12 @@ Partial Public Class FrmRapporteBearbeiten
     Private Sub SetProjekteCodeItem()
         If (Not IsNothing(CmbProjekteNummer.SelectedItem)) Then
             If (IsNumeric(CmbProjekteNummer.SelectedItem.DataValue)) Then
-                Dim strCode As Integer = CInt(CmbProjekteNummer.SelectedItem.DataValue)
+                Dim intCode As Integer = CInt(CmbProjekteNummer.SelectedItem.DataValue)
                 Dim intI As Integer = 0
                 ' Precondition: the code list must hold an item whose value equals the selected
                 ' number. The loop has no upper bound, so a missing value runs past the last item
                 ' and throws.
-                While (CmbProjekteCode.Items(intI).DataValue <> strCode)
+                While (CmbProjekteCode.Items(intI).DataValue <> intCode)
                     intI += 1
                 End While
                 CmbProjekteCode.SelectedItem = CmbProjekteCode.Items(intI)
@@ -116,11 +116,11 @@ Partial Public Class FrmRapporteBearbeiten
     Private Sub SetProjekteNummerItem()
         If ((Not (IsNothing(CmbProjekteCode.SelectedItem)))) Then
             If (IsNumeric(CmbProjekteCode.SelectedItem.DataValue)) Then
-                Dim strNummer As Integer = CInt(CmbProjekteCode.SelectedItem.DataValue)
+                Dim intNummer As Integer = CInt(CmbProjekteCode.SelectedItem.DataValue)
                 Dim intI As Integer = 0
                 ' Precondition: the number list must hold an item whose value equals the selected
                 ' code's value. The loop has no upper bound, so a missing value throws.
-                While (CmbProjekteNummer.Items(intI).DataValue <> strNummer)
+                While (CmbProjekteNummer.Items(intI).DataValue <> intNummer)
                     intI = intI + 1
                 End While
                 CmbProjekteNummer.SelectedItem = CmbProjekteNummer.Items(intI)

@@ -37,7 +37,7 @@ Partial Public Class FrmRapporteBearbeiten
     ''' <summary>
     ''' Holds an Integer, not a String.
     ''' </summary>
-    Dim strStdAnsatzNrLast As Integer
+    Dim intStdAnsatzNrLast As Integer
     Dim bolChange As Boolean
 
     Dim intLastField As Integer = 0

@@ -333,7 +333,7 @@ Partial Public Class FrmRapportePendenzenListe
 
         If intAnzahl > 0 Then
             Dim strFrageText As String
-            Dim intIndexText As String = ""
+            Dim strIndexText As String = ""
             Dim intAnzahlSelected As Integer
 
             intAnzahlSelected = Me.DataGridPendenzenAbt.Selected.Rows.Count
@@ -344,13 +344,13 @@ Partial Public Class FrmRapportePendenzenListe
                         ' Collects column 0 of every selected row as a comma list, e.g.
                         ' "12,15,20,". The trailing comma is cut off afterwards to give
                         ' "12,15,20".
-                        intIndexText = intIndexText & CInt(Me.DataGridPendenzenAbt.DisplayLayout.Rows(ptVerarbeitung).Cells(0).Value) & ","
+                        strIndexText = strIndexText & CInt(Me.DataGridPendenzenAbt.DisplayLayout.Rows(ptVerarbeitung).Cells(0).Value) & ","
                     End If
                 Next
-                If intIndexText.Trim.Length > 0 Then
+                If strIndexText.Trim.Length > 0 Then
                     ' Trim.Length is used as the length, which works here because the list
                     ' contains no spaces.
-                    intIndexText = Mid(intIndexText, 1, intIndexText.Trim.Length - 1)
+                    strIndexText = Mid(strIndexText, 1, strIndexText.Trim.Length - 1)
                 End If
             Else
                 If DataGridPendenzenAbt.Selected.Rows.Count > 0 Then
@@ -362,15 +362,15 @@ Partial Public Class FrmRapportePendenzenListe
                 ' With a single selection, the active row is used. Row 0 is used when no row is
                 ' active.
                 intPendenzenListeId = DataGridPendenzenAbt.DisplayLayout.Rows(intActiveRow).Cells(0).Value
-                intIndexText = intPendenzenListeId
+                strIndexText = intPendenzenListeId
             End If
             'frage wegen löschen
             If intAnzahlSelected > 1 Then
-                strFrageText = "Wollen Sie die Pendenzen mit den IDs ' " & intIndexText
+                strFrageText = "Wollen Sie die Pendenzen mit den IDs ' " & strIndexText
                 strFrageText = strFrageText & " ' löschen?"
             Else
                 ' The single-row prompt also shows column 1 of the row next to the ID.
-                strFrageText = "Wollen Sie die Pendenz mit der ID/PendenzArt ' " & intIndexText
+                strFrageText = "Wollen Sie die Pendenz mit der ID/PendenzArt ' " & strIndexText
                 strFrageText = strFrageText & " / " & DataGridPendenzenAbt.DisplayLayout.Rows(intActiveRow).Cells(1).Value
                 strFrageText = strFrageText & " ' löschen?"
             End If
@@ -387,7 +387,7 @@ Partial Public Class FrmRapportePendenzenListe
                 myConnection.Open()
                 ' Deleting only sets Status to '1'. The rows stay in mPendenzenListe, and every ID
                 ' in the comma list is affected at once.
-                SqlString = "Update mPendenzenListe Set Status='1' Where PendenzenListeId in (" & intIndexText & ")"
+                SqlString = "Update mPendenzenListe Set Status='1' Where PendenzenListeId in (" & strIndexText & ")"
 
                 Try
                     myCommand.Connection = myConnection

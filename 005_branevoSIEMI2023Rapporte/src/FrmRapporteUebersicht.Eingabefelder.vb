@@ -58,16 +58,16 @@ Partial Public Class FrmRapporteUebersicht
                 ' Only touched while the foreign-currency amount is shown. Codes 400000 to 699999
                 ' allow a foreign amount and currency, e.g. 450000 on, 700000 off.
                 If UneAnzahlFW.Visible Then
-                    Dim strLstCode As Integer
+                    Dim intLstCode As Integer
                     ' Text of six characters or less gives 0 here, which switches foreign currency
                     ' off.
                     If CmbLeistungsCode.Text.Trim.Length > 6 Then
-                        strLstCode = CInt(Strings.Left(CmbLeistungsCode.Text, 6))
+                        intLstCode = CInt(Strings.Left(CmbLeistungsCode.Text, 6))
                     Else
-                        strLstCode = 0
+                        intLstCode = 0
                     End If
                     'Fremdwährung
-                    If strLstCode >= 400000 And strLstCode < 700000 Then
+                    If intLstCode >= 400000 And intLstCode < 700000 Then
                         UneAnzahlFW.Enabled = True
                         CmbWaehrung.Enabled = True
                     Else
