@@ -50,7 +50,7 @@ Partial Public Class FrmAdressen
 
         ' Below a form width of 1050 the check editor shrinks to 100 px, leaving room for the
         ' other controls.
-        If CInt(Me.Width) < 1050 Then
+        If Me.Width < 1050 Then
             Me.CboUAdressen.Width = 100
         Else
             Me.CboUAdressen.Width = 200
@@ -96,7 +96,7 @@ Partial Public Class FrmAdressen
 
         ' *** LV1 + ExpTree1
         ' ########################################################################
-        If CInt(Me.Panel1.Width - Me.UltraPanelPreiview.Width - intExpTree - 20) < 100 Then
+        If Me.Panel1.Width - Me.UltraPanelPreiview.Width - intExpTree - 20 < 100 Then
             Me.Lv1.Width = 100
             Me.ExpTree1.Width = Me.Panel1.Width - Me.UltraPanelPreiview.Width - 100 - 20
         Else
