@@ -12,7 +12,6 @@ Partial Public Class FrmAdressen
     ''' </summary>
     Private Function DatenUeberpruefung() As Boolean
 
-        Dim boolDatenUeberpruefung As Boolean
         Dim bool As Boolean = True
 
         If (TxtSuchschluessel.Text.Trim.Length = 0) Or (TxtName.Text.Trim.Length = 0) Then
@@ -26,14 +25,12 @@ Partial Public Class FrmAdressen
             bool = False
         End If
 
-        boolDatenUeberpruefung = bool
-        Return boolDatenUeberpruefung
+        Return bool
 
     End Function
 
     Private Function DatenUeberpruefung5() As Boolean
 
-        Dim boolDatenUeberpruefung As Boolean
         Dim bool As Boolean = True
 
         If (LbAdresse.Text.Trim.Length = 0) Or (CmbCode5.Text.Trim.Length = 0) Then
@@ -41,8 +38,7 @@ Partial Public Class FrmAdressen
             bool = False
         End If
 
-        boolDatenUeberpruefung = bool
-        Return boolDatenUeberpruefung
+        Return bool
 
     End Function
 
