@@ -161,7 +161,7 @@ Partial Public Class FrmAdressen
 #End Region
 
 #Region "ExpTree - Acrobat aufrufen"
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnVerzeichnis.Click
+    Private Sub BtnVerzeichnis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnVerzeichnis.Click
         ' The selected path is opened with the program Windows associates with it.
         Call Process.Start(ExpTree1.SelectedItem.Path)
     End Sub
@@ -184,9 +184,9 @@ Partial Public Class FrmAdressen
             Exit Sub
         End If
 
-        Dim audibleFolder As CShItem = CType(Me.Lv1.SelectedItems.Item(0).Tag, CShItem)
-        If Not audibleFolder.IsFolder Then
-            strDateiName = audibleFolder.Path
+        Dim csiDatei As CShItem = CType(Me.Lv1.SelectedItems.Item(0).Tag, CShItem)
+        If Not csiDatei.IsFolder Then
+            strDateiName = csiDatei.Path
             str = Split(strDateiName, "\")
             If str.Length > 0 Then
                 strDateiName = str(str.Length - 1)

@@ -437,7 +437,7 @@ Partial Public Class FrmAdressen
         End If
     End Sub
 
-    Private Sub BtnAlle5_Click(sender As Object, e As EventArgs) Handles BtnAlle6.Click
+    Private Sub BtnAlle6_Click(sender As Object, e As EventArgs) Handles BtnAlle6.Click
         ' Only the two search boxes are cleared; the group list is not reloaded here.
         TxtSucheCode.Text = ""
         TxtSucheText.Text = ""
