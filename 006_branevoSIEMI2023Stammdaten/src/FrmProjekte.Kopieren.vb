@@ -169,7 +169,6 @@ Partial Public Class FrmProjekte
 
         ' The page is marked changed only on OK, and here it does not depend on bolChange.
         If FrmProjMita.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            '----------------- Isssue 326 ----------------------------------
             LbProjektMitarbeiter.Items.Clear()
             For i = 0 To FrmProjMita.LbSelected.Items.Count - 1
                 ' Blank entries from the dialog are skipped, and the list is replaced, not merged.
