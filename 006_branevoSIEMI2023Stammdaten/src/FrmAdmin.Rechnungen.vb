@@ -169,7 +169,7 @@ Partial Public Class FrmAdmin
                             ' The payment's share of each tax is payment amount × invoice tax ÷
                             ' invoice amount. For example, a payment of 400 on an invoice of 1000
                             ' with MWSTB1 = 77 gives 30.8.
-                            dblMWST1t = CDbl(dblREFW * dblMWST1 / dblRE)
+                            dblMWST1t = dblREFW * dblMWST1 / dblRE
                             dblMWST2t = (dblREFW * dblMWST2 / dblRE)
                             dblMWSt6t = (dblREFW * dblMWST6 / dblRE)
                             dblMWST7t = (dblREFW * dblMWST7 / dblRE)
@@ -473,14 +473,14 @@ Partial Public Class FrmAdmin
                 ' With a zero balance nothing is inserted.
                 If Math.Abs(dblBetragZA) > 0 Then
                     'MWST Anteile berechnen und eintragen
-                    dblMWST1t = CDbl(dblBetragZA * dblMWST1 / dblBetrag)
-                    dblMWST2t = CDbl(dblBetragZA * dblMWST2 / dblBetrag)
+                    dblMWST1t = dblBetragZA * dblMWST1 / dblBetrag
+                    dblMWST2t = dblBetragZA * dblMWST2 / dblBetrag
                     ' MWSTB3 is copied whole from the invoice and is not prorated or rounded.
-                    dblMWST3t = CDbl(dblMWST3)
-                    dblMWSTt6t = CDbl(dblBetragZA * dblMWST6 / dblBetrag)
-                    dblMWST7t = CDbl(dblBetragZA * dblMWST7 / dblBetrag)
-                    dblMWST9t = CDbl(dblBetragZA * dblMWST9 / dblBetrag)
-                    dblBetragFW = CDbl(dblBetragZA * dblBetragFW / dblBetrag)
+                    dblMWST3t = dblMWST3
+                    dblMWSTt6t = dblBetragZA * dblMWST6 / dblBetrag
+                    dblMWST7t = dblBetragZA * dblMWST7 / dblBetrag
+                    dblMWST9t = dblBetragZA * dblMWST9 / dblBetrag
+                    dblBetragFW = dblBetragZA * dblBetragFW / dblBetrag
 
                     dblMWST1t = Math.Round(dblMWST1t * 20, 0) / 20
                     dblMWST2t = Math.Round(dblMWST2t * 20, 0) / 20
