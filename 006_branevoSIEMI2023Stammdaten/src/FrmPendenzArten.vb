@@ -2122,7 +2122,6 @@ ErrLblDef:
     ''' result is Nothing.
     ''' </summary>
     Private Function GetMIDParent(ByVal ctrl As Control) As IFormAction
-        Dim returnCtrl As IFormAction
         Dim retValue As IFormAction = Nothing
 
         If TypeOf ctrl Is IFormAction Then
@@ -2133,8 +2132,7 @@ ErrLblDef:
         If Not (ctrl.Parent Is Nothing) Then
             retValue = GetMIDParent(ctrl.Parent)
         End If
-        returnCtrl = retValue
-        Return returnCtrl
+        Return retValue
 
     End Function
 

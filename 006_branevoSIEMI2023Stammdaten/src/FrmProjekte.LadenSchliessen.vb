@@ -389,7 +389,6 @@ Fehlerbehandlung:
         System.Windows.Forms.Cursor.Current = Cursors.Default
     End Sub
     Private Function SqlStringProjekte() As String
-        Dim SqlReadProjekte As String
         ' Only projects of the current company gFirma are listed; the LEFT JOIN keeps projects
         ' without a department.
         SqlString = "SELECT mProjekte.ProjekteId, mProjekte.ProjekteCode, mProjekte.ProjekteNummer, " & _
@@ -415,8 +414,7 @@ Fehlerbehandlung:
                 & "%' or mProjekte.ProjekteNummer like '" & TxtProjektCode.Text.Trim.Replace("'", "''") & "%')"
             End If
         End If
-        SqlReadProjekte = SqlString
-        Return SqlReadProjekte
+        Return SqlString
     End Function
     Public Shared Function CreateSqlDataAdapter(ByVal connection As SqlConnection) As SqlClient.SqlDataAdapter
 
