@@ -296,7 +296,7 @@ Fehlerbehandlung:
             rKey.SetValue("WindowState", 0)
         ElseIf Me.WindowState = FormWindowState.Minimized Then
             rKey.SetValue("WindowState", 1)
-        ElseIf Me.WindowState = 0 Then
+        ElseIf Me.WindowState = FormWindowState.Normal Then
             rKey.SetValue("WindowState", 2)
         End If
         rKey.SetValue("Spalte0w", intSpalten(0))

@@ -80,7 +80,7 @@ Public Class FrmWaehrung
         Dim result As Boolean = True
 
         If TxtCode.Text.Trim.Length = 0 Then
-            MsgBox("Bitte Code für Währung erfassen!", 16)
+            MsgBox("Bitte Code für Währung erfassen!", MsgBoxStyle.Critical)
             result = False
         End If
 
@@ -118,7 +118,7 @@ Public Class FrmWaehrung
                 ' means another entry already uses this code.
                 If SQLCommand2.ExecuteScalar > 0 Then
                     Me.Refresh()
-                    MsgBox("Währung bereits vorhanden!", 16)
+                    MsgBox("Währung bereits vorhanden!", MsgBoxStyle.Critical)
                     sqlConnection1.Close()
                     Exit Sub
                 End If
@@ -163,7 +163,7 @@ Public Class FrmWaehrung
 
                 If SQLCommand2.ExecuteScalar > 0 Then
                     Me.Refresh()
-                    MsgBox("Währungscode bereits vorhanden!", 16)
+                    MsgBox("Währungscode bereits vorhanden!", MsgBoxStyle.Critical)
                     sqlConnection1.Close()
                     Exit Sub
                 End If
@@ -184,7 +184,7 @@ Public Class FrmWaehrung
                     SQLCommand1.ExecuteNonQuery()
                     Me.DialogResult = DialogResult.OK
                 Catch ex As Exception
-                    MsgBox(ex.Message, 16)
+                    MsgBox(ex.Message, MsgBoxStyle.Critical)
                 End Try
                 sqlConnection1.Close()
 
