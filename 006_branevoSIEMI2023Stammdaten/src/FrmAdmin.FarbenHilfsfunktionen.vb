@@ -10,7 +10,7 @@ Partial Public Class FrmAdmin
     ''' Colour parts are stored in A, R, G, B order at indexes 0 to 3, the same order Color.FromArgb
     ''' takes them in the reset handlers below.
     ''' </summary>
-    Private Sub UltraButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UBFarbe1.Click
+    Private Sub UBFarbe1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UBFarbe1.Click
         Dim FarbDialog As Windows.Forms.ColorDialog = New Windows.Forms.ColorDialog
         FarbDialog.AllowFullOpen = True
         FarbDialog.ShowHelp = True

@@ -122,7 +122,7 @@ Partial Public Class FrmAdmin
     ''' Rewrites the group code of every project in mProjekte. Only the first character is mapped,
     ''' and a changed value keeps at most 40 characters.
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles UltraButton1.Click
+    Private Sub UltraButton1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles UltraButton1.Click
         Dim myConnection1, myConnection2 As New SqlClient.SqlConnection
         Dim myCommand As New SqlClient.SqlCommand
         Dim strSQLDel As String

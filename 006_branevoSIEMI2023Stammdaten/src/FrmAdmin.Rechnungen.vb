@@ -358,7 +358,7 @@ Partial Public Class FrmAdmin
         Dim dblMWST1t As Double
         Dim dblMWST2t As Double
         Dim dblMWST3t As Double
-        Dim dblMWSTt6t As Double
+        Dim dblMWST6t As Double
         Dim dblMWST7t As Double
         Dim dblMWST9t As Double
 
@@ -477,14 +477,14 @@ Partial Public Class FrmAdmin
                     dblMWST2t = dblBetragZA * dblMWST2 / dblBetrag
                     ' MWSTB3 is copied whole from the invoice and is not prorated or rounded.
                     dblMWST3t = dblMWST3
-                    dblMWSTt6t = dblBetragZA * dblMWST6 / dblBetrag
+                    dblMWST6t = dblBetragZA * dblMWST6 / dblBetrag
                     dblMWST7t = dblBetragZA * dblMWST7 / dblBetrag
                     dblMWST9t = dblBetragZA * dblMWST9 / dblBetrag
                     dblBetragFW = dblBetragZA * dblBetragFW / dblBetrag
 
                     dblMWST1t = Math.Round(dblMWST1t * 20, 0) / 20
                     dblMWST2t = Math.Round(dblMWST2t * 20, 0) / 20
-                    dblMWSTt6t = Math.Round(dblMWSTt6t * 20, 0) / 20
+                    dblMWST6t = Math.Round(dblMWST6t * 20, 0) / 20
                     dblMWST7t = Math.Round(dblMWST7t * 20, 0) / 20
                     dblMWST9t = Math.Round(dblMWST9t * 20, 0) / 20
 
@@ -497,7 +497,7 @@ Partial Public Class FrmAdmin
                         dblMWST1t = -dblMWST1t
                         dblMWST2t = -dblMWST2t
                         dblMWST3t = -dblMWST3t
-                        dblMWSTt6t = -dblMWSTt6t
+                        dblMWST6t = -dblMWST6t
                         dblMWST7t = -dblMWST7t
                         dblMWST9t = -dblMWST9t
                     Else
@@ -527,7 +527,7 @@ Partial Public Class FrmAdmin
 
                         MyCommand.Parameters.Add("@MWSTB3", SqlDbType.Float, 8, "MWSTB3").Value = dblMWST3t
                         MyCommand.Parameters.Add("@MWSTB4", SqlDbType.Float, 8, "MWSTB4").Value = dblMWST4
-                        MyCommand.Parameters.Add("@MWSTB6", SqlDbType.Float, 8, "MWSTB6").Value = dblMWSTt6t
+                        MyCommand.Parameters.Add("@MWSTB6", SqlDbType.Float, 8, "MWSTB6").Value = dblMWST6t
                         MyCommand.Parameters.Add("@MWSTB7", SqlDbType.Float, 8, "MWSTB7").Value = dblMWST7t
                         MyCommand.Parameters.Add("@MWSTB9", SqlDbType.Float, 8, "MWSTB9").Value = dblMWST9t
 

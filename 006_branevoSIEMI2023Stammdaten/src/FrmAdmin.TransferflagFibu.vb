@@ -55,7 +55,7 @@ Partial Public Class FrmAdmin
     ''' </summary>
     Private Sub PopulateFakNr()
         Dim strQuery As String
-        Dim connection_Renamed As New SqlClient.SqlConnection
+        Dim connection As New SqlClient.SqlConnection
         Dim sqlReader As SqlClient.SqlDataReader
         Dim sqlCommand As New SqlClient.SqlCommand
         Dim cmdReader As New SqlClient.SqlCommand
@@ -67,8 +67,8 @@ Partial Public Class FrmAdmin
         Me.CmbBisFakNr.Items.Clear()
         Me.CmbBisFakNr.Text = ""
 
-        connection_Renamed.ConnectionString = myConnectionString
-        connection_Renamed.Open()
+        connection.ConnectionString = myConnectionString
+        connection.Open()
 
         ' DISTINCT applies to the whole row. An invoice number that joins to two different
         ' projects is therefore listed twice.
@@ -77,7 +77,7 @@ Partial Public Class FrmAdmin
         strQuery = strQuery & " mProjekte.FirmaId=@FirmaId"
         strQuery = strQuery & " order by mRechnung.FakturenNummer ASC "
         Try
-            cmdReader.Connection = connection_Renamed
+            cmdReader.Connection = connection
             cmdReader.CommandText = strQuery
             cmdReader.Parameters.AddWithValue("@FirmaId", gFirma)
             sqlReader = cmdReader.ExecuteReader()
@@ -93,7 +93,7 @@ Partial Public Class FrmAdmin
         Catch DBex As DataException
             Call MsgBox(DBex.Message, vbCritical)
         End Try
-        connection_Renamed.Close()
+        connection.Close()
 
         ' A non-empty list preselects the widest range, for example 1001 to 1250 when those are
         ' the first and last numbers.
@@ -126,7 +126,7 @@ Partial Public Class FrmAdmin
     Private Sub VonFakturenDatumAnzeigen()
         Dim strQuery As String
         Dim intFakNr As Integer
-        Dim connection_Renamed As New SqlClient.SqlConnection
+        Dim connection As New SqlClient.SqlConnection
         Dim sqlReader As SqlClient.SqlDataReader
         Dim sqlCommand As New SqlClient.SqlCommand
         Dim cmdReader As New SqlClient.SqlCommand
@@ -147,10 +147,10 @@ Partial Public Class FrmAdmin
         strQuery = strQuery & " mRechnung.FakturenNummer = @FakNr"
         strQuery = strQuery & " AND (mRechnung.FakturenArt = 1 or mRechnung.FakturenArt=2)"
 
-        connection_Renamed.ConnectionString = myConnectionString
-        connection_Renamed.Open()
+        connection.ConnectionString = myConnectionString
+        connection.Open()
         Try
-            cmdReader.Connection = connection_Renamed
+            cmdReader.Connection = connection
             cmdReader.CommandText = strQuery
             cmdReader.Parameters.AddWithValue("@FakNr", intFakNr)
 
@@ -165,7 +165,7 @@ Partial Public Class FrmAdmin
         Catch DBex As DataException
             Call MsgBox(DBex.Message, vbCritical)
         End Try
-        connection_Renamed.Close()
+        connection.Close()
         ' The test is on the project label, not the date label. An invoice with a project but no
         ' type 1 or 2 row therefore shows an empty date and no message. Clearing Von also clears
         ' Bis, so the range is never left half filled.
@@ -182,7 +182,7 @@ Partial Public Class FrmAdmin
     Private Sub BisFakturenDatumAnzeigen()
         Dim strQuery As String
         Dim intFakNr As Integer
-        Dim connection_Renamed As New SqlClient.SqlConnection
+        Dim connection As New SqlClient.SqlConnection
         Dim sqlReader As SqlClient.SqlDataReader
         Dim sqlCommand As New SqlClient.SqlCommand
         Dim cmdReader As New SqlClient.SqlCommand
@@ -202,10 +202,10 @@ Partial Public Class FrmAdmin
         strQuery = strQuery & " mRechnung.FakturenNummer = @FakNr"
         strQuery = strQuery & " AND (mRechnung.FakturenArt = 1 or mRechnung.FakturenArt=2)"
 
-        connection_Renamed.ConnectionString = myConnectionString
-        connection_Renamed.Open()
+        connection.ConnectionString = myConnectionString
+        connection.Open()
         Try
-            cmdReader.Connection = connection_Renamed
+            cmdReader.Connection = connection
             cmdReader.CommandText = strQuery
             cmdReader.Parameters.AddWithValue("@FakNr", intFakNr)
 
@@ -220,7 +220,7 @@ Partial Public Class FrmAdmin
         Catch DBex As DataException
             Call MsgBox(DBex.Message, vbCritical)
         End Try
-        connection_Renamed.Close()
+        connection.Close()
         If Me.LblBisProjekt.Text.Trim.Length = 0 Then
             Call MsgBox("Keine Faktura-Nr. " & Me.CmbBisFakNr.Text & " gefunden!", vbInformation)
             Me.CmbBisFakNr.Text = ""
@@ -322,7 +322,7 @@ Partial Public Class FrmAdmin
     Private Sub VonProjektAnzeigen()
         Dim strQuery As String
         Dim intFakNr As Integer
-        Dim connection_Renamed As New SqlClient.SqlConnection
+        Dim connection As New SqlClient.SqlConnection
         Dim sqlReader As SqlClient.SqlDataReader
         Dim sqlCommand As New SqlClient.SqlCommand
         Dim cmdReader As New SqlClient.SqlCommand
@@ -342,10 +342,10 @@ Partial Public Class FrmAdmin
         strQuery = strQuery & " mProjekte.FirmaId=@FirmaId"
         strQuery = strQuery & " AND mRechnung.FakturenNummer = @FakNr"
 
-        connection_Renamed.ConnectionString = myConnectionString
-        connection_Renamed.Open()
+        connection.ConnectionString = myConnectionString
+        connection.Open()
         Try
-            cmdReader.Connection = connection_Renamed
+            cmdReader.Connection = connection
             cmdReader.CommandText = strQuery
             cmdReader.Parameters.AddWithValue("@FirmaId", gFirma)
             cmdReader.Parameters.AddWithValue("@FakNr", intFakNr)
@@ -361,7 +361,7 @@ Partial Public Class FrmAdmin
         Catch DBex As DataException
             Call MsgBox(DBex.Message, vbCritical)
         End Try
-        connection_Renamed.Close()
+        connection.Close()
         If Me.LblVonProjekt.Text.Trim.Length = 0 Then
             Call MsgBox("Keine Faktura-Nr. " & Me.CmbVonFakNr.Text & " gefunden!", vbInformation)
             Me.CmbVonFakNr.Text = ""
@@ -376,7 +376,7 @@ Partial Public Class FrmAdmin
     Private Sub BisProjektAnzeigen()
         Dim strQuery As String
         Dim intFakNr As Integer
-        Dim connection_Renamed As New SqlClient.SqlConnection
+        Dim connection As New SqlClient.SqlConnection
         Dim sqlReader As SqlClient.SqlDataReader
         Dim sqlCommand As New SqlClient.SqlCommand
         Dim cmdReader As New SqlClient.SqlCommand
@@ -396,10 +396,10 @@ Partial Public Class FrmAdmin
         strQuery = strQuery & " mProjekte.FirmaId=@FirmaId"
         strQuery = strQuery & " AND mRechnung.FakturenNummer = @FakNr"
 
-        connection_Renamed.ConnectionString = myConnectionString
-        connection_Renamed.Open()
+        connection.ConnectionString = myConnectionString
+        connection.Open()
         Try
-            cmdReader.Connection = connection_Renamed
+            cmdReader.Connection = connection
             cmdReader.CommandText = strQuery
             cmdReader.Parameters.AddWithValue("@FirmaId", gFirma)
             cmdReader.Parameters.AddWithValue("@FakNr", intFakNr)
@@ -415,7 +415,7 @@ Partial Public Class FrmAdmin
         Catch DBex As DataException
             Call MsgBox(DBex.Message, vbCritical)
         End Try
-        connection_Renamed.Close()
+        connection.Close()
         If Me.LblBisProjekt.Text.Trim.Length = 0 Then
             Call MsgBox("Keine Faktura-Nr. " & Me.CmbBisFakNr.Text & " gefunden!", vbInformation)
             Me.CmbBisFakNr.Text = ""
@@ -443,7 +443,7 @@ Partial Public Class FrmAdmin
         dateAktuelleZeit = Date.Now
         Datumsstring = CStr(dateAktuelleZeit)
 
-        Dim connection_Renamed As New SqlClient.SqlConnection
+        Dim connection As New SqlClient.SqlConnection
         Dim sqlCommand As New SqlClient.SqlCommand
 
         ' Non-numeric text becomes 0, which the next check treats as "no number chosen". Invoice
@@ -492,8 +492,8 @@ Partial Public Class FrmAdmin
 
             System.Windows.Forms.Cursor.Current = Cursors.AppStarting
 
-            connection_Renamed.ConnectionString = myConnectionString
-            connection_Renamed.Open()
+            connection.ConnectionString = myConnectionString
+            connection.Open()
 
             Try
                 ' Every SET fragment ends with a comma, so the UpdatedBy part can always be
@@ -515,7 +515,7 @@ Partial Public Class FrmAdmin
                 strQuery = strQuery & " Where FakturenNummer >= @VonFakNr AND FakturenNummer <= @BisFakNr"
 
                 Try
-                    sqlCommand.Connection = connection_Renamed
+                    sqlCommand.Connection = connection
                     sqlCommand.CommandText = strQuery
                     ' The flag is passed as a one-character string, "0" or "1".
                     sqlCommand.Parameters.AddWithValue("@Flag", CStr(cFlagChar))
@@ -534,7 +534,7 @@ Partial Public Class FrmAdmin
             Catch ex As DataException
                 Call MsgBox("Fehler beim Zurücksetzen bzw. Setzen der Kennzeichnungen (Flags)!" & ex.Message, vbInformation + vbOKOnly, "SIEMI")
             End Try
-            connection_Renamed.Close()
+            connection.Close()
 
         End If
 
@@ -557,7 +557,7 @@ Partial Public Class FrmAdmin
     ''' </summary>
     Private Sub BtnProErstellen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnProErstellen.Click
         Dim strQuery As String                                                  'Datenbankstring
-        Dim connection_Renamed As New SqlClient.SqlConnection                   'Verbindung zur Datenbank
+        Dim connection As New SqlClient.SqlConnection                   'Verbindung zur Datenbank
         Dim sqlReader As SqlClient.SqlDataReader                                'SQL Reader
         Dim cmdReader As New SqlClient.SqlCommand                               'SQL Commando
         Dim intProjId As Integer
@@ -567,13 +567,13 @@ Partial Public Class FrmAdmin
         intProjId = 0
         read_OK = False
         Try
-            connection_Renamed.ConnectionString = myConnectionString            'Verbindung zur Datenbank herstellen
-            connection_Renamed.Open()
+            connection.ConnectionString = myConnectionString            'Verbindung zur Datenbank herstellen
+            connection.Open()
 
 
             strQuery = "SELECT AdressenId, Suchschluessel FROM mAdressen Order by Suchschluessel"
 
-            cmdReader.Connection = connection_Renamed
+            cmdReader.Connection = connection
             cmdReader.CommandText = strQuery
 
             sqlReader = cmdReader.ExecuteReader()
@@ -593,7 +593,7 @@ Partial Public Class FrmAdmin
             Loop
 
             sqlReader.Close()
-            connection_Renamed.Close()
+            connection.Close()
 
         Catch sql_ex As SqlClient.SqlException
             MsgBox("Fehler beim Einlesen der Projekte: " & sql_ex.Message, vbCritical + vbOKOnly, "SIEMI Fehlermeldung!")

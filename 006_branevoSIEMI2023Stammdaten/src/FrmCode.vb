@@ -25,7 +25,7 @@ Public Class FrmCode
     ''' is being entered. DatenSpeichern picks its branch from this value.
     ''' </summary>
     Private strMode As String
-    Private intLandIdAlt As String
+    Private strLandIdAlt As String
     Private intTabWoher As Short
     Private strAlterCode As String
     Private ReadOnly DataGridCode As New UltraGrid

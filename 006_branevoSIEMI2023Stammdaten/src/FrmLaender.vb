@@ -13,7 +13,7 @@ Public Class FrmLaender
     Private SqlString As String
     Private intLandId As Integer
     Private strMode As String
-    Private intLandIdAlt As String
+    Private strLandIdAlt As String
     Private strTabWoher As String
     Private bolChange As Boolean
     Private intSortexpression As Short
@@ -716,7 +716,7 @@ Fortfahren:
 
             myReader.Close()
             ' Kept so "Abbrechen" can reload this record.
-            intLandIdAlt = CStr(intLandId)
+            strLandIdAlt = CStr(intLandId)
         Catch Err As SqlException
             MsgBox(Err.Message)
         End Try
@@ -892,10 +892,10 @@ Fortfahren:
 
     Private Sub BtnClose1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose1.Click
         ' The caption tells cancel from close. Cancel discards the edits by reloading the record
-        ' remembered in intLandIdAlt. When that is "0", DatenLesen asks for a country instead.
+        ' remembered in strLandIdAlt. When that is "0", DatenLesen asks for a country instead.
         If BtnClose1.Text = "Abbrechen" Then
             Seite1Sperren()
-            DatenLesen(CInt(intLandIdAlt))
+            DatenLesen(CInt(strLandIdAlt))
         Else
             Me.Close()
         End If
@@ -910,7 +910,7 @@ Fortfahren:
         Else
             ' Must run before FelderNeu clears the fields, because it reads the record currently
             ' shown.
-            intLandIdAlt = CStr(LandIdLesen(TxtCode.Text.Trim, SpracheIdLesen(CmbSprache.Text.Trim)))
+            strLandIdAlt = CStr(LandIdLesen(TxtCode.Text.Trim, SpracheIdLesen(CmbSprache.Text.Trim)))
             intLandId = 0
             FelderNeu()
             ' Set after FelderNeu. Later typing calls Seite1Geaendert, which acts only when

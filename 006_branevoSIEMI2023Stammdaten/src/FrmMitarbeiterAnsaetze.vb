@@ -118,7 +118,7 @@ Readini:
 
     End Sub
 
-    Private Sub BtnClose6_Click(sender As Object, e As EventArgs) Handles BtnClose.Click
+    Private Sub BtnClose_Click(sender As Object, e As EventArgs) Handles BtnClose.Click
         Me.Close()
     End Sub
 

@@ -193,11 +193,11 @@ Partial Public Class FrmOutlookSync
         End If
         intLastField = sender.tabindex
     End Sub
-    Private Sub UneVonBetrag_MouseClick(sender As Object, e As MouseEventArgs) Handles UneErrMinuten.MouseClick
+    Private Sub UneErrMinuten_MouseClick(sender As Object, e As MouseEventArgs) Handles UneErrMinuten.MouseClick
         sender.selectall
     End Sub
 
-    Private Sub UneVonBetrag_Enter(sender As Object, e As EventArgs) Handles UneErrMinuten.Enter
+    Private Sub UneErrMinuten_Enter(sender As Object, e As EventArgs) Handles UneErrMinuten.Enter
         sender.selectall
     End Sub
     Private Sub FrmOutlookSync_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
