@@ -1,4 +1,0 @@
-Partial Public Class FrmAusArbPro1
-    Inherits System.Windows.Forms.Form
-
-End Class

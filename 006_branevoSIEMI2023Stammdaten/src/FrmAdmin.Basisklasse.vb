@@ -1,4 +1,0 @@
-Partial Public Class FrmAdmin
-    Inherits System.Windows.Forms.Form
-
-End Class
