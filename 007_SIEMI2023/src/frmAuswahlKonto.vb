@@ -8,7 +8,7 @@ Public Class frmAuswahlKonto
     Public strKonto As String
     Public strKonten As String
 
-    Private Sub FrmAuswahlFirma_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmAuswahlKonto_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim lleft As Integer
         Dim ltop As Integer
@@ -52,7 +52,7 @@ UMS0:
 
     End Sub
 
-    Private Sub FrmAuswahlFirma_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub frmAuswahlKonto_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Dim FensterKey As RegistryKey = Registry.CurrentUser.OpenSubKey(gPfadReg + "TopalAuswahlKonto", True)
 
         FensterKey.SetValue("Top", Me.Top)

@@ -50,7 +50,7 @@ namespace TopalServerAPI
         public TopalList<FiscalYear> FiscalYears { get; } = new TopalList<FiscalYear>();
     }
 
-    // Declared by the debtor export (FrmFakturenExportDebiTopal.4.vb), not used further.
+    // Declared by the debtor export (FrmFakturenExportDebiTopal.KontiTesten.vb), not used further.
     public class Project { }
 
     public class Account { public int ID { get; set; } public string Code { get; set; } public string Name { get; set; } }
