@@ -9,4 +9,4 @@ if ! (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null; then
   dotnet stubs/SqlServer/bin/Debug/SqlServerStandIn.dll --port 1433 --data data >data-server.log 2>&1 &
   for i in $(seq 30); do (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null && break; sleep 1; done
 fi
-LANG=de_CH.UTF-8 MONO_IOMAP=all exec mono 007_SIEMI2023/src/bin/SIEMI2023.exe "$@"
+LANG=de_CH.UTF-8 MONO_IOMAP=all exec mono SIEMI2023/src/bin/SIEMI2023.exe "$@"

@@ -38,7 +38,7 @@ Partial Public Class AuswertungenTests
         Next
         Dim strBasis As String = Path.Combine(Path.GetTempPath(), "siemi-arbeit-tests")
         Directory.CreateDirectory(Path.Combine(strBasis, "Auswertungen"))
-        For Each strDatei As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "007_SIEMI2023", "src", "Auswertungen"), "*.lst")
+        For Each strDatei As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "SIEMI2023", "src", "Auswertungen"), "*.lst")
             File.Copy(strDatei, Path.Combine(strBasis, "Auswertungen", Path.GetFileName(strDatei)), True)
         Next
         Sql("UPDATE mFirma2012 SET PfadDokumente = '" & strBasis & "\Dokumente\'")

@@ -66,7 +66,7 @@ Partial Public Class AuswertungenTests
 
         Dim strBasis As String = IO.Path.Combine(IO.Path.GetTempPath(), "siemi-fakturen-tests")
         IO.Directory.CreateDirectory(IO.Path.Combine(strBasis, "Auswertungen"))
-        For Each strDatei As String In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "007_SIEMI2023", "src", "Auswertungen"), "Fak*.lst")
+        For Each strDatei As String In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "SIEMI2023", "src", "Auswertungen"), "Fak*.lst")
             IO.File.Copy(strDatei, IO.Path.Combine(strBasis, "Auswertungen", IO.Path.GetFileName(strDatei)), True)
         Next
         FakSql("UPDATE mFirma2012 SET PfadDokumente = @p0", strBasis.Replace("/", "\") & "\Dokumente\")

@@ -12,8 +12,8 @@ Partial Public Class AuswertungenTests
 
     ''' <summary>Addresses, staff, projects, services and groups of the list tests.</summary>
     Private Shared Sub ListenDaten()
-        ' The report projects are found beside the documents folder: 007_SIEMI2023/src/Auswertungen.
-        Dim strSrc As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "007_SIEMI2023", "src"))
+        ' The report projects are found beside the documents folder: SIEMI2023/src/Auswertungen.
+        Dim strSrc As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "SIEMI2023", "src"))
         Sql("UPDATE mFirma2012 SET PfadDokumente = '" & strSrc & "\Dokumente\'",
             "DELETE FROM mAdressen WHERE AdressenId BETWEEN 20000 AND 20999",
             "INSERT INTO mAdressen (AdressenId, FirmaId, SpracheId, Suchschluessel, Name, Vorname, PLZ, Ort, Adressengruppen, Gesperrt, Geburtstag, FrauName, FrauVorname, FrauGeburtstag) VALUES " &

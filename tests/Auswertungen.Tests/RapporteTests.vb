@@ -55,8 +55,8 @@ Partial Public Class AuswertungenTests
     ''' </summary>
     Private Shared Function Auswerten(frm As Form, setzen As Action(Of Func(Of String, Object)), ByRef meldung As String) As String
         ' The report projects stand beside the company's documents folder, here the program's
-        ' (007_SIEMI2023/src).
-        gstrHauptPfad = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "007_SIEMI2023", "src")) & "\Dokumente\"
+        ' (SIEMI2023/src).
+        gstrHauptPfad = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "SIEMI2023", "src")) & "\Dokumente\"
         Sql("UPDATE mFirma2012 SET PfadDokumente = '" & gstrHauptPfad & "' WHERE FirmaId = 1")
         gKurzz = "ADMIN"   ' the logged-in user, as the login sets it
         ' The code's message boxes are closed as they come; the text of one shown by OK is kept.

@@ -60,7 +60,7 @@ Public Class AuswertungTests
         ' GetAuswertung finds the report project beside the company's documents folder.
         Dim strBasis As String = Path.Combine(Path.GetTempPath(), "siemi-outside-tests")
         Directory.CreateDirectory(Path.Combine(strBasis, "Auswertungen"))
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "007_SIEMI2023", "src", "Auswertungen", "Leistungen1.lst"),
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "SIEMI2023", "src", "Auswertungen", "Leistungen1.lst"),
                   Path.Combine(strBasis, "Auswertungen", "Leistungen1.lst"), True)
         Sql("UPDATE mFirma2012 SET PfadDokumente = @p0 WHERE FirmaId = 1", strBasis & "\Dokumente\")
 

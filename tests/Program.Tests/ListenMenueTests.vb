@@ -58,13 +58,13 @@ Public Class ListenMenueTests
     End Function
 
     ''' <summary>
-    ''' Logs in; the report projects are found beside the documents folder (007_SIEMI2023/src). Shown,
+    ''' Logs in; the report projects are found beside the documents folder (SIEMI2023/src). Shown,
     ''' the window reads the company's own product line; a licensed line is tried on a window not shown.
     ''' </summary>
     Private Shared Function Hauptfenster(intLinie As Integer) As MdiSIEMI
         Anmelden()
         gSIEMI_Linie = intLinie
-        Dim strSrc As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "007_SIEMI2023", "src"))
+        Dim strSrc As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "SIEMI2023", "src"))
         Sql("UPDATE mFirma2012 SET PfadDokumente = @p0", strSrc & "\Dokumente\")
         Sql("DELETE FROM mLogin")
         Dim frm As New MdiSIEMI

@@ -104,8 +104,8 @@ Public Class FakturenTests
     <Fact>
     Public Sub Report_Rechnung_hat_ihre_Vorlage()
         Dim strWurzel As String = Firma.Wurzel()
-        Dim strLst As String = INIFileInteropVB.INIWrapper.GetINIValue(Path.Combine(strWurzel, "005_branevoSIEMI2023Rapporte", "src", "Vorlagen", "Rechnung.ini"), "Texte", "tLLVorlage")
-        Assert.True(File.Exists(Path.Combine(strWurzel, "007_SIEMI2023", "src", "Auswertungen", strLst)))
+        Dim strLst As String = INIFileInteropVB.INIWrapper.GetINIValue(Path.Combine(strWurzel, "branevo.SIEMI2023.Rapporte", "src", "Vorlagen", "Rechnung.ini"), "Texte", "tLLVorlage")
+        Assert.True(File.Exists(Path.Combine(strWurzel, "SIEMI2023", "src", "Auswertungen", strLst)))
     End Sub
 
     <Fact>

@@ -64,7 +64,7 @@ Public Class FakturierenTests
         Dim strOrdner As String = Path.Combine(Path.GetTempPath(), myDB)
         Directory.CreateDirectory(Path.Combine(strOrdner, "Vorlagen"))
         For Each strName As String In {"Rechnung.ini", "SIEMI.DOCX"}
-            File.Copy(Path.Combine(strWurzel, "005_branevoSIEMI2023Rapporte", "src", "Vorlagen", strName), Path.Combine(strOrdner, "Vorlagen", strName))
+            File.Copy(Path.Combine(strWurzel, "branevo.SIEMI2023.Rapporte", "src", "Vorlagen", strName), Path.Combine(strOrdner, "Vorlagen", strName))
         Next
         Firma.Sql("UPDATE mFirma2012 SET PfadDokumente = '" & strOrdner & "/'")
         gstrHauptPfad = strOrdner & "/"

@@ -62,10 +62,10 @@ Public Class Firma
             & intId & ", " & intLeistung & ", '" & Date.Today.ToString("yyyy-MM-dd") & "', 1, " & Str(dblAnzahl) & ", '0', 'Arbeit', " & Str(dblAnsatz) & ", 1, 1, " & Str(dblRabatt) & ", " & intProjekt & ", 1, '1', 1, " & intMwst & ", 1, 0, '')")
     End Sub
 
-    '''<summary>The repository's folder (the one that holds 007_SIEMI2023), found from the test's own.</summary>
+    '''<summary>The repository's folder (the one that holds SIEMI2023), found from the test's own.</summary>
     Public Shared Function Wurzel() As String
         Dim strWurzel As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not IO.Directory.Exists(IO.Path.Combine(strWurzel, "007_SIEMI2023"))
+        While Not IO.Directory.Exists(IO.Path.Combine(strWurzel, "SIEMI2023"))
             strWurzel = IO.Path.GetDirectoryName(strWurzel.TrimEnd(IO.Path.DirectorySeparatorChar))
         End While
         Return strWurzel

@@ -2,7 +2,7 @@ Imports branevo.SIEMI2023.Rapporte
 Imports branevo.SIEMI2023.Common.ModuleVariablen
 
 ''' <summary>
-''' One test a job of part 005: reports of work, tasks, invoices.
+''' One test a job of branevo.SIEMI2023.Rapporte: reports of work, tasks, invoices.
 ''' </summary>
 <Collection("rapporte")>
 Public Class JobsTests
