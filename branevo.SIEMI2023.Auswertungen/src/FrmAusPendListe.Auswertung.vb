@@ -106,9 +106,10 @@ Partial Public Class FrmAusPendListe
                 End If
             Loop 'Mitarbeiterid table loop
 
-            ' Drops the trailing comma. The id list goes straight into an IN (...) clause below,
-            ' so it must hold at least one id.
-            strMitar = Strings.Left(strMitar, strMitar.Length - 1)
+            ' Drops the trailing comma. The id list goes straight into an IN (...) clause below;
+            ' a range without employees leaves it empty, and the evaluation ends with its message
+            ' below.
+            If strMitar.Length > 0 Then strMitar = Strings.Left(strMitar, strMitar.Length - 1)
 
             Command.Dispose()
             sqlReader.Close()
@@ -200,7 +201,7 @@ Partial Public Class FrmAusPendListe
         ' gemäss ListBox(Multi) werden die Projekte für Auswertung gefunden
         '----------------------------------------------------------------------------------
         Dim strProGru As String = ""
-        If LbProjektGruppen.Items.Count > 0 Then
+        If LbProjektGruppen.Items.Count > 0 And strProj.Length > 0 Then
 
             strSql = "Select distinct ProjekteId,ProjekteGruppen From " & _
                           "mProjekte where ProjekteId in ( " & strProj & ")"
@@ -242,6 +243,14 @@ Partial Public Class FrmAusPendListe
                 strProj = GruppenText(arrProjektIDGruppe, arrProjektNameGruppe, strProGru, False)
             End If
 
+        End If
+
+        ' No employee or no project in the chosen ranges and groups: an empty id list would make
+        ' the IN (...) clauses below invalid.
+        If strMitar.Length = 0 Or strProj.Length = 0 Then
+            conn.Close()
+            MsgBox("Keine Daten vorhanden!")
+            Exit Sub
         End If
 
 

@@ -360,6 +360,10 @@ Partial Public Class AuswertungenTests
         astrPro = {"RP3", "RP1"}
         Assert.Null(Auswerten(New FrmAusPendListe(), setzen, meldung))
         Assert.Equal("Keine Daten vorhanden!", meldung)
+        ' So does a staff range with nobody in it.
+        astrPro = {"RP1", "RP3"}
+        Assert.Null(Auswerten(New FrmAusPendListe(), OhneMitarbeiter(setzen), meldung))
+        Assert.Equal("Keine Daten vorhanden!", meldung)
     End Sub
 
 End Class
