@@ -602,7 +602,7 @@ HoleVoreinstellung:
             Exit Sub
          End Try
          'Projektgruppe auswerten
-         If LbProjektGruppen.Items.Count > 0 Then
+         If lngProjektId.Length > 0 And LbProjektGruppen.Items.Count > 0 Then
             sqlstrFilter = "Select distinct ProjekteId,ProjekteGruppen From mProjekte where ProjekteId in ( " & lngProjektId & ")"
             objCommand.CommandText = sqlstrFilter
             objCommand.Connection = objConn
@@ -706,6 +706,7 @@ HoleVoreinstellung:
 
       ' Prüfen ob überhaupt noch Daten in der ProjektId enthalten sind
       If lngProjektId.Trim = "" Or IsNothing(lngProjektId) Then
+         objConn.Close()
          MsgBox("Keine Daten zu den gewählten Kriterien gefunden!", MsgBoxStyle.Critical, "SIEMI Hinweis!")
          Exit Sub
       End If
