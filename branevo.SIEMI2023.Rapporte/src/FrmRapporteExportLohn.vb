@@ -556,7 +556,7 @@ Fortsetzen:
                     If intMDat > 0 Then
                         'letzten Datensatz exportieren
                         If intMLeistungenCode < 400000 Or intMLeistungenCode >= 900000 Then
-                            If bolSSP Then
+                            If bolMSSP Then
                                 myFirma = tmpMDat & "," & intMDat & ",," & myVTotal & ",,,,,"
                             Else
                                 myFirma = tmpMDat & "," & intMDat & "," & myVTotal & ",,,,,,"

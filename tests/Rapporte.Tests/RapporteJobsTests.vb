@@ -9,14 +9,11 @@ Imports branevo.SIEMI2023.Common.ModuleVariablen
 <Collection("rapporte")>
 Public Class RapporteJobsTests
 
-    <Fact>
-    Public Sub Lohnexport_zaehlt_Stunden_einer_Leistung_mit_zwei_Faktoren_einmal()
-        Dim objFirma As New Firma()
-        Firma.Sql("UPDATE mFirma2012 SET Lohnartenschluessel_m = 1000 WHERE Version = 2020")
-        ' 4 hours at factor 1 and 2 hours at factor 0.8 (as "Leistungsfaktor anpassen" leaves them).
-        Firma.Rapport(1, 1, 1, 4, 150, 0)
-        Firma.Rapport(2, 1, 1, 2, 150, 0)
-        Firma.Sql("UPDATE mRapporte SET LeistungenFaktor = 0.8 WHERE RapporteId = 2")
+    ''' <summary>
+    ''' The payroll export of the monthly wages' hours up to today, every question answered with Yes:
+    ''' the line the file holds.
+    ''' </summary>
+    Private Shared Function Lohnexport() As String
         Dim strOrdner As String = Path.Combine(Path.GetTempPath(), "lohn_" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
         Directory.CreateDirectory(strOrdner)
         ' Every question is answered with Yes, every note closed.
@@ -34,9 +31,32 @@ Public Class RapporteJobsTests
         Firma.Feld(frm, "dtpBisDat").Value = Date.Today
         Firma.Feld(frm, "btnOK").PerformClick()
         tmr.Stop()
-        Assert.Equal("0,1000,6,,,,,,", File.ReadAllText(Directory.GetFiles(strOrdner)(0)).Trim(ChrW(&HFEFF), ChrW(13), ChrW(10)))
-        Assert.Equal(2, CInt(Firma.Wert("SELECT COUNT(*) FROM mRapporte WHERE LohnFlag = '1'")))
         frm.Dispose()
+        Return File.ReadAllText(Directory.GetFiles(strOrdner)(0)).Trim(ChrW(&HFEFF), ChrW(13), ChrW(10))
+    End Function
+
+    <Fact>
+    Public Sub Lohnexport_zaehlt_Stunden_einer_Leistung_mit_zwei_Faktoren_einmal()
+        Dim objFirma As New Firma()
+        Firma.Sql("UPDATE mFirma2012 SET Lohnartenschluessel_m = 1000 WHERE Version = 2020")
+        ' 4 hours at factor 1 and 2 hours at factor 0.8 (as "Leistungsfaktor anpassen" leaves them).
+        Firma.Rapport(1, 1, 1, 4, 150, 0)
+        Firma.Rapport(2, 1, 1, 2, 150, 0)
+        Firma.Sql("UPDATE mRapporte SET LeistungenFaktor = 0.8 WHERE RapporteId = 2")
+        Assert.Equal("0,1000,6,,,,,,", Lohnexport())
+        Assert.Equal(2, CInt(Firma.Wert("SELECT COUNT(*) FROM mRapporte WHERE LohnFlag = '1'")))
+    End Sub
+
+    <Fact>
+    Public Sub Lohnexport_schreibt_die_letzte_Gruppe_in_die_Spalte_ihres_Ansatzes()
+        Dim objFirma As New Firma()
+        Firma.Sql("UPDATE mFirma2012 SET Lohnartenschluessel_m = 1000 WHERE Version = 2020")
+        ' Two hour services of a monthly wage go to the company's monthly key, one group; its first
+        ' service is paid by rate (fourth field), the one read last is not.
+        Firma.Sql("UPDATE mLeistungen SET LohnAnsatz = 1 WHERE LeistungenId = 1")
+        Firma.Rapport(1, 1, 1, 4, 150, 0)
+        Firma.Rapport(2, 1, 7, 2, 150, 0)
+        Assert.Equal("0,1000,,6,,,,,", Lohnexport())
     End Sub
 
     <Fact>
