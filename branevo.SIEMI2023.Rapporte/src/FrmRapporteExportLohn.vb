@@ -177,10 +177,12 @@ Fortsetzen:
 
         conn.Close()
 
-        cmbVonMit.SelectedIndex = 0
-        ' Preselecting the first and last entry makes the default range cover every listed
-        ' employee.
-        cmbBisMit.SelectedIndex = cmbBisMit.Items.Count - 1
+        If cmbVonMit.Items.Count > 0 Then
+            cmbVonMit.SelectedIndex = 0
+            ' Preselecting the first and last entry makes the default range cover every listed
+            ' employee.
+            cmbBisMit.SelectedIndex = cmbBisMit.Items.Count - 1
+        End If
 
     End Sub
     Private Sub BtnOrdner_Click(sender As Object, e As System.EventArgs) Handles btnOrdner.Click
