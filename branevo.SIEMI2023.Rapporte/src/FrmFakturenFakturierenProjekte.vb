@@ -775,7 +775,7 @@ LoadSettingsEnd:
         dblMWSTB3 = 0               'Summe mehrwertsteuerbefreit
         intWaehrungId = ModuleTools.WaehrungIdLesen(ModuleVariablen.gLeitWaehrung)
 
-        intWaehrungIdProjekt = ModuleTools.ProjekteWaehrungIdLesen(CStr(ModuleTools.ProjekteIdLesen(CStr(intProjektRechIdF), False)))
+        intWaehrungIdProjekt = ModuleTools.ProjekteWaehrungIdLesen(ModuleTools.ProjekteCodeLesenVonId(intProjektRechIdF))
         'Auslandprojekt?
         bolAuslandProjekt = ModuleTools.ProjekteLesenAusland(intProjektRechIdF)
         If intWaehrungIdProjekt <> intWaehrungId Then

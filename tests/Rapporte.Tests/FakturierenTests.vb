@@ -27,6 +27,28 @@ Public Class FakturierenTests
     End Sub
 
     ''' <summary>
+    ''' A project billed in euros (factor 0.9 to the francs): the invoice and its reports carry the
+    ''' project's currency and factor, and the invoice its total in euros.
+    ''' </summary>
+    <Fact>
+    Public Sub Faktura_in_der_Waehrung_des_Projekts()
+        Dim objFirma As New Firma()
+        gSIEMI_Linie = 1
+        Firma.Sql("INSERT INTO mWaehrung (WaehrungId, FirmaId, Code, Faktor, WaehrungFlag) VALUES (2, 1, 'EUR', 0.9, 0)")
+        Firma.Sql("UPDATE mProjekte SET WaehrungId = 2 WHERE ProjekteId = 1")
+        Firma.Rapport(1, 1, 1, 3, 150, 0)
+        Dim frm As New FrmFakturenFakturierenProjekte With {.strRapporteId = "1", .strProjekteId = "1", .strMitarbeiterId = "1", .strLeistungenId = "1", .intFakNr = 1,
+            .strJahr = "", .strKommentar = "", .dtVonDatum = Date.Today.AddDays(-30), .dtBisDatum = Date.Today, .dtFakDatum = Date.Today}
+        Firma.Zeigen(frm)
+        Assert.True(CBool(Firma.Aufruf(frm, "FncFakturaErstellen", "1", "1", "1", "1", 1, 1)))
+        frm.Dispose()
+        Assert.Equal(2, CInt(Firma.Wert("SELECT WaehrungId FROM mRechnung WHERE FakturenNummer = 1")))
+        Assert.Equal(Math.Round(CDbl(Firma.Wert("SELECT FakturenBetrag FROM mRechnung WHERE FakturenNummer = 1")) * 0.9, 2),
+                     CDbl(Firma.Wert("SELECT FakturenBetragFW FROM mRechnung WHERE FakturenNummer = 1")), 2)
+        Assert.Equal({2, 0.9}, {CDbl(Firma.Wert("SELECT WaehrungId FROM mRapporte WHERE RapporteId = 1")), CDbl(Firma.Wert("SELECT WaehrungFaktor FROM mRapporte WHERE RapporteId = 1"))})
+    End Sub
+
+    ''' <summary>
     ''' Invoicing open work closed with the start of its number range cleared: it closes, and the
     ''' range is kept as 0 to 0.
     ''' </summary>
