@@ -55,7 +55,7 @@ Partial Public Class FrmAdmin
                                 cmdi.Parameters.AddWithValue("@MandantBuchhaltung", gMandantBuchhaltung)
                                 cmdi.ExecuteNonQuery()
                                 cmdi.Dispose()
-                            Catch excpt As System.Data.DataException
+                            Catch excpt As SqlException
                                 MsgBox("Änderungen konnten nicht in Firma gespeichert werden: " & excpt.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung")
                             End Try
                             cnni.Close()
@@ -286,10 +286,9 @@ Partial Public Class FrmAdmin
             ' the VAT code read from the import database, because MWSTId values may differ between
             ' the two databases.
             LeistId = MWSTIdLesen(MWST)
-            ' The same command object is reused for every row and its Parameters collection is
-            ' never cleared, so each row's 29 parameters are added on top of earlier ones. The z
-            ' suffix keeps the names unique. For example, on row 3 the collection holds 87
-            ' parameters, and only the names ending in 3 appear in the SQL text.
+            ' The same command object is reused for every row; its Parameters collection is
+            ' cleared before each row's 29 parameters are added, so a long list stays below the
+            ' server's parameter limit. The z suffix still numbers each row's names.
             z = z + 1
 
             ' cmd1 can be overwritten here because the SELECT it held has already been sent and is
@@ -313,6 +312,7 @@ Partial Public Class FrmAdmin
             cmd1 = cmd1 & ", @Status" & z & ")"
 
             With LeistungenCommand
+                .Parameters.Clear()
                 ' LeistungenCode is copied unchanged. NULL codes arrive as 0, so several rows can
                 ' be inserted with code 0.
                 .Parameters.Add("@LeistungenCode" & z, SqlDbType.Int, 4, "LeistungenCode").Value = LeistCode

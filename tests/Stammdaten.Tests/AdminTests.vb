@@ -93,6 +93,29 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub Admin_SageMandantWhoseCompanyUpdateFailsShowsTheMessage()
+        Anmelden()
+        Dim strVerbindung As String = myConnectionString
+        Dim intSchnittstelle As Short = gSchnittstelle
+        Dim strMandant As String = gMandantBuchhaltung
+        Dim meldung As String = ""
+        ' A catalog of its own whose company table is gone: the server refuses the UPDATE.
+        myConnectionString = New SqlClient.SqlConnectionStringBuilder(strVerbindung) With {.InitialCatalog = "SIEMI_ADMINTEST_OHNEFIRMA"}.ConnectionString
+        Try
+            Wert("IF EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'mFirma2012') DROP TABLE mFirma2012")
+            gSchnittstelle = 2
+            Using frm As New FrmAdmin
+                MitMeldung(Function() Feld(Of Button)(frm, "KnopfVerz").InvokeOnClick(), meldung)
+            End Using
+        Finally
+            myConnectionString = strVerbindung
+            gSchnittstelle = intSchnittstelle
+            gMandantBuchhaltung = strMandant
+        End Try
+        Assert.Contains("Änderungen konnten nicht in Firma gespeichert werden", meldung)
+    End Sub
+
+    <Fact>
     Public Sub Admin_RapporteImportWithAnUnreadableDateSkipsTheLine()
         Anmelden()
         Dim strDatei As String = Path.Combine(Path.GetTempPath(), "siemi-import-" & Guid.NewGuid.ToString("N") & ".txt")
