@@ -377,6 +377,7 @@ Partial Public Class FrmAdmin
                                       "Anzahl," & _
                                       "AnzahlFW," & _
                                       "WaehrungId," & _
+                                      "WaehrungFaktor," & _
                                       "Kommentar," & _
                                       "ZeitIn," & _
                                       "ZeitOut," & _
@@ -405,6 +406,7 @@ Partial Public Class FrmAdmin
                                       "@Anzahl" & SessionID & "," & _
                                       "@AnzahlFW" & SessionID & "," & _
                                       "@WaehrungId" & SessionID & "," & _
+                                      "@WaehrungFaktor" & SessionID & "," & _
                                       "@Kommentar" & SessionID & "," & _
                                       "@ZeitIn" & SessionID & "," & _
                                       "@ZeitOut" & SessionID & "," & _

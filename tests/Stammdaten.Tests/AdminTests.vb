@@ -116,6 +116,27 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub Admin_RapporteImportKeepsTheCurrencyFactor()
+        Anmelden()
+        Dim strNr As String = "W" & New Random().Next(10000, 99999)
+        Dim intProId = CInt(Wert("INSERT INTO mProjekte (FirmaId, ProjekteCode) VALUES (@p0, @p1); SELECT SCOPE_IDENTITY()", gFirma, strNr))
+        Dim intLstId = CInt(Wert("INSERT INTO mLeistungen (FirmaId, LeistungenCode, Bezeichnung) VALUES (@p0, @p1, 'Beratung'); SELECT SCOPE_IDENTITY()", gFirma, New Random().Next(10000, 99999)))
+        Dim intMitId = CInt(Wert("SELECT MIN(MitarbeiterId) FROM mMitarbeiter WHERE FirmaId = @p0", gFirma))
+        Dim intWaeId = CInt(Wert("SELECT MIN(WaehrungId) FROM mWaehrung WHERE FirmaId = @p0", gFirma))
+        Dim strDatei As String = Path.Combine(Path.GetTempPath(), "siemi-import-" & Guid.NewGuid.ToString("N") & ".txt")
+        File.WriteAllText(strDatei, "RapporteId¦RapporteNummer¦MitarbeiterId¦RapporteDatum¦ProjekteId¦LeistungenId¦Anzahl¦WaehrungId¦WaehrungFaktor" & vbCrLf &
+                          "1¦" & strNr & "¦" & intMitId & "¦" & Date.Today.ToShortDateString & "¦" & intProId & "¦" & intLstId & "¦2¦" & intWaeId & "¦" & 1.25.ToString & vbCrLf, Text.Encoding.Default)
+        Dim meldung As String = ""
+        Using frm As New FrmAdmin
+            Feld(Of Control)(frm, "TxtVerzDateiImport").Text = strDatei
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnOKRapImport").InvokeOnClick(), meldung, DialogResult.Yes)
+        End Using
+        File.Delete(strDatei)
+        Assert.Contains("Total 1 Rapporte eingelesen!", meldung)
+        Assert.Equal(1.25, CDbl(Wert("SELECT WaehrungFaktor FROM mRapporte WHERE ProjekteId = @p0 AND RapporteNummer = @p1", intProId, strNr)))
+    End Sub
+
+    <Fact>
     Public Sub Admin_RapporteImportWithAnUnreadableDateSkipsTheLine()
         Anmelden()
         Dim strDatei As String = Path.Combine(Path.GetTempPath(), "siemi-import-" & Guid.NewGuid.ToString("N") & ".txt")
