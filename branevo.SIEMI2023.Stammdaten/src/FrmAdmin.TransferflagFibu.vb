@@ -510,9 +510,11 @@ Partial Public Class FrmAdmin
                 End If
                 strQuery = strQuery & " UpdatedBy = @UpdatedBy, UpdatedDate = @UpdatedDate"
                 ' Both limits are inclusive; 1001 to 1003 updates 1001, 1002 and 1003. If Von is
-                ' greater than Bis, no row matches. Unlike the list queries, there is no FirmaId
-                ' or FakturenArt condition, so every mRechnung row in the number range is updated.
+                ' greater than Bis, no row matches. As in the list queries, only rows of this
+                ' firm's projects are updated; there is no FakturenArt condition, so every such
+                ' mRechnung row in the number range is updated.
                 strQuery = strQuery & " Where FakturenNummer >= @VonFakNr AND FakturenNummer <= @BisFakNr"
+                strQuery = strQuery & " AND ProjekteId IN (SELECT ProjekteId FROM mProjekte WHERE FirmaId = @FirmaId)"
 
                 Try
                     sqlCommand.Connection = connection
@@ -525,6 +527,7 @@ Partial Public Class FrmAdmin
                     sqlCommand.Parameters.AddWithValue("@UpdatedDate", Datumsstring)
                     sqlCommand.Parameters.AddWithValue("@VonFakNr", lVonFakNr)
                     sqlCommand.Parameters.AddWithValue("@BisFakNr", lBisFakNr)
+                    sqlCommand.Parameters.AddWithValue("@FirmaId", gFirma)
                     sqlCommand.ExecuteNonQuery()
                     sqlCommand.Dispose()
                 Catch ex2 As DataException

@@ -74,6 +74,30 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub Admin_UpdateFibuSetsTheFlagsOfThisCompanysInvoicesOnly()
+        Anmelden()
+        Dim intNr As Integer = New Random().Next(800000000, 899999999)
+        Dim intEigen = CInt(Wert("INSERT INTO mProjekte (FirmaId, ProjekteCode) VALUES (@p0, @p1); SELECT SCOPE_IDENTITY()", gFirma, "TF" & intNr))
+        Dim intFremd = CInt(Wert("INSERT INTO mProjekte (FirmaId, ProjekteCode) VALUES (@p0, @p1); SELECT SCOPE_IDENTITY()", gFirma + 1000, "TF" & intNr))
+        ' Another company's invoice lies within this company's range.
+        Const strRechnung As String = "INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, BuchungFibu, ZahlungFibu) VALUES (@p0, @p1, '1', '0', '0')"
+        Wert(strRechnung, intNr, intEigen)
+        Wert(strRechnung, intNr + 1, intFremd)
+        Wert(strRechnung, intNr + 2, intEigen)
+        Dim meldung As String = ""
+        Using frm As New FrmAdmin
+            Feld(Of RadioButton)(frm, "RbSetFlag").Checked = True
+            Feld(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(frm, "CmbVonFakNr").Text = CStr(intNr)
+            Feld(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(frm, "CmbBisFakNr").Text = CStr(intNr + 2)
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnFlagEinAus").InvokeOnClick(), meldung, DialogResult.Yes)
+        End Using
+        Const strFlags As String = "SELECT BuchungFibu + ZahlungFibu FROM mRechnung WHERE FakturenNummer = @p0"
+        Assert.Equal("11", Wert(strFlags, intNr))
+        Assert.Equal("11", Wert(strFlags, intNr + 2))
+        Assert.Equal("00", Wert(strFlags, intNr + 1))
+    End Sub
+
+    <Fact>
     Public Sub Admin_RechnungenAusbuchenGivesThePaymentTheForeignAmountOfTheOpenBalance()
         Anmelden()
         Dim intNr As Integer = New Random().Next(700000000, 799999999)
