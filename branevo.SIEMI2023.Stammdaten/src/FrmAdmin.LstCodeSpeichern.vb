@@ -256,7 +256,7 @@ Partial Public Class FrmAdmin
     End Function
 
     ''' <summary>
-    ''' Creates employee records from every address with FAdressenId set, in Suchschluessel order.
+    ''' Creates employee records from every address of this firm with FAdressenId set, in Suchschluessel order.
     ''' The run stops at the first address that fails, and an employee that already exists counts as
     ''' a failure.
     ''' </summary>
@@ -275,9 +275,10 @@ Partial Public Class FrmAdmin
         Try
             myConnection.ConnectionString = myConnectionString
             myConnection.Open()
-            strSQL = "SELECT AdressenId, Suchschluessel, " & vbCrLf & ", Bemerkung1 FROM mAdressen where not (FAdressenId is NULL) Order by Suchschluessel"
+            strSQL = "SELECT AdressenId, Suchschluessel, Kurzadresse, Bemerkung1 FROM mAdressen where not (FAdressenId is NULL) and FirmaId = @FirmaId Order by Suchschluessel"
             myCommand.Connection = myConnection
             myCommand.CommandText = strSQL
+            myCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
             myDReader = myCommand.ExecuteReader
             If myDReader.HasRows = True Then
                 Do While myDReader.Read

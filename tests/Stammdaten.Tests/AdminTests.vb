@@ -98,6 +98,21 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub Admin_MitarbeiterEroeffnenTakesTheShortSignOfThisCompanysAddresses()
+        Anmelden()
+        Dim intNr As Integer = New Random().Next(10000, 99999)
+        Const strAdresse As String = "INSERT INTO mAdressen (FirmaId, Suchschluessel, Name, FAdressenId, Kurzadresse, Bemerkung1) VALUES (@p0, @p1, 'Mitarbeiter', @p2, @p3, ''); SELECT SCOPE_IDENTITY()"
+        Dim intEigen = CInt(Wert(strAdresse, gFirma, "0ME" & intNr, CStr(intNr), "m" & intNr))
+        Dim intFremd = CInt(Wert(strAdresse, gFirma + 1000, "0MA" & intNr, CStr(intNr), "x" & intNr))
+        Dim meldung As String = ""
+        Using frm As New FrmAdmin
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnMitErstellen").InvokeOnClick(), meldung)
+        End Using
+        Assert.Equal("M" & intNr, Wert("SELECT Kurzzeichen FROM mMitarbeiter WHERE FirmaId = @p0 AND AdressenId = @p1", gFirma, intEigen))
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mMitarbeiter WHERE AdressenId = @p0", intFremd)))
+    End Sub
+
+    <Fact>
     Public Sub Admin_RechnungenAusbuchenGivesThePaymentTheForeignAmountOfTheOpenBalance()
         Anmelden()
         Dim intNr As Integer = New Random().Next(700000000, 799999999)
