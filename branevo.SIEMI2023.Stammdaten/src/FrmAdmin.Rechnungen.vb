@@ -276,10 +276,11 @@ Partial Public Class FrmAdmin
             Me.TxtInfo2.Text = "Start Rechnungen bis " & CStr(DtpDatumAusbuchen.Value) & vbCrLf
             Me.TxtInfo2.Text += "------------------------------------------------------------------------------------------------------------------------" & vbCrLf
 
-            ' Only invoice rows (type 1 or 2) are listed. Payments are type 3 or 4 rows with the
-            ' same number.
+            ' Only invoice rows (type 1 or 2) of this firm's projects are listed. Payments are
+            ' type 3 or 4 rows with the same number.
             strSQL = "SELECT FakturenNummer From mRechnung " &
                      "where (FakturenArt='1' or FakturenArt='2') and FakturenDatum <= @FakDatum " &
+                     "and ProjekteId IN (SELECT ProjekteId FROM mProjekte WHERE FirmaId = @FirmaId) " &
                      "Order by FakturenNummer "
 
             Try
@@ -287,6 +288,7 @@ Partial Public Class FrmAdmin
                 MyCommand.Connection = MyConnection
                 MyCommand.CommandText = strSQL
                 MyCommand.Parameters.Add("@FakDatum", SqlDbType.DateTime, 8, "FakturenDatum").Value = DtpDatumAusbuchen.Value
+                MyCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
                 MyReader = MyCommand.ExecuteReader()      'Reader mit Resultset öffnen
 
@@ -531,8 +533,8 @@ Partial Public Class FrmAdmin
                         MyCommand.Parameters.Add("@MWSTB7", SqlDbType.Float, 8, "MWSTB7").Value = dblMWST7t
                         MyCommand.Parameters.Add("@MWSTB9", SqlDbType.Float, 8, "MWSTB9").Value = dblMWST9t
 
-                        MyCommand.Parameters.Add("@DatumVon", SqlDbType.VarChar, 8, "DatumVon").Value = DtpDatumAusbuchen.Value
-                        MyCommand.Parameters.Add("@DatumBis", SqlDbType.VarChar, 8, "DatumBis").Value = DtpDatumAusbuchen.Value
+                        MyCommand.Parameters.Add("@DatumVon", SqlDbType.VarChar, 0, "DatumVon").Value = DatumInTTMMJJ(DtpDatumAusbuchen.Value)
+                        MyCommand.Parameters.Add("@DatumBis", SqlDbType.VarChar, 0, "DatumBis").Value = DatumInTTMMJJ(DtpDatumAusbuchen.Value)
                         MyCommand.Parameters.Add("@WaehrungId", SqlDbType.Int, 4, "WaehrungId").Value = intWaehrungId
                         MyCommand.Parameters.Add("@FakturenBetragFW", SqlDbType.Float, 8, "FakturenBetragFW").Value = dblBetragFW
                         ' The Short value 3 or 4 is sent as the single character '3' or '4'.

@@ -113,7 +113,7 @@ Public Class AdminTests
     End Sub
 
     <Fact>
-    Public Sub Admin_RechnungenAusbuchenGivesThePaymentTheForeignAmountOfTheOpenBalance()
+    Public Sub Admin_RechnungenAusbuchenGivesThePaymentTheForeignAmountAndTheDayOfThisCompanysOpenBalance()
         Anmelden()
         Dim intNr As Integer = New Random().Next(700000000, 799999999)
         Dim datum As New Date(1951, 3, 1)
@@ -121,6 +121,9 @@ Public Class AdminTests
         ' An invoice of 1000 (800 in foreign currency) with 400 paid: 600 are open.
         Wert("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, FakturenBetragFW, MWSTB1, WaehrungId) VALUES (@p0, @p1, '1', @p2, 1000, 800, 77, 2)", intNr, intProId, datum)
         Wert("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, FakturenBetragFW, WaehrungId) VALUES (@p0, @p1, '3', @p2, 400, 320, 2)", intNr, intProId, datum)
+        ' Another company's open invoice of the same day stays open.
+        Dim intFremd = CInt(Wert("INSERT INTO mProjekte (FirmaId, ProjekteCode) VALUES (@p0, @p1); SELECT SCOPE_IDENTITY()", gFirma + 1000, "RA" & intNr))
+        Wert("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, FakturenBetragFW, WaehrungId) VALUES (@p0, @p1, '1', @p2, 500, 500, 2)", intNr + 1, intFremd, datum)
         Dim meldung As String = ""
         Using frm As New FrmAdmin
             Feld(Of Infragistics.Win.UltraWinEditors.UltraDateTimeEditor)(frm, "DtpDatumAusbuchen").Value = datum
@@ -129,6 +132,9 @@ Public Class AdminTests
         Const strZahlung As String = "FROM mRechnung WHERE FakturenNummer = @p0 AND FakturenText = 'automatische Ausbuchung'"
         Assert.Equal(600.0, CDbl(Wert("SELECT FakturenBetrag " & strZahlung, intNr)))
         Assert.Equal(480.0, CDbl(Wert("SELECT FakturenBetragFW " & strZahlung, intNr)))
+        Assert.Equal(datum, CDate(Wert("SELECT DatumVon " & strZahlung, intNr)))
+        Assert.Equal(datum, CDate(Wert("SELECT DatumBis " & strZahlung, intNr)))
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) " & strZahlung, intNr + 1)))
     End Sub
 
     <Fact>
