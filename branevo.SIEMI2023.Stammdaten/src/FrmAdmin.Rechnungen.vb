@@ -590,8 +590,8 @@ Partial Public Class FrmAdmin
         Dim MyConnection As New SqlConnection
         Dim MyCommand As New SqlCommand
 
-        ' There is no WHERE clause, so every project receives the same account.
-        strSQL = "Update mProjekte set FibuKonto=@FibuKonto"
+        ' Every project of this firm receives the same account.
+        strSQL = "Update mProjekte set FibuKonto=@FibuKonto Where FirmaId=@FirmaId"
 
 
         Try
@@ -604,6 +604,7 @@ Partial Public Class FrmAdmin
             MyCommand.Connection = MyConnection
             MyCommand.CommandType = CommandType.Text
             MyCommand.Parameters.Add("@FibuKonto", SqlDbType.Int, 4, "FibuKonto").Value = intDebiNr
+            MyCommand.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
 
             MyCommand.ExecuteNonQuery()
             MyCommand.Dispose()

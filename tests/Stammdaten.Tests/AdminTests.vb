@@ -113,6 +113,20 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub Admin_UpdateDebitorenGivesThisCompanysProjectsTheAccountOnly()
+        Anmelden()
+        Dim strCode As String = "DK" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+        Const strProjekt As String = "INSERT INTO mProjekte (FirmaId, ProjekteCode, FibuKonto) VALUES (@p0, @p1, 2000); SELECT SCOPE_IDENTITY()"
+        Dim intEigen = CInt(Wert(strProjekt, gFirma, strCode))
+        Dim intFremd = CInt(Wert(strProjekt, gFirma + 1000, strCode))
+        Using frm As New FrmAdmin
+            Feld(Of Button)(frm, "BtnDebiNr").InvokeOnClick()
+        End Using
+        Assert.Equal(1100, Wert("SELECT FibuKonto FROM mProjekte WHERE ProjekteId = @p0", intEigen))
+        Assert.Equal(2000, Wert("SELECT FibuKonto FROM mProjekte WHERE ProjekteId = @p0", intFremd))
+    End Sub
+
+    <Fact>
     Public Sub Admin_RechnungenAusbuchenGivesThePaymentTheForeignAmountAndTheDayOfThisCompanysOpenBalance()
         Anmelden()
         Dim intNr As Integer = New Random().Next(700000000, 799999999)
