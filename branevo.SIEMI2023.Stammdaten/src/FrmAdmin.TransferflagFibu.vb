@@ -554,7 +554,7 @@ Partial Public Class FrmAdmin
     End Sub
 
     ''' <summary>
-    ''' Goes through all addresses in Suchschluessel order and hands each AdressenId and
+    ''' Goes through all addresses of this firm in Suchschluessel order and hands each AdressenId and
     ''' Suchschluessel to DatenSpeichernProjekt. The first False result stops the run, and addresses
     ''' after it are not processed.
     ''' </summary>
@@ -574,10 +574,11 @@ Partial Public Class FrmAdmin
             connection.Open()
 
 
-            strQuery = "SELECT AdressenId, Suchschluessel FROM mAdressen Order by Suchschluessel"
+            strQuery = "SELECT AdressenId, Suchschluessel FROM mAdressen Where FirmaId = @FirmaId Order by Suchschluessel"
 
             cmdReader.Connection = connection
             cmdReader.CommandText = strQuery
+            cmdReader.Parameters.AddWithValue("@FirmaId", gFirma)
 
             sqlReader = cmdReader.ExecuteReader()
 

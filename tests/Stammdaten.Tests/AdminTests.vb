@@ -113,6 +113,21 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub Admin_ProjekteEroeffnenOpensProjectsForThisCompanysAddressesOnly()
+        Anmelden()
+        Dim strCode As String = "0PE" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+        Const strAdresse As String = "INSERT INTO mAdressen (FirmaId, Suchschluessel, Name) VALUES (@p0, @p1, 'Projekt AG'); SELECT SCOPE_IDENTITY()"
+        Dim intEigen = CInt(Wert(strAdresse, gFirma, strCode & "E"))
+        Wert(strAdresse, gFirma + 1000, strCode & "A")
+        Dim meldung As String = ""
+        Using frm As New FrmAdmin
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnProErstellen").InvokeOnClick(), meldung)
+        End Using
+        Assert.Equal(intEigen, Wert("SELECT AdressenId FROM mProjekte WHERE FirmaId = @p0 AND ProjekteCode = @p1", gFirma, strCode & "E"))
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mProjekte WHERE ProjekteCode = @p0", strCode & "A")))
+    End Sub
+
+    <Fact>
     Public Sub Admin_UpdateDebitorenGivesThisCompanysProjectsTheAccountOnly()
         Anmelden()
         Dim strCode As String = "DK" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
