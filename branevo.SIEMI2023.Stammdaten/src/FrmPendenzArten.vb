@@ -165,8 +165,8 @@ ErrLblDef:
     End Sub
 
     ''' <summary>
-    ''' If FunkStop reports that the user cancelled the save prompt, closing is cancelled. Otherwise
-    ''' the window position, column widths and sort are written to the registry.
+    ''' If FunkStop reports that the user cancelled the save prompt or the save failed, closing is
+    ''' cancelled. Otherwise the window position, column widths and sort are written to the registry.
     ''' </summary>
     Private Sub FrmPendenzArten_Closing(sender As Object, e As CancelEventArgs) Handles MyBase.Closing
 
@@ -580,8 +580,8 @@ ErrLblDef:
     End Sub
 
     ''' <summary>
-    ''' Returns True only when the user picks Cancel. Yes and No both return False, whatever the
-    ''' save result. Without a pending edit, no prompt appears and the function returns False.
+    ''' Returns True when the user picks Cancel or saving fails, so callers stop navigating or
+    ''' closing. Without a pending edit, no prompt appears and the function returns False.
     ''' </summary>
     Private Function FunkStop() As Boolean
 
@@ -593,6 +593,7 @@ ErrLblDef:
                 Case MsgBoxResult.Yes
                     ' A failed save moves the user back to the detail tab to correct the input.
                     If Not DatenSpeichern() Then
+                        FunkStop = True
                         TabControl1.SelectedTab = TabPage2
                     Else
                         strMode = ""
@@ -1026,7 +1027,7 @@ ErrLblDef:
 
         Try
             If TabControl1.SelectedIndex = 0 Then
-                ' If the user cancels, the detail tab stays selected.
+                ' If the user cancels or the save fails, the detail tab stays selected.
                 If Not FunkStop() Then
                     Cursor.Current = Cursors.AppStarting
                     CancelButton = BtnClose

@@ -140,7 +140,7 @@ Public Class StammdatenMaskenTests
     End Sub
 
     <Fact>
-    Public Sub PendenzArten_SavesATaskTypeRefusesAnEmptyOrTakenNameAndDeletesIt()
+    Public Sub PendenzArten_SavesATaskTypeRefusesAnEmptyOrTakenNameAlsoOnClosingAndDeletesIt()
         Anmelden()
         Dim strArt As String = "Art " & Guid.NewGuid.ToString("N").Substring(0, 8)
         Dim meldung As String = ""
@@ -159,6 +159,13 @@ Public Class StammdatenMaskenTests
             Feld(Of Control)(frm, "TxtPendenzArt").Text = strArt
             MitMeldung(Function() btnNeu.InvokeOnClick(), meldung)
             Assert.Contains("Pendenzart bereits vorhanden!", meldung)
+            ' Closing with "Yes, save" meets the same duplicate: the closing is cancelled, the input stays.
+            Dim schliessen As New ComponentModel.CancelEventArgs
+            Dim closing = frm.GetType().GetMethod("FrmPendenzArten_Closing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            MitMeldung(Function() closing.Invoke(frm, {frm, schliessen}), meldung, DialogResult.Yes)
+            Assert.True(schliessen.Cancel)
+            Assert.Equal("Speichern", btnNeu.Text)
+            Assert.Equal(strArt, Feld(Of Control)(frm, "TxtPendenzArt").Text)
 
             Feld(Of Button)(frm, "BtnClose1").InvokeOnClick()
             Feld(Of Control)(frm, "TxtPendenzArt").Text = strArt
