@@ -54,8 +54,12 @@ Partial Public Class FrmMitarbeiter
                 cmd1 = New SqlCommand()
                 sqlConnection1.ConnectionString = myConnectionString
                 sqlConnection1.Open()
+                ' Every delete below waits in this transaction until the employee is deleted; each
+                ' refusal closes the connection, which rolls back what was deleted before it.
+                Dim myTrans As SqlTransaction = sqlConnection1.BeginTransaction()
 
                 cmd1.Connection = sqlConnection1
+                cmd1.Transaction = myTrans
                 cmd1.CommandText = strSQl
                 cmd1.Parameters.Add("@MitarbeiterId1", SqlDbType.Int, 4, "MitarbeiterId").Value = intMitarbeiterId
                 ' ExecuteScalar returns the first column of the first row, here a RapporteId. With
@@ -82,8 +86,8 @@ Partial Public Class FrmMitarbeiter
                         sqlConnection1.Dispose()
                         Exit Sub
                     End If
-                    ' The user row is deleted here, before the project and login checks run, so a
-                    ' later refusal leaves the employee in place but the user already gone.
+                    ' The user row is deleted here, before the project and login checks run; a
+                    ' later refusal rolls it back with the transaction, so the user stays.
                     If MsgBox("Mitarbeiter wird für Benutzer '" & strBenutzerName & "' noch verwendet! Soll auch der Benutzer '" & strBenutzerName & "' gelöscht werden?", vbYesNo) = vbYes Then
 
                         Dim cmdDelLogin As New SqlCommand
@@ -91,6 +95,7 @@ Partial Public Class FrmMitarbeiter
                         strSQl1 = "DELETE FROM mBenutzer Where BenutzerName = @BenutzerName "
                         Try
                             cmdDelLogin.Connection = sqlConnection1
+                            cmdDelLogin.Transaction = myTrans
                             cmdDelLogin.CommandText = strSQl1
                             cmdDelLogin.Parameters.Add("@BenutzerName", SqlDbType.VarChar, 50, "BenutzerName").Value = strBenutzerName
                             cmdDelLogin.ExecuteNonQuery()
@@ -149,8 +154,8 @@ Partial Public Class FrmMitarbeiter
                 cmd1.Connection = sqlConnection1
                 cmd1.CommandText = strSQl
                 cmd1.Parameters.Add("@MitarbeiterId3", SqlDbType.Int, 4, "MitarbeiterId").Value = intMitarbeiterId
-                ' Target times are removed without asking and before the report-time question, so
-                ' answering no there keeps the employee but not these rows.
+                ' Target times are removed without asking and before the report-time question;
+                ' answering no there rolls their delete back with the employee's.
                 If cmd1.ExecuteScalar() > 0 Then
                     'Sollzeiten vorhanden
                     Dim cmdDelSollIst As New SqlCommand
@@ -158,6 +163,7 @@ Partial Public Class FrmMitarbeiter
                     strSQl1 = "DELETE FROM mMitarbeiterSollIst Where MitarbeiterId = @MitarbeiterId4 AND FirmaId = @FirmaId4 "
                     Try
                         cmdDelSollIst.Connection = sqlConnection1
+                        cmdDelSollIst.Transaction = myTrans
                         cmdDelSollIst.CommandText = strSQl1
                         cmdDelSollIst.Parameters.Add("@MitarbeiterId4", SqlDbType.Int, 4, "MitarbeiterId").Value = intMitarbeiterId
                         cmdDelSollIst.Parameters.Add("@FirmaId4", SqlDbType.Int, 4, "FirmaId").Value = gFirma
@@ -188,6 +194,7 @@ Partial Public Class FrmMitarbeiter
                         strSQl1 = "DELETE FROM mRapporteZeit Where MitarbeiterId = @MitarbeiterId5 "
                         Try
                             cmdDelRapZeit.Connection = sqlConnection1
+                            cmdDelRapZeit.Transaction = myTrans
                             cmdDelRapZeit.CommandText = strSQl1
                             cmdDelRapZeit.Parameters.Add("@MitarbeiterId5", SqlDbType.Int, 4, "MitarbeiterId").Value = intMitarbeiterId
                             cmdDelRapZeit.ExecuteNonQuery()
@@ -210,10 +217,12 @@ Partial Public Class FrmMitarbeiter
                 strSQl1 = "DELETE FROM mMitarbeiter Where MitarbeiterId = @MitarbeiterId6 AND FirmaId = @FirmaId6 "
                 Try
                     cmd.Connection = sqlConnection1
+                    cmd.Transaction = myTrans
                     cmd.CommandText = strSQl1
                     cmd.Parameters.Add("@MitarbeiterId6", SqlDbType.Int, 4, "MitarbeiterId").Value = intMitarbeiterId
                     cmd.Parameters.Add("@FirmaId6", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                     cmd.ExecuteNonQuery()
+                    myTrans.Commit()
                     cmd.Dispose()
                 Catch objExc As DataException
                     MsgBox(objExc.Message, MsgBoxStyle.Critical)

@@ -226,6 +226,31 @@ Public Class StammdatenMaskenTests
         Assert.Equal(strKurzz, strZeile)
     End Sub
 
+    <Fact>
+    Public Sub Mitarbeiter_ADeleteRefusedForAProjectKeepsTheEmployeesUser()
+        Anmelden()
+        Dim strKurzz As String = "D" & New Random().Next(1000, 9999).ToString()
+        Wert("INSERT INTO mMitarbeiter (FirmaId, Kurzzeichen, Status, AdressenId) VALUES (@p0, @p1, '0', 1)", gFirma, strKurzz)
+        Dim intMitId As Integer = CInt(Wert("SELECT MitarbeiterId FROM mMitarbeiter WHERE FirmaId = @p0 AND Kurzzeichen = @p1", gFirma, strKurzz))
+        Wert("INSERT INTO mBenutzer (BenutzerName, FirmaId, MitarbeiterId) VALUES (@p0, @p1, @p2)", "U" & strKurzz, gFirma, intMitId)
+        Wert("INSERT INTO mProjekte (FirmaId, ProjekteCode, Zustaendig) VALUES (@p0, @p1, @p2)", gFirma, "P" & strKurzz, intMitId)
+        Dim meldung As String = ""
+        Using frm As New FrmMitarbeiter
+            Feld(Of Control)(frm, "TxtKurzzeichen").Text = strKurzz
+            ' Yes to the delete and to deleting the user with it; then the project refuses the delete.
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnDelete1").InvokeOnClick(), meldung, DialogResult.Yes)
+            Assert.Contains("in Projekte noch verwendet", meldung)
+            Assert.Equal(1, CInt(Wert("SELECT COUNT(*) FROM mBenutzer WHERE BenutzerName = @p0", "U" & strKurzz)))
+
+            ' Without the project the employee goes, and the user with it.
+            Wert("UPDATE mProjekte SET Zustaendig = 0 WHERE Zustaendig = @p0", intMitId)
+            Feld(Of Control)(frm, "TxtKurzzeichen").Text = strKurzz
+            MitMeldung(Function() Feld(Of Button)(frm, "BtnDelete1").InvokeOnClick(), meldung, DialogResult.Yes)
+        End Using
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mMitarbeiter WHERE MitarbeiterId = @p0", intMitId)))
+        Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mBenutzer WHERE BenutzerName = @p0", "U" & strKurzz)))
+    End Sub
+
     ''' <summary>Runs aufruf and closes each message box it shows (the form itself stays open).</summary>
     Private Shared Sub NurMeldungenSchliessen(aufruf As Action)
         Using timer As New Timer With {.Interval = 300}
