@@ -298,11 +298,11 @@ Partial Public Class FrmBanken
                     Return False
                 End Try
 
-                ' mBank's BankCode is assigned by the database at insert, so it is read back by
-                ' matching BankNummer, Bank, ESR and Konto; IBAN is not part of the match. If
-                ' several rows match, the last one read wins. If none match, intBankCode keeps the
-                ' value taken from LblBankCode.
-                strSQL = "Select BankCode from mBank where BankNummer = @BankNummer3 AND Bank = @Bank3 AND ESR = @ESR3 AND Konto = @Konto3"
+                ' mBank's BankCode is assigned by the database at insert, so it is read back as the
+                ' identity this connection generated last (@@IDENTITY outlasts the insert's own
+                ' statement), which is the row just inserted even when another row has the same
+                ' BankNummer, Bank, ESR and Konto.
+                strSQL = "Select BankCode from mBank where BankNummer = @BankNummer3 AND Bank = @Bank3 AND ESR = @ESR3 AND Konto = @Konto3 AND BankCode = @@IDENTITY"
                 Try
                     myCommand.Connection = myConnection1
                     myCommand.CommandText = strSQL
