@@ -290,7 +290,7 @@ errorhandler1:
         Try
             intVonFakNr = CmbVonFakNr.Text
             intBisFakNr = CmbBisFakNr.Text
-        Catch e1 As System.FormatException
+        Catch e1 As System.InvalidCastException
             ' kein Eintrag
             intVonFakNr = 0
             intBisFakNr = 0
@@ -330,10 +330,9 @@ errorhandler1:
         strRechnungenGewählt = ""
         ' Only entries that parse as numbers enter the IN list, each written out again through
         ' CLng, so the list holds digits and commas only. An empty result becomes "0", which keeps
-        ' the statement valid.
+        ' the statement valid. The invoices that the query returns, not the selection itself, are
+        ' exported.
         If strAuswahlFakturen.Trim.Length > 0 Then
-            strFakturenNr = strAuswahlFakturen
-
             Dim strAuswahlListe As String = ""
             For Each strAuswahl As String In Split(strAuswahlFakturen, ",")
                 If IsNumeric(strAuswahl) Then
@@ -366,6 +365,9 @@ errorhandler1:
                 dr4 = mycommand4.ExecuteReader()
                 iNonZero = 0
                 Do While dr4.Read()
+                    If dr4.IsDBNull(0) = False Then
+                        strFakturenNr = strFakturenNr & dr4.GetValue(0) & ","
+                    End If
                     If dr4.IsDBNull(2) = False Then
                         strRechnungenGewählt = strRechnungenGewählt & dr4.GetInt32(2) & ","
                     End If
@@ -377,6 +379,9 @@ errorhandler1:
                 dr4.Close()
                 mycommand4.Dispose()
                 connection4.Close()
+                If strFakturenNr.Length > 0 Then
+                    strFakturenNr = Mid(strFakturenNr, 1, strFakturenNr.Length - 1)
+                End If
                 ' strRechnungenGewählt holds one project id per invoice. Repeated ids do no harm
                 ' inside IN, so each project is read once.
                 If strRechnungenGewählt.Length > 0 Then
@@ -385,8 +390,9 @@ errorhandler1:
                     MsgBox("Keine noch nicht transferierte Rechnungen vorhanden!", MsgBoxStyle.Information, "SIEMI")
                     Exit Sub
                 End If
-            Catch exc As DataException
+            Catch exc As SqlException
                 MsgBox("Fehler beim Einlesen der gewählten Fakturen: " & exc.Message, MsgBoxStyle.Critical, "SIEMI")
+                connection4.Close()
                 Exit Sub
             End Try
         Else
@@ -439,8 +445,9 @@ errorhandler1:
                     MsgBox("Keine noch nicht transferierte Rechnungen vorhanden!", MsgBoxStyle.Information, "SIEMI")
                     Exit Sub
                 End If
-            Catch exc As DataException
+            Catch exc As SqlException
                 MsgBox("Fehler beim Einlesen der gewählten Fakturen: " & exc.Message, MsgBoxStyle.Critical, "SIEMI")
+                connection4.Close()
                 Exit Sub
             End Try
         End If

@@ -121,10 +121,57 @@ Public Class ExportTests
         Assert.Equal(0, CInt(Wert("SELECT COUNT(*) FROM mRechnung WHERE FakturenNummer IN (9201, 9202) AND BuchungFibu = '0'")))
     End Sub
 
-    ''' <summary>Runs the export handler over the number range (no invoices chosen one by one),
-    ''' answering its questions with Yes.</summary>
-    Private Sub ExportMitJa(frm As Form, strHandler As String)
-        frm.GetType().GetField("strAuswahlFakturen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, "")
+    ''' <summary>
+    ''' The TAF debtor export: a range combo left empty transfers nothing. Of invoices chosen one by
+    ''' one, only those that the range would take too (open, of the logged-in firm) are written and
+    ''' marked booked; one booked already and another firm's stay out of the file, and the other
+    ''' firm's stays open.
+    ''' </summary>
+    <Fact>
+    Public Sub TafNurOffeneRechnungenDerEigenenFirma()
+        Dim strOrdner As String = Path.Combine(Path.GetTempPath(), "siemi-program-tests-taf") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(strOrdner)
+        If File.Exists(strOrdner & "ExportSIEMI.TAF") Then File.Delete(strOrdner & "ExportSIEMI.TAF")
+
+        Anmelden()
+        gLeitWaehrung = "CHF"
+        Sql("DELETE FROM mRechnung WHERE FakturenNummer IN (9301, 9302, 9303)")
+        Sql("DELETE FROM mProjekte WHERE ProjekteCode IN ('TAF1', 'TAF2')")
+        Sql("UPDATE mAdressen SET FAdressenId = '1001', PLZ = '8000', Ort = 'Zürich' WHERE AdressenId = 1")
+        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Eigene', 1, '0', 'TAF1', 1, 1001)")
+        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Andere', 2, '0', 'TAF2', 1, 1001)")
+        For Each rechnung In {(9301, "TAF1", "0"), (9302, "TAF1", "1"), (9303, "TAF2", "0")}
+            Sql("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, BuchungFibu) SELECT @p0, ProjekteId, '1', @p1, 540, @p2 FROM mProjekte WHERE ProjekteCode = @p3",
+                rechnung.Item1, #3/1/2024#, rechnung.Item3, rechnung.Item2)
+        Next
+
+        Using frm As New FrmFakturenExportDebiTAF
+            Feld(Of Control)(frm, "TxtOrdner").Text = strOrdner
+            Feld(Of Control)(frm, "TxtFibuKontoDebi").Text = "1100"
+            Feld(Of Control)(frm, "TxtKontoMwst").Text = "2200"
+            Feld(Of Control)(frm, "TxtZahlBed").Text = "30"
+            ' A range combo left empty counts as 0: nothing to transfer, no file.
+            Feld(Of Control)(frm, "CmbVonFakNr").Text = ""
+            ExportMitJa(frm, "BtnOK_Click")
+            Assert.False(File.Exists(strOrdner & "ExportSIEMI.TAF"))
+
+            Feld(Of Control)(frm, "CmbVonFakNr").Text = "9301"
+            Feld(Of Control)(frm, "CmbBisFakNr").Text = "9301"
+            ExportMitJa(frm, "BtnOK_Click", "9301,9302,9303")
+        End Using
+
+        Dim strTaf = File.ReadAllText(strOrdner & "ExportSIEMI.TAF")
+        Assert.Contains("OpId=9301 ", strTaf)
+        Assert.DoesNotContain("OpId=9302 ", strTaf)
+        Assert.DoesNotContain("OpId=9303 ", strTaf)
+        Assert.Equal("1", CStr(Wert("SELECT BuchungFibu FROM mRechnung WHERE FakturenNummer = 9301")))
+        Assert.Equal("0", CStr(Wert("SELECT BuchungFibu FROM mRechnung WHERE FakturenNummer = 9303")))
+    End Sub
+
+    ''' <summary>Runs the export handler over the number range, or over the invoices chosen one by
+    ''' one in strAuswahl, answering its questions with Yes.</summary>
+    Private Sub ExportMitJa(frm As Form, strHandler As String, Optional strAuswahl As String = "")
+        frm.GetType().GetField("strAuswahlFakturen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, strAuswahl)
         Using timer As New Timer With {.Interval = 300}
             AddHandler timer.Tick, Sub()
                                        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
