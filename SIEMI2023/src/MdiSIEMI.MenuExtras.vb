@@ -270,7 +270,7 @@ Partial Public Class MdiSIEMI
           Process.Start(cmi)
           Me.Close()
 
-        Catch ex As NotImplementedException
+        Catch ex As Exception
           MsgBox("Fehler beim Upaten von SIEMI!", MsgBoxStyle.Critical, "SIEMI")
         End Try
       Else

@@ -147,4 +147,67 @@ Public Class MdiSIEMITests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The update button when an update is listed but its download fails: the program's own error
+    ''' message shows instead of the error leaving the click. The update server is a stand-in
+    ''' registered for the update address: it answers the check, then the download finds no connection.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdateMitFehlgeschlagenemDownloadMeldetDenFehler()
+        Anmelden()
+        gSIEMI_Linie = 0
+        Net.WebRequest.RegisterPrefix("https://updates.example/", New UpdateServer)
+        Dim strText As String = ""
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().DeclaringType Is GetType(MessageBox)).ToList()
+                                       strText &= CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+                                       f.Close()
+                                   Next
+                               End Sub
+        Using frm As New MdiSIEMI
+            timer.Start()
+            Try
+                Menu(frm, "TblUpdate").PerformClick()
+            Finally
+                timer.Dispose()
+            End Try
+            Assert.Equal("Fehler beim Upaten von SIEMI!", strText)
+        End Using
+    End Sub
+
+    ''' <summary>The update server: the check's request gets an answer, a download's request no connection.</summary>
+    Private Class UpdateServer
+        Implements Net.IWebRequestCreate
+
+        Private bolGeprueft As Boolean
+
+        Public Function Create(uri As Uri) As Net.WebRequest Implements Net.IWebRequestCreate.Create
+            If bolGeprueft Then Throw New Net.WebException("Keine Verbindung", Net.WebExceptionStatus.ConnectFailure)
+            bolGeprueft = True
+            Return CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Anfrage)), Net.WebRequest)
+        End Function
+
+        Private Class Anfrage
+            Inherits Net.HttpWebRequest
+            Protected Sub New()
+                MyBase.New(Nothing, Nothing)
+            End Sub
+            Public Overrides Property Proxy As Net.IWebProxy
+            Public Overrides Property Credentials As Net.ICredentials
+            Public Overrides Function GetResponse() As Net.WebResponse
+                Return CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Antwort)), Net.WebResponse)
+            End Function
+        End Class
+
+        Private Class Antwort
+            Inherits Net.HttpWebResponse
+            Protected Sub New()
+                MyBase.New(Nothing, Nothing)
+            End Sub
+            Public Overrides Sub Close()
+            End Sub
+        End Class
+    End Class
+
 End Class
