@@ -326,7 +326,12 @@ L1:
                 myCommand.Parameters.Add("@FirmaId1", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                 myReader = myCommand.ExecuteReader
                 n = 0
+                ' The invoices that the query returns, not the selection itself, are exported.
+                strVon = ""
                 Do While (myReader.Read() = True)
+                    If myReader.IsDBNull(0) = False Then
+                        strVon += myReader.GetValue(0) & ","
+                    End If
                     If myReader.IsDBNull(2) = False Then
                         strProjektId += myReader.GetInt32(2) & ","
                     End If
@@ -338,6 +343,9 @@ L1:
                 myReader.Close()
                 myCommand.Dispose()
                 myConnection.Close()
+                If strVon.Length > 0 Then
+                    strVon = Mid(strVon, 1, strVon.Length - 1)
+                End If
                 If strProjektId.Length > 0 Then
                     strProjektId = Strings.Left(strProjektId, strProjektId.Length - 1)
                 Else

@@ -168,6 +168,44 @@ Public Class ExportTests
         Assert.Equal("0", CStr(Wert("SELECT BuchungFibu FROM mRechnung WHERE FakturenNummer = 9303")))
     End Sub
 
+    ''' <summary>
+    ''' The Abacus debtor export: of invoices chosen one by one, only the open ones of the logged-in
+    ''' firm are written and marked booked; one booked already and another firm's stay out of the
+    ''' file, and the other firm's stays open.
+    ''' </summary>
+    <Fact>
+    Public Sub AbacusNurOffeneRechnungenDerEigenenFirma()
+        Dim strOrdner As String = Path.Combine(Path.GetTempPath(), "siemi-program-tests-abacus") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(strOrdner)
+        For Each strDatei In {"xml-kunden.txt", "xml-belege.txt"}
+            If File.Exists(strOrdner & strDatei) Then File.Delete(strOrdner & strDatei)
+        Next
+
+        Anmelden()
+        gLeitWaehrung = "CHF"
+        Sql("DELETE FROM mRechnung WHERE FakturenNummer IN (9401, 9402, 9403)")
+        Sql("DELETE FROM mProjekte WHERE ProjekteCode IN ('ABA1', 'ABA2')")
+        Sql("UPDATE mAdressen SET Suchschluessel = 'MUSTER', FAdressenId = '1001', PLZ = '8000', Ort = 'Zürich' WHERE AdressenId = 1")
+        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Eigene', 1, '0', 'ABA1', 1, 1001)")
+        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Andere', 2, '0', 'ABA2', 1, 1001)")
+        For Each rechnung In {(9401, "ABA1", "0"), (9402, "ABA1", "1"), (9403, "ABA2", "0")}
+            Sql("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, BuchungFibu) SELECT @p0, ProjekteId, '1', @p1, 540, @p2 FROM mProjekte WHERE ProjekteCode = @p3",
+                rechnung.Item1, #3/1/2024#, rechnung.Item3, rechnung.Item2)
+        Next
+
+        Using frm As New FrmFakturenAbacus
+            Feld(Of Control)(frm, "TxtOrdner").Text = strOrdner
+            ExportMitJa(frm, "BtnOK_Click", "9401,9402,9403")
+        End Using
+
+        Dim strBelege = File.ReadAllText(strOrdner & "xml-belege.txt")
+        Assert.Contains("<Number>9401</Number>", strBelege)
+        Assert.DoesNotContain("<Number>9402</Number>", strBelege)
+        Assert.DoesNotContain("<Number>9403</Number>", strBelege)
+        Assert.Equal("1", CStr(Wert("SELECT BuchungFibu FROM mRechnung WHERE FakturenNummer = 9401")))
+        Assert.Equal("0", CStr(Wert("SELECT BuchungFibu FROM mRechnung WHERE FakturenNummer = 9403")))
+    End Sub
+
     ''' <summary>Runs the export handler over the number range, or over the invoices chosen one by
     ''' one in strAuswahl, answering its questions with Yes.</summary>
     Private Sub ExportMitJa(frm As Form, strHandler As String, Optional strAuswahl As String = "")
