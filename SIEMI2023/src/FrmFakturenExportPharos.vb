@@ -287,14 +287,10 @@ step_3:
         strFibu = ""
 
         If strAuswahlFakturen.Trim.Length > 0 Then
-            ' In selection mode this query supplies only the project ids. The invoice list
-            ' processed later is the dialog text itself, split on commas.
-            strSelect2 = strAuswahlFakturen
-
             ' Each selected entry must parse as an integer and is bound as @FakNr0, @FakNr1 and so
             ' on. Example: "105, 107" becomes "@FakNr0,@FakNr1". A single bad entry stops the run
             ' before any file is opened.
-            Dim arrAuswahl() As String = Split(strSelect2, ",")
+            Dim arrAuswahl() As String = Split(strAuswahlFakturen, ",")
             Dim strInListe As String = ""
             For j = 0 To arrAuswahl.Length - 1
                 Dim intAuswahlNr As Integer
@@ -326,6 +322,12 @@ step_3:
                 obReader2 = myCommandR.ExecuteReader()
                 intStep = 0
                 Do While obReader2.Read()
+                    ' As in range mode, the invoices that this query returns (open, of this
+                    ' company, of an unlocked project) are the list processed later, not the
+                    ' dialog text itself.
+                    If Not obReader2.IsDBNull(0) Then
+                        strSelect2 &= CStr(obReader2.GetValue(0)) & ","
+                    End If
                     If Not obReader2.IsDBNull(2) Then
                         ' The same project can appear for many invoices, so ids may repeat here.
                         ' The IN query below returns each project only once.
@@ -339,6 +341,9 @@ step_3:
                 obReader2.Close()
                 myCommandR.Dispose()
                 myConnectionR.Close()
+                If strSelect2.Length > 0 Then
+                    strSelect2 = Mid(strSelect2, 1, strSelect2.Length - 1)
+                End If
                 ' No project id means no matching open invoice, and nothing is written.
                 If strFibu.Length > 0 Then
                     ' Removes the trailing comma, so "12,15," becomes "12,15".

@@ -206,6 +206,51 @@ Public Class ExportTests
         Assert.Equal("0", CStr(Wert("SELECT BuchungFibu FROM mRechnung WHERE FakturenNummer = 9403")))
     End Sub
 
+    ''' <summary>
+    ''' The Pharos debtor export: of invoices chosen one by one, only the open ones of the logged-in
+    ''' firm are written and marked booked; one booked already and another firm's stay out of the
+    ''' file, and the other firm's stays open.
+    ''' </summary>
+    <Fact>
+    Public Sub PharosNurOffeneRechnungenDerEigenenFirma()
+        Dim strOrdner As String = Path.Combine(Path.GetTempPath(), "siemi-program-tests-pharos") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(strOrdner)
+        For Each strDatei In {"Adressen_Pharos.txt", "Fakturen_Pharos.txt"}
+            If File.Exists(strOrdner & strDatei) Then File.Delete(strOrdner & strDatei)
+        Next
+
+        Anmelden()
+        gLeitWaehrung = "CHF"
+        Sql("DELETE FROM mRapporte WHERE FakturenNummer IN (9501, 9502, 9503)")
+        Sql("DELETE FROM mRechnung WHERE FakturenNummer IN (9501, 9502, 9503)")
+        Sql("DELETE FROM mProjekte WHERE ProjekteCode IN ('PHAROS1', 'PHAROS2')")
+        Sql("DELETE FROM mLeistungen WHERE LeistungenCode = 100600")
+        Sql("UPDATE mAdressen SET Suchschluessel = 'MUSTER', PLZ = '8000', Ort = 'Zürich' WHERE AdressenId = 1")
+        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Eigene', 1, '0', 'PHAROS1', 1, 1001)")
+        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Andere', 2, '0', 'PHAROS2', 1, 1001)")
+        Sql("INSERT INTO mLeistungen (LeistungenCode, FibuKonto, FirmaId) VALUES (100600, 3400, 1)")
+        Dim intLeistungenId = CInt(Wert("SELECT LeistungenId FROM mLeistungen WHERE LeistungenCode = 100600"))
+        Dim intMwstId = CInt(Wert("SELECT Mwstid FROM dMWST WHERE MWSTCode = 3"))
+        For Each rechnung In {(9501, "PHAROS1", "0"), (9502, "PHAROS1", "1"), (9503, "PHAROS2", "0")}
+            Sql("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, BuchungFibu) SELECT @p0, ProjekteId, '1', @p1, 108.1, @p2 FROM mProjekte WHERE ProjekteCode = @p3",
+                rechnung.Item1, #3/1/2024#, rechnung.Item3, rechnung.Item2)
+            Sql("INSERT INTO mRapporte (LeistungenId, FakturenNummer, RapporteDatum, Anzahl, LeistungenFaktor, AnsatzBetrag, ProAnzahl, MWSTId, ProjekteId) SELECT @p0, @p1, @p2, 1, 1, 100, 1, @p3, ProjekteId FROM mProjekte WHERE ProjekteCode = @p4",
+                intLeistungenId, rechnung.Item1, #3/1/2024#, intMwstId, rechnung.Item2)
+        Next
+
+        Using frm As New FrmFakturenExportPharos
+            Feld(Of Control)(frm, "TxtOrdner").Text = strOrdner
+            ExportMitJa(frm, "BtnOK_Click", "9501,9502,9503")
+        End Using
+
+        Dim strFakturen = File.ReadAllText(strOrdner & "Fakturen_Pharos.txt")
+        Assert.Contains("9501;", strFakturen)
+        Assert.DoesNotContain("9502;", strFakturen)
+        Assert.DoesNotContain("9503;", strFakturen)
+        Assert.Equal("1", CStr(Wert("SELECT BuchungFibu FROM mRechnung WHERE FakturenNummer = 9501")))
+        Assert.Equal("0", CStr(Wert("SELECT BuchungFibu FROM mRechnung WHERE FakturenNummer = 9503")))
+    End Sub
+
     ''' <summary>Runs the export handler over the number range, or over the invoices chosen one by
     ''' one in strAuswahl, answering its questions with Yes.</summary>
     Private Sub ExportMitJa(frm As Form, strHandler As String, Optional strAuswahl As String = "")
