@@ -135,15 +135,8 @@ Public Class ExportTests
 
         Anmelden()
         gLeitWaehrung = "CHF"
-        Sql("DELETE FROM mRechnung WHERE FakturenNummer IN (9301, 9302, 9303)")
-        Sql("DELETE FROM mProjekte WHERE ProjekteCode IN ('TAF1', 'TAF2')")
         Sql("UPDATE mAdressen SET FAdressenId = '1001', PLZ = '8000', Ort = 'Zürich' WHERE AdressenId = 1")
-        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Eigene', 1, '0', 'TAF1', 1, 1001)")
-        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Andere', 2, '0', 'TAF2', 1, 1001)")
-        For Each rechnung In {(9301, "TAF1", "0"), (9302, "TAF1", "1"), (9303, "TAF2", "0")}
-            Sql("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, BuchungFibu) SELECT @p0, ProjekteId, '1', @p1, 540, @p2 FROM mProjekte WHERE ProjekteCode = @p3",
-                rechnung.Item1, #3/1/2024#, rechnung.Item3, rechnung.Item2)
-        Next
+        RechnungenZweierFirmen("TAF", 9300, 540)
 
         Using frm As New FrmFakturenExportDebiTAF
             Feld(Of Control)(frm, "TxtOrdner").Text = strOrdner
@@ -183,15 +176,8 @@ Public Class ExportTests
 
         Anmelden()
         gLeitWaehrung = "CHF"
-        Sql("DELETE FROM mRechnung WHERE FakturenNummer IN (9401, 9402, 9403)")
-        Sql("DELETE FROM mProjekte WHERE ProjekteCode IN ('ABA1', 'ABA2')")
         Sql("UPDATE mAdressen SET Suchschluessel = 'MUSTER', FAdressenId = '1001', PLZ = '8000', Ort = 'Zürich' WHERE AdressenId = 1")
-        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Eigene', 1, '0', 'ABA1', 1, 1001)")
-        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Andere', 2, '0', 'ABA2', 1, 1001)")
-        For Each rechnung In {(9401, "ABA1", "0"), (9402, "ABA1", "1"), (9403, "ABA2", "0")}
-            Sql("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, BuchungFibu) SELECT @p0, ProjekteId, '1', @p1, 540, @p2 FROM mProjekte WHERE ProjekteCode = @p3",
-                rechnung.Item1, #3/1/2024#, rechnung.Item3, rechnung.Item2)
-        Next
+        RechnungenZweierFirmen("ABA", 9400, 540)
 
         Using frm As New FrmFakturenAbacus
             Feld(Of Control)(frm, "TxtOrdner").Text = strOrdner
@@ -222,18 +208,13 @@ Public Class ExportTests
         Anmelden()
         gLeitWaehrung = "CHF"
         Sql("DELETE FROM mRapporte WHERE FakturenNummer IN (9501, 9502, 9503)")
-        Sql("DELETE FROM mRechnung WHERE FakturenNummer IN (9501, 9502, 9503)")
-        Sql("DELETE FROM mProjekte WHERE ProjekteCode IN ('PHAROS1', 'PHAROS2')")
         Sql("DELETE FROM mLeistungen WHERE LeistungenCode = 100600")
         Sql("UPDATE mAdressen SET Suchschluessel = 'MUSTER', PLZ = '8000', Ort = 'Zürich' WHERE AdressenId = 1")
-        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Eigene', 1, '0', 'PHAROS1', 1, 1001)")
-        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Andere', 2, '0', 'PHAROS2', 1, 1001)")
+        RechnungenZweierFirmen("PHAROS", 9500, 108.1)
         Sql("INSERT INTO mLeistungen (LeistungenCode, FibuKonto, FirmaId) VALUES (100600, 3400, 1)")
         Dim intLeistungenId = CInt(Wert("SELECT LeistungenId FROM mLeistungen WHERE LeistungenCode = 100600"))
         Dim intMwstId = CInt(Wert("SELECT Mwstid FROM dMWST WHERE MWSTCode = 3"))
-        For Each rechnung In {(9501, "PHAROS1", "0"), (9502, "PHAROS1", "1"), (9503, "PHAROS2", "0")}
-            Sql("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, BuchungFibu) SELECT @p0, ProjekteId, '1', @p1, 108.1, @p2 FROM mProjekte WHERE ProjekteCode = @p3",
-                rechnung.Item1, #3/1/2024#, rechnung.Item3, rechnung.Item2)
+        For Each rechnung In {(9501, "PHAROS1"), (9502, "PHAROS1"), (9503, "PHAROS2")}
             Sql("INSERT INTO mRapporte (LeistungenId, FakturenNummer, RapporteDatum, Anzahl, LeistungenFaktor, AnsatzBetrag, ProAnzahl, MWSTId, ProjekteId) SELECT @p0, @p1, @p2, 1, 1, 100, 1, @p3, ProjekteId FROM mProjekte WHERE ProjekteCode = @p4",
                 intLeistungenId, rechnung.Item1, #3/1/2024#, intMwstId, rechnung.Item2)
         Next
@@ -249,6 +230,19 @@ Public Class ExportTests
         Assert.DoesNotContain("9503;", strFakturen)
         Assert.Equal("1", CStr(Wert("SELECT BuchungFibu FROM mRechnung WHERE FakturenNummer = 9501")))
         Assert.Equal("0", CStr(Wert("SELECT BuchungFibu FROM mRechnung WHERE FakturenNummer = 9503")))
+    End Sub
+
+    ''' <summary>Seeds project Code1 of the logged-in firm and Code2 of firm 2, with invoices Nr+1
+    ''' (open) and Nr+2 (booked) of the first and Nr+3 (open) of the second.</summary>
+    Private Sub RechnungenZweierFirmen(strCode As String, intNr As Integer, dblBetrag As Double)
+        Sql("DELETE FROM mRechnung WHERE FakturenNummer IN (@p0, @p1, @p2)", intNr + 1, intNr + 2, intNr + 3)
+        Sql("DELETE FROM mProjekte WHERE ProjekteCode IN (@p0, @p1)", strCode & "1", strCode & "2")
+        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Eigene', 1, '0', @p0, 1, 1001)", strCode & "1")
+        Sql("INSERT INTO mProjekte (ProjekteNummer, FirmaId, Gesperrt, ProjekteCode, AdressenId, PersonenKonto) VALUES ('Andere', 2, '0', @p0, 1, 1001)", strCode & "2")
+        For Each rechnung In {(intNr + 1, strCode & "1", "0"), (intNr + 2, strCode & "1", "1"), (intNr + 3, strCode & "2", "0")}
+            Sql("INSERT INTO mRechnung (FakturenNummer, ProjekteId, FakturenArt, FakturenDatum, FakturenBetrag, BuchungFibu) SELECT @p0, ProjekteId, '1', @p1, @p2, @p3 FROM mProjekte WHERE ProjekteCode = @p4",
+                rechnung.Item1, #3/1/2024#, dblBetrag, rechnung.Item3, rechnung.Item2)
+        Next
     End Sub
 
     ''' <summary>Runs the export handler over the number range, or over the invoices chosen one by
