@@ -522,9 +522,9 @@ Partial Public Class FrmAdmin
                     ' The flag is passed as a one-character string, "0" or "1".
                     sqlCommand.Parameters.AddWithValue("@Flag", CStr(cFlagChar))
                     sqlCommand.Parameters.AddWithValue("@UpdatedBy", gUserId)
-                    ' The timestamp is passed as text in the current culture's format, so the
-                    ' server has to convert it to the column type.
-                    sqlCommand.Parameters.AddWithValue("@UpdatedDate", Datumsstring)
+                    ' The timestamp is passed as a date, so the server's date format does not
+                    ' matter.
+                    sqlCommand.Parameters.AddWithValue("@UpdatedDate", dateAktuelleZeit)
                     sqlCommand.Parameters.AddWithValue("@VonFakNr", lVonFakNr)
                     sqlCommand.Parameters.AddWithValue("@BisFakNr", lBisFakNr)
                     sqlCommand.Parameters.AddWithValue("@FirmaId", gFirma)
