@@ -44,8 +44,8 @@ Partial Public Class FrmFakturenExportDebiTopal
         Dim strPostfach As String
         Dim intSprachId As Int32
         Dim intLandId As Int32
-        ' Assigning the date to a string converts it with the current culture. That text is later
-        ' sent as @UpdatedDate.
+        ' Assigning the date to a string converts it with the current culture. @UpdatedDate reads
+        ' it back as a date.
         Dim strHeute As String = DateTime.Today()
 
         ' This text shows in the error message below if the query fails before any row is read.
@@ -414,7 +414,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                                     myUpdateCommand.Parameters.AddWithValue("@PersonenKonto", debiNr)
                                     myUpdateCommand.Parameters.AddWithValue("@FibuKonto", strFibuNeu)
                                     myUpdateCommand.Parameters.AddWithValue("@UpdatedBy", gUserId)
-                                    myUpdateCommand.Parameters.AddWithValue("@UpdatedDate", strHeute)
+                                    myUpdateCommand.Parameters.AddWithValue("@UpdatedDate", CDate(strHeute))
                                     myUpdateCommand.Parameters.AddWithValue("@ProjekteId", intProjekteId)
                                     myUpdateCommand.ExecuteNonQuery()
                                     myUpdateCommand.Dispose()

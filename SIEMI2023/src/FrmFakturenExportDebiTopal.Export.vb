@@ -1365,7 +1365,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                                     mySqlCommand.CommandText = Sql
                                     mySqlCommand.Parameters.Clear()
                                     mySqlCommand.Parameters.AddWithValue("@UpdatedBy", gUserId)
-                                    mySqlCommand.Parameters.AddWithValue("@UpdatedDate", mydate)
+                                    mySqlCommand.Parameters.AddWithValue("@UpdatedDate", CDate(mydate))
                                     mySqlCommand.Parameters.Add("@FakturenNummer", SqlDbType.Int).Value = rFaktura
                                     mySqlCommand.ExecuteNonQuery()
                                     mySqlCommand.Dispose()
@@ -1401,7 +1401,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                         mySqlCommand.CommandText = Sql
                         mySqlCommand.Parameters.Clear()
                         mySqlCommand.Parameters.AddWithValue("@UpdatedBy", gUserId)
-                        mySqlCommand.Parameters.AddWithValue("@UpdatedDate", mydate)
+                        mySqlCommand.Parameters.AddWithValue("@UpdatedDate", CDate(mydate))
                         mySqlCommand.Parameters.Add("@FakturenNummer", SqlDbType.Int).Value = rFaktura
                         mySqlCommand.ExecuteNonQuery()
                         mySqlCommand.Dispose()

@@ -1219,7 +1219,7 @@ step_3:
                                 myCommandR.CommandText = strSelect
                                 myCommandR.Parameters.Clear()
                                 myCommandR.Parameters.AddWithValue("@UpdatedBy", gUserId)
-                                myCommandR.Parameters.AddWithValue("@UpdatedDate", dtmRechnningsdatum)
+                                myCommandR.Parameters.AddWithValue("@UpdatedDate", CDate(dtmRechnningsdatum))
                                 myCommandR.Parameters.Add("@FakturenNummer", SqlDbType.Int).Value = intFakturaNr
                                 myCommandR.ExecuteNonQuery()
                                 myCommandR.Dispose()
@@ -1236,7 +1236,7 @@ step_3:
                                 myCommandR.CommandText = strSelect
                                 myCommandR.Parameters.Clear()
                                 myCommandR.Parameters.AddWithValue("@UpdatedBy", gUserId)
-                                myCommandR.Parameters.AddWithValue("@UpdatedDate", dtmRechnningsdatum)
+                                myCommandR.Parameters.AddWithValue("@UpdatedDate", CDate(dtmRechnningsdatum))
                                 myCommandR.Parameters.Add("@FakturenNummer", SqlDbType.Int).Value = intFakturaNr
                                 myCommandR.ExecuteNonQuery()
                                 myCommandR.Dispose()

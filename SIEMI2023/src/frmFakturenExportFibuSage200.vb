@@ -1108,7 +1108,7 @@ err_Renamed:
                             strSql = "UPDATE mRechnung Set BuchungFibu = '1', UpdatedBy = @UpdatedBy, UpdatedDate = @UpdatedDate Where FakturenNummer = @FakturenNummer"
                             cmd.Parameters.Clear()
                             cmd.Parameters.AddWithValue("@UpdatedBy", gUserId)
-                            cmd.Parameters.AddWithValue("@UpdatedDate", strDatum)
+                            cmd.Parameters.AddWithValue("@UpdatedDate", CDate(strDatum))
                             cmd.Parameters.AddWithValue("@FakturenNummer", PKKintFakturenNummer)
 
                             Try
@@ -1133,7 +1133,7 @@ err_Renamed:
                         strSql = "UPDATE mRechnung Set BuchungFibu = '1', UpdatedBy = @UpdatedBy, UpdatedDate = @UpdatedDate Where FakturenNummer = @FakturenNummer"
                         cmd.Parameters.Clear()
                         cmd.Parameters.AddWithValue("@UpdatedBy", gUserId)
-                        cmd.Parameters.AddWithValue("@UpdatedDate", strDatum)
+                        cmd.Parameters.AddWithValue("@UpdatedDate", CDate(strDatum))
                         cmd.Parameters.AddWithValue("@FakturenNummer", PKKintFakturenNummer)
 
                         Try

@@ -435,8 +435,8 @@ Public Class FrmRapStdAnp
                     If TxtRapZusatz.Text.Trim.Length > 0 Then
                         ConvCmd.Parameters.AddWithValue("@Jahr", TxtRapZusatz.Text.Trim)
                     End If
-                    ConvCmd.Parameters.AddWithValue("@VonDatum", CStr(DtpVonDat.Value))
-                    ConvCmd.Parameters.AddWithValue("@BisDatum", CStr(DtpBisDat.Value))
+                    ConvCmd.Parameters.AddWithValue("@VonDatum", DtpVonDat.Value)
+                    ConvCmd.Parameters.AddWithValue("@BisDatum", DtpBisDat.Value)
                     dr4 = ConvCmd.ExecuteReader
                     While dr4.Read
                         If dr4.IsDBNull(0) = False Then
@@ -475,7 +475,7 @@ Public Class FrmRapStdAnp
                             ConvCmd.Parameters.Clear()
                             ConvCmd.Parameters.AddWithValue("@AnsatzNeu", FncRemoveFormatControl(TxtAnsatzNeu.Text))
                             ConvCmd.Parameters.AddWithValue("@UpdatedBy", ModuleVariablen.gUserId)
-                            ConvCmd.Parameters.AddWithValue("@UpdatedDate", varDatum)
+                            ConvCmd.Parameters.AddWithValue("@UpdatedDate", CDate(varDatum))
                             ConvCmd.Parameters.AddWithValue("@RapporteId", strAktive(i))
                             ConvCmd.ExecuteNonQuery()
                         Catch ex
