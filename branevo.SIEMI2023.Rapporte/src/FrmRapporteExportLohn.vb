@@ -312,9 +312,9 @@ Fortsetzen:
                 Dim cmdMitarbeiter2 As New SqlClient.SqlCommand
                 sql = "SELECT MitarbeiterId FROM mMitarbeiter "
                 ' Inclusive string comparison of Kurzzeichen under the database collation, so
-                ' every code sorting between the two selections is included, not only the listed
-                ' ones.
-                sql = sql & " WHERE Kurzzeichen >= @vonMit AND  Kurzzeichen <= @bisMit "
+                ' every code of this company sorting between the two selections is included, not
+                ' only the listed ones.
+                sql = sql & " WHERE Kurzzeichen >= @vonMit AND  Kurzzeichen <= @bisMit AND FirmaId = @FirmaId "
                 If cbMonatsloehne.Checked = True And cbStundenloehne.Checked = True Then
                     sql = sql & " AND (Monatslohn ='1' OR Stundenlohn ='1') "
                 ElseIf cbMonatsloehne.Checked Then
@@ -328,6 +328,7 @@ Fortsetzen:
                     cmdMitarbeiter2.CommandType = CommandType.Text
                     cmdMitarbeiter2.Parameters.Add("@vonMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = cmbVonMit.Text.Trim
                     cmdMitarbeiter2.Parameters.Add("@bisMit", SqlDbType.VarChar, 6, "Kurzzeichen").Value = cmbBisMit.Text.Trim
+                    cmdMitarbeiter2.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                     Dim drMitarbeiter2 As SqlClient.SqlDataReader
                     drMitarbeiter2 = cmdMitarbeiter2.ExecuteReader()
                     strMitarbeiterIds = ""

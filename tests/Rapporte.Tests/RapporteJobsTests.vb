@@ -60,6 +60,19 @@ Public Class RapporteJobsTests
     End Sub
 
     <Fact>
+    Public Sub Lohnexport_liest_nur_die_Mitarbeiter_dieser_Firma()
+        Dim objFirma As New Firma()
+        Firma.Sql("UPDATE mFirma2012 SET Lohnartenschluessel_m = 1000 WHERE Version = 2020")
+        ' The other company's employee has the same code, so it lies in the chosen range.
+        Firma.Sql("INSERT INTO mMitarbeiter (MitarbeiterId, FirmaId, AdressenId, Kurzzeichen, Status, Stundenlohn, Monatslohn, Personalnummer) VALUES (2, 2, 1, 'ADMIN', '0', 0, 1, 7)")
+        Firma.Rapport(1, 1, 1, 4, 150, 0)
+        Firma.Rapport(2, 1, 1, 2, 150, 0)
+        Firma.Sql("UPDATE mRapporte SET MitarbeiterId = 2 WHERE RapporteId = 2")
+        Assert.Equal("0,1000,4,,,,,,", Lohnexport())
+        Assert.Equal(1, CInt(Firma.Wert("SELECT COUNT(*) FROM mRapporte WHERE LohnFlag = '1'")))
+    End Sub
+
+    <Fact>
     Public Sub Kopieren_zeigt_den_Mitarbeiter_der_Quelle()
         Dim objFirma As New Firma()
         gRapporteKurzzF = "ADMIN" : gRapporteNrF = "20260105"
