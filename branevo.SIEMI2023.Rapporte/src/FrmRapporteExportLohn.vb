@@ -611,7 +611,7 @@ Fortsetzen:
                         'Transfer der Lohndaten vermerken in Firma
                         Try
                             sql = "UPDATE mFirma2012 Set LohnDatumAbrechnung = @LohnDatum "
-                            sql = sql & "where Version = @Version"
+                            sql = sql & "where Version = @Version AND FirmaId = @FirmaId"
 
                             Try
                                 cmdMitarbeiter.Connection = connMitarbeiter
@@ -620,6 +620,7 @@ Fortsetzen:
                                 ' statements; this statement does not reference them.
                                 cmdMitarbeiter.Parameters.AddWithValue("@LohnDatum", " " & CStr(dtpBisDat.Value))
                                 cmdMitarbeiter.Parameters.AddWithValue("@Version", gVersionDB)
+                                cmdMitarbeiter.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                                 cmdMitarbeiter.ExecuteNonQuery()
                                 cmdMitarbeiter.Dispose()
                             Catch ex As SqlClient.SqlException

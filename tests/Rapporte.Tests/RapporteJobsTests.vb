@@ -73,6 +73,16 @@ Public Class RapporteJobsTests
     End Sub
 
     <Fact>
+    Public Sub Lohnexport_vermerkt_das_Transferdatum_nur_bei_dieser_Firma()
+        Dim objFirma As New Firma()
+        Firma.Sql("UPDATE mFirma2012 SET Lohnartenschluessel_m = 1000 WHERE Version = 2020")
+        Firma.Sql("INSERT INTO mFirma2012 (Firma2012Id, FirmaId, FirmaName, Version) VALUES (3, 2, 'Andere', 2020)")
+        Firma.Rapport(1, 1, 1, 4, 150, 0)
+        Lohnexport()
+        Assert.Equal(DBNull.Value, Firma.Wert("SELECT LohnDatumAbrechnung FROM mFirma2012 WHERE FirmaId = 2"))
+    End Sub
+
+    <Fact>
     Public Sub Kopieren_zeigt_den_Mitarbeiter_der_Quelle()
         Dim objFirma As New Firma()
         gRapporteKurzzF = "ADMIN" : gRapporteNrF = "20260105"
