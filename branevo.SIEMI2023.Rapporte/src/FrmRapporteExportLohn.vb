@@ -502,18 +502,18 @@ Fortsetzen:
                                         ' third field, true in the fourth; both forms have nine
                                         ' fields. Both code ranges build the same line.
                                         If bolMSSP Then
-                                            ' myVTotal is a Double concatenated with the current
-                                            ' culture's number format, so the decimal separator
-                                            ' follows the user's locale.
-                                            myFirma = tmpMDat & "," & intMDat & ",," & myVTotal & ",,,,,"
+                                            ' myVTotal is written with the invariant culture's
+                                            ' number format, so the decimal separator is a point
+                                            ' whatever the user's locale.
+                                            myFirma = tmpMDat & "," & intMDat & ",," & myVTotal.ToString(Globalization.CultureInfo.InvariantCulture) & ",,,,,"
                                         Else
-                                            myFirma = tmpMDat & "," & intMDat & "," & myVTotal & ",,,,,,"
+                                            myFirma = tmpMDat & "," & intMDat & "," & myVTotal.ToString(Globalization.CultureInfo.InvariantCulture) & ",,,,,,"
                                         End If
                                     Else
                                         If bolMSSP Then
-                                            myFirma = tmpMDat & "," & intMDat & ",," & myVTotal & ",,,,,"
+                                            myFirma = tmpMDat & "," & intMDat & ",," & myVTotal.ToString(Globalization.CultureInfo.InvariantCulture) & ",,,,,"
                                         Else
-                                            myFirma = tmpMDat & "," & intMDat & "," & myVTotal & ",,,,,,"
+                                            myFirma = tmpMDat & "," & intMDat & "," & myVTotal.ToString(Globalization.CultureInfo.InvariantCulture) & ",,,,,,"
                                         End If
 
                                     End If
@@ -560,15 +560,15 @@ Fortsetzen:
                         'letzten Datensatz exportieren
                         If intMLeistungenCode < 400000 Or intMLeistungenCode >= 900000 Then
                             If bolMSSP Then
-                                myFirma = tmpMDat & "," & intMDat & ",," & myVTotal & ",,,,,"
+                                myFirma = tmpMDat & "," & intMDat & ",," & myVTotal.ToString(Globalization.CultureInfo.InvariantCulture) & ",,,,,"
                             Else
-                                myFirma = tmpMDat & "," & intMDat & "," & myVTotal & ",,,,,,"
+                                myFirma = tmpMDat & "," & intMDat & "," & myVTotal.ToString(Globalization.CultureInfo.InvariantCulture) & ",,,,,,"
                             End If
                         Else
                             If bolMSSP Then
-                                myFirma = tmpMDat & "," & intMDat & ",," & myVTotal & ",,,,,"
+                                myFirma = tmpMDat & "," & intMDat & ",," & myVTotal.ToString(Globalization.CultureInfo.InvariantCulture) & ",,,,,"
                             Else
-                                myFirma = tmpMDat & "," & intMDat & "," & myVTotal & ",,,,,,"
+                                myFirma = tmpMDat & "," & intMDat & "," & myVTotal.ToString(Globalization.CultureInfo.InvariantCulture) & ",,,,,,"
                             End If
 
                         End If

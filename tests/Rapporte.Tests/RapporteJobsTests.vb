@@ -83,6 +83,20 @@ Public Class RapporteJobsTests
     End Sub
 
     <Fact>
+    Public Sub Lohnexport_schreibt_Dezimalstellen_mit_Punkt_in_jeder_Sprache()
+        Dim objFirma As New Firma()
+        Firma.Sql("UPDATE mFirma2012 SET Lohnartenschluessel_m = 1000 WHERE Version = 2020")
+        Firma.Rapport(1, 1, 1, 1.5, 150, 0)
+        Dim objKultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Assert.Equal("0,1000,1.5,,,,,,", Lohnexport())
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = objKultur
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Kopieren_zeigt_den_Mitarbeiter_der_Quelle()
         Dim objFirma As New Firma()
         gRapporteKurzzF = "ADMIN" : gRapporteNrF = "20260105"
