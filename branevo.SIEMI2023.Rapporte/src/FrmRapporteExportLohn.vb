@@ -618,7 +618,7 @@ Fortsetzen:
                                 cmdMitarbeiter.CommandText = sql
                                 ' The command still holds @vonDat and @bisDat from the earlier
                                 ' statements; this statement does not reference them.
-                                cmdMitarbeiter.Parameters.AddWithValue("@LohnDatum", " " & CStr(dtpBisDat.Value))
+                                cmdMitarbeiter.Parameters.AddWithValue("@LohnDatum", dtpBisDat.Value)
                                 cmdMitarbeiter.Parameters.AddWithValue("@Version", gVersionDB)
                                 cmdMitarbeiter.Parameters.Add("@FirmaId", SqlDbType.Int, 4, "FirmaId").Value = gFirma
                                 cmdMitarbeiter.ExecuteNonQuery()
