@@ -371,6 +371,7 @@ Partial Public Class FrmFakturenExportDebiTopal
         Dim intKundenId As Integer
         Dim bolRegelAusfuehren As Boolean
         Dim strPKNummer As String
+        Dim bolAlleOk As Boolean = True
 
         bolContinue = True
         Cursor = Cursors.AppStarting
@@ -486,8 +487,9 @@ Partial Public Class FrmFakturenExportDebiTopal
 
                 While NewCmdRdr.Read()
                     ' Each row starts with the flag set again, so a failure or a Cancel on one
-                    ' project does not stop the rows after it. The returned value reflects only
-                    ' the last row processed.
+                    ' project does not stop the rows after it. bolAlleOk keeps the failure, so
+                    ' the function returns False when any row failed or was cancelled.
+                    bolAlleOk = bolAlleOk And bolContinue
                     bolContinue = True
                     ' Column positions follow the invoice queries: 2 is ProjekteId, 3
                     ' ProjekteCode, 4 PersonenKonto and 5 FibuKonto.
@@ -626,6 +628,7 @@ Partial Public Class FrmFakturenExportDebiTopal
                         End If
                     End If
                 End While
+                bolContinue = bolContinue And bolAlleOk
                 RichTextBox1.Text += "Überprüfung der " & gProjektBezeichnungMZ & " abgeschlossen!" & vbLf & vbLf
 
                 mySqlComm.Dispose()

@@ -232,6 +232,32 @@ Public Class ExportTests
         Assert.Equal("0", CStr(Wert("SELECT BuchungFibu FROM mRechnung WHERE FakturenNummer = 9503")))
     End Sub
 
+    ''' <summary>
+    ''' The Topal debtor check over two invoices: the question to create the first one's missing
+    ''' debtor is cancelled, the second one's debtor is updated; the check reports the failure.
+    ''' </summary>
+    <Fact>
+    Public Sub TopalPruefungMeldetAbbruchVorDemLetztenDebitor()
+        Anmelden()
+        RechnungenZweierFirmen("TOPALPK", 9700, 540)
+        Sql("UPDATE mProjekte SET FirmaId = 1 WHERE ProjekteCode = 'TOPALPK2'")
+
+        Using frm As New FrmFakturenExportDebiTopal, timer As New Timer With {.Interval = 300}
+            Feld(Of Control)(frm, "TxtId").Text = "Mandant1"
+            Feld(Of Control)(frm, "TxtUser").Text = "admin"
+            Feld(Of Control)(frm, "TxtZahlBed").Text = "30"
+            Assert.True(frm.TopalMandantOeffnen())
+            Assert.True(frm.TopalDebitorErstellen(CInt(Wert("SELECT ProjekteId FROM mProjekte WHERE ProjekteCode = 'TOPALPK2'")), "1100") > 0)
+
+            Feld(Of Control)(frm, "CmbVonFakNr").Text = "9701"
+            Feld(Of Control)(frm, "CmbBisFakNr").Text = "9703"
+            frm.GetType().GetField("strAuswahlFakturen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, "")
+            AddHandler timer.Tick, Sub() Application.OpenForms.Cast(Of Form).ToList().ForEach(Sub(f) f.DialogResult = DialogResult.Cancel)
+            timer.Start()
+            Assert.False(frm.PKTesten(False, "1100"))
+        End Using
+    End Sub
+
     ''' <summary>Seeds project Code1 of the logged-in firm and Code2 of firm 2, with invoices Nr+1
     ''' (open) and Nr+2 (booked) of the first and Nr+3 (open) of the second.</summary>
     Private Sub RechnungenZweierFirmen(strCode As String, intNr As Integer, dblBetrag As Double)
