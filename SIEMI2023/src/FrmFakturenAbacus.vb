@@ -1388,9 +1388,9 @@ L1:
                                             dblRapportbetrag = dblLEISTUNGANZAHL * dblLEISTUNGFAKTOR * dblRAPPORTEINHEIT * (100 - dblRAPPORTRABATT) / 100
                                         Case 600000 To 699999
                                             dblRapportbetrag = dblLEISTUNGANZAHL * dblLEISTUNGFAKTOR * dblRAPPORTEINHEIT * (100 - dblRAPPORTRABATT) / 100
-                                        Case 700000 To 700100
+                                        Case 700000 To 700199
                                             dblRapportbetrag = dblLEISTUNGANZAHL
-                                        Case 700200 To 700400
+                                        Case 700200 To 700499
                                             dblRapportbetrag = -dblLEISTUNGANZAHL
                                         Case 800000 To 899999
                                             If strDokCode = "2" Then

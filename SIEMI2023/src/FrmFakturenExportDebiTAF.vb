@@ -1493,10 +1493,10 @@ errorhandler1:
                                             Case 600000 To 699999
                                                 '(Skontokto / Bestandeskto / Auschussverrechnung)
                                                 dblBetragOP = ianzahl * dblFaktor1 * dblAnsatzKorrR * (100 - dblAnsatzKorrRab) / 100
-                                            Case 700000 To 700100
+                                            Case 700000 To 700199
                                                 '(Bestandeskonten)
                                                 dblBetragOP = ianzahl
-                                            Case 700200 To 700400
+                                            Case 700200 To 700499
                                                 '(Bestandeskonten)
                                                 dblBetragOP = -ianzahl
                                             Case 800000 To 899999

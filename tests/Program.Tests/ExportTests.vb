@@ -258,6 +258,50 @@ Public Class ExportTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The TAF and Abacus debtor exports book a surcharge (service code 700150) with its amount on
+    ''' its own account beside the hours' account.
+    ''' </summary>
+    <Fact>
+    Public Sub TafUndAbacusBuchenDenZuschlagAufSeinKonto()
+        Dim strOrdner As String = Path.Combine(Path.GetTempPath(), "siemi-program-tests-zuschlag") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(strOrdner)
+        For Each strDatei In {"ExportSIEMI.TAF", "xml-kunden.txt", "xml-belege.txt"}
+            If File.Exists(strOrdner & strDatei) Then File.Delete(strOrdner & strDatei)
+        Next
+
+        Anmelden()
+        gLeitWaehrung = "CHF"
+        Sql("DELETE FROM mRapporte WHERE FakturenNummer = 9601")
+        Sql("DELETE FROM mLeistungen WHERE LeistungenCode IN (100700, 700150)")
+        Sql("UPDATE mAdressen SET Suchschluessel = 'MUSTER', FAdressenId = '1001', PLZ = '8000', Ort = 'Zürich' WHERE AdressenId = 1")
+        RechnungenZweierFirmen("ZUSCHLAG", 9600, 162.15)
+        Sql("INSERT INTO mLeistungen (LeistungenCode, FibuKonto, FirmaId) VALUES (100700, 3400, 1), (700150, 3200, 1)")
+        For Each rapport In {(100700, 100), (700150, 50)}
+            Sql("INSERT INTO mRapporte (LeistungenId, FakturenNummer, RapporteDatum, Anzahl, LeistungenFaktor, AnsatzBetrag, ProAnzahl, MWSTId, ProjekteId) " &
+                "SELECT LeistungenId, 9601, @p0, @p1, 1, 1, 1, (SELECT Mwstid FROM dMWST WHERE MWSTCode = 3), (SELECT ProjekteId FROM mProjekte WHERE ProjekteCode = 'ZUSCHLAG1') FROM mLeistungen WHERE LeistungenCode = @p2",
+                #3/1/2024#, rapport.Item2, rapport.Item1)
+        Next
+
+        Using frm As New FrmFakturenExportDebiTAF
+            Feld(Of Control)(frm, "TxtOrdner").Text = strOrdner
+            Feld(Of Control)(frm, "TxtFibuKontoDebi").Text = "1100"
+            Feld(Of Control)(frm, "TxtKontoMwst").Text = "2200"
+            Feld(Of Control)(frm, "TxtZahlBed").Text = "30"
+            Feld(Of Control)(frm, "CmbVonFakNr").Text = "9601"
+            Feld(Of Control)(frm, "CmbBisFakNr").Text = "9601"
+            ExportMitJa(frm, "BtnOK_Click")
+        End Using
+        Sql("UPDATE mRechnung SET BuchungFibu = '0' WHERE FakturenNummer = 9601")
+        Using frm As New FrmFakturenAbacus
+            Feld(Of Control)(frm, "TxtOrdner").Text = strOrdner
+            ExportMitJa(frm, "BtnOK_Click", "9601")
+        End Using
+
+        Assert.Contains("{Bk AccId=3200 ", File.ReadAllText(strOrdner & "ExportSIEMI.TAF"))
+        Assert.Contains("<CreditAccount>3200</CreditAccount>", File.ReadAllText(strOrdner & "xml-belege.txt"))
+    End Sub
+
     ''' <summary>Seeds project Code1 of the logged-in firm and Code2 of firm 2, with invoices Nr+1
     ''' (open) and Nr+2 (booked) of the first and Nr+3 (open) of the second.</summary>
     Private Sub RechnungenZweierFirmen(strCode As String, intNr As Integer, dblBetrag As Double)
