@@ -488,7 +488,7 @@ L1:
                 xmlWriter.WriteEndElement()
                 xmlWriter.WriteEndElement()
 
-                strSql = "Select mProjekte.PersonenKonto,mProjekte.ProjekteCode,mProjekte.ProjekteNummer, mAdressen.Suchschluessel From mProjekte inner Join mAdressen on mProjekte.AdressenId=mAdressen.AdressenId "
+                strSql = "Select mProjekte.PersonenKonto,mProjekte.ProjekteCode,mProjekte.ProjekteNummer, mAdressen.Suchschluessel, mProjekte.WaehrungId From mProjekte inner Join mAdressen on mProjekte.AdressenId=mAdressen.AdressenId "
                 strSql = strSql & " where mProjekte.ProjekteId in (" & strProjektId & ")"
 
                 Try
@@ -525,6 +525,12 @@ L1:
                             strFaktDate = ""
                         End If
                         strFaktDate = RechnungsAdresseLesen(strFaktDate)
+
+                        If Not myReader.IsDBNull(4) Then
+                            intWaehrungId = myReader.GetInt32(4)
+                        Else
+                            intWaehrungId = 0
+                        End If
 
                         RichTextBox1.Text = RichTextBox1.Text & "Start Adresse " & strFaktDate
 

@@ -302,6 +302,34 @@ Public Class ExportTests
         Assert.Contains("<CreditAccount>3200</CreditAccount>", File.ReadAllText(strOrdner & "xml-belege.txt"))
     End Sub
 
+    ''' <summary>
+    ''' The Abacus debtor export writes the customer of a project kept in euros with EUR as its
+    ''' currency.
+    ''' </summary>
+    <Fact>
+    Public Sub AbacusKundeInDerWaehrungDesProjekts()
+        Dim strOrdner As String = Path.Combine(Path.GetTempPath(), "siemi-program-tests-abacus") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(strOrdner)
+        For Each strDatei In {"xml-kunden.txt", "xml-belege.txt"}
+            If File.Exists(strOrdner & strDatei) Then File.Delete(strOrdner & strDatei)
+        Next
+
+        Anmelden()
+        gLeitWaehrung = "CHF"
+        Sql("DELETE FROM mWaehrung WHERE WaehrungId = 2")
+        Sql("INSERT INTO mWaehrung (WaehrungId, FirmaId, Code, Faktor, WaehrungFlag) VALUES (2, 1, 'EUR', 0.9, 0)")
+        Sql("UPDATE mAdressen SET Suchschluessel = 'MUSTER', FAdressenId = '1001', PLZ = '8000', Ort = 'Zürich' WHERE AdressenId = 1")
+        RechnungenZweierFirmen("ABAEUR", 9800, 540)
+        Sql("UPDATE mProjekte SET WaehrungId = 2 WHERE ProjekteCode = 'ABAEUR1'")
+
+        Using frm As New FrmFakturenAbacus
+            Feld(Of Control)(frm, "TxtOrdner").Text = strOrdner
+            ExportMitJa(frm, "BtnOK_Click", "9801")
+        End Using
+
+        Assert.Contains("<Currency>EUR</Currency>", File.ReadAllText(strOrdner & "xml-kunden.txt"))
+    End Sub
+
     ''' <summary>Seeds project Code1 of the logged-in firm and Code2 of firm 2, with invoices Nr+1
     ''' (open) and Nr+2 (booked) of the first and Nr+3 (open) of the second.</summary>
     Private Sub RechnungenZweierFirmen(strCode As String, intNr As Integer, dblBetrag As Double)
