@@ -1177,9 +1177,9 @@ error_handler:
                                                     dblTotalLeistung = dblAnzahl * dblLeistungsFaktor * dblProzent * (100 - dblProzentMwst) / 100
                                                 Case 600000 To 699999
                                                     dblTotalLeistung = dblAnzahl * dblLeistungsFaktor * dblProzent * (100 - dblProzentMwst) / 100
-                                                Case 700000 To 700100
+                                                Case 700000 To 700199
                                                     dblTotalLeistung = dblAnzahl
-                                                Case 700200 To 700400
+                                                Case 700200 To 700499
                                                     dblTotalLeistung = -dblAnzahl
                                                 Case 800000 To 899999
                                                     dblTotalLeistung = -dblAnzahl * dblLeistungsFaktor * dblProzent * (100 - dblProzentMwst) / 100

@@ -861,7 +861,7 @@ err_Renamed:
 
                                 ' The line amount depends on the code range. 100000–399999:
                                 ' quantity * factor * rate. 400000–699999: quantity * factor.
-                                ' 700000–700100: quantity. 700200–700400: minus quantity.
+                                ' 700000–700199: quantity. 700200–700499: minus quantity.
                                 ' 800000–899999: minus quantity * factor. 900000–999999 and any
                                 ' other code: zero.
                                 Select Case lngLeistungenId
@@ -871,9 +871,9 @@ err_Renamed:
                                         dblLeistungenFibuKonto = dblRapporteAnzahl * dblLeistungenFaktor
                                     Case 600000 To 699999 'Anlagen
                                         dblLeistungenFibuKonto = dblRapporteAnzahl * dblLeistungenFaktor
-                                    Case 700000 To 700100 'Stundenentschädigung
+                                    Case 700000 To 700199 'Stundenentschädigung
                                         dblLeistungenFibuKonto = dblRapporteAnzahl
-                                    Case 700200 To 700400 'Unkostenspesen, Essensspesen, Pauschalspesen
+                                    Case 700200 To 700499 'Unkostenspesen, Essensspesen, Pauschalspesen
                                         dblLeistungenFibuKonto = -dblRapporteAnzahl
                                     Case 800000 To 899999 'Ertrag
                                         dblLeistungenFibuKonto = -dblRapporteAnzahl * dblLeistungenFaktor

@@ -259,14 +259,14 @@ Public Class ExportTests
     End Sub
 
     ''' <summary>
-    ''' The TAF and Abacus debtor exports book a surcharge (service code 700150) with its amount on
-    ''' its own account beside the hours' account.
+    ''' The TAF, Abacus and Buspro debtor exports and the Sage 200 ledger export book a surcharge
+    ''' (service code 700150) with its amount on its own account beside the hours' account.
     ''' </summary>
     <Fact>
-    Public Sub TafUndAbacusBuchenDenZuschlagAufSeinKonto()
+    Public Sub ExporteBuchenDenZuschlagAufSeinKonto()
         Dim strOrdner As String = Path.Combine(Path.GetTempPath(), "siemi-program-tests-zuschlag") & Path.DirectorySeparatorChar
         Directory.CreateDirectory(strOrdner)
-        For Each strDatei In {"ExportSIEMI.TAF", "xml-kunden.txt", "xml-belege.txt"}
+        For Each strDatei In {"ExportSIEMI.TAF", "xml-kunden.txt", "xml-belege.txt", "ExportSIEMI_Buspro.txt", "Buchungen_SIEMI_Sage200.txt"}
             If File.Exists(strOrdner & strDatei) Then File.Delete(strOrdner & strDatei)
         Next
 
@@ -297,9 +297,25 @@ Public Class ExportTests
             Feld(Of Control)(frm, "TxtOrdner").Text = strOrdner
             ExportMitJa(frm, "BtnOK_Click", "9601")
         End Using
+        Sql("UPDATE mRechnung SET BuchungFibu = '0' WHERE FakturenNummer = 9601")
+        Using frm As New FrmFakturenExportDebiBuspro
+            Feld(Of Control)(frm, "TxtOrdner").Text = strOrdner
+            Feld(Of Control)(frm, "TxtZahlBed1").Text = "30"
+            ExportMitJa(frm, "BtnOK_Click", "9601")
+        End Using
+        Sql("UPDATE mRechnung SET BuchungFibu = '0' WHERE FakturenNummer = 9601")
+        Using frm As New frmFakturenExportFibuSage200
+            Feld(Of Control)(frm, "txtOrdner").Text = strOrdner
+            Feld(Of Control)(frm, "txtFibuKontoDebi").Text = "1100"
+            Feld(Of Control)(frm, "cmbVonFakNr").Text = "9601"
+            Feld(Of Control)(frm, "cmbBisFakNr").Text = "9601"
+            ExportMitJa(frm, "btnOK_Click")
+        End Using
 
         Assert.Contains("{Bk AccId=3200 ", File.ReadAllText(strOrdner & "ExportSIEMI.TAF"))
         Assert.Contains("<CreditAccount>3200</CreditAccount>", File.ReadAllText(strOrdner & "xml-belege.txt"))
+        Assert.Contains("3200<CR>" & vbCr & "50<CR>", File.ReadAllText(strOrdner & "ExportSIEMI_Buspro.txt"))
+        Assert.Contains("3200", File.ReadAllLines(strOrdner & "Buchungen_SIEMI_Sage200.txt"))
     End Sub
 
     ''' <summary>
