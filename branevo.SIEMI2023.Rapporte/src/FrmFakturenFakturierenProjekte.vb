@@ -1123,7 +1123,8 @@ LoadSettingsEnd:
             reader.Close()    'Datareader schliessen
         Catch ex As SqlClient.SqlException
             MsgBox("Fehler beim Berechnen der Zwischentotale: " & ex.Message, MsgBoxStyle.Critical, "SIEMI Fehlermeldung")
-            bolok = False
+            connection.Close()
+            Return False    'Funtkion verlassen
         End Try
 
         command.Dispose() 'Verarbeitung mit command abschliessen
@@ -1758,7 +1759,7 @@ LoadSettingsEnd:
             commandRap.Dispose() 'Verarbeitung abschliessen
 
             ' RapporteId im zuletzt gespeicherten Eintrag zurückgeben 
-            strSql = "Select RapporteId from mRapporte Where"
+            strSql = "Select Top 1 RapporteId from mRapporte Where"
             strSql = strSql & " RapporteNummer = '1'"
             strSql = strSql & " AND MitarbeiterId = @MitarbeiterId2 "
             strSql = strSql & " AND LeistungenId = @LeistungenId2 "

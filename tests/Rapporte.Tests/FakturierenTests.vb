@@ -49,6 +49,21 @@ Public Class FakturierenTests
     End Sub
 
     ''' <summary>
+    ''' The same special line (service 2, the small-expense flat rate of project 1) saved twice in one
+    ''' second, as the per-report invoicing loop can: each save returns its own report, the newer one last.
+    ''' </summary>
+    <Fact>
+    Public Sub Spezialleistung_gibt_ihren_eigenen_Rapport_zurueck()
+        Dim objFirma As New Firma()
+        Dim frm As New FrmFakturenFakturierenProjekte With {.strJahr = ""}
+        ' Both saves start early in a second, so they carry the same time stamp.
+        Do While Date.Now.Millisecond > 300 : Threading.Thread.Sleep(10) : Loop
+        Dim intErste As Integer = CInt(Firma.Aufruf(frm, "SpezialleistungenSpeichern", Date.Today, 1, 2, 1.0, 5.0, 1))
+        Assert.Equal(intErste + 1, CInt(Firma.Aufruf(frm, "SpezialleistungenSpeichern", Date.Today, 1, 2, 1.0, 5.0, 1)))
+        frm.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' Invoicing open work closed with the start of its number range cleared: it closes, and the
     ''' range is kept as 0 to 0.
     ''' </summary>
