@@ -83,6 +83,7 @@ Partial Public Class FrmFakturenBearbeiten
         Dim strIBAN1 As String
         Dim strLand As String
         Dim strLandCode As String
+        Dim strFirmaLandCode As String
         Dim strBetrag As String
 
         Dim intAnzahl As Integer
@@ -253,7 +254,8 @@ Partial Public Class FrmFakturenBearbeiten
 
                 ' Columns are read by position below, so this SELECT order fixes every index. For
                 ' example, 12 is dBank.Konto, 14 dBank.ESR1, 26 mProjekte.ProjekteID, 42
-                ' mAdressen.Hausnummer, 43 dBank.KundenHausnummer and 44 FakturenBetragFW. Add new
+                ' mAdressen.Hausnummer, 43 dBank.KundenHausnummer, 44 FakturenBetragFW and 45 the
+                ' company's country (mFirma2012.Land, through the bank lookup's @FirmaId). Add new
                 ' columns only at the end.
                 strCommand = "Select mRechnung.FakturenBetrag, mRechnung.FakturenDatum, mRechnung.BankId as FakBankId,mRechnung.WaehrungId, "
                 strCommand = strCommand & " dBank.Bank, dBank.BankPLZ, dBank.BankOrt, dBank.KundenName, "
@@ -264,7 +266,7 @@ Partial Public Class FrmFakturenBearbeiten
                 strCommand = strCommand & "mProjekte.Bemerkungen1, mProjekte.Bemerkungen2, mProjekte.ProjekteCode, mProjekte.ProjekteNummer, "
                 strCommand = strCommand & "mRechnung.DatumVon, mRechnung.DatumBis, mRechnung.FakturenNummer, mRechnung.Kommentar, "
                 strCommand = strCommand & "mRechnung.MWSTB1,mRechnung.MWSTB2,mRechnung.MWSTB3,mRechnung.MWSTB4,mRechnung.MWSTB6,mRechnung.MWSTB7,mRechnung.MWSTB9, mAdressen.Hausnummer, dBank.KundenHausnummer, "
-                strCommand = strCommand & "mRechnung.FakturenBetragFW "
+                strCommand = strCommand & "mRechnung.FakturenBetragFW, (SELECT TOP 1 Land FROM mFirma2012 WHERE FirmaId = @FirmaId AND Version = 2023) AS FirmaLand "
 
                 strCommand = strCommand & "from mRechnung "
 
@@ -284,6 +286,7 @@ Partial Public Class FrmFakturenBearbeiten
                     intWaehrungId = 0
                     strLand = ""
                     strLandCode = ""
+                    strFirmaLandCode = ""
                     ' These defaults stay in place when dBank.ESR1 or dBank.Konto is null.
                     strPostKonto1 = "+ 010005304>"
                     strIBAN1 = "00-000-0"
@@ -616,6 +619,10 @@ Partial Public Class FrmFakturenBearbeiten
                             dblBruttoBetrag1 = myReader.GetValue(44)
                         End If
 
+                        If Not myReader.IsDBNull(45) Then
+                            strFirmaLandCode = myReader.GetString(45)
+                        End If
+
                         If Not myReader.IsDBNull(35) Then
                             dblMWSTB1 = myReader.GetValue(35)
                         Else
@@ -768,17 +775,21 @@ Partial Public Class FrmFakturenBearbeiten
 
                         strQRCode += Mid(strInhalt(18), 1, 35).Trim & strB
 
-                        ' strLandCode is the country of the mAdressen row. Anything that is not
-                        ' exactly two characters, empty included, becomes CH. This one code is
-                        ' written for the creditor here and for the debtor below, and it is also
-                        ' what the LandCode field receives.
+                        ' strLandCode is the country of the mAdressen row, strFirmaLandCode the
+                        ' company's. Anything that is not exactly two characters, empty included,
+                        ' becomes CH. The company's code is written for the creditor here; the
+                        ' address's for the debtor below, and it is also what the LandCode field
+                        ' receives.
                         If strLandCode.Length <> 2 Then
                             strLandCode = "CH"
                             strLand = "Schweiz"
                         End If
+                        If strFirmaLandCode.Length <> 2 Then
+                            strFirmaLandCode = "CH"
+                        End If
 
 
-                        strQRCode += strLandCode & strB
+                        strQRCode += strFirmaLandCode & strB
 
                         ' These seven empty lines fill the ultimate creditor block, which has
                         ' seven elements and must stay empty.

@@ -101,6 +101,40 @@ Public Class FakturenTests
         Directory.Delete(strOrdner, True)
     End Sub
 
+    ''' <summary>
+    ''' The QR slip alone (Fakturen bearbeiten, EZ) of invoice 7 for a debtor in Germany: the creditor,
+    ''' the company's bank account in Zuerich, keeps the company's country CH and the debtor its DE.
+    ''' </summary>
+    <Fact>
+    Public Sub QR_Einzahlungsschein_Kreditor_im_Land_der_Firma()
+        Dim objFirma As New Firma()
+        FakturaMitZahlung()
+        Firma.Sql("INSERT INTO dBank (BankId, FirmaId, ESR, IBAN, UID, KundenName, KundenStrasse, KundenHausnummer, KundenPLZ, KundenOrt) VALUES (1, 1, '123456', 'CH4431999123000889012', 'CHE-123.456.789', 'Firma', 'Weg', '1', '8000', 'Zuerich')")
+        Firma.Sql("UPDATE mRechnung SET BankId = 1")
+        Firma.Sql("UPDATE mAdressen SET Land = 'DE', PLZ = '10115', Ort = 'Berlin' WHERE AdressenId = 1")
+        Dim strWurzel As String = Firma.Wurzel()
+        Dim strOrdner As String = Path.Combine(Path.GetTempPath(), myDB)
+        Directory.CreateDirectory(Path.Combine(strOrdner, "Vorlagen"))
+        For Each strDatei As String In {Path.Combine("branevo.SIEMI2023.Rapporte", "src", "Vorlagen", "SIEMI.DOCX"), Path.Combine("SIEMI2023", "src", "Auswertungen", "Einzahlungsschein.lst")}
+            File.Copy(Path.Combine(strWurzel, strDatei), Path.Combine(strOrdner, "Vorlagen", Path.GetFileName(strDatei)))
+        Next
+        File.WriteAllText(Path.Combine(strOrdner, "Vorlagen", "Rechnung.ini"), File.ReadAllText(Path.Combine(strWurzel, "branevo.SIEMI2023.Rapporte", "src", "Vorlagen", "Rechnung.ini")).Replace("QR=0" & vbLf & "ESR=0", "QR=1" & vbLf & "ESR=123456"))
+        ' The report lookup takes the slip from the Vorlagen folder beside the documents' path.
+        Firma.Sql("UPDATE mFirma2012 SET PfadDokumente = '" & strOrdner & "\'")
+        gstrHauptPfad = strOrdner & "\"
+        Dim frm As FrmFakturenBearbeiten = Firma.Zeigen(New FrmFakturenBearbeiten())
+        Firma.Feld(frm, "UneVonFakNr").Text = "7"
+        Firma.Feld(frm, "UneVorlage").Text = "Rechnung.ini"
+        Firma.Feld(frm, "CbEZ").Checked = True
+        Firma.MitMeldungen(Sub() Firma.Aufruf(frm, "BtnOK_Click", frm, EventArgs.Empty))
+        frm.Dispose()
+        Dim strSchein As String = File.ReadAllText(Path.Combine(strOrdner, "ADMIN", "Fakturen", "RE7EZ.PDF"))
+        Directory.Delete(strOrdner, True)
+        ' The payload's lines stand side by side in the report's text: creditor, then debtor.
+        Assert.Contains(" S Firma Weg 1 8000 Zuerich CH ", strSchein)
+        Assert.Contains(" 10115 Berlin DE QRR ", strSchein)
+    End Sub
+
     <Fact>
     Public Sub Report_Rechnung_hat_ihre_Vorlage()
         Dim strWurzel As String = Firma.Wurzel()
